@@ -1,0 +1,16 @@
+Imports System.Windows
+
+Public Class fwpNeuerSchlagBetrieb
+
+    Private Sub btCancel_Click(sender As Object, e As RoutedEventArgs) Handles btCancel.Click
+        DialogResult = False
+    End Sub
+
+    ''' <summary>
+    ''' Setting DialogResult closes the dialog and gives True to ShowDialog.
+    ''' </summary>
+    Private Sub btOK_Click(sender As Object, e As RoutedEventArgs) Handles btOK.Click
+        DialogResult = True
+    End Sub
+
+End Class

@@ -1,0 +1,55 @@
+Imports System.Windows.Controls
+Imports System.Windows.Input
+Imports Datenmodel.Buchen
+Imports Datenmodel.Produktion
+''' <summary>
+''' Every handler expects DataContext to be a vmBE, or a DetailMaster for the master-data buttons.
+''' Otherwise TryCast yields Nothing and the call throws.
+''' </summary>
+Public Class ucBE
+
+    Public Sub OnItemEdit(sender As Object, args As ExecutedRoutedEventArgs)
+        Dim tmp = TryCast(DataContext, vmBE)
+        ' CType throws if the command parameter is not a PsDetail.
+        tmp.AktuelleBeize = CType(args.Parameter, PsDetail)
+        tmp.OnBeizeEdit(False)
+    End Sub
+    Public Sub OnItemDelete(sender As Object, args As ExecutedRoutedEventArgs)
+        Dim tmp = TryCast(DataContext, vmBE)
+        tmp.AktuelleBeize = CType(args.Parameter, PsDetail)
+        tmp.OnBeizeDelete()
+    End Sub
+    Public Sub DoppelClick()
+
+        ' Unlike OnItemEdit, this does not set AktuelleBeize, so the edit acts on whatever it
+        ' already holds.
+        Dim tmp = TryCast(DataContext, vmBE)
+        tmp.OnBeizeEdit(False)
+    End Sub
+
+    Private Sub btNewSorte_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btNewSorte.Click
+        Dim tmp = TryCast(DataContext, DetailMaster)
+        tmp.OnDatenVerwalten(BuchungsBereich.Sorte)
+    End Sub
+
+    Private Sub btAddBeize_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btAddBeize.Click
+        Dim tmp = TryCast(DataContext, vmBE)
+        tmp.OnBeizeEdit(True)
+    End Sub
+
+    Private Sub btAddSorte_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btAddSorte.Click
+        Dim tmp = TryCast(DataContext, vmBE)
+        tmp.OnAddSorte()
+    End Sub
+
+    Public Sub OnItem2Delete(sender As Object, args As ExecutedRoutedEventArgs)
+        Dim tmp = TryCast(DataContext, vmBE)
+        tmp.AktuelleSortenDaten = CType(args.Parameter, VmSorteBestellung)
+        tmp.OnDelteSorte()
+    End Sub
+
+    Private Sub btNewZF_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btNewZF.Click
+        Dim tmp = TryCast(DataContext, DetailMaster)
+        tmp.OnDatenVerwalten(BuchungsBereich.Zweitfrucht)
+    End Sub
+End Class

@@ -1,0 +1,20 @@
+Imports System.Windows.Input
+Imports Datenmodel
+Imports Datenmodel.Buchen
+Imports DatenVewaltung
+Imports IXRIRIO.Interfaces
+
+Public Class ucBestellSorte
+    ''' <summary>
+    ''' Ignores the command parameter; the view model opens variety selection from its own state.
+    ''' </summary>
+    Public Sub OnItemEdit(sender As Object, args As ExecutedRoutedEventArgs)
+        Dim me1 = TryCast(Me.DataContext, VmSorteBestellung)
+        me1.OnSorten()
+    End Sub
+
+    Public Sub OnItemDelete(sender As Object, args As ExecutedRoutedEventArgs)
+
+    End Sub
+
+End Class

@@ -1,0 +1,7 @@
+''' <summary>
+''' Interaktionslogik für ucNmin.xaml
+''' </summary>
+Partial Public Class ucNmin
+    Inherits System.Windows.Controls.UserControl
+
+End Class

@@ -1,0 +1,11 @@
+Public Class ucTimeLineSatz
+
+    ''' <summary>
+    ''' Expects a VmVirtualSatz as DataContext and hands the edit on to it.
+    ''' </summary>
+    Public Sub DoppelClick()
+        Dim VS As VmVirtualSatz = TryCast(DataContext, VmVirtualSatz)
+        VS.OnBuchungEdit()
+    End Sub
+
+End Class

@@ -1,0 +1,6 @@
+''' <summary>
+''' No code-behind logic; the class pairs with the XAML view.
+''' </summary>
+Public Class ucSonstige
+
+End Class

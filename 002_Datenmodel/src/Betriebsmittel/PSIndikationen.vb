@@ -1,0 +1,106 @@
+Imports Datenmodel.Betriebsmittel.Pflanzenschutz
+Imports Datenmodel.Fachdaten
+
+Namespace Betriebsmittel
+
+    ''' <summary>
+    ''' Approved uses of plant-protection products, stored in table PSIndikation. Each use is also
+    ''' kept in its product's Indikationen list.
+    ''' </summary>
+    Public Class PsIndikationen
+        Inherits DatenMaster
+
+
+        Public Sub New(Datenmodel As Daten)
+            MyBase.New(Datenmodel)
+            HauptKlasse = True
+            Variablenname = NameOf(IndikationsListe)
+            MyType = GetType(PsIndikation)
+            _datenArt = Stuff.KeyFunktionen.UUIDArt.PSIndikation
+
+
+            Tabelle = New Datenbank.Tabelle(Me, "PSIndikation", "tblPsIndi",
+                                            New Dictionary(Of String, Datenbank.Spalte) From
+                                            {
+                                            {NameOf(PsIndikation.Id), New Datenbank.Spalte("IndNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.PSIndikation)},
+                                            {NameOf(PsIndikation.geloescht), New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Name), New Datenbank.Spalte("IndiOnline", Datenbank.DatenArt.VARCHAR(150))},
+                                            {NameOf(PsIndikation.ZulassungNr), New Datenbank.Spalte("IndNr", Datenbank.DatenArt.VARCHAR(20))},
+                                            {NameOf(PsIndikation.Regelmenge), New Datenbank.Spalte(NameOf(PsIndikation.Regelmenge), Datenbank.DatenArt.VARCHAR(255))},
+                                            {NameOf(PsIndikation.Aufwand), New Datenbank.Spalte("", Datenbank.DatenArt.LONGTEXT)},
+                                            {NameOf(PsIndikation.Wartezeit), New Datenbank.Spalte(NameOf(PsIndikation.Wartezeit), Datenbank.DatenArt.VARCHAR(3))},
+                                            {NameOf(PsIndikation.AbstandEH), New Datenbank.Spalte(NameOf(PsIndikation.AbstandEH), Datenbank.DatenArt.VARCHAR(1))},
+                                            {NameOf(PsIndikation.Datenstand), New Datenbank.Spalte(NameOf(PsIndikation.Datenstand), Datenbank.DatenArt.DATETIME)},
+                                            {NameOf(PsIndikation.ZulassungsEnde), New Datenbank.Spalte(NameOf(PsIndikation.ZulassungsEnde), Datenbank.DatenArt.DATETIME)},
+                                            {NameOf(PsIndikation.Zeitpunkt), New Datenbank.Spalte(NameOf(PsIndikation.Zeitpunkt), Datenbank.DatenArt.LONGTEXT)},
+                                            {NameOf(PsIndikation.ZeitpunktCODE), New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(30))},
+                                            {NameOf(PsIndikation.NutzCODE), New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(30))},
+                                            {NameOf(PsIndikation.EPPOcode), New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(6))},
+                                            {NameOf(PsIndikation.Zulassungsart), New Datenbank.Spalte("Zulasungsart", Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.Von), New Datenbank.Spalte("Zulasungsart", Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.Bis), New Datenbank.Spalte("Zulasungsart", Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.MaxAnwendung), New Datenbank.Spalte(NameOf(PsIndikation.MaxAnwendung), Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.MaxKultur), New Datenbank.Spalte(NameOf(PsIndikation.MaxKultur), Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.AbstandVON), New Datenbank.Spalte(NameOf(PsIndikation.AbstandVON), Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.AbstandBIS), New Datenbank.Spalte(NameOf(PsIndikation.AbstandBIS), Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.PSmittel), New Datenbank.Spalte("PSNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Pflanzenschutzmittel, "Id")},
+                                            {NameOf(PsIndikation.IndiHinweis), New Datenbank.Spalte(NameOf(PsIndikation.IndiHinweis), Datenbank.DatenArt.VARCHAR(6), Stuff.KeyFunktionen.UUIDArt.Stammdaten)},
+                                            {NameOf(PsIndikation.UnterGlas), New Datenbank.Spalte(NameOf(PsIndikation.UnterGlas), Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Beize), New Datenbank.Spalte(NameOf(PsIndikation.Beize), Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Jungpflanzen), New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Splittbar), New Datenbank.Spalte(NameOf(PsIndikation.Splittbar), Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Hoehenbezug), New Datenbank.Spalte("Höhenbezug", Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Laubwand), New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Abgelaufen), New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.AusPSMliste), New Datenbank.Spalte("AusPSMListe", Datenbank.DatenArt.BOOL)}
+                                         }, False)
+
+        End Sub
+
+        ''' <summary>
+        ''' Keyed by Id. ElementIsCreated reads it to find the earlier instance of a reloaded
+        ''' record.
+        ''' </summary>
+        Public Property IndikationsListe As New ObservableDictionary(Of Guid, PsIndikation)
+
+
+        Public Overrides Function addToMap(o2 As Object) As Object
+            Dim indikation As PsIndikation = o2
+
+
+            ' Off the dispatcher thread, the call is re-run on it so the product's list and the
+            ' map change on one thread. With no dispatcher, CheckAccess yields Nothing, the If
+            ' defaults to True, and the code runs directly.
+            If Not If(Datenmodel.Dispatcher?.CheckAccess(), True) Then Return Datenmodel.Dispatcher.Invoke(Function() addToMap(indikation))
+
+            'Liste korrigieren
+            If Not IsNothing(indikation.PSmittel) AndAlso Not indikation.PSmittel.Indikationen.Contains(indikation) Then
+                ' An earlier instance with the same Id is removed first, so each Id appears once
+                ' in the product's list. For example, reloading use X swaps the old X object for
+                ' the new one.
+                Dim doppelt = indikation.PSmittel.Indikationen.FirstOrDefault(Function(e) e.Id = indikation.Id)
+                If Not IsNothing(doppelt) Then indikation.PSmittel.Indikationen.Remove(doppelt)
+                indikation.PSmittel.Indikationen.Add(indikation)
+            End If
+
+
+            ' The base step runs only after the product's list has been corrected.
+            Return MyBase.addToMap(indikation)
+        End Function
+
+        Protected Overrides Function ElementIsCreated(o As Object, row As DataRow) As Object
+
+            ' A reloaded record replaces the one already in the map. The new object takes over the
+            ' earlier instance's KulturListe, so crops already attached are not lost.
+            If IndikationsListe.ContainsKey(o.Id) Then
+                Dim indikation = IndikationsListe(o.Id)
+                o.KulturListe = indikation.KulturListe
+            End If
+
+            Return MyBase.ElementIsCreated(o, row)
+
+        End Function
+
+    End Class
+
+End Namespace

@@ -1,0 +1,13 @@
+Namespace GrundDaten
+''' <summary>
+''' Keine = 0 is also the default of an unset field. The other members count up to 5.
+''' </summary>
+Public Enum GeraeteTypen
+    Keine
+    USBstick
+    AgriRouter
+    Trackingbox
+    AppTracking
+    TeltonikaBox
+End Enum
+End Namespace

@@ -1,0 +1,17 @@
+Namespace Lagerung
+''' <summary>
+''' Runs from Reinigung = 0 to Einlagern = 9. Einlagerung (1) and Einlagern (9) are distinct values.
+''' </summary>
+Public Enum LagerAktionsTyp
+    Reinigung
+    Einlagerung
+    Kontrolle
+    Behandlung
+    Vorfall
+    Luft
+    Auslagerung
+    Schädling
+    Umlagerung
+    Einlagern
+End Enum
+End Namespace

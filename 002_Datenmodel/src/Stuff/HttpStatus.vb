@@ -1,0 +1,10 @@
+Namespace Stuff
+''' <summary>
+''' An unset HttpStatus reads as ok, because ok is 0.
+''' </summary>
+Public Enum HttpStatus
+    ok
+    keinInternet
+    fehler
+End Enum
+End Namespace

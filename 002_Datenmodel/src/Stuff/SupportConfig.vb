@@ -1,0 +1,19 @@
+Imports System.Xml.Serialization
+Imports System.IO
+Namespace Stuff
+Public Class SupportConfig
+
+	Public Shared Function GetConfig() As SupportConfigNeu
+		Dim path As String = $"{Daten.Instance.Pfad()}\SupportNeu.cfg"
+		If File.Exists(path) Then
+			Dim ser As New XmlSerializer(GetType(SupportConfigNeu))
+			Dim reader As New FileStream(path, FileMode.Open)
+			Dim conf As SupportConfigNeu = DirectCast(ser.Deserialize(reader), SupportConfigNeu)
+			reader.Close()
+			Return conf
+		End If
+		Return Nothing
+	End Function
+
+End Class
+End Namespace

@@ -1,0 +1,15 @@
+Imports System.Windows
+
+Public Class fwpPSIndikation
+
+    ''' <summary>
+    ''' Setting DialogResult closes the dialog; valid only while opened with ShowDialog.
+    ''' </summary>
+    Private Sub btOK_Click(sender As Object, e As RoutedEventArgs) Handles btOK.Click
+        DialogResult = True
+    End Sub
+
+    Private Sub btCancel_Click(sender As Object, e As RoutedEventArgs) Handles btCancel.Click
+        DialogResult = False
+    End Sub
+End Class

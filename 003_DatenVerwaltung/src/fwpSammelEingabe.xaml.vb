@@ -1,0 +1,36 @@
+Imports System.ComponentModel
+Imports System.Windows.Threading
+Imports System.Data.Common
+
+Partial Public Class fwpSammelEingabe
+	Inherits Window
+	Public Sub New()
+
+		' Dieser Aufruf ist für den Designer erforderlich.
+		InitializeComponent()
+
+		' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
+
+	End Sub
+
+	''' <summary>
+	''' DataContext must be an Anbauplan.VMSammelErfassung, or vm is Nothing.
+	''' </summary>
+	Private Sub btAlleWählen_Click(sender As Object, e As RoutedEventArgs) Handles btAlleWählen.Click
+		Dim vm As Anbauplan.VMSammelErfassung = TryCast(DataContext, Anbauplan.VMSammelErfassung)
+		vm.OnAlleWählen()
+	End Sub
+	Private Sub btCancel_Click(sender As Object, e As RoutedEventArgs) Handles btCancel.Click
+		Me.DialogResult = False
+	End Sub
+
+	''' <summary>
+	''' Setting DialogResult closes the window, and ShowDialog returns True. IsDefault alone never
+	''' closes it.
+	''' </summary>
+	Private Sub btOK_Click(sender As Object, e As RoutedEventArgs) Handles btOK.Click
+		Me.DialogResult = True
+	End Sub
+
+
+End Class

@@ -1,0 +1,14 @@
+Imports System.Windows
+
+Public Class fwpSoloIsoMaschine
+    ''' <summary>
+    ''' DialogResult True closes the window and makes ShowDialog report the choice as confirmed.
+    ''' </summary>
+    Private Sub btOK_Click(sender As Object, e As RoutedEventArgs) Handles btOK.Click
+        Me.DialogResult = True
+    End Sub
+
+    Private Sub btCancel_Click(sender As Object, e As RoutedEventArgs) Handles btCancel.Click
+        Me.DialogResult = False
+    End Sub
+End Class

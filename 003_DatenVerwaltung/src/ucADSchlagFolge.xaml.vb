@@ -1,0 +1,6 @@
+''' <summary>
+''' Interaktionslogik für ucADSchlagFolge.xaml
+''' </summary>
+Partial Public Class ucADSchlagFolge
+
+End Class

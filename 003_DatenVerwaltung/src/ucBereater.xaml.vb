@@ -1,0 +1,18 @@
+Imports System.Windows
+Imports System.Windows.Input
+
+Public Class ucBereater
+    Private Sub btNeu_Click(sender As Object, e As RoutedEventArgs) Handles btNeu.Click
+
+    End Sub
+    ''' <summary>
+    ''' This is attached to a CommandBinding's Executed event from the XAML.
+    ''' </summary>
+    Private Sub OnBeraterDelete(sender As Object, args As ExecutedRoutedEventArgs)
+
+    End Sub
+
+    Private Sub btAktuall_Click(sender As Object, e As RoutedEventArgs) Handles btAktuall.Click
+
+    End Sub
+End Class

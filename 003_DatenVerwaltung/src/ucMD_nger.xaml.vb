@@ -1,0 +1,5 @@
+''' <summary>
+''' Interaktionslogik für ucMDünger.xaml
+''' </summary>
+Partial Public Class ucMDünger
+End Class

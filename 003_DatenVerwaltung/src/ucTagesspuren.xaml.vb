@@ -1,0 +1,7 @@
+''' <summary>
+''' Interaction logic for ucTagesspuren.xaml
+''' </summary>
+Public Class ucTagesspuren
+
+
+End Class

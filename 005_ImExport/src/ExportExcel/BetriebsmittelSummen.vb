@@ -1,0 +1,127 @@
+Imports System.ComponentModel
+Imports System.Windows.Data
+Imports Datenmodel
+Imports Datenmodel.Betriebsmittel
+Imports Datenmodel.Buchen
+Imports Datenmodel.GrundDaten
+Imports Datenmodel.GrundDaten.Betriebe
+
+Namespace ExportExcel
+
+
+    Friend Class BetriebsmittelSummen
+
+        Inherits ViewModelMaster
+
+        Public Class MittelMengen
+
+            Public Property Mittel As BetriebsmittelElementMaster
+            Public Property Betrieb As Betrieb
+            Public Property Menge As Double
+            Public Property Preis As Double
+
+        End Class
+
+        Public Sub New(xWS As Object, Umfang As ExportUmfang, Von As DateTime, Bis As DateTime,
+                       Optional SchlagListe As List(Of Schlaege.Schlag) = Nothing)
+            Dim Sammelbuchungen As List(Of Buchen.Sammelbuchung)
+
+            Select Case Umfang
+                Case ExportUmfang.Erntejahr
+                    ' The harvest year comes from the first allocation's field. Bookings with no
+                    ' allocations are left out.
+                    Sammelbuchungen = (From S In DModell.Buchungen.Sammelbuchungen.SammelbuchungsListe.Values
+                                       Where S.Anzeigen AndAlso S.Zuordnungen.Count > 0 AndAlso S.Zuordnungen(0).Schlag.Erntejahr = DModell.AktuellesJahr).ToList
+                    xWS.range("B4").Value = "Erntejahr " & DModell.AktuellesJahr
+                Case ExportUmfang.Kalenderjahr
+                    Sammelbuchungen = (From S In DModell.Buchungen.Sammelbuchungen.SammelbuchungsListe.Values
+                                       Where S.Anzeigen AndAlso S.FirstDate.Year = DModell.AktuellesJahr).ToList
+                    xWS.range("B4").Value = "Kalenderjahr " & DModell.AktuellesJahr
+                ' This branch writes no heading into B4. It adds each collective booking once per
+                ' field, even when several allocations of that field point to it.
+                Case If(SchlagListe Is Nothing, False, True)
+                    Sammelbuchungen = New List(Of Buchen.Sammelbuchung)
+                    For Each Schlag As Schlaege.Schlag In SchlagListe
+                        For Each G In (From S In Schlag.BuchungsZuordnungen.Values
+                                       Where S.Anzeigen).GroupBy(Function(S) S.Sammelbuchung, Function(Sammelbuchung, b) New With {Sammelbuchung, b.ToList}).ToList
+                            Sammelbuchungen.Add(G.Sammelbuchung)
+                        Next
+                    Next
+                Case Else
+                    Sammelbuchungen = (From S In DModell.Buchungen.Sammelbuchungen.SammelbuchungsListe.Values
+                                       Where S.Anzeigen AndAlso S.FirstDate.Date >= Von AndAlso S.FirstDate.Date <= Bis).ToList
+                    xWS.range("B4").Value = "Zeitraum " & Von.Date & " - " & Bis.Date
+            End Select
+
+            Dim MiBetrieb As New Dictionary(Of Betrieb, Double)
+
+            Dim aktBetrieb As Betrieb = DModell.AktuellerBetrieb
+            Dim Mittel As New List(Of MittelMengen)
+            For Each S In Sammelbuchungen
+                For Each D As BuchungsDetailElementMaster In S.Details
+                    If D.Mittel IsNot Nothing AndAlso D.Mittel.MittelTyp <> 0 Then
+                        ' The dictionary is reused for every detail. It is cleared and seeded with
+                        ' the current farm at 0, so each call starts from that one key.
+                        MiBetrieb.Clear()
+                        MiBetrieb(aktBetrieb) = 0
+                        S.BetriebsmittelMenge(MiBetrieb, D.Mittel, True, aktBetrieb)
+                        For Each KV In MiBetrieb
+                            ' There is one entry per supply and farm, matched by object identity
+                            ' rather than by name.
+                            Dim Eintrag As MittelMengen = Mittel.FirstOrDefault(Function(M) M.Mittel Is D.Mittel AndAlso M.Betrieb Is KV.Key)
+                            If Eintrag Is Nothing Then
+                                Eintrag = New MittelMengen With {.Betrieb = KV.Key, .Mittel = D.Mittel}
+                                Mittel.Add(Eintrag)
+                            End If
+                            Eintrag.Menge += KV.Value
+                            ' Keeps the highest price seen, not an average. A supply that never
+                            ' has a price keeps 0.
+                            If D.Preis IsNot Nothing AndAlso Eintrag.Preis < D.Preis Then Eintrag.Preis = D.Preis
+                        Next
+                    End If
+                Next D
+            Next S
+
+            Dim Q As New ListCollectionView(Mittel)
+            ' The loop below writes a header whenever the farm or type changes, so it relies on
+            ' this sort order.
+            Q.SortDescriptions.Add(New SortDescription("Betrieb.Name", ComponentModel.ListSortDirection.Ascending))
+            Q.SortDescriptions.Add(New SortDescription("Mittel.MittelTyp", ComponentModel.ListSortDirection.Ascending))
+            Q.SortDescriptions.Add(New SortDescription("Mittel.Name", ComponentModel.ListSortDirection.Ascending))
+
+            ' The first increment makes the data start at row 6, below the heading in B4.
+            Dim Z As Integer = 5
+            Dim aktBetr As Betrieb = Nothing
+            Dim aktMittel As MittelTypen = 0
+
+
+            For Each M As MittelMengen In Q
+                ' Zero or negative totals produce no row and no farm or type header.
+                If M.Menge > 0.0 Then
+                    Z += 1
+                    If M.Betrieb IsNot aktBetr Then
+                        aktBetr = M.Betrieb
+                        xWS.range("A" & Z).Value = M.Betrieb.Name & ", " & M.Betrieb.Kontakt.Ort
+                        aktMittel = 0
+                        Z += 1
+                    End If
+                    If M.Mittel.MittelTyp <> aktMittel Then
+                        aktMittel = M.Mittel.MittelTyp
+                        xWS.range("B" & Z).Value = aktMittel.ToString
+                        Z += 1
+                    End If
+                    xWS.range("C" & Z).Value = M.Mittel.Name
+                    xWS.range("F" & Z).Value = Math.Round(M.Menge, 2)
+                    xWS.range("G" & Z).Value = M.Mittel.DosierEH.Name
+                    If M.Preis > 0.0 Then
+                        xWS.range("H" & Z).Value = M.Preis
+                        xWS.range("I" & Z).Value = "€/" & M.Mittel.DosierEH.Name
+                    End If
+                End If
+            Next M
+
+        End Sub
+
+    End Class
+
+End Namespace

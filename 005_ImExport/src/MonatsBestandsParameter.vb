@@ -1,0 +1,16 @@
+''' <summary>
+''' Plain public fields, unlike the classes based on ViewModelMaster.
+''' </summary>
+Public Class MonatsBestandsParameter
+
+    Public Jahr As Integer
+
+    Public Enum MittelTypen
+        PSMittel
+        Mineraldünger
+        Saatgut
+        Zwischenfruch
+    End Enum
+
+    Public MittelTyp As MittelTypen
+End Class

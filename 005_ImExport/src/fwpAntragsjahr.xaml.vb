@@ -1,0 +1,13 @@
+Imports System.Windows
+
+Public Class fwpAntragsjahr
+
+    Private Sub btOK_Click(sender As Object, e As RoutedEventArgs) Handles btOK.Click
+        ' Setting DialogResult closes the modal dialog; ShowDialog returns this value.
+        Me.DialogResult = True
+    End Sub
+
+    Private Sub btCancel_Click(sender As Object, e As RoutedEventArgs) Handles btCancel.Click
+        Me.DialogResult = False
+    End Sub
+End Class

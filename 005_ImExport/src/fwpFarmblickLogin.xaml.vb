@@ -1,0 +1,16 @@
+Imports System.Windows
+
+Public Class fwpFarmblickLogin
+    ''' <summary>
+    ''' Setting DialogResult closes the dialog and becomes ShowDialog's return value.
+    ''' </summary>
+    Private Sub btOK_Click(sender As Object, e As RoutedEventArgs) Handles btOK.Click
+        DialogResult = True
+
+
+    End Sub
+
+    Private Sub btCancel_Click(sender As Object, e As RoutedEventArgs) Handles btCancel.Click
+        DialogResult = False
+    End Sub
+End Class

@@ -1,0 +1,5 @@
+''' <summary>
+''' Holds no logic; its XAML contains only a Grid.
+''' </summary>
+Public Class ucComPartner
+End Class

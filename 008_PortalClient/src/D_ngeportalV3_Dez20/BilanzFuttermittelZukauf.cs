@@ -1,0 +1,18 @@
+namespace PortalClient.DüngeportalV3_Dez20
+{
+    using Newtonsoft.Json;
+
+    [System.CodeDom.Compiler.GeneratedCode("NJsonSchema", "9.13.18.0 (Newtonsoft.Json v11.0.0.0)")]
+    public class BilanzFuttermittelZukauf : BilanzFuttermittel
+    {
+        public string ToJson()
+        {
+            return Newtonsoft.Json.JsonConvert.SerializeObject(this);
+        }
+
+        public static BilanzFuttermittelZukauf FromJson(string data)
+        {
+            return Newtonsoft.Json.JsonConvert.DeserializeObject<BilanzFuttermittelZukauf>(data);
+        }
+    }
+}

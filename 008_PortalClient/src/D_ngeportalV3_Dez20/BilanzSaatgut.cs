@@ -1,0 +1,24 @@
+namespace PortalClient.DüngeportalV3_Dez20
+{
+    using Newtonsoft.Json;
+
+    [System.CodeDom.Compiler.GeneratedCode("NJsonSchema", "9.13.18.0 (Newtonsoft.Json v11.0.0.0)")]
+    public class BilanzSaatgut 
+    {
+        [JsonProperty("saatgutCode", Required = Required.DisallowNull, NullValueHandling = NullValueHandling.Ignore)]
+        public string SaatgutCode { get; set; }
+
+        [JsonProperty("menge", Required = Required.DisallowNull, NullValueHandling = NullValueHandling.Ignore)]
+        public double Menge { get; set; }
+        
+        public string ToJson()
+        {
+            return Newtonsoft.Json.JsonConvert.SerializeObject(this);
+        }
+
+        public static BilanzSaatgut FromJson(string data)
+        {
+            return Newtonsoft.Json.JsonConvert.DeserializeObject<BilanzSaatgut>(data);
+        }
+    }
+}
