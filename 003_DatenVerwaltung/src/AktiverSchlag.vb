@@ -97,7 +97,7 @@ Public Class AktiverSchlag
 		Public Sub New(P As AktiverSchlag)
 			Parent = P
 		End Sub
-		Public Property Schlag As GrundDaten.Schlaege.Schlag
+		Public Property Schlag As Datenmodel.GrundDaten.Schlaege.Schlag
 		Public Property GruppenName As String
 		Public Property Aktiv As Boolean
 			Get

@@ -58,7 +58,7 @@ Public Class ErtragsModell
         If fLeer Is Nothing Then Exit Sub
         fLeer.Close()
     End Sub
-    Public Function GetKulturErtag(Kultur As GrundDaten.Kulturen.Kultur) As Double
+    Public Function GetKulturErtag(Kultur As Datenmodel.GrundDaten.Kulturen.Kultur) As Double
         ' Crops are matched by instance, not by name.
         Dim emod = ErtragsListe.FirstOrDefault(Function(k) k.Kultur Is Kultur)
 
@@ -108,7 +108,7 @@ Public Class ErtragsModell
         Next
 
     End Sub
-    Private Sub KulturEintragen(Kultur As GrundDaten.Kulturen.Kultur, Jahr As Integer, Fläche As Double, Anzahl As Integer)
+    Private Sub KulturEintragen(Kultur As Datenmodel.GrundDaten.Kulturen.Kultur, Jahr As Integer, Fläche As Double, Anzahl As Integer)
         ' zuerst die Kultur raussuchen
         Dim ListeSl = DModell.Grunddaten.Schlaege.SchlagListe.Values
         Dim emod = ErtragsListe.FirstOrDefault(Function(k) k.Kultur Is Kultur)
@@ -154,13 +154,13 @@ Public Class ErtragsModell
                                                                                                      AndAlso KE.Kultur Is Kultur)
 
                 If kuErtrag Is Nothing Then
-                    JahresWert.KulturErtrag = New GrundDaten.KulturJahesErtraege.KulturJahresErtrag(
+                    JahresWert.KulturErtrag = New Datenmodel.GrundDaten.KulturJahesErtraege.KulturJahresErtrag(
                             DModell.Grunddaten.KulturJahresErtrag) With {.Betrieb = DModell.AktuellerBetrieb,
                                                                          .Kultur = Kultur,
                                                                          .Jahr = Jahr - i}
 
                 Else
-                    JahresWert.KulturErtrag = CType(kuErtrag.Clone(Nothing), GrundDaten.KulturJahesErtraege.KulturJahresErtrag)
+                    JahresWert.KulturErtrag = CType(kuErtrag.Clone(Nothing), Datenmodel.GrundDaten.KulturJahesErtraege.KulturJahresErtrag)
                 End If
                 emod.VorJahresListe.Add(JahresWert)
                 ' Each entry links to the one a year older; the list runs newest first, from Jahr

@@ -94,7 +94,7 @@ Public Class VmHopfenSatz
 			KGHopfen = GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppen, KulturGruppe.hopfen, Nothing).Value
 		End Sub
 		Public Function Filter(item As Object) As Boolean
-			Dim K As Kultur = TryCast(item, Kultur)
+			Dim K As GrundDaten.Kulturen.Kultur = TryCast(item, GrundDaten.Kulturen.Kultur)
 			' Crops without a crop group are always hidden.
 			Return If(K Is Nothing OrElse K.Kulturgruppe Is Nothing, False, K.Kulturgruppe.Id = KGHopfen)
 		End Function
@@ -106,7 +106,7 @@ Public Class VmHopfenSatz
 			KGHopfen = GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppen, KulturGruppe.hopfen, Nothing).Value
 		End Sub
 		Public Function Filter(item As Object) As Boolean
-			Dim Sorte As Betriebsmittel.Sorten.Sorte = TryCast(item, Betriebsmittel.Sorten.Sorte)
+			Dim Sorte As Datenmodel.Betriebsmittel.Sorten.Sorte = TryCast(item, Datenmodel.Betriebsmittel.Sorten.Sorte)
 			Return If(Sorte Is Nothing OrElse Sorte.KulturGruppe Is Nothing, False, Sorte.KulturGruppe?.Id = KGHopfen)
 		End Function
 	End Class

@@ -8,7 +8,7 @@ Public Class WirkStoffMenge
         Wirkstoff = ws
     End Sub
     Public Property Wirkstoff As Datenmodel.GrundDaten.PSWirkstoffe.PSwirkstoff
-    Public Property PSMListe As List(Of Betriebsmittel.PsMittel) = New List(Of Betriebsmittel.PsMittel)
+    Public Property PSMListe As List(Of Datenmodel.Betriebsmittel.PsMittel) = New List(Of Datenmodel.Betriebsmittel.PsMittel)
     Public Property Menge As Double
     Public Property PlanMenge As Double
     Public Property GesamtMenge As Double

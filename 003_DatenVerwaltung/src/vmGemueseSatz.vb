@@ -24,14 +24,14 @@ Public Class vmGemueseSatz
     ''' Placeholder entry meaning "no previous crop". It is matched by reference (Is) and is stored
     ''' in Daten.Vorkultur as Nothing.
     ''' </summary>
-    Private ErsteKultur As Kultur = New Kultur(Nothing) With {.Name = "Erste Gemüsekultur"}
+    Private ErsteKultur As Datenmodel.GrundDaten.Kulturen.Kultur = New Datenmodel.GrundDaten.Kulturen.Kultur(Nothing) With {.Name = "Erste Gemüsekultur"}
 
     Public Sub New()
         ' Added before the sorted crops so the placeholder stays the first entry, because
         ' VorkulturView has no sort description.
         VorFruchtListe.Add(ErsteKultur)
         ' Crops without a Kulturgruppe are skipped, so reading KulturKategorie cannot hit Nothing.
-        For Each K As Kultur In From K1 In DModell.Grunddaten.Kulturen.KulturListe.Values Where K1.Anzeigen AndAlso K1.Kulturgruppe IsNot Nothing AndAlso K1.Kulturgruppe.KulturKategorie.Key = "G" Order By K1.Name
+        For Each K As Datenmodel.GrundDaten.Kulturen.Kultur In From K1 In DModell.Grunddaten.Kulturen.KulturListe.Values Where K1.Anzeigen AndAlso K1.Kulturgruppe IsNot Nothing AndAlso K1.Kulturgruppe.KulturKategorie.Key = "G" Order By K1.Name
             VorFruchtListe.Add(K)
         Next
         Dim KulturFilterObj = New KulturFilter
@@ -148,12 +148,12 @@ Public Class vmGemueseSatz
     End Property
 
     Property ZeigeFolgeInfos As Boolean
-    Property VorKultur() As Kultur
+    Property VorKultur() As Datenmodel.GrundDaten.Kulturen.Kultur
         Get
             ' Nothing is shown as the placeholder, so the list always has a selection.
             Return If(Daten.Vorkultur Is Nothing, ErsteKultur, Daten.Vorkultur)
         End Get
-        Set(ByVal Value As Kultur)
+        Set(ByVal Value As Datenmodel.GrundDaten.Kulturen.Kultur)
             If Value Is ErsteKultur Then
                 Daten.Vorkultur = Nothing
                 ZeigeFolgeInfos = False
@@ -167,7 +167,7 @@ Public Class vmGemueseSatz
     End Property
 
 
-    Public Property VorFruchtListe As New ObjectModel.ObservableCollection(Of Kultur)
+    Public Property VorFruchtListe As New ObjectModel.ObservableCollection(Of Datenmodel.GrundDaten.Kulturen.Kultur)
 
     ''' <summary>
     ''' Field initializers run in declaration order, so VorFruchtListe must be declared above this
@@ -187,7 +187,7 @@ Public Class vmGemueseSatz
         Public DModell As Datenmodel.Daten
         Public VorKulturen As Boolean
         Public Function Filter(item As Object) As Boolean
-            Dim AktKultur As Kultur = TryCast(item, Kultur)
+            Dim AktKultur As Datenmodel.GrundDaten.Kulturen.Kultur = TryCast(item, Datenmodel.GrundDaten.Kulturen.Kultur)
             Dim RetVal As Boolean
             If AktKultur IsNot Nothing AndAlso AktKultur.Kulturgruppe IsNot Nothing Then
                 Dim Kategorie As String = AktKultur.Kulturgruppe.KulturKategorie.Key
@@ -340,8 +340,8 @@ Public Class vmGemueseSatz
         OnPropertyChanged("HatGeoDaten")
     End Sub
 
-    Property Kultur As Kultur
-        Set(ByVal Value As Kultur)
+    Property Kultur As Datenmodel.GrundDaten.Kulturen.Kultur
+        Set(ByVal Value As Datenmodel.GrundDaten.Kulturen.Kultur)
             Daten.Kultur = Value
             OnPropertyChanged("Kultur")
         End Set

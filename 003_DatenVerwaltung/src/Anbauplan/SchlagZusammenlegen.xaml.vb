@@ -396,7 +396,7 @@ Namespace Anbauplan
                     NeueKontur.Add(Kontur1(i))
                 Next
 
-                MapView.DrawRoute(NeueKontur, Drawing.Color.Blue, False)
+                MapView.DrawRoute(NeueKontur, System.Drawing.Color.Blue, False)
                 Return NeueKontur
             Else
                 Return Nothing
@@ -423,20 +423,20 @@ Namespace Anbauplan
         ''' Builds a ring of 36 points, one every 10 degrees, at dist metres around the point, using
         ''' the great-circle destination formula; X is taken as longitude and Y as latitude.
         ''' </summary>
-        Private Function UmkreisErmitteln(Dlzka As Double, Sirka As Double, dist As Double) As List(Of Drawing.PointF)
+        Private Function UmkreisErmitteln(Dlzka As Double, Sirka As Double, dist As Double) As List(Of System.Drawing.PointF)
             Dim ErdRadius = 6378.137
             ' ErdRadius is in kilometres, so dist is in metres and Winkel is in radians; the
             ' default Radius of 2 gives 2 / 6378137 ≈ 3.1e-7 rad.
             Dim Winkel = dist / ErdRadius / 1000
             Dim Breite As Double = toRad(Sirka)
             Dim Laenge As Double = toRad(Dlzka)
-            Dim Umkreis As New List(Of Drawing.PointF)
+            Dim Umkreis As New List(Of System.Drawing.PointF)
 
             For Grad As Integer = 0 To 359 Step 10
                 Dim Richtung As Double = toRad(Grad)
                 Dim NeueBreite = Math.Asin(Math.Sin(Breite) * Math.Cos(Winkel) + Math.Cos(Breite) * Math.Sin(Winkel) * Math.Cos(Richtung))
                 Dim NeueLaenge = Laenge + Math.Atan2(Math.Sin(Richtung) * Math.Sin(Winkel) * Math.Cos(Breite), Math.Cos(Winkel) - Math.Sin(Breite) * Math.Sin(NeueBreite)) / 1.6
-                Umkreis.Add(New Drawing.PointF(CSng(toDeg(NeueLaenge)), CSng(toDeg(NeueBreite))))
+                Umkreis.Add(New System.Drawing.PointF(CSng(toDeg(NeueLaenge)), CSng(toDeg(NeueBreite))))
             Next
 
             ' Repeats the first point so the ring is closed for the point-in-polygon test.

@@ -111,7 +111,7 @@ Namespace Betriebsdaten
                     Exit Sub
                 End If
                 ' A new farm gets its own Betrieb contact and the business type with key 1.
-                VM.Daten = New Datenmodel.GrundDaten.Betriebe.Betrieb(DModell.Grunddaten.Betriebe) With {.Kontakt = New GrundDaten.Kontakte.Kontakt(DModell.Grunddaten.Kontakte,
+                VM.Daten = New Datenmodel.GrundDaten.Betriebe.Betrieb(DModell.Grunddaten.Betriebe) With {.Kontakt = New Datenmodel.GrundDaten.Kontakte.Kontakt(DModell.Grunddaten.Kontakte,
                                                                                                                                                    Datenmodel.GrundDaten.KontakType.Betrieb)}
                 VM.Daten.BetriebsTyp = DModell.Stammdaten.BetriebsTyp.GetElement(1)
             Else

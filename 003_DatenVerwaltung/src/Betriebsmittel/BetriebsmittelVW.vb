@@ -48,7 +48,7 @@ Public Class BetriebsmittelVW
     ''' is returned and Detail keeps its old value.
     ''' </summary>
     Public Overrides Function GetControl() As Windows.Controls.UserControl
-        Dim Container As New Betriebsmittel.ucBetriebsmittel
+        Dim Container As New ucBetriebsmittel
 
 
         Select Case Modus
@@ -68,34 +68,34 @@ Public Class BetriebsmittelVW
                 P.ZeigeBestand = False
                 P.ZeigeAnfangsbestand = False
                 Container.DataContext = P
-                Dim A As New Betriebsmittel.ucWasserquellen
+                Dim A As New ucWasserquellen
                 Container.panCont.Children.Add(A)
                 Detail = P
             Case BetriebsmittelModus.Zwischenfrüchte
                 Dim P As New ZwischenfruchtVW
                 Container.DataContext = P
-                Dim A As New Betriebsmittel.ucZwischenfrüchte
+                Dim A As New ucZwischenfrüchte
                 Container.panCont.Children.Add(A)
                 Detail = P
             Case BetriebsmittelModus.Pflanzenschutz
                 Dim P As New PSMittelVW
                 Container.DataContext = P
-                Dim A As New Betriebsmittel.ucPSMliste
+                Dim A As New ucPSMliste
                 Container.panCont.Children.Add(A)
                 ' The default content of panNeu and panDetailInfo is replaced by the
                 ' plant-protection controls.
                 Container.panNeu.Children.Clear()
-                Dim B As New Betriebsmittel.ucNeuPS
+                Dim B As New ucNeuPS
                 Container.panNeu.Children.Add(B)
                 Container.panDetailInfo.Children.Clear()
-                Dim C As New Betriebsmittel.ucPSMinfo
+                Dim C As New ucPSMinfo
                 Container.panDetailInfo.Children.Add(C)
 
                 Detail = P
             Case BetriebsmittelModus.Saatgut
                 Dim P As New SaatgutVW
                 Container.DataContext = P
-                Dim A As New Betriebsmittel.ucSaatgut
+                Dim A As New ucSaatgut
                 Container.panCont.Children.Add(A)
 
                 Detail = P
@@ -108,7 +108,7 @@ Public Class BetriebsmittelVW
                 Container.panNeu.Children.Clear()
                 Container.panNeu.Children.Add(W)
                 Container.DataContext = Vm
-                Dim A As New Betriebsmittel.ucWirtschaftsduenger
+                Dim A As New ucWirtschaftsduenger
                 Container.panCont.Children.Add(A)
                 Detail = Vm
         End Select

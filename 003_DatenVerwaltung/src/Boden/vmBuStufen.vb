@@ -35,10 +35,10 @@ Public Class vmBuStufen
         ' With no stored classes for this group, four empty ones are created and queued, so
         ' confirming the dialog saves them.
         If X.Count = 0 Then
-            AWerte = New GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "A", .BodenartGruppe = _AktuelleBodenart}
-            BWerte = New GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "B", .BodenartGruppe = _AktuelleBodenart}
-            CWerte = New GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "C", .BodenartGruppe = _AktuelleBodenart}
-            DWerte = New GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "D", .BodenartGruppe = _AktuelleBodenart}
+            AWerte = New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "A", .BodenartGruppe = _AktuelleBodenart}
+            BWerte = New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "B", .BodenartGruppe = _AktuelleBodenart}
+            CWerte = New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "C", .BodenartGruppe = _AktuelleBodenart}
+            DWerte = New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "D", .BodenartGruppe = _AktuelleBodenart}
             ChangeList.Add(AWerte)
             ChangeList.Add(BWerte)
             ChangeList.Add(CWerte)
@@ -75,11 +75,11 @@ Public Class vmBuStufen
         OnPropertyChanged("DWerte")
     End Sub
 
-    Dim ChangeList As New List(Of GrundDaten.BUStufenDaten.BUStufe)
+    Dim ChangeList As New List(Of Datenmodel.GrundDaten.BUStufenDaten.BUStufe)
 
 
     Private Sub ResetBUStufe(Id As Integer, Stufe As String, P As Integer, K As Integer, Mg As Integer, BoArt As Integer)
-        Dim CC As GrundDaten.BUStufenDaten.BUStufe
+        Dim CC As Datenmodel.GrundDaten.BUStufenDaten.BUStufe
 
         ' The numeric Id is mapped to the UUID key of the stored class.
         CC = DModell.Grunddaten.BUSufen.StufenListe(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.tUBoStufe, Id, Nothing))
@@ -123,10 +123,10 @@ Public Class vmBuStufen
 
     End Sub
 
-    Public Property AWerte As GrundDaten.BUStufenDaten.BUStufe
-    Public Property BWerte As GrundDaten.BUStufenDaten.BUStufe
-    Public Property CWerte As GrundDaten.BUStufenDaten.BUStufe
-    Public Property DWerte As GrundDaten.BUStufenDaten.BUStufe
+    Public Property AWerte As Datenmodel.GrundDaten.BUStufenDaten.BUStufe
+    Public Property BWerte As Datenmodel.GrundDaten.BUStufenDaten.BUStufe
+    Public Property CWerte As Datenmodel.GrundDaten.BUStufenDaten.BUStufe
+    Public Property DWerte As Datenmodel.GrundDaten.BUStufenDaten.BUStufe
 
 
     Public Sub ShowBUStufen()

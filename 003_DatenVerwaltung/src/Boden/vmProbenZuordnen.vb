@@ -6,14 +6,14 @@ Namespace Boden
 
     Public Class vmProbenZuordnen
         Inherits Datenmodel.DatenViewMaster
-        Property KulturListe As New List(Of Kultur)
-        Private _AktuelleKultur As Kultur
+        Property KulturListe As New List(Of Datenmodel.GrundDaten.Kulturen.Kultur)
+        Private _AktuelleKultur As Datenmodel.GrundDaten.Kulturen.Kultur
         Private SFilter As New SchlagFilter
-        Property AktuelleKultur As Kultur
+        Property AktuelleKultur As Datenmodel.GrundDaten.Kulturen.Kultur
             Get
                 Return _AktuelleKultur
             End Get
-            Set(ByVal value As Kultur)
+            Set(ByVal value As Datenmodel.GrundDaten.Kulturen.Kultur)
                 _AktuelleKultur = value
                 SFilter.Kultur = value
                 ' Assigning the filter again makes the view re-apply it with the new crop.
@@ -37,7 +37,7 @@ Namespace Boden
                         ' samples yet. It walks SchlagView, so fields hidden by the crop filter
                         ' are skipped.
                         If vms.Schlag.Flaeche < 1 AndAlso vms.Zuordnungen.Count = 0 Then
-                            Dim z As New GrundDaten.BodenuntersuchungsZuordnungen.BUZuodnung(Me.DModell.Grunddaten.ProbenZuodrnung) With {.Gewichtung = 1, .Probe = AktuelleProbe, .Schlag = vms.Schlag}
+                            Dim z As New Datenmodel.GrundDaten.BodenuntersuchungsZuordnungen.BUZuodnung(Me.DModell.Grunddaten.ProbenZuodrnung) With {.Gewichtung = 1, .Probe = AktuelleProbe, .Schlag = vms.Schlag}
                             vms.Schlag.BodenUntersuchungsZuordnungen.Add(z)
                             Dim vmz = New vmZuodrnung With {.Zuodrnung = z}
                             ' Every assignment entry is wired to Bewerten, so changing its
@@ -54,7 +54,7 @@ Namespace Boden
 
         Private Class ProbenFilter
             Public Function Filter(ByVal item As Object) As Boolean
-                Dim bu = TryCast(item, GrundDaten.BodenProben.BUWert)
+                Dim bu = TryCast(item, Datenmodel.GrundDaten.BodenProben.BUWert)
                 If bu IsNot Nothing Then
                     ' Only samples flagged Anzeigen are offered for assignment.
                     Return bu.Anzeigen
@@ -65,7 +65,7 @@ Namespace Boden
         End Class
 
         Private Class SchlagFilter
-            Public Kultur As Kultur
+            Public Kultur As Datenmodel.GrundDaten.Kulturen.Kultur
 
             Public Function Filter(ByVal item As Object) As Boolean
                 Dim Schl = TryCast(item, vmProbenZO)
@@ -130,11 +130,11 @@ Namespace Boden
             OnProbeAdd(AktuelleProbe, AktuellerSchlag)
         End Sub
 
-        Public Sub OnAddProbeDragDrop(ByVal Probe As GrundDaten.BodenProben.BUWert, ByVal Schlag As vmProbenZO)
+        Public Sub OnAddProbeDragDrop(ByVal Probe As Datenmodel.GrundDaten.BodenProben.BUWert, ByVal Schlag As vmProbenZO)
             OnProbeAdd(Probe, Schlag)
         End Sub
 
-        Private Sub OnProbeAdd(ByVal AProbe As GrundDaten.BodenProben.BUWert, ByVal ASchlag As vmProbenZO)
+        Private Sub OnProbeAdd(ByVal AProbe As Datenmodel.GrundDaten.BodenProben.BUWert, ByVal ASchlag As vmProbenZO)
             SpeichernAbfragen = True
             If ASchlag IsNot Nothing Then
                 For Each z In ASchlag.Zuordnungen
@@ -154,7 +154,7 @@ Namespace Boden
                         Return
                     End If
                 Next
-                Dim zuo As New GrundDaten.BodenuntersuchungsZuordnungen.BUZuodnung(Me.DModell.Grunddaten.ProbenZuodrnung) With {.Gewichtung = 1, .Probe = AProbe, .Schlag = ASchlag.Schlag}
+                Dim zuo As New Datenmodel.GrundDaten.BodenuntersuchungsZuordnungen.BUZuodnung(Me.DModell.Grunddaten.ProbenZuodrnung) With {.Gewichtung = 1, .Probe = AProbe, .Schlag = ASchlag.Schlag}
                 ASchlag.Schlag.BodenUntersuchungsZuordnungen.Add(zuo)
                 Dim vmzo = New vmZuodrnung With {.Zuodrnung = zuo}
                 AddHandler vmzo.NeueGewichtung, AddressOf ASchlag.Bewerten
@@ -224,7 +224,7 @@ Namespace Boden
                          Order By Hauptkultur.Name)
             ' The unnamed crop comes first in the list and is preselected, so all fields show at
             ' start.
-            AktuelleKultur = New Kultur(Nothing)
+            AktuelleKultur = New Datenmodel.GrundDaten.Kulturen.Kultur(Nothing)
             KulturListe.Add(AktuelleKultur)
             For Each K In Kulsl
                 KulturListe.Add(K.Hauptkultur)

@@ -26,7 +26,7 @@ Namespace Duengebedarf
         ''' <summary>
         ''' Runs this class's calculation before the base one.
         ''' </summary>
-        Public Overrides Sub EinzelRechnung(value As GrundDaten.Schlaege.Schlag, Optional Satz As GrundDaten.Saetze.Satz = Nothing)
+        Public Overrides Sub EinzelRechnung(value As Datenmodel.GrundDaten.Schlaege.Schlag, Optional Satz As Datenmodel.GrundDaten.Saetze.Satz = Nothing)
             _EinzelRechnung(value, Satz)
             MyBase.EinzelRechnung(value, Satz)
 
@@ -35,13 +35,13 @@ Namespace Duengebedarf
         ''' Sets the flag that shows the input form. It always returns Nothing, and Rechnen may
         ''' still be running when it returns.
         ''' </summary>
-        Private Function _EinzelRechnung(value As GrundDaten.Schlaege.Schlag, Optional Satz As GrundDaten.Saetze.Satz = Nothing)
+        Private Function _EinzelRechnung(value As Datenmodel.GrundDaten.Schlaege.Schlag, Optional Satz As Datenmodel.GrundDaten.Saetze.Satz = Nothing)
             ZeigeEingabeFormular = True
             Rechnen(value, Satz)
             Return Nothing
         End Function
 
-        Public Overrides Sub SammelRechnung(Liste As System.Collections.Generic.List(Of GrundDaten.Schlaege.Schlag))
+        Public Overrides Sub SammelRechnung(Liste As System.Collections.Generic.List(Of Datenmodel.GrundDaten.Schlaege.Schlag))
             _SammelRechnung(Liste)
 
         End Sub
@@ -114,7 +114,7 @@ Namespace Duengebedarf
         ''' Builds the N request from field, set and history data. Notes and errors go into BErg;
         ''' missing values get defaults rather than stopping the request.
         ''' </summary>
-        Private Function NLesen(Schlag As GrundDaten.Schlaege.Schlag, BErg As BerechnungErgebnis, Optional Satz As GrundDaten.Saetze.Satz = Nothing) As PortalClient.DüngeportalV3.NBerechnungWsRequest
+        Private Function NLesen(Schlag As Datenmodel.GrundDaten.Schlaege.Schlag, BErg As BerechnungErgebnis, Optional Satz As Datenmodel.GrundDaten.Saetze.Satz = Nothing) As PortalClient.DüngeportalV3.NBerechnungWsRequest
             Dim NRequest As New NBerechnungWsRequest
             'Boden: 
             If Schlag.Bodenwertzahl Is Nothing Then
@@ -393,8 +393,8 @@ Namespace Duengebedarf
                 ElseIf Schlag.Vorkultur.AltId = 399 Then
                     Dim FlächeKohl As Double
                     Dim FlächeNocht As Double
-                    Dim KohlKultur As Kultur = Nothing
-                    Dim AnderesGemüse As Kultur = Nothing
+                    Dim KohlKultur As Datenmodel.GrundDaten.Kulturen.Kultur = Nothing
+                    Dim AnderesGemüse As Datenmodel.GrundDaten.Kulturen.Kultur = Nothing
                     If Schlag.Vorschlag IsNot Nothing AndAlso Schlag.Vorschlag.Hauptkultur.AltId = 399 AndAlso Schlag.Vorschlag.SatzListe IsNot Nothing Then
                         For Each SatzKohl In Schlag.Vorschlag.SatzListe
                             If SatzKohl.Kultur.KohlGemuese Then
@@ -566,7 +566,7 @@ Namespace Duengebedarf
         ''' Builds the P, K and Mg request. Returns Nothing only when there is no soil test and the
         ''' field area is at least 1, which skips that calculation.
         ''' </summary>
-        Public Function PKLesen(Schlag As GrundDaten.Schlaege.Schlag, BErg As BerechnungErgebnis) As PortalClient.DüngeportalV3.GnsBerechnungWsRequest
+        Public Function PKLesen(Schlag As Datenmodel.GrundDaten.Schlaege.Schlag, BErg As BerechnungErgebnis) As PortalClient.DüngeportalV3.GnsBerechnungWsRequest
             Dim Zeugs = Schlag.BUwerte
             Dim PKRequest As New GnsBerechnungWsRequest
             'Bodenart

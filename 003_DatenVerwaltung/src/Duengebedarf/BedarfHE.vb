@@ -535,7 +535,7 @@ Namespace Duengebedarf
             Dim Dat As Schlag.Organische3JahresDuengerWerte = Schlag.OrganischeVorjahresduengung(False)
             If Not Dat Is Nothing Then
                 For Each element In Dat.DetailListe
-                    Dim WD As Betriebsmittel.WirtschaftsDuenger = TryCast(element.Detail.Mittel, Betriebsmittel.WirtschaftsDuenger)
+                    Dim WD As Datenmodel.Betriebsmittel.WirtschaftsDuenger = TryCast(element.Detail.Mittel, Datenmodel.Betriebsmittel.WirtschaftsDuenger)
                     If Not WD Is Nothing Then
                         ' A null ReferenzTyp makes the condition false, so such manure is counted
                         ' with slurry at 10 %.
@@ -550,8 +550,8 @@ Namespace Duengebedarf
                         Else
                             Gülle += element.Detail.Menge * WD.NGehalt * 0.1
                         End If
-                    ElseIf TypeOf element.Detail.Mittel Is Betriebsmittel.MineralDuenger Then
-                        Gülle += element.Detail.Menge * CType(element.Detail.Mittel, Betriebsmittel.MineralDuenger).NGehalt * 0.1
+                    ElseIf TypeOf element.Detail.Mittel Is Datenmodel.Betriebsmittel.MineralDuenger Then
+                        Gülle += element.Detail.Menge * CType(element.Detail.Mittel, Datenmodel.Betriebsmittel.MineralDuenger).NGehalt * 0.1
                     End If
                 Next
             End If

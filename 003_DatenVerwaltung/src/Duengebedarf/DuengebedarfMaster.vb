@@ -61,7 +61,7 @@ Public MustInherit Class DuengebedarfMaster
 
 
     Protected Friend MustOverride Sub Rechnen(Schlag As Schlag, Optional Satz As Satz = Nothing)
-    Public Property UnbekannteKulturen As New List(Of Kultur)
+    Public Property UnbekannteKulturen As New List(Of Datenmodel.GrundDaten.Kulturen.Kultur)
     Protected Friend DBEAbbruch As Boolean
 
     Public Function ShowUnbekannteKulturen() As Boolean

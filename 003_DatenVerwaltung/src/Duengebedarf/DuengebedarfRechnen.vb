@@ -360,8 +360,8 @@ Public Class DuengebedarfRechnen : Inherits ViewModellMaster
         RaiseEvent ShwoErtragswerte(Me)
     End Sub
 
-    Public Event DuengerdatenUnvollstaendig(sender As Object, DML As List(Of Betriebsmittel.WirtschaftsDuenger))
-    Private Sub BedarfRechner_DuengerdatenUnvollstaendig(sender As Object, DML As List(Of Betriebsmittel.WirtschaftsDuenger)) Handles BedarfRechner.DuengerdatenUnvollstaendig
+    Public Event DuengerdatenUnvollstaendig(sender As Object, DML As List(Of Datenmodel.Betriebsmittel.WirtschaftsDuenger))
+    Private Sub BedarfRechner_DuengerdatenUnvollstaendig(sender As Object, DML As List(Of Datenmodel.Betriebsmittel.WirtschaftsDuenger)) Handles BedarfRechner.DuengerdatenUnvollstaendig
         RaiseEvent DuengerdatenUnvollstaendig(Me, DML)
     End Sub
 

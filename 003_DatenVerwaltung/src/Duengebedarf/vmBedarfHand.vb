@@ -15,7 +15,7 @@ Namespace Duengebedarf
 Public Class vmBedarfHand
     Inherits Datenmodel.DatenViewMaster
     Dim fLeer As New fwpContainerWindow
-    Dim _AktuelleKultur As Kultur
+    Dim _AktuelleKultur As GrundDaten.Kulturen.Kultur
     Dim bOK As Boolean
     Private KulturFilter As New KulturenFilter
 
@@ -39,7 +39,7 @@ Public Class vmBedarfHand
 
         ' A pseudo-crop without data stands for "no filter". Setting it here also installs the
         ' view filter.
-        AktuelleKultur = New Kultur(Nothing) With {.Name = "Alle"}
+        AktuelleKultur = New GrundDaten.Kulturen.Kultur(Nothing) With {.Name = "Alle"}
         KulturListe.Add(AktuelleKultur)
 
         ' Liste der Kulturen
@@ -86,7 +86,7 @@ Public Class vmBedarfHand
     End Sub
 
     Private Class KulturenFilter
-        Public RefKultur As Kultur
+        Public RefKultur As GrundDaten.Kulturen.Kultur
 
         Public Sub New()
 
@@ -105,11 +105,11 @@ Public Class vmBedarfHand
         End Function
     End Class
 
-    Public Property AktuelleKultur As Kultur
+    Public Property AktuelleKultur As GrundDaten.Kulturen.Kultur
         Get
             Return _AktuelleKultur
         End Get
-        Set(value As Kultur)
+        Set(value As GrundDaten.Kulturen.Kultur)
             _AktuelleKultur = value
             KulturFilter.RefKultur = _AktuelleKultur
             SchlagView.Filter = New Predicate(Of Object)(AddressOf KulturFilter.Filter)
@@ -132,7 +132,7 @@ Public Class vmBedarfHand
         End Get
     End Property
 
-    Public Property KulturListe As New List(Of Kultur)
+    Public Property KulturListe As New List(Of GrundDaten.Kulturen.Kultur)
     Public Property SchlagListe As New ObjectModel.ObservableCollection(Of vmBedarfSchlagHand)
     Public Property SchlagView As New ListCollectionView(SchlagListe)
     Public Property AktuellerSchlag As vmBedarfSchlagHand

@@ -69,14 +69,14 @@ Public Class MaschinenVW
         Einrichten()
         Dim DWind As UserControl
         Select Case value
-            Case Datenmodel.MaschinenModus.Maschinen
+            Case MaschinenModus.Maschinen
                 DWind = New ucMaschinen
-            Case Datenmodel.MaschinenModus.Kombinationen
+            Case MaschinenModus.Kombinationen
                 DWind = New ucKombinationen
-            Case Datenmodel.MaschinenModus.ISOxmlMaschinen
+            Case MaschinenModus.ISOxmlMaschinen
                 DWind = New ucIsoMaschinen
 
-            Case Datenmodel.MaschinenModus.SoloMaschinen
+            Case MaschinenModus.SoloMaschinen
                 DWind = New ucIsoSoloMaschinen
         End Select
         DWind.DataContext = Me
@@ -92,21 +92,21 @@ Public Class MaschinenVW
             _VWModus = value
             ucMVW.panDetail.Children.Clear()
             Select Case _VWModus
-                Case Datenmodel.MaschinenModus.Maschinen
+                Case MaschinenModus.Maschinen
                     Dim DWind As New ucMaschinen
                     DWind.DataContext = Me
                     ucMVW.panDetail.Children.Add(DWind)
-                Case Datenmodel.MaschinenModus.Kombinationen
+                Case MaschinenModus.Kombinationen
 
                     Dim DWind As New ucKombinationen
                     DWind.DataContext = Me
                     ucMVW.panDetail.Children.Add(DWind)
-                Case Datenmodel.MaschinenModus.ISOxmlMaschinen
+                Case MaschinenModus.ISOxmlMaschinen
 
                     Dim DWind As New ucIsoMaschinen
                     DWind.DataContext = Me
                     ucMVW.panDetail.Children.Add(DWind)
-                Case Datenmodel.MaschinenModus.SoloMaschinen
+                Case MaschinenModus.SoloMaschinen
 
                     Dim DWind As New ucIsoSoloMaschinen
                     DWind.DataContext = Me
@@ -292,7 +292,7 @@ Public Class MaschinenVW
         End Set
     End Property
 
-    Private _VWModus As MaschinenModus = Datenmodel.MaschinenModus.Maschinen
+    Private _VWModus As MaschinenModus = MaschinenModus.Maschinen
 
 #Region "IsoSoloMaschinen"
     Private SoloMachFilter As New SoloMaschinenFilter

@@ -19,7 +19,7 @@ Namespace MitarbeiterVerwaltung
         End Sub
 
         Public Event VorschlagSenden()
-        Public Property Base As DienstLeister
+        Public Property Base As Datenmodel.DienstLeister
         Public ReadOnly Property VorschlagTitel As String
             Get
                 ' Any type other than Berater gets the Dienstleister wording.

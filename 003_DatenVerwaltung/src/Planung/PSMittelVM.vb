@@ -8,7 +8,7 @@ Namespace Planung
     ''' by treated area share, and compares them with the permitted maximum.
     ''' </summary>
     Public Class VmPSMittel
-        Public Property PSMittel As Betriebsmittel.PsMittel
+        Public Property PSMittel As Datenmodel.Betriebsmittel.PsMittel
         Public Property Zuodrnungen As ObjectModel.ObservableCollection(Of Buchen.BuchungsZuordnung) = New ObjectModel.ObservableCollection(Of Buchen.BuchungsZuordnung)
         Friend WSmap As Dictionary(Of GrundDaten.PSWirkstoffe.PSwirkstoff, Double) = New Dictionary(Of GrundDaten.PSWirkstoffe.PSwirkstoff, Double)
         Public ReadOnly Property Zuordnung As Object
@@ -48,7 +48,7 @@ Namespace Planung
                         GMenge = DET2.Menge * BZ1.Faktor
                         ' Same object as the PSMittel property, because only details whose Mittel
                         ' Is PSMittel reach this point.
-                        Dim PSMittel As Betriebsmittel.PsMittel = DET2.Mittel
+                        Dim PSMittel As Datenmodel.Betriebsmittel.PsMittel = DET2.Mittel
                         For Each WS1 As GrundDaten.PSWirkstoffGehalte.PSWirkstoffGehalt In PSMittel.WirkstoffListe
                             If Not WS1.Wirkstoff Is Nothing Then
                                 ' The key must already be in WSmap, because the Dictionary indexer
@@ -183,7 +183,7 @@ Namespace Planung
         ''' order.
         ''' </summary>
         Public Overrides Sub Bewerten()
-            Dim AnzList As Dictionary(Of Datenmodel.Betriebsmittel.PsMittel, PSAnzhl) = New Dictionary(Of Betriebsmittel.PsMittel, PSAnzhl)
+            Dim AnzList As Dictionary(Of Datenmodel.Betriebsmittel.PsMittel, PSAnzhl) = New Dictionary(Of Datenmodel.Betriebsmittel.PsMittel, PSAnzhl)
             Dim WSM As WirkStoffMenge
             For Each ps As VmPSMittel In PSMittel
                 ps.Bewerten()
@@ -228,7 +228,7 @@ Namespace Planung
             Next
         End Sub
         Private Class PSAnzhl
-            Public Property PSMittel As Betriebsmittel.PsMittel
+            Public Property PSMittel As Datenmodel.Betriebsmittel.PsMittel
             Public Property Anzahl As Double
         End Class
         Public Overrides ReadOnly Property GesamtZahl As Integer

@@ -38,7 +38,7 @@ Public Class PlanungDung
                                  Order By S.Schlag.Hauptkultur.Name
                                  Group By Hauptkultur = S.Schlag.Hauptkultur Into Group
         ' This entry goes first and is preselected, so the view starts with all fields shown.
-        AktuelleKultur = New Kultur(Nothing) With {.Name = "[ALLE]"}
+        AktuelleKultur = New Datenmodel.GrundDaten.Kulturen.Kultur(Nothing) With {.Name = "[ALLE]"}
         KulturListe.Add(AktuelleKultur)
         For Each G In GruppierteSchlaege
             KulturListe.Add(G.Hauptkultur)

@@ -35,7 +35,7 @@ Namespace Planung
         ''' view on the old one.
         ''' </summary>
         Public Property SchlagView As ListCollectionView = New ListCollectionView(SchlagListe)
-        Public Property KulturListe As List(Of Kultur) = New List(Of Kultur)
+        Public Property KulturListe As List(Of Datenmodel.GrundDaten.Kulturen.Kultur) = New List(Of Datenmodel.GrundDaten.Kulturen.Kultur)
 
 
 #Region "Planungen"
@@ -193,7 +193,7 @@ Namespace Planung
                         ' view.
                         If Z.Sammelbuchung.Status = BuchungsStatus.Wirksam Then
 
-                            If PSGeladen AndAlso Det.geloescht = False AndAlso TypeOf Det.Mittel Is Betriebsmittel.PsMittel Then
+                            If PSGeladen AndAlso Det.geloescht = False AndAlso TypeOf Det.Mittel Is Datenmodel.Betriebsmittel.PsMittel Then
                                 Dim VSchlag As VmSchlag = SchlagListe.Where(Function(Slg) Slg.Schlag.Id = Z.Schlag.Id).FirstOrDefault
 
                                 If VSchlag.Schlag.Satzanbau AndAlso VSchlag.Schlag.SatzListe Is Nothing = False AndAlso VSchlag.Schlag.SatzListe.Count > 0 Then
@@ -216,7 +216,7 @@ Namespace Planung
                                     AddPlanPS(Det.Mittel, VS, Z)
                                     VS.Bewerten()
                                 End If
-                            ElseIf DungGeladen AndAlso Det.geloescht = False AndAlso (TypeOf Det.Mittel Is Betriebsmittel.MineralDuenger Or TypeOf Det.Mittel Is Betriebsmittel.WirtschaftsDuenger) Then
+                            ElseIf DungGeladen AndAlso Det.geloescht = False AndAlso (TypeOf Det.Mittel Is Datenmodel.Betriebsmittel.MineralDuenger Or TypeOf Det.Mittel Is Datenmodel.Betriebsmittel.WirtschaftsDuenger) Then
                                 Dim VSchlag As VmSchlag = SchlagListe.Where(Function(Slg) Slg.Schlag.Id = Z.Schlag.Id).FirstOrDefault
 
                                 If VSchlag.Schlag.Satzanbau AndAlso VSchlag.Schlag.SatzListe Is Nothing = False AndAlso VSchlag.Schlag.SatzListe.Count > 0 Then

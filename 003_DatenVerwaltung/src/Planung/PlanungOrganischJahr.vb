@@ -70,15 +70,15 @@ Public Class PlanungOrganischJahr
     ''' </summary>
     Public Property SchlagView As ListCollectionView = New ListCollectionView(Me.JahresSchlaege)
 
-    Public Property KulturListe As List(Of Kultur) = New List(Of Kultur)
+    Public Property KulturListe As List(Of Datenmodel.GrundDaten.Kulturen.Kultur) = New List(Of Datenmodel.GrundDaten.Kulturen.Kultur)
     Private SFilter As SchlagFilter = New SchlagFilter()
-    Private _AktuelleKultur As Kultur
+    Private _AktuelleKultur As Datenmodel.GrundDaten.Kulturen.Kultur
 
-    Public Property AktuelleKultur As Kultur
+    Public Property AktuelleKultur As Datenmodel.GrundDaten.Kulturen.Kultur
         Get
             Return Me._AktuelleKultur
         End Get
-        Set(value As Kultur)
+        Set(value As Datenmodel.GrundDaten.Kulturen.Kultur)
             Me._AktuelleKultur = value
             Me.SFilter.Kultur = value
             ' The filter object is shared, so its Kultur is updated before the filter is
@@ -89,7 +89,7 @@ Public Class PlanungOrganischJahr
 
 
     Private Class SchlagFilter
-        Public Kultur As Kultur
+        Public Kultur As Datenmodel.GrundDaten.Kulturen.Kultur
         Public Function Filter(ByVal item As Object) As Boolean
             Dim Schlag As VmJahresSchlag = TryCast(item, VmJahresSchlag)
             If Not Schlag Is Nothing Then
@@ -147,7 +147,7 @@ Public Class PlanungOrganischJahr
         ' The rates below are per net area, e.g. 50 ha minus 5 ha fertiliser ban gives 45 ha; the
         ' slurry ban area is not subtracted.
         Me.DuengeFlaeche -= Me.DuengeVerbotFlaeche
-        Dim DungListe = New Dictionary(Of BetriebsmittelElementMaster, VmZuAbgang)
+        Dim DungListe = New Dictionary(Of BetriebsmittelElementMaster, Datenmodel.SharedTypes.DungJahr.VmZuAbgang)
         Me.JahresWert.Jahr = Me.DModell.AktuellesJahr
         For Each Z As ZuAbgangMenge In (From A As ZuAbgangMenge In Me.DModell.Betriebsmittel.ZuAbGaenge.BewegungsListe.Values Where A.Anzeigen _
                  AndAlso A.Datum.Year = Me.DModell.AktuellesJahr _
@@ -167,16 +167,16 @@ Public Class PlanungOrganischJahr
             Me.JahresWert.Aufnahme.K += WD.KGehalt * Z.Menge
 
             If Not DungListe.ContainsKey(WD) Then
-                Dim VM = New VmZuAbgang() With {.Mittel = WD}
+                Dim VM = New Datenmodel.SharedTypes.DungJahr.VmZuAbgang() With {.Mittel = WD}
                 DungListe.Add(WD, VM)
             End If
 
-            Dim DV As VmZuAbgang = DungListe(WD)
+            Dim DV As Datenmodel.SharedTypes.DungJahr.VmZuAbgang = DungListe(WD)
             DV.Menge += Z.Menge
         Next
 
         'Abgänge
-        Dim aDungListe = New Dictionary(Of BetriebsmittelElementMaster, VmZuAbgang)
+        Dim aDungListe = New Dictionary(Of BetriebsmittelElementMaster, Datenmodel.SharedTypes.DungJahr.VmZuAbgang)
 
         For Each Z As ZuAbgangMenge In (From A As ZuAbgangMenge In Me.DModell.Betriebsmittel.ZuAbGaenge.BewegungsListe.Values Where A.Anzeigen _
              AndAlso A.Datum.Year = Me.DModell.AktuellesJahr _
@@ -201,9 +201,9 @@ Public Class PlanungOrganischJahr
             End If
 
 
-            Dim DV As VmZuAbgang = New VmZuAbgang()
+            Dim DV As Datenmodel.SharedTypes.DungJahr.VmZuAbgang = New Datenmodel.SharedTypes.DungJahr.VmZuAbgang()
             If Not aDungListe.ContainsKey(WD) Then
-                Dim VM = New VmZuAbgang() With {.Mittel = WD}
+                Dim VM = New Datenmodel.SharedTypes.DungJahr.VmZuAbgang() With {.Mittel = WD}
                 DV = VM
                 aDungListe.Add(WD, DV)
             Else
@@ -316,9 +316,9 @@ Public Class PlanungOrganischJahr
             For Each d In v.DungDetails
                 If d.Mittel Is Nothing Then Continue For
                 If Not DungListe.ContainsKey(d.Mittel) Then
-                    DungListe.Add(d.Mittel, New VmZuAbgang With {.Mittel = d.Mittel})
+                    DungListe.Add(d.Mittel, New Datenmodel.SharedTypes.DungJahr.VmZuAbgang With {.Mittel = d.Mittel})
                 End If
-                Dim TVB As VmZuAbgang = DungListe(d.Mittel)
+                Dim TVB As Datenmodel.SharedTypes.DungJahr.VmZuAbgang = DungListe(d.Mittel)
                 ' The amount is rate times area used, e.g. 20 m³/ha on 3 ha gives 60. It is split
                 ' into planned or applied by the booking status.
                 If d.Zuordnung.Sammelbuchung.Status = BuchungsStatus.Geplant Then
@@ -433,7 +433,7 @@ Public Class PlanungOrganischJahr
 
         ' Setting AktuelleKultur assigns the filter, which refreshes the view. It has to come
         ' after JahresSchlaege is filled so the rows appear.
-        Me.AktuelleKultur = New Kultur(Nothing) With {.Name = "[Alle]"}
+        Me.AktuelleKultur = New Datenmodel.GrundDaten.Kulturen.Kultur(Nothing) With {.Name = "[Alle]"}
         Me.KulturListe.Add(Me.AktuelleKultur)
         For Each Element In List
             If Element.Hauptkultur IsNot Nothing Then

@@ -5,7 +5,7 @@ Namespace Planung
 Public Class VmDungDetailJahr
 	Inherits ViewModellMaster
 	Public Property Zuordnung As BuchungsZuordnung
-	Public Property Mittel As Betriebsmittel.BetriebsmittelElementMaster
+	Public Property Mittel As Datenmodel.Betriebsmittel.BetriebsmittelElementMaster
 	Public Property Menge As Double
 	Public Property Schlag As Datenmodel.GrundDaten.Schlaege.Schlag
 	Public Property Farbe As Windows.Media.Brush

@@ -113,8 +113,8 @@ Public Class VmJahresSchlag
 			End If
 		Next
 		For Each dd In DungDetails
-			If TypeOf dd.Mittel Is Betriebsmittel.WirtschaftsDuenger Then
-				Dim wd As Betriebsmittel.WirtschaftsDuenger = CType(dd.Mittel, Betriebsmittel.WirtschaftsDuenger)
+			If TypeOf dd.Mittel Is Datenmodel.Betriebsmittel.WirtschaftsDuenger Then
+				Dim wd As Datenmodel.Betriebsmittel.WirtschaftsDuenger = CType(dd.Mittel, Datenmodel.Betriebsmittel.WirtschaftsDuenger)
 				' Any status other than Geplant counts as actual.
 				If dd.Zuordnung.Sammelbuchung.Status = BuchungsStatus.Geplant Then
 					' Manure content is per unit amount, scaled by the treated share of the field:
@@ -127,8 +127,8 @@ Public Class VmJahresSchlag
 					DInfo.RealP += dd.Menge * wd.PGehalt * dd.Zuordnung.Einsatzflaeche / dd.Zuordnung.Schlag.Flaeche
 					DInfo.RealK += dd.Menge * wd.KGehalt * dd.Zuordnung.Einsatzflaeche / dd.Zuordnung.Schlag.Flaeche
 				End If
-			ElseIf TypeOf dd.Mittel Is Betriebsmittel.MineralDuenger Then
-				Dim md As Betriebsmittel.MineralDuenger = CType(dd.Mittel, Betriebsmittel.MineralDuenger)
+			ElseIf TypeOf dd.Mittel Is Datenmodel.Betriebsmittel.MineralDuenger Then
+				Dim md As Datenmodel.Betriebsmittel.MineralDuenger = CType(dd.Mittel, Datenmodel.Betriebsmittel.MineralDuenger)
 				If dd.Zuordnung.Sammelbuchung.Status = BuchungsStatus.Geplant Then
 					' Mineral content is a percentage: 300 x 27 / 100 = 81, before the area share.
 					DInfo.PlanN += dd.Menge * md.NGehalt / 100 * dd.Zuordnung.Einsatzflaeche / dd.Zuordnung.Schlag.Flaeche

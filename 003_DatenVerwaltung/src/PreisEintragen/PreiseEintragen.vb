@@ -173,7 +173,7 @@ Public Class PreiseEintragen
     End Sub
 
     Private Sub ListeFüllen()
-        Dim Zurodnung As New Dictionary(Of Betriebsmittel.BetriebsmittelElementMaster, MittelZuordnungen)
+        Dim Zurodnung As New Dictionary(Of Datenmodel.Betriebsmittel.BetriebsmittelElementMaster, MittelZuordnungen)
 
         If AktuellerModus > 10000 Then
             For Each S In DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(Sch) Sch.Anzeigen AndAlso Sch.Erntejahr = AktuellerModus Mod 10000)
@@ -237,7 +237,7 @@ Public Class PreiseEintragen
     Public Property MittelView As New ListCollectionView(MittelListe)
 
     Public Class MittelZuordnungen
-        Public Mittel As Betriebsmittel.BetriebsmittelElementMaster
+        Public Mittel As Datenmodel.Betriebsmittel.BetriebsmittelElementMaster
         Public Buchungen As New List(Of Buchen.Sammelbuchung)
     End Class
     Public Property AktuellesMittel As vmBetriebsmittelPreis

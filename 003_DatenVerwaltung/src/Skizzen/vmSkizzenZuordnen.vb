@@ -300,7 +300,7 @@ Public Class vmSkizzenZuordnen
                 End If
             Next
 
-            Dim NeuSchlag As New Schlagkartei.SchlagVW With {.DirektEdit = True, .AktuellesJahr = DModell.AktuellesJahr}
+            Dim NeuSchlag As New SchlagVW With {.DirektEdit = True, .AktuellesJahr = DModell.AktuellesJahr}
             If NeuSchlag.OnSchlagEdit(Nothing, xwerte) = True Then
                 xSkizze.Speichern(True)
 

@@ -56,7 +56,7 @@ Public Class StoffStromVW
 
         ' Same four years as JahresListe (Year above Now.Year - 4), limited to mineral and farm
         ' fertilizer movements where the current farm receives or supplies.
-        Dim QListe = From Z As Betriebsmittel.ZuAbgaengeMengen.ZuAbgangMenge In DModell.Betriebsmittel.ZuAbGaenge.BewegungsListe.Values
+        Dim QListe = From Z As Datenmodel.Betriebsmittel.ZuAbgaengeMengen.ZuAbgangMenge In DModell.Betriebsmittel.ZuAbGaenge.BewegungsListe.Values
                      Where Z.Anzeigen _
                         AndAlso (Z.Aufnehmer Is DModell.AktuellerBetrieb OrElse Z.Lieferant Is DModell.AktuellerBetrieb) _
                         AndAlso Z.Datum.Year > (Now.Year - 4) _
@@ -65,7 +65,7 @@ Public Class StoffStromVW
 
         For Each Z In QListe
 
-            Dim WD = TryCast(Z, Betriebsmittel.WDZuAbgaengeMengen.WdZuAbgangMenge)
+            Dim WD = TryCast(Z, Datenmodel.Betriebsmittel.WDZuAbgaengeMengen.WdZuAbgangMenge)
 
             ' Simulated farm fertilizer movements are left out of the list.
             If WD IsNot Nothing AndAlso WD.Simuliert Then Continue For

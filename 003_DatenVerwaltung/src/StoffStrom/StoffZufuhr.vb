@@ -28,7 +28,7 @@ Namespace StoffStrom
                 ' The comparison is by reference. Any receiver other than the current farm
                 ' instance makes this an outflow.
                 If _ZuAbgang.Aufnehmer Is DModell.AktuellerBetrieb Then
-                    If TypeOf _ZuAbgang.Mittel Is Betriebsmittel.MineralDuenger Then
+                    If TypeOf _ZuAbgang.Mittel Is Datenmodel.Betriebsmittel.MineralDuenger Then
                         _Bereich = AufAbnahmeModi.ZuMineralDünger
                     Else
                         _Bereich = AufAbnahmeModi.ZuWirtDünger
@@ -37,7 +37,7 @@ Namespace StoffStrom
                     ' _Abgabe is only ever set to True, so assigning an inflow afterwards does not
                     ' clear it.
                     _Abgabe = True
-                    If TypeOf _ZuAbgang.Mittel Is Betriebsmittel.MineralDuenger Then
+                    If TypeOf _ZuAbgang.Mittel Is Datenmodel.Betriebsmittel.MineralDuenger Then
                         _Bereich = AufAbnahmeModi.AbMieralDünger
                     Else
                         _Bereich = AufAbnahmeModi.AbWirtDünger

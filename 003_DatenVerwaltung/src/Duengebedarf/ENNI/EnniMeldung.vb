@@ -66,8 +66,8 @@ Namespace Duengebedarf.ENNI
         ''' Filled by GetDüngung across every field and read once by DüngerlistenEintragen. Neither
         ''' list is cleared between runs.
         ''' </summary>
-        Private WDungliste As New List(Of Betriebsmittel.WirtschaftsDuenger)
-        Private MDungliste As New List(Of Betriebsmittel.MineralDuenger)
+        Private WDungliste As New List(Of Datenmodel.Betriebsmittel.WirtschaftsDuenger)
+        Private MDungliste As New List(Of Datenmodel.Betriebsmittel.MineralDuenger)
         Private xEnni As EnniDBE2023.enni
         Private AbbruchKriteriumGefunden As Boolean
         Private KulturWechselListe As New List(Of Schlaege.Schlag)
@@ -213,7 +213,7 @@ Namespace Duengebedarf.ENNI
                     ' NGehalt. Compost is split by booking year into one, two and three years
                     ' back, and older compost is not counted.
                     For Each Detail In OrgDu.DetailListe
-                        Dim WD = TryCast(Detail.Detail.Mittel, Betriebsmittel.WirtschaftsDuenger)
+                        Dim WD = TryCast(Detail.Detail.Mittel, Datenmodel.Betriebsmittel.WirtschaftsDuenger)
                         If WD Is Nothing Then
                             Dim MD = TryCast(Detail.Detail.Mittel, MineralDuenger)
                             If MD Is Nothing Then Continue For
@@ -1463,7 +1463,7 @@ Namespace Duengebedarf.ENNI
                         If Not S.IstZwischenfrucht Then Continue For
 
 
-                        Dim ZF = TryCast(D.Mittel, Betriebsmittel.Zwischenfrucht)
+                        Dim ZF = TryCast(D.Mittel, Datenmodel.Betriebsmittel.Zwischenfrucht)
                         If ZF Is Nothing Then Continue For
 
                         Dim X = GetZF(ZF)
@@ -1483,7 +1483,7 @@ Namespace Duengebedarf.ENNI
         ''' Example: Nothing or 0 gives without legumes, 30.5 gives up to 30 %, 74 gives 31-75 %, 75
         ''' gives above 75 %.
         ''' </summary>
-        Public Function GetZF(ZF As Betriebsmittel.Zwischenfrucht) As ZfNDS
+        Public Function GetZF(ZF As Datenmodel.Betriebsmittel.Zwischenfrucht) As ZfNDS
             Dim ZfDaten As New ZfNDS
             If ZF.Leguminosenanteil Is Nothing OrElse ZF.Leguminosenanteil = 0 Then
                 ZfDaten.Name = "ZF Gründüngung ohne Leguminosen"
@@ -1532,7 +1532,7 @@ Namespace Duengebedarf.ENNI
         ''' </summary>
         Private Sub DüngerlistenEintragen()
             Dim XDuenger As New List(Of EnniDBE2023.duenger)
-            Dim KompostPflicht As New List(Of Betriebsmittel.WirtschaftsDuenger)
+            Dim KompostPflicht As New List(Of Datenmodel.Betriebsmittel.WirtschaftsDuenger)
 
             For Each WD In WDungliste
 
