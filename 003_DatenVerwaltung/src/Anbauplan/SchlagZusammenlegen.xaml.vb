@@ -53,7 +53,7 @@ Namespace Anbauplan
             FlächeErmitteln()
         End Sub
 
-        Public Function OnSchlagZusammenlegen(Betrieb As Grunddaten.Betriebe.Betrieb, Jahr As Integer, Schlaege As ObservableCollection(Of Grunddaten.Schlaege.Schlag)) As Boolean
+        Public Function OnSchlagZusammenlegen(Betrieb As Grunddaten.Betriebe.Betrieb, Jahr As Integer, Optional Schlaege As ObservableCollection(Of Grunddaten.Schlaege.Schlag) = Nothing) As Boolean
             ' Only visible plots of that farm and year are offered.
             For Each BestandSchlag In DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Betrieb Is Betrieb And S.Erntejahr = Jahr And S.Anzeigen)
                 BestandsSchlagListe.Add(BestandSchlag)

@@ -111,7 +111,7 @@ Namespace AutoDoku
         Public Overrides Sub Speichern()
             MyBase.Speichern()
             ' Every point in the list is saved, including ones flagged as deleted.
-            For Each pv In PunktListe
+            For Each pv As VmEinzelPunkt In PunktListe
                 pv.Daten.Speichern(True, True, Nothing)
             Next
             ' The prompt flag is cleared before the base save and Close, which also reloads the

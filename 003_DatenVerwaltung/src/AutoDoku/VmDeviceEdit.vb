@@ -142,9 +142,9 @@ Namespace AutoDoku
             Dim Feldname As String = ""
             Select Case columnName
                 Case "Name"
-                    bName = PfLogos.Prüfen.WertCheck(Daten.Name, Feldname, 3, False, False, Nothing, 0, False)
+                    bName = Prüfen.WertCheck(Daten.Name, Feldname, 3, False, False, Nothing, 0, False)
                 Case "Kennung"
-                    bKennung = PfLogos.Prüfen.WertCheck(Kennung, Feldname, 6, False, False, Nothing, 0, False)
+                    bKennung = Prüfen.WertCheck(Kennung, Feldname, 6, False, False, Nothing, 0, False)
                 Case "ZeitPunkt"
                     bZeit = False
                     ' Single digits pass, so "7:5" is accepted. "24:00" and "12:30:00" fail.

@@ -97,7 +97,7 @@ Namespace Betriebsmittel
         ''' False, AktuelleZwischenfrucht must be set, otherwise reading its Daten throws. New items
         ''' take element 2 of DosierEH and PreisEH.
         ''' </summary>
-        Public Overrides Sub OnItemEdit(Optional Id As Guid? = Nothing, Optional Neu As Boolean = False)
+        Public Overrides Sub OnItemEdit(Id As Guid?, Neu As Boolean)
             Dim Zf As VMZwischenfrucht = New VMZwischenfrucht
             If Neu Then
                 Zf.Daten = New Datenmodel.Betriebsmittel.Zwischenfrucht(DModell.Betriebsmittel.Zwischenfruechte)

@@ -279,11 +279,11 @@ Public Class DuengebedarfRechnen : Inherits ViewModellMaster
                                       Hauptkultur = Schlag.Hauptkultur Into Group
             End Select
             If Not Gruppierung Is Nothing Then
-                For Each item In Gruppierung
-                    Dim K As New VmKultur With {.Kultur = item.Hauptkultur}
+                For Each gruppe In Gruppierung
+                    Dim K As New VmKultur With {.Kultur = gruppe.Hauptkultur}
                     AddHandler K.AuswahlGeaendert, AddressOf AuswahlPrüfen
                     ' Crops whose category key is "X" are never offered.
-                    If Not item.Hauptkultur.KulturGruppe.KulturKategorie.Key = "X" Then KulturenListe.Add(K)
+                    If Not gruppe.Hauptkultur.KulturGruppe.KulturKategorie.Key = "X" Then KulturenListe.Add(K)
                 Next
             End If
         End Set

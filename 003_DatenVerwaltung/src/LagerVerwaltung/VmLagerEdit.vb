@@ -65,7 +65,7 @@ Public Class VmLagerEdit
   Public Function ItemCheck(value As String) As String
     Dim prop As String = ""
     Select Case value
-      Case NameOf(VmLagerEdit.Daten.Name)
+      Case NameOf(Daten.Name)
         ' prop receives the message that is returned to the binding.
         Me.bName = Prüfen.WertCheck(Me.Daten.Name, prop, 3)
     End Select

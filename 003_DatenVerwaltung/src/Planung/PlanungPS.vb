@@ -34,7 +34,7 @@ Namespace Planung
                         VmS.SatzListe.Add(VmSatz)
                     Next
                 Else
-                    Dim SA As New Satz With {.Schlag = S}
+                    Dim SA As New Satz(DModell.Grunddaten.SatzDaten) With {.Schlag = S}
                     Dim VmSatz As New VmSatzPS With {.Satz = SA}
                     VmS.SatzListe.Add(VmSatz)
                 End If

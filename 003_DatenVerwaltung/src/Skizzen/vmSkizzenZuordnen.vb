@@ -198,7 +198,7 @@ Public Class vmSkizzenZuordnen
                 _AktuellerSchlag.SetSatz1Aktiv()
             End If
             If _AktuellerSchlag IsNot Nothing Then
-                If Not _AktuellerSchlag.Schlag.GeoDaten Is Nothing Then MapView.OnAktuellerSchlag(_AktuellerSchlag.Schlag)
+                If Not _AktuellerSchlag.Schlag.GeoDaten Is Nothing Then MapView.OnAktuellerSchlag(_AktuellerSchlag.Schlag, False)
             End If
         End Set
     End Property
