@@ -1,6 +1,11 @@
 Imports System.Windows
 Imports System.Windows.Controls
 Imports Datenmodel.Stammdaten.Einheiten
+''' <summary>Minimum lengths passed to WertCheck.</summary>
+Public Enum PrüfTyp
+    Name = 3
+End Enum
+
 ''' <summary>
 ''' Shared input checks for IDataErrorInfo view models. Each returns True when valid and writes a
 ''' message into result.

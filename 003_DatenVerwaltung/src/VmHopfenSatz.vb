@@ -87,11 +87,16 @@ Public Class VmHopfenSatz
 
 #End Region
 
+	''' <summary>Number of the hop crop group in the crop-group keys.</summary>
+	Private Enum KulturGruppe
+		hopfen = 70
+	End Enum
+
 	Private Class HopfenKulturFilter
 		Private KGHopfen As Guid
 		Public Sub New()
 			' The hop group key is looked up once per filter instance, not once per item.
-			KGHopfen = GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppen, KulturGruppe.hopfen, Nothing).Value
+			KGHopfen = GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppe, KulturGruppe.hopfen, Nothing).Value
 		End Sub
 		Public Function Filter(item As Object) As Boolean
 			Dim K As GrundDaten.Kulturen.Kultur = TryCast(item, GrundDaten.Kulturen.Kultur)
@@ -103,7 +108,7 @@ Public Class VmHopfenSatz
 	Private Class HopfenSortenFilter
 		Private KGHopfen As Guid
 		Public Sub New()
-			KGHopfen = GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppen, KulturGruppe.hopfen, Nothing).Value
+			KGHopfen = GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppe, KulturGruppe.hopfen, Nothing).Value
 		End Sub
 		Public Function Filter(item As Object) As Boolean
 			Dim Sorte As Datenmodel.Betriebsmittel.Sorten.Sorte = TryCast(item, Datenmodel.Betriebsmittel.Sorten.Sorte)

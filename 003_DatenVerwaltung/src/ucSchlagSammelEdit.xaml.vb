@@ -16,12 +16,12 @@ Partial Public Class ucSchlagSammelEdit
     End Sub
 
     ''' <summary>
-    ''' The "Gemarkung" column is kept only for farms in BetrLand.P. The loop runs backwards, so
+    ''' The "Gemarkung" column is kept only for farms in Rheinland-Pfalz. The loop runs backwards, so
     ''' RemoveAt does not shift indexes not yet visited, and it stops at the first match.
     ''' </summary>
     Private Sub fwpSchlagSammelEdit_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         Dim VM As VmSchlagSammelEdit = TryCast(Me.DataContext, VmSchlagSammelEdit)
-        If VM.DModell.AktuellerBetrieb.BLand <> BetrLand.P Then
+        If VM.DModell.AktuellerBetrieb.BLand <> LaenderEnum.DE_RheinlandPfalz Then
             Dim n As Integer = lvwSchlagView.Columns.Count
             For i As Integer = n - 1 To 0 Step -1
                 If lvwSchlagView.Columns(i).Header = "Gemarkung" Then

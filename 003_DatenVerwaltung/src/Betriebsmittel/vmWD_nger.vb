@@ -321,6 +321,8 @@ Namespace Betriebsmittel
         End Class
 
         Public Property WDuegerView As ListCollectionView
+        ''' <summary>Type id of manures entered from an analysis.</summary>
+        Private Const WirtschaftsDuengerAnalyse As Integer = -998
 
         Private _AktuellerWD As Datenmodel.Betriebsmittel.WirtschaftsDuenger
         Public Property AktuellerWD As Datenmodel.Betriebsmittel.WirtschaftsDuenger

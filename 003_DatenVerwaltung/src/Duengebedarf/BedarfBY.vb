@@ -285,7 +285,7 @@ Namespace Duengebedarf
             End If
             'Rechnung ausführen
 
-            Me.BErg = New BerechnungErgebnis(Me.Ergebnis, Schlag) With {.Modell = Modell.Duengebedarf_NW, .Datum = Me.RDatum}
+            Me.BErg = New BerechnungErgebnis(Me.Ergebnis, Schlag) With {.Modell = DuengungsModelle.BY, .Datum = Me.RDatum}
 
             Me.BErg.Satz = Satz
             Me.Ergebnis.Ergebnisse.Add(BErg)

@@ -72,7 +72,7 @@ Namespace Duengebedarf
             End If
             ' The result is added before any calculation, so even a crop that cannot be calculated
             ' shows up with its error detail.
-            Dim Erg As New BerechnungErgebnis(Ergebnis, Schlag) With {.Datum = Now, .Modell = Modelltyp.HE_2020, .RoteZone = Schlag.Nitratgebiet}
+            Dim Erg As New BerechnungErgebnis(Ergebnis, Schlag) With {.Datum = Now, .Modell = DuengungsModelle.HE, .RoteZone = Schlag.Nitratgebiet}
             Erg.Satz = Satz
             Ergebnis.Ergebnisse.Add(Erg)
 

@@ -1,6 +1,14 @@
 Imports System.ComponentModel
 Namespace StoffStrom
     ''' <summary>
+    ''' The booking module that ZeigeErfassung asks the host to open; the numbers are the host's
+    ''' booking areas (MD = 4, WD = 5).
+    ''' </summary>
+    Public Enum ModulModus As Integer
+        Mineraldünger = 4
+        Wirtschaftsdünger = 5
+    End Enum
+    ''' <summary>
     ''' The explicit values 0 to 10 keep stored numbers stable. New categories need new numbers, not
     ''' reused ones.
     ''' </summary>

@@ -91,7 +91,7 @@ Namespace Duengebedarf.ENNI
 
         Protected Friend Overrides Sub Rechnen(Schlag As Schlaege.Schlag, Optional Satz As Saetze.Satz = Nothing)
             Dim ER As New BerechnungErgebnis(Ergebnis, Schlag)
-            ER.Modell = Enums.DuengeModell.ENNI
+            ER.Modell = DuengungsModelle.ENNI
         End Sub
 
         ''' <summary>
