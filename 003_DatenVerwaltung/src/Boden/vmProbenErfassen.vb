@@ -29,6 +29,12 @@ Public Class vmProbenErfassen
 
 
     End Sub
+
+    Public Overrides Function GetControl() As System.Windows.Controls.UserControl
+        Dim uc As New ucProbenErfassen
+        uc.DataContext = Me
+        Return uc
+    End Function
     ''' <summary>
     ''' Die Substanz die das Filtern übernimmt
     ''' </summary>
