@@ -37,8 +37,13 @@ Public Class ucProbenZuordnen
 
     Private Sub lstSchlag_Drop(sender As Object, e As DragEventArgs) Handles lstSchlag.Drop
         Dim Probe = TryCast(e.Data.GetData(GetType(BUWert)), BUWert)
-        Dim Ziel = TryCast(e.OriginalSource, FrameworkElement)
-        Dim Schlag = TryCast(Ziel?.DataContext, Boden.vmProbenZO)
+        ' The field is the first element up from the drop point whose DataContext is a field.
+        Dim Ziel = TryCast(e.OriginalSource, DependencyObject)
+        Dim Schlag As Boden.vmProbenZO = Nothing
+        While Ziel IsNot Nothing AndAlso Schlag Is Nothing
+            Schlag = TryCast(TryCast(Ziel, FrameworkElement)?.DataContext, Boden.vmProbenZO)
+            Ziel = Media.VisualTreeHelper.GetParent(Ziel)
+        End While
         If Probe IsNot Nothing AndAlso Schlag IsNot Nothing Then VM.OnAddProbeDragDrop(Probe, Schlag)
     End Sub
 End Class
