@@ -2,8 +2,6 @@ Imports System.Collections.ObjectModel
 Imports Datenmodel
 Imports Datenmodel.GrundDaten
 Imports Datenmodel.GrundDaten.GeoDaten
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.Operation.Polygonize
 
 Namespace Anbauplan
     ''' <summary>
@@ -32,7 +30,7 @@ Namespace Anbauplan
             MapView.OnAktuellerSchlag(Schlag, False)
             If Not w.ShowDialog Then Return False
 
-            Dim Teile = Teilen(Schlag.GeoDaten.Polygon, SchnittLinie)
+            Dim Teile = GeometryFunktionen.PolygonTeilen(Schlag.GeoDaten.Polygon, SchnittLinie)
             If Teile Is Nothing Then
                 MsgBox("Die Linie muss den Schlag vollständig in zwei Teile schneiden.", MsgBoxStyle.Exclamation, "ProFlura")
                 Return False
@@ -68,24 +66,6 @@ Namespace Anbauplan
             Geo.LinienTyp = GeoDetailTyp.PolygonExterior
             Geo.Polygon = Polygon
             Return Geo
-        End Function
-
-        ''' <summary>
-        ''' The two parts of the outline cut by the line, or Nothing when the line does not cut it
-        ''' into exactly two parts. Coordinates are X = longitude, Y = latitude.
-        ''' </summary>
-        Public Shared Function Teilen(Kontur As List(Of Punkt), Linie As List(Of Punkt)) As List(Of List(Of Punkt))
-            If Kontur Is Nothing OrElse Kontur.Count < 3 OrElse Linie Is Nothing OrElse Linie.Count < 2 Then Return Nothing
-            Dim gf As New GeometryFactory()
-            Dim Ring = Kontur.Select(Function(P) New Coordinate(P.X, P.Y)).ToList
-            If Not Ring(0).Equals2D(Ring(Ring.Count - 1)) Then Ring.Add(Ring(0).Copy)
-            Dim Flaeche = gf.CreatePolygon(Ring.ToArray)
-            Dim Schnitt = gf.CreateLineString(Linie.Select(Function(P) New Coordinate(P.X, P.Y)).ToArray)
-            Dim pz As New Polygonizer()
-            pz.Add(Flaeche.Boundary.Union(Schnitt))
-            Dim Teile = pz.GetPolygons().Cast(Of Geometry).Where(Function(G) Flaeche.Contains(G.InteriorPoint)).ToList
-            If Teile.Count <> 2 Then Return Nothing
-            Return Teile.Select(Function(G) CType(G, Polygon).ExteriorRing.Coordinates.Select(Function(C) New Punkt(C.X, C.Y)).ToList).ToList
         End Function
 
         Private Sub MapView_PoistionClick(X As Double, Y As Double) Handles MapView.PoistionClick
