@@ -11,21 +11,21 @@ Public Class LagerBuchungsTemplateSelector
     If Aktion IsNot Nothing Then
       Dim treplate As String = String.Empty
       Select Case Aktion.AktionsTyp
-        Case LagerAktionsTyp.Einlagerung
+        Case LagerAktionsTyp.Einlagerung, LagerAktionsTyp.Einlagern
           treplate = "EinTemplate"
         Case LagerAktionsTyp.Auslagerung
           treplate = "AusTemplate"
-        Case LagerAktionsTyp.Beheizung
+        Case LagerAktionsTyp.Behandlung
           treplate = "BeHaTemplate"
         Case LagerAktionsTyp.Kontrolle
           treplate = "KoTemplate"
-        Case LagerAktionsTyp.Lüftung
+        Case LagerAktionsTyp.Luft
           treplate = "LuftTemplate"
         Case LagerAktionsTyp.Reinigung
           treplate = "ReinTemplate"
-        Case LagerAktionsTyp.Vorkeimung
+        Case LagerAktionsTyp.Vorfall
           treplate = "VorTemplate"
-        Case LagerAktionsTyp.Schädlingskontrolle
+        Case LagerAktionsTyp.Schädling
           ' This key has no Template suffix, so the resource must be named exactly this.
           treplate = "Schaedlinge"
         Case LagerAktionsTyp.Umlagerung

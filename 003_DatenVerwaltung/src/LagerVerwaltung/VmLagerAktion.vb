@@ -376,7 +376,7 @@ Namespace LagerVerwaltung
                         ' Behandlung needs the quantity, the agent or procedure (bWert) and Grund
                         ' (bWert2).
                         Return bMenge And bWert And bWert2
-                    Case LagerAktionsTyp.Belueftung
+                    Case LagerAktionsTyp.Luft
                         Return bMenge
                     Case LagerAktionsTyp.Reinigung
                         Return bWert And bWert2
@@ -384,7 +384,7 @@ Namespace LagerVerwaltung
                         Return bMenge Or bWert
                     Case LagerAktionsTyp.Auslagerung
                         Return bMenge
-                    Case LagerAktionsTyp.Schaedling
+                    Case LagerAktionsTyp.Schädling
                         Return bWert
                     Case LagerAktionsTyp.Umlagerung
                         Return bMenge And bWert

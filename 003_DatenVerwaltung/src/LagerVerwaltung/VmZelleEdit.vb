@@ -51,7 +51,7 @@ Namespace LagerVerwaltung
         ''' </summary>
         Public Sub OnDelete()
             If Not Prüfen.Rückfrage(Zelle) Then Exit Sub
-            If Zelle.Insert Then
+            If Zelle.Id Is Nothing OrElse Zelle.Insert Then
                 Parent.Daten.Zellen.Remove(Zelle)
                 Parent.ZellenListe.Remove(Me)
             Else
