@@ -106,7 +106,7 @@ Namespace Planung
                       Order By S.Schlag.Hauptkultur.Name
                       Group By S.Schlag.Hauptkultur Into Group
             ' "[ALLE]" goes first in the crop list and is selected at the start.
-            AktuelleKultur = New GrundDaten.Kulturen.Kultur With {.Name = "[ALLE]"}
+            AktuelleKultur = New GrundDaten.Kulturen.Kultur(Nothing) With {.Name = "[ALLE]"}
             KulturListe.Add(Me.AktuelleKultur)
             For Each S In GLS
                 Me.KulturListe.Add(S.Hauptkultur)

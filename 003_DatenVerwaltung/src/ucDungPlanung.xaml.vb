@@ -1,0 +1,2 @@
+Public Class ucDungPlanung
+End Class

@@ -1,0 +1,2 @@
+Public Class ucNorganischJahr
+End Class

@@ -1,0 +1,2 @@
+Public Class ucPKBedarf
+End Class

@@ -1,0 +1,2 @@
+Public Class ucPSPlanung
+End Class
