@@ -89,7 +89,7 @@ Namespace Biogas
         Form.ChildContainer.Children.Add(GetControl)
         Form.Title = "Material verwalten"
 
-        Site = Form
+        Owner = Form
         Form.ShowDialog()
 
 
