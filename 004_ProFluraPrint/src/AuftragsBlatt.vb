@@ -88,7 +88,7 @@ Public Class AuftragsBlatt
 		Dim mengeLetzte As Double
 		For Each det As Datenmodel.Buchen.BuchungsDetailElementMaster In buchung.Details
 			If Not det.geloescht Then anzDetail += 1
-			If det.Bereich = Datenmodel.Buchen.BuchungsBereich.Wassermenge Then
+			If det.Bereich = Datenmodel.Buchen.BuchungsBereich.PSRahmen Then
 				mengeRahmen = det.Menge
 			End If
 		Next
@@ -96,7 +96,7 @@ Public Class AuftragsBlatt
 		Dim letzte As Double? = Nothing
 		Dim anderemenge As Boolean = False
 		Dim einhLetzte As String = ""
-		Dim psRahmen As Boolean = sammenbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.PSRahmen
+		Dim psRahmen As Boolean = sammenbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz
 		If psRahmen Then
 			Dim behaelterinhalt As Double
 			For Each cb As Datenmodel.GrundDaten.MaschinenEinsaetze.MaschinenEinsatz In sammenbuchung.MaschinenKombi.MaschinenEinsatzListe
@@ -107,7 +107,7 @@ Public Class AuftragsBlatt
 					Exit For
 				End If
 			Next
-			' If no Wassermenge detail exists, mengeRahmen is 0, so gesFL, anzMaxSpritz and
+			' If no PSRahmen detail exists, mengeRahmen is 0, so gesFL, anzMaxSpritz and
 			' fmLetzte are all 0 and neither division below runs.
 			If behaelterinhalt = 0 Then
 
@@ -158,25 +158,25 @@ Public Class AuftragsBlatt
 				Me.drawString(det.bereich, Me.x + 7, Me.y, H2, det.brush)
 				Me.drawString(bd.Mittel.Name, Me.x + 100, Me.y, 235, False, H2)
 				Dim tx As String = If(bd.Mittel?.DosierEH?.Name Is Nothing, "?", bd.Mittel.DosierEH.Name)
-				Dim p As String = " " & If(bd.Bereich = Datenmodel.Buchen.BuchungsBereich.Bewaesserung, "%", tx & "/ha")
+				Dim p As String = " " & If(bd.Bereich = Datenmodel.Buchen.BuchungsBereich.Kontrolle, "%", tx & "/ha")
 				Dim m As Double? = 1
-				' Irrigation details named "kc stadium…" get no rate. Other irrigation rates are
+				' Control details named "kc stadium…" get no rate. Other control rates are
 				' shown in %.
-				If bd.Bereich <> Datenmodel.Buchen.BuchungsBereich.Bewaesserung OrElse Not bd.Mittel.Name.ToLower.StartsWith("kc stadium") Then
+				If bd.Bereich <> Datenmodel.Buchen.BuchungsBereich.Kontrolle OrElse Not bd.Mittel.Name.ToLower.StartsWith("kc stadium") Then
 					Me.drawString(Global.Datenmodel.Stuff.Stuff.round(bd.Menge, 3) & p, Me.x + If(psRahmen, 300, 400), Me.y, True, H2)
 				End If
 				If psRahmen Then
 					If menge10 > 0 Then Me.drawString(Global.Datenmodel.Stuff.Stuff.round(bd.Menge * menge10, 3) & " " & tx, Me.x + 380, Me.y, True, H2)
 					Me.drawString(Global.Datenmodel.Stuff.Stuff.round(bd.Menge * mengeLetzte, 3) & " " & tx, Me.x + 450, Me.y, True, H2)
 				End If
-				' The total is area × rate × mean factor. Irrigation has no total.
-				If bd.Bereich <> Datenmodel.Buchen.BuchungsBereich.Bewaesserung Then Me.drawString(Global.Datenmodel.Stuff.Stuff.round(anzFM * bd.Menge * faktor, 3) & " " & tx, Me.x + 520, Me.y, True, H2)
+				' The total is area × rate × mean factor. Controls have no total.
+				If bd.Bereich <> Datenmodel.Buchen.BuchungsBereich.Kontrolle Then Me.drawString(Global.Datenmodel.Stuff.Stuff.round(anzFM * bd.Menge * faktor, 3) & " " & tx, Me.x + 520, Me.y, True, H2)
 
 				Me.y += H2.Height
 				' letzte keeps the rate of the detail that matches the booking's own area. It
 				' drives the per-field amounts below.
 				If (sammenbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.PSRahmendetail AndAlso bd.Bereich = Datenmodel.Buchen.BuchungsBereich.PSRahmendetail) OrElse
-					(sammenbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.PSRahmen AndAlso bd.Bereich = Datenmodel.Buchen.BuchungsBereich.Wassermenge) OrElse
+					(sammenbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz AndAlso bd.Bereich = Datenmodel.Buchen.BuchungsBereich.PSRahmen) OrElse
 					(sammenbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanznahrung AndAlso bd.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanznahrung) OrElse
 					(sammenbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Behälterspülung AndAlso bd.Bereich = Datenmodel.Buchen.BuchungsBereich.Behälterspülung) Then
 					' If more than one detail matches, the per-field amounts can't use a single
@@ -189,7 +189,7 @@ Public Class AuftragsBlatt
 
 		End If
 
-		If sammenbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.PSRahmen Then
+		If sammenbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz Then
 			Dim gef As New List(Of Datenmodel.Stammdaten.GefahrenKlassen.GefahrenKlasse)
 			Dim auflagenSF As New Dictionary(Of String, Datenmodel.Stammdaten.PSAuflagen.PSAuflage)
 			Dim auflagen As New Dictionary(Of String, Datenmodel.Stammdaten.PSAuflagen.PSAuflage)

@@ -137,13 +137,13 @@ Public Class Lagerung
             Case LagerAktionsTyp.Vorfall
                 Return "Vorfall"
 
-            Case LagerAktionsTyp.Belüftung
+            Case LagerAktionsTyp.Luft
                 Return "Belüftung"
 
             Case LagerAktionsTyp.Auslagerung
                 Return "Auslagerung"
 
-            Case LagerAktionsTyp.Schädlinge
+            Case LagerAktionsTyp.Schädling
                 Return "Schädlinge"
 
             Case LagerAktionsTyp.Umlagerung

@@ -30,13 +30,12 @@ Public Class Lieferschein
         mittel = CType(buchung.Mittel, WirtschaftsDuenger)
         Me.zugang = zugang
 
-        ' The booking's own value overrides the fertiliser default. If both are Nothing, .Value
-        ' throws, so one of them must carry each content.
-        NGehalt = If(buchung.NGehalt, mittel.NGehalt).Value
-        PGehalt = If(buchung.PGehalt, mittel.PGehalt).Value
-        KGehalt = If(buchung.KGehalt, mittel.KGehalt).Value
-        NOrgGehalt = If(buchung.NTier, mittel.NTier).Value
-        NH4Gehalt = If(buchung.NH4Gehalt, mittel.NH4Gehalt).Value
+        ' The booking's own value overrides the fertiliser default.
+        NGehalt = If(buchung.NGehalt, mittel.NGehalt)
+        PGehalt = If(buchung.PGehalt, mittel.PGehalt)
+        KGehalt = If(buchung.KGehalt, mittel.KGehalt)
+        NOrgGehalt = If(buchung.NTier, mittel.NTier)
+        NH4Gehalt = If(buchung.NH4Gehalt, mittel.NH4Gehalt)
 
         createPage()
         ' zugang swaps roles: on intake the receiving farm heads the page and the supplier is the
@@ -147,7 +146,7 @@ Public Class Lieferschein
         drawStringPushY(If(String.IsNullOrWhiteSpace(buchung.Kommentar), "keine", buchung.Kommentar), x + 75, y)
         ' The sustainability block only prints for this BetriebsId, when the supplier isn't the
         ' current farm and the fertiliser isn't digestate.
-        If Datenmodel.BetriebsId = 13808 AndAlso buchung.Lieferant IsNot Datenmodel.AktuellerBetrieb AndAlso Not mittel.ReferenzTyp.IstGaerrest Then
+        If DModell.BetriebsId = 13808 AndAlso buchung.Lieferant IsNot DModell.AktuellerBetrieb AndAlso Not mittel.ReferenzTyp.IstGaerrest Then
             y += 10
             drawStringPushY("Nachhaltig produzierte Biomasse nach EU-REDcert-555-07102401", H3)
             drawStringPushY("THG-Wert: E= - 104,66 g CO2 Äq MJ")

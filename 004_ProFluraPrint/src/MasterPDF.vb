@@ -13,10 +13,10 @@ Imports Datenmodel
 ''' </summary>
 Public MustInherit Class MasterPDF
 
-    Friend Datenmodel As Daten = Daten.Instance
+    Friend DModell As Daten = Daten.Instance
     Friend Pfad As String
     Friend BlackWhite As Boolean = False
-    Friend logoPF As XImage = XImage.FromFile(Environment.CurrentDirectory & "\Images\Logo.png")
+    Friend logoPF As XImage = XImage.FromFile(Path.Combine(Environment.CurrentDirectory, "Images", "Logo.png"))
     Private KundenLogoVerwenden As Boolean
 
     Friend Const xStart As Integer = 45
@@ -56,9 +56,9 @@ Public MustInherit Class MasterPDF
     Friend F1 As XFont = New XFont("Calibri", 8, Nothing)
     Friend F2 As XFont = New XFont("Calibri", 7, Nothing)
     Friend F3 As XFont = New XFont("Calibri", 4, Nothing)
-    Friend H1 As XFont = New XFont("Calibri", 14, XFontStyle.Bold)
-    Friend H2 As XFont = New XFont("Calibri", 10, XFontStyle.Bold)
-    Friend H3 As XFont = New XFont("Calibri", 8, XFontStyle.Bold)
+    Friend H1 As XFont = New XFont("Calibri", 14, XFontStyleEx.Bold)
+    Friend H2 As XFont = New XFont("Calibri", 10, XFontStyleEx.Bold)
+    Friend H3 As XFont = New XFont("Calibri", 8, XFontStyleEx.Bold)
     Friend T1 As XFont = New XFont("Calibri", 10, Nothing)
 
     Friend penBlack As XPen = New XPen(XColor.FromArgb(0, 0, 0))
@@ -73,29 +73,35 @@ Public MustInherit Class MasterPDF
     Friend penKO As XPen = New XPen(KO)
 
     ''' <summary>
-    ''' Black-and-white mode overrides every area with gray. Both manure fill areas share one
-    ''' colour. Unlisted areas are drawn black.
+    ''' The fonts above need a resolver before the first report is made.
+    ''' </summary>
+    Shared Sub New()
+        If GlobalFontSettings.FontResolver Is Nothing Then GlobalFontSettings.FontResolver = New CalibriFontResolver
+    End Sub
+
+    ''' <summary>
+    ''' Black-and-white mode overrides every area with gray. Unlisted areas are drawn black.
     ''' </summary>
     Friend Function getPen(ByVal bereich As Datenmodel.Buchen.BuchungsBereich) As XPen
         If BlackWhite Then
             Return penDark
         End If
         Select Case bereich
-            Case Global.Datenmodel.Buchen.BuchungsBereich.Mist
+            Case Global.Datenmodel.Buchen.BuchungsBereich.Mechanisch
                 Return penMM
-            Case Global.Datenmodel.Buchen.BuchungsBereich.Bewegung
+            Case Global.Datenmodel.Buchen.BuchungsBereich.Bestellung
                 Return penBE
-            Case Global.Datenmodel.Buchen.BuchungsBereich.PSM
+            Case Global.Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz
                 Return penPS
-            Case Global.Datenmodel.Buchen.BuchungsBereich.Düngung
+            Case Global.Datenmodel.Buchen.BuchungsBereich.Mineraldüngung
                 Return penMD
-            Case Global.Datenmodel.Buchen.BuchungsBereich.WirtschaftsDüngerAbfüllen, Global.Datenmodel.Buchen.BuchungsBereich.WirtschaftsdüngerUnterBetrieb
+            Case Global.Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger
                 Return penWD
-            Case Global.Datenmodel.Buchen.BuchungsBereich.WirtschaftsdüngerAbgeben
+            Case Global.Datenmodel.Buchen.BuchungsBereich.Wassergabe
                 Return penWA
             Case Global.Datenmodel.Buchen.BuchungsBereich.Ernte
                 Return penER
-            Case Global.Datenmodel.Buchen.BuchungsBereich.Korrektur
+            Case Global.Datenmodel.Buchen.BuchungsBereich.Kontrolle
                 Return penKO
             Case Else
                 Return penBlack

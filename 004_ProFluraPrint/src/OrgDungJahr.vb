@@ -10,7 +10,7 @@ Public Class OrgDungJahr
 
     Public Function Create(JDung As Datenmodel.SharedTypes.DungJahr.VmJahresDungMengen) As String
         createPage()
-        createBetrieb(Datenmodel.AktuellerBetrieb)
+        createBetrieb(DModell.AktuellerBetrieb)
         DungFlaeche(JDung)
 
         ' The separator is placed from y before y is advanced, so it sits just below the area
@@ -43,24 +43,24 @@ Public Class OrgDungJahr
         ' The three area queries must keep identical filters so that all three sums cover the same
         ' fields. Only the main use (NutzNummer 0) counts, and fields without a main crop or of
         ' category "X" are left out.
-        Dim DFlaeche As Double = (From S In Datenmodel.Grunddaten.Schlaege.SchlagListe.Values
+        Dim DFlaeche As Double = (From S In DModell.Grunddaten.Schlaege.SchlagListe.Values
                                   Where S.Anzeigen = True AndAlso
                                   S.Erntejahr = JDung.Jahr AndAlso
-                                  S.Betrieb Is Datenmodel.AktuellerBetrieb AndAlso
+                                  S.Betrieb Is DModell.AktuellerBetrieb AndAlso
                                   S.NutzNummer = 0 AndAlso
                                   S.Hauptkultur IsNot Nothing AndAlso
                                   S.Hauptkultur.Kulturgruppe.KulturKategorie.Key <> "X").Sum(Function(S) S.Flaeche)
-        Dim GFlaeche As Double = (From S In Datenmodel.Grunddaten.Schlaege.SchlagListe.Values
+        Dim GFlaeche As Double = (From S In DModell.Grunddaten.Schlaege.SchlagListe.Values
                                   Where S.Anzeigen = True AndAlso
                                   S.Erntejahr = JDung.Jahr AndAlso
-                                  S.Betrieb Is Datenmodel.AktuellerBetrieb AndAlso
+                                  S.Betrieb Is DModell.AktuellerBetrieb AndAlso
                                   S.NutzNummer = 0 AndAlso
                                   S.Hauptkultur IsNot Nothing AndAlso
                                   S.Hauptkultur.Kulturgruppe.KulturKategorie.Key <> "X").Sum(Function(S) S.GuelleVerbot)
-        Dim DuFlaeche As Double = (From S In Datenmodel.Grunddaten.Schlaege.SchlagListe.Values
+        Dim DuFlaeche As Double = (From S In DModell.Grunddaten.Schlaege.SchlagListe.Values
                                    Where S.Anzeigen = True AndAlso
                                    S.Erntejahr = JDung.Jahr AndAlso
-                                   S.Betrieb Is Datenmodel.AktuellerBetrieb AndAlso
+                                   S.Betrieb Is DModell.AktuellerBetrieb AndAlso
                                    S.NutzNummer = 0 AndAlso
                                    S.Hauptkultur IsNot Nothing AndAlso
                                    S.Hauptkultur.Kulturgruppe.KulturKategorie.Key <> "X").Sum(Function(S) S.DuenegeVerbot)
@@ -110,8 +110,8 @@ Public Class OrgDungJahr
             createSectionHedader("Nährstoffanfall im Betrieb")
 
 
-            Dim TListe As IEnumerable(Of Datenmodel.GrundDaten.Tierbestandsdaten.Tierbestand) = (From T In Datenmodel.Grunddaten.Tierbestand.Tierbestandsliste.Values
-                                                                                                 Where T.Betrieb Is Datenmodel.AktuellerBetrieb _
+            Dim TListe As IEnumerable(Of Datenmodel.GrundDaten.Tierbestandsdaten.Tierbestand) = (From T In DModell.Grunddaten.Tierbestand.Tierbestandsliste.Values
+                                                                                                 Where T.Betrieb Is DModell.AktuellerBetrieb _
                                                                                           AndAlso T.Jahr = Jahr _
                                                                                           AndAlso T.geloescht = False)
             For Each T In TListe

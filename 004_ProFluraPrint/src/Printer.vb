@@ -3,7 +3,7 @@ Imports Microsoft.Win32
 
 Public Class Printer
 
-    Private PrintDocument As New Drawing.Printing.PrintDocument
+    Private PrintDocument As New System.Drawing.Printing.PrintDocument
 
     Private keyDuplex As String
     Private keyOrientation As String

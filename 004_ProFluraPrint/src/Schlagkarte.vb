@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Printing
 Imports System.Text
@@ -169,7 +170,7 @@ Public Class Schlagkarte
         End If
 
         If Me.Umfang.MD Then
-            Me.createBuchungsBereich(Schlag, Satz, Datenmodel.Buchen.BuchungsBereich.Mineraldünger)
+            Me.createBuchungsBereich(Schlag, Satz, Datenmodel.Buchen.BuchungsBereich.Mineraldüngung)
         End If
 
         If Me.Umfang.WD Then
@@ -177,7 +178,7 @@ Public Class Schlagkarte
         End If
 
         If Me.Umfang.WA Then
-            Me.createBuchungsBereich(Schlag, Satz, Datenmodel.Buchen.BuchungsBereich.Wasser)
+            Me.createBuchungsBereich(Schlag, Satz, Datenmodel.Buchen.BuchungsBereich.Wassergabe)
         End If
 
         If Me.Umfang.ER Then
@@ -189,7 +190,7 @@ Public Class Schlagkarte
         End If
 
         If Me.Umfang.Weide Then
-            Me.createBuchungsBereich(Schlag, Satz, Datenmodel.Buchen.BuchungsBereich.Beweidung)
+            Me.createBuchungsBereich(Schlag, Satz, Datenmodel.Buchen.BuchungsBereich.Weide)
         End If
 
         If Umfang.DungSumme Then
@@ -312,7 +313,7 @@ Public Class Schlagkarte
 
         'Bedarf
 
-        printDuengebedarf("Düngebedarf" & If(Me.Datenmodel.AktuelleSettings.AbfuhrAnstattEnzug, " (Abfuhr):", ":"), 1)
+        printDuengebedarf("Düngebedarf" & If(Me.DModell.AktuelleSettings.AbfuhrAnstattEnzug, " (Abfuhr):", ":"), 1)
 
         ' BedarfsWert may be Nothing. In that case no date is drawn and the N demand is passed as
         ' Nothing.
@@ -429,7 +430,7 @@ Public Class Schlagkarte
             Dim BuchungsDetailListe As New List(Of BuchungsDetail)
 
             ' These sections draw an employee row.
-            If bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz Or bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldünger Or bereich = Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger Or bereich = Datenmodel.Buchen.BuchungsBereich.Kontrolle Then
+            If bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz Or bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldüngung Or bereich = Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger Or bereich = Datenmodel.Buchen.BuchungsBereich.Kontrolle Then
                 height += H3.Height 'für PSSumme
             End If
 
@@ -509,7 +510,7 @@ Public Class Schlagkarte
             ' printed; otherwise the booking's own area is shown. The value is rounded to 3
             ' decimals.
             drawString(Stuff.round(If(Z.Satz IsNot Nothing OrElse Schlagkarte.LocalSatz Is Nothing, Z.Einsatzflaeche, Schlagkarte.LocalSatz.Flaeche), 3) & " ha", x + 100, y, True) 'flaeche
-            If bereich <> Datenmodel.Buchen.BuchungsBereich.Beweidung Then
+            If bereich <> Datenmodel.Buchen.BuchungsBereich.Weide Then
                 drawString(Stuff.round(Z.RealDauer, 3) & " h", x + 130, y, True) 'Stunden
             End If
             If Not Z.Satz Is Nothing Then
@@ -550,7 +551,7 @@ Public Class Schlagkarte
 
             Select Case bereich
 
-                Case Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz, Datenmodel.Buchen.BuchungsBereich.Mineraldünger, Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger, Datenmodel.Buchen.BuchungsBereich.Kontrolle
+                Case Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz, Datenmodel.Buchen.BuchungsBereich.Mineraldüngung, Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger, Datenmodel.Buchen.BuchungsBereich.Kontrolle
 
                     If Not Z.Sammelbuchung.Mitarbeiter Is Nothing Then
 
@@ -571,7 +572,7 @@ Public Class Schlagkarte
 
                         ' The water-course note is shown only for crop protection on a Satz, and
                         ' only when the setting is enabled.
-                        If Me.Datenmodel.AktuelleSettings.WasserFuehrung AndAlso bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz AndAlso Not Z.Satz Is Nothing Then
+                        If Me.DModell.AktuelleSettings.WasserFuehrung AndAlso bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz AndAlso Not Z.Satz Is Nothing Then
 
                             If Z.Satz.Wasserfuehrung IsNot Nothing AndAlso Z.Satz.Wasserfuehrung.Id > 0 Then
 
@@ -685,7 +686,7 @@ Public Class Schlagkarte
 
             ' Details malen
 
-            If BuchungsDetailListe.Count > 0 AndAlso Not bereich = Datenmodel.Buchen.BuchungsBereich.Beweidung Then
+            If BuchungsDetailListe.Count > 0 AndAlso Not bereich = Datenmodel.Buchen.BuchungsBereich.Weide Then
                 createBuchungsDetailHeader(Z, Me)
 
 
@@ -730,17 +731,17 @@ Public Class Schlagkarte
                 bereichTitel = "Bestellungen"
             Case Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz
                 bereichTitel = "Pflanzenschutz"
-            Case Datenmodel.Buchen.BuchungsBereich.Mineraldünger
+            Case Datenmodel.Buchen.BuchungsBereich.Mineraldüngung
                 bereichTitel = "Mineraldünger"
             Case Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger
                 bereichTitel = "Wirtschaftsdünger"
-            Case Datenmodel.Buchen.BuchungsBereich.Wasser
+            Case Datenmodel.Buchen.BuchungsBereich.Wassergabe
                 bereichTitel = "Bewässerungen"
             Case Datenmodel.Buchen.BuchungsBereich.Ernte
                 bereichTitel = "Ernten"
             Case Datenmodel.Buchen.BuchungsBereich.Kontrolle
                 bereichTitel = "Kontrollen"
-            Case Datenmodel.Buchen.BuchungsBereich.Beweidung
+            Case Datenmodel.Buchen.BuchungsBereich.Weide
                 bereichTitel = "Beweidungen"
 
         End Select
@@ -755,15 +756,15 @@ Public Class Schlagkarte
         drawString("Datum", x, y, H3)
         drawString("Fläche", x + 100, y, True, H3)
         drawString("Dauer", x + 130, y, True, H3)
-        If Me.Datenmodel.ProgrammConfig.OGS Then
+        If Me.DModell.ProgrammConfig.OGS Then
             drawString("Satz", x + 240, y, True, H3)
         End If
         drawString("Tätigkeit", x + 360, y, True, H3)
-        If Not bereich = Datenmodel.Buchen.BuchungsBereich.Beweidung Then
+        If Not bereich = Datenmodel.Buchen.BuchungsBereich.Weide Then
             drawString("Maschinen", x + 490, y, True, H3)
         End If
         If bereich <> Datenmodel.Buchen.BuchungsBereich.Bestellung Then
-            If Not bereich = Datenmodel.Buchen.BuchungsBereich.Beweidung Then
+            If Not bereich = Datenmodel.Buchen.BuchungsBereich.Weide Then
                 drawString("BBCH", x + 515, y, True, H3)
             End If
         End If
@@ -1012,7 +1013,7 @@ Public Class Schlagkarte
 
                 punkt = Satz.GeoDaten.InnerPunkt
 
-            ElseIf Satz.GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Punkt Then
+            ElseIf Satz.GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.PointOther Then
 
                 punkt = Satz.GeoDaten.Punkt
 
@@ -1180,12 +1181,12 @@ Public Class Schlagkarte
                     bereich = "Pflanzenschutzmittel:"
                     brush = parser.BrushPS
 
-                Case Datenmodel.Buchen.BuchungsBereich.BM
+                Case Datenmodel.Buchen.BuchungsBereich.PSRahmen
 
                     bereich = "Brühmenge:"
                     brush = parser.BrushWA
 
-                Case Datenmodel.Buchen.BuchungsBereich.Mineraldünger
+                Case Datenmodel.Buchen.BuchungsBereich.Mineraldüngung
 
                     bereich = "Mineraldünger:"
                     brush = parser.BrushMD
@@ -1195,7 +1196,7 @@ Public Class Schlagkarte
                     bereich = "Wirtschaftsdünger:"
                     brush = parser.BrushWD
 
-                Case Datenmodel.Buchen.BuchungsBereich.Wasser
+                Case Datenmodel.Buchen.BuchungsBereich.Wassergabe
 
                     bereich = "Quelle:"
                     brush = parser.BrushWA
@@ -1205,7 +1206,7 @@ Public Class Schlagkarte
                     bereich = "Kontrolle:"
                     brush = parser.BrushKO
 
-                Case Datenmodel.Buchen.BuchungsBereich.Beweidung
+                Case Datenmodel.Buchen.BuchungsBereich.Weide
 
                     bereich = "Beweiung:"
                     brush = parser.BrushWD
@@ -1407,7 +1408,7 @@ Public Class Schlagkarte
             Dim xStart = parser.x
             Dim yStart = parser.y
 
-            If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Beweidung Then
+            If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Weide Then
 
                 Dim BeweidungsDetail = CType(detail, Datenmodel.Buchen.WeideDetail)
 
@@ -1451,7 +1452,7 @@ Public Class Schlagkarte
             Dim DosierEinheit As String = If(detail.Mittel?.DosierEH?.Name Is Nothing, "?", detail.Mittel.DosierEH.Name)
             Dim DosierEinheitHA As String = If(detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Kontrolle, "%", " " & DosierEinheit & "/ha")
 
-            If Not detail.Mittel.DosierEH Is Nothing AndAlso detail.Mittel.DosierEH.EHTyp = Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.Prozent Then
+            If Not detail.Mittel.DosierEH Is Nothing AndAlso detail.Mittel.DosierEH.EHTyp = Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.Kontrolle Then
                 mengenUmbruch = 0
             End If
 
@@ -1484,7 +1485,7 @@ Public Class Schlagkarte
 
                     DosierEinheit = ErDetail.Verpackung.DosierEH.Name
 
-                    If ErDetail.Verpackung.DosierEH.EHTyp = Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.St Then
+                    If ErDetail.Verpackung.DosierEH.EHTyp = Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.Anzahl Then
                         mengenUmbruch = 0
                     End If
 
@@ -1494,7 +1495,7 @@ Public Class Schlagkarte
 
                     ' Piece-counted harvests with a total quantity show the amount without "/ha"
                     ' and skip the total column.
-                    If ErDetail.Mittel.DosierEH.EHTyp = Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.St AndAlso ErDetail.GesamtMenge.HasValue Then
+                    If ErDetail.Mittel.DosierEH.EHTyp = Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.Anzahl AndAlso ErDetail.GesamtMenge.HasValue Then
 
                         DosierEinheitHA = DosierEinheit
                         mengenUmbruch = 0
@@ -1524,7 +1525,7 @@ Public Class Schlagkarte
 
             parser.drawString(Indikationen, xStart + 505, yStart, 100, True)
 
-            parser.drawString(PSGrund, xStart + 180, yStart + 9, 250, False, New XFont("Calibri", 6.5, XFontStyle.Italic))
+            parser.drawString(PSGrund, xStart + 180, yStart + 9, 250, False, New XFont("Calibri", 6.5, XFontStyleEx.Italic))
 
             If RestBrühe <> "" Then parser.drawString(RestBrühe, xStart + 75, yStart + texthoehe - parser.getTextHoehe(RestBrühe, parser.F1, 400) - 2, 400)
 
@@ -1540,9 +1541,9 @@ Public Class Schlagkarte
 
             End If
 
-            If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldünger Or detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger Then
+            If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldüngung Or detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger Then
 
-                If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldünger Then
+                If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldüngung Then
 
                     Dim Muduener = CType(detail.Mittel, Datenmodel.Betriebsmittel.MineralDuenger)
 
@@ -1584,7 +1585,7 @@ Public Class Schlagkarte
                 parser.drawString("P", xStart + 345, yStart, parser.H3)
                 parser.drawString("K", xStart + 425, yStart, parser.H3)
 
-                If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldünger Then
+                If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldüngung Then
                     ' A zero content shows only the figure, with no per-hectare value.
                     parser.drawString(N.ToString & "%" & If(N = 0, "", (" = " & round((N / 100) * detail.GrundMenge, 2) & " kg/ha")), xStart + 271, yStart)
                     parser.drawString(P.ToString & "%" & If(P = 0, "", (" = " & round((P / 100) * detail.GrundMenge, 2) & " kg/ha")), xStart + 351, yStart)

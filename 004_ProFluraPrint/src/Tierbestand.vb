@@ -66,15 +66,15 @@ Public Class Tierbestand
 
         drawString(tier.Anzahl.ToString, x + 250, y, True, Nothing, Nothing)
 
-        drawString(tier.Haltungsform.Name, x + 270, y, Nothing, Nothing)
+        drawString(tier.Haltungsform.Name, x + 270, y)
 
         ' Pasture days and hours are printed only when Weidetage is above zero.
         If tier.Weidetage > 0 Then
 
-            drawString(tier.Weidetage, x + 400, y, Nothing, Nothing)
-            drawString("Tage", x + 420, y, Nothing, Nothing)
-            drawString(tier.Weidestunden, x + 450, y, Nothing, Nothing)
-            drawString("h/Tag", x + 465, y, Nothing, Nothing)
+            drawString(tier.Weidetage, x + 400, y)
+            drawString("Tage", x + 420, y)
+            drawString(tier.Weidestunden, x + 450, y)
+            drawString("h/Tag", x + 465, y)
 
         End If
 
