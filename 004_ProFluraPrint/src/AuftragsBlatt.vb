@@ -235,16 +235,7 @@ Public Class AuftragsBlatt
 			Me.gfx.DrawRoundedRectangle(Me.penBlack, New PdfSharp.Drawing.XRect(Me.x, Me.y - 5, Me.page.Width.Point - 20 - Me.x, 42), New PdfSharp.Drawing.XSize(5, 5))
 			Me.x += 7
 			For Each gkl As Datenmodel.Stammdaten.GefahrenKlassen.GefahrenKlasse In gef
-				Dim bitmapImage As New System.Windows.Media.Imaging.BitmapImage(New System.Uri(String.Format("pack://application:,,,/ProFluraRes;component/Gefahren/{0}.gif", gkl.Name)))
-				' The WPF resource is re-encoded as a BMP stream so PDFsharp can load it.
-				Dim p1 As New System.Windows.Media.Imaging.BmpBitmapEncoder()
-				p1.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(bitmapImage))
-				Dim mp As New IO.MemoryStream
-				p1.Save(mp)
-
-				Dim drawingImage As New System.Drawing.Bitmap(mp)
-
-				Dim xp As PdfSharp.Drawing.XImage = PdfSharp.Drawing.XImage.FromStream(mp)
+				Dim xp As PdfSharp.Drawing.XImage = GefahrenBild(gkl)
 				Me.gfx.DrawImage(xp, Me.x, Me.y, 32, 32)
 				Me.x += 35
 			Next
@@ -359,5 +350,21 @@ Public Class AuftragsBlatt
 
 		Return Me.speichern
 
+	End Function
+
+	''' <summary>
+	''' Apart from create, so the WPF imaging types are loaded only when a hazard class is printed.
+	''' </summary>
+	Private Function GefahrenBild(gkl As Datenmodel.Stammdaten.GefahrenKlassen.GefahrenKlasse) As PdfSharp.Drawing.XImage
+		Dim bitmapImage As New System.Windows.Media.Imaging.BitmapImage(New System.Uri(String.Format("pack://application:,,,/ProFluraRes;component/Gefahren/{0}.gif", gkl.Name)))
+		' The WPF resource is re-encoded as a BMP stream so PDFsharp can load it.
+		Dim p1 As New System.Windows.Media.Imaging.BmpBitmapEncoder()
+		p1.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(bitmapImage))
+		Dim mp As New IO.MemoryStream
+		p1.Save(mp)
+
+		Dim drawingImage As New System.Drawing.Bitmap(mp)
+
+		Return PdfSharp.Drawing.XImage.FromStream(mp)
 	End Function
 End Class
