@@ -114,9 +114,10 @@ Public MustInherit Class MasterPDF
         Dim str() = Dateiname.Split(".")
         ' Keeps only the part of the name before the first dot. Adds the current time and
         ' milliseconds so reports made within the same second get distinct names. Colons from
-        ' the time are replaced, since they are not allowed in Windows file names.
+        ' the time and slashes from the date (in cultures that write it so) are replaced, since
+        ' they are not allowed in file names.
         Dateiname = str(0) & "_" & Now.ToString & " " & Now.Millisecond & ".pdf"
-        Dateiname = Dateiname.Replace(":", "_")
+        Dateiname = Dateiname.Replace(":", "_").Replace("/", "_")
 
         Pfad = Path.Combine(Path.GetTempPath(), Dateiname)
         KundenLogoVerwenden = UseKundenLogo
