@@ -26,6 +26,22 @@ Friend Module PdfLesen
     End Function
 
     ''' <summary>
+    ''' A unit of the program's catalog, e.g. 21 = "m³", 2 = "kg".
+    ''' </summary>
+    Friend Function Einheit(id As Integer) As Stammdaten.Einheiten.Einheit
+        Return New Stammdaten.Einheiten().GetElement(id)
+    End Function
+
+    ''' <summary>
+    ''' The list of manure movements the account sheet reads, emptied.
+    ''' </summary>
+    Friend Function LeereBewegungsListe() As ObservableDictionary(Of Guid, Betriebsmittel.ZuAbgaengeMengen.ZuAbgangMenge)
+        If DModell.Betriebsmittel.ZuAbGaenge Is Nothing Then DModell.Betriebsmittel.ZuAbGaenge = New Betriebsmittel.ZuAbgaengeMengen(DModell)
+        DModell.Betriebsmittel.ZuAbGaenge.BewegungsListe.Clear()
+        Return DModell.Betriebsmittel.ZuAbGaenge.BewegungsListe
+    End Function
+
+    ''' <summary>
     ''' The pages' words, joined by blanks, one string per page. The file is deleted after reading.
     ''' </summary>
     Friend Function Seiten(pfad As String) As List(Of String)
