@@ -6,6 +6,7 @@ Imports Datenmodel.Betriebsmittel.WDZuAbgaengeMengen
 ''' Delivery note and account sheet of farm manure (Lieferschein, Kontenblatt).
 ''' </summary>
 Public Class ManureTests
+    Inherits BerichtTest
 
     Private ReadOnly hof As GrundDaten.Betriebe.Betrieb = NeuerBetrieb("Hofmann")
     Private ReadOnly biogas As GrundDaten.Betriebe.Betrieb = NeuerBetrieb("Biogas Süd")

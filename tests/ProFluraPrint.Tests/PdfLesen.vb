@@ -6,14 +6,24 @@ Imports UglyToad.PdfPig
 ''' </summary>
 Friend Module PdfLesen
 
-    ''' <summary>
-    ''' The shared data model without its catalogs (Stammdaten would read Excel\Gülle2020.csv).
-    ''' </summary>
     Friend ReadOnly Property DModell As Daten
         Get
-            Return Daten.Instance
+            Return Daten.createInstance(False)
         End Get
     End Property
+
+    ''' <summary>
+    ''' The settings of this user and machine, as the data model finds them once its list holds them.
+    ''' </summary>
+    Friend Function Einstellungen() As GrundDaten.UserSettings.UserSetting
+        If Not DModell.HasAktuelleSettings Then
+            DModell.Grunddaten.UserSettings = New GrundDaten.UserSettings(DModell)
+            Dim s As New GrundDaten.UserSettings.UserSetting(DModell.Grunddaten.UserSettings) With {
+                .Id = Guid.NewGuid, .Zuordnungen = Environment.UserName & ":" & Environment.MachineName}
+            DModell.Grunddaten.UserSettings.SettingsListe.Add(s.Id.Value, s)
+        End If
+        Return DModell.AktuelleSettings
+    End Function
 
     Friend Function NeuerBetrieb(name As String) As GrundDaten.Betriebe.Betrieb
         Dim b As New GrundDaten.Betriebe.Betrieb(DModell.Grunddaten.Betriebe)
@@ -23,6 +33,28 @@ Friend Module PdfLesen
         b.Ortsnummer = "1234"
         b.LfdNr = "77"
         Return b
+    End Function
+
+    ''' <summary>
+    ''' A crop of a crop group of the category key given ("A" arable, "G" vegetables, "O" fruit).
+    ''' </summary>
+    Friend Function NeueKultur(name As String, kategorie As String) As GrundDaten.Kulturen.Kultur
+        Dim gruppe As New GrundDaten.KulturGruppen.KulturGruppe(Nothing) With {
+            .Id = Guid.NewGuid, .Name = name, .PSCode = "PS" & name.Substring(0, 2),
+            .KulturKategorie = New Stammdaten.KulturKategorien.KulturKategorie(1, kategorie, kategorie)}
+        Return New GrundDaten.Kulturen.Kultur(Nothing) With {.Id = Guid.NewGuid, .Name = name, .Kulturgruppe = gruppe}
+    End Function
+
+    ''' <summary>
+    ''' A field of the farm in the main use (NutzNummer 0), listed in the data model's field list.
+    ''' </summary>
+    Friend Function NeuerSchlag(betrieb As GrundDaten.Betriebe.Betrieb, name As String, jahr As Integer, flaeche As Double, kultur As GrundDaten.Kulturen.Kultur) As GrundDaten.Schlaege.Schlag
+        Einstellungen()
+        If DModell.Grunddaten.Schlaege Is Nothing Then DModell.Grunddaten.Schlaege = New GrundDaten.Schlaege(DModell)
+        Dim s As New GrundDaten.Schlaege.Schlag(DModell.Grunddaten.Schlaege) With {
+            .Id = Guid.NewGuid, .Betrieb = betrieb, .Name = name, .SchlagNr = 7, .Erntejahr = jahr, .Flaeche = flaeche, .Hauptkultur = kultur}
+        DModell.Grunddaten.Schlaege.SchlagListe.Add(s.Id.Value, s)
+        Return s
     End Function
 
     ''' <summary>

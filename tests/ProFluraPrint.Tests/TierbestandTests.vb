@@ -2,6 +2,7 @@ Imports Datenmodel
 Imports Datenmodel.GrundDaten
 
 Public Class TierbestandTests
+    Inherits BerichtTest
 
     <Fact>
     Public Sub ListeDruckenZeigtTiereUndWeide()
