@@ -1,0 +1,47 @@
+Imports Datenmodel
+Imports Datenmodel.Buchen
+
+Public Class AuftragsBlattTests
+    Inherits BerichtTest
+
+    ''' <summary>
+    ''' A spraying order on two fields (5 ha and 6.5 ha) with 300 l/ha of spray liquid and 2 l/ha of
+    ''' a product, run with a 1000 l sprayer.
+    ''' </summary>
+    <Fact>
+    Public Sub SpritzauftragTeiltDieBruehmengeAufTankfuellungenUndSchlaege()
+        Dim hof = NeuerBetrieb("Hofmann")
+        Dim weizen = NeueKultur("Winterweizen", "A")
+        Dim spritze As New GrundDaten.Maschinen.Maschine(Nothing) With {
+            .Name = "Feldspritze 24 m", .MaschinenTyp = New Stammdaten.StammdatenMaster.StammdatenElement(6, "Spritze"), .Behaelterinhalt = 1000}
+        Dim kombi As New GrundDaten.MaschinenKombinationen.MaschinenKombi(Nothing) With {.Name = "Spritzen"}
+        kombi.MaschinenEinsatzListe.Add(New GrundDaten.MaschinenEinsaetze.MaschinenEinsatz(Nothing) With {.Maschine = spritze, .Kombination = kombi})
+        Dim buchung As New Sammelbuchung(Nothing, BuchungsBereich.Pflanzenschutz) With {
+            .Mitarbeiter = New GrundDaten.Mitarbeitende.Mitarbeiter(Nothing) With {.Name = "Bauer"},
+            .Taetigkeit = New GrundDaten.Arbeitsgaenge.Arbeitsgang(Nothing) With {.Name = "Pflanzenschutz", .Bereich = "P"},
+            .MaschinenKombi = kombi, .Status = BuchungsStatus.Auftrag}
+        Dim breite = NeuerSchlag(hof, "Breite", 2024, 5, weizen)
+        Dim anger = NeuerSchlag(hof, "Anger", 2024, 6.5, weizen)
+        buchung.Zuordnungen.Add(New BuchungsZuordnung(Nothing) With {.Schlag = breite, .Datum = #4/22/2024#, .Sammelbuchung = buchung, .Reihung = 1})
+        buchung.Zuordnungen.Add(New BuchungsZuordnung(Nothing) With {.Schlag = anger, .Datum = #4/22/2024#, .Sammelbuchung = buchung, .Reihung = 2})
+        Dim bruehe As New Betriebsmittel.BetriebsmittelElementMaster With {.Name = "Spritzbrühe", .DosierEH = Einheit(1)}
+        buchung.Details.Add(New PSRahmenDetail(Nothing) With {.Mittel = bruehe, .Menge = 300})
+        Dim fungizid As New Betriebsmittel.PsMittel(Nothing) With {.Name = "Fungizid X", .DosierEH = Einheit(1), .PSNummer = "024711-00"}
+        buchung.Details.Add(New PsDetail(Nothing) With {.Mittel = fungizid, .Menge = 2})
+
+        Dim seiten = PdfLesen.Seiten(New ProFluraPrint.AuftragsBlatt("Arbeitsauftrag.pdf").create(buchung))
+
+        Assert.Single(seiten)
+        Dim text = seiten(0)
+        Assert.Contains("Arbeitsauftrag: Bauer", text)
+        Assert.Contains("22.04.2024", text)
+        Assert.Contains("Feldspritze 24 m", text)
+        Assert.Contains("3 x volle Spritze", text)           ' 300 l/ha × 11.5 ha = 3450 l: 3 full tanks
+        Assert.Contains("Fungizid X 2 l/ha 6,667 l 3 l 23 l", text)   ' per full tank, last tank (450 l), total
+        Assert.Contains("Breite", text)
+        Assert.Contains("1500 l", text)                      ' spray liquid per field: 5 ha × 300 l
+        Assert.Contains("1950 l", text)
+        Assert.Contains("11,5 ha 3450 l", text)
+    End Sub
+
+End Class
