@@ -19,7 +19,7 @@ Public Class SchlagkarteTests
     Public Sub SchlagkarteZeigtGebuchteMassnahmenJeBereich()
         If DModell.ProgrammConfig Is Nothing Then DModell.ProgrammConfig = New ProFluraConfiguration
         Dim schlag = NeuerSchlag(NeuerBetrieb("Hofmann"), "Breite", 2024, 5, NeueKultur("Winterweizen", "A"))
-        schlag.FLIK = "DEBWLI0512345678"
+        schlag.GeoDaten = New GrundDaten.GeoDaten.GeoData(Nothing) With {.GData = "7.85,48.00 7.86,48.00 7.86,48.01 7.85,48.01 7.85,48.00"}
         schlag.Duegebedarfsrechnugen = New ObjectModel.ObservableCollection(Of GrundDaten.DungBedarfswerte.DuengeBedarf)
         schlag.Kommentar = "Drainage erneuern"
         schlag.KommentarDrucken = True
@@ -39,7 +39,7 @@ Public Class SchlagkarteTests
         Dim text = seiten(0)
         Assert.Contains("7 Breite", text)
         Assert.Contains("Erntejahr: 2024", text)
-        Assert.Contains("FLIK: DEBWLI0512345678", text)
+        Assert.Contains("N 48,00500; E 7,85500", text)      ' inner point of the outline, drawn with its sketch
         Assert.Contains("Winterweizen", text)
         Assert.Contains("Mineraldünger", text)
         Assert.Contains("12.03.2024", text)
