@@ -29,7 +29,11 @@ Public Class AuftragsBlattTests
         Dim fungizid As New Betriebsmittel.PsMittel(Nothing) With {.Name = "Fungizid X", .DosierEH = Einheit(1), .PSNummer = "024711-00"}
         buchung.Details.Add(New PsDetail(Nothing) With {.Mittel = fungizid, .Menge = 2})
 
-        Dim seiten = PdfLesen.Seiten(New ProFluraPrint.AuftragsBlatt("Arbeitsauftrag.pdf").create(buchung))
+        Dim pfad = New ProFluraPrint.AuftragsBlatt("Arbeitsauftrag.pdf").create(buchung)
+
+        Assert.Equal(IO.Path.GetTempPath(), IO.Path.GetDirectoryName(pfad) & IO.Path.DirectorySeparatorChar)
+        Assert.Matches("^Arbeitsauftrag_[^:/]+ \d+\.pdf$", IO.Path.GetFileName(pfad))   ' name, date, time, ms
+        Dim seiten = PdfLesen.Seiten(pfad)
 
         Assert.Single(seiten)
         Dim text = seiten(0)

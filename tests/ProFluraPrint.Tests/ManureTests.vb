@@ -42,6 +42,16 @@ Public Class ManureTests
     End Sub
 
     <Fact>
+    Public Sub AnnahmescheinNenntDenLieferanten()
+        Dim text = PdfLesen.Seiten(New ProFluraPrint.Lieferschein("Lieferschein.pdf").create(Bewegung(nachbar, hof, #5/3/2024#, 20), True))(0)
+
+        Assert.Contains("Annahmeschein", text)
+        Assert.Contains("Lieferant Nachbar", text)
+        Assert.DoesNotContain("Empfänger Hofmann", text)
+        Assert.Contains("80 kg", text)          ' 20 m³ × the product's 4 kg N
+    End Sub
+
+    <Fact>
     Public Sub KontenblattSaldiertAufnahmeUndAbgabeImZeitraum()
         Dim liste = LeereBewegungsListe()
         Dim zu = Bewegung(biogas, hof, #3/1/2024#, 10)

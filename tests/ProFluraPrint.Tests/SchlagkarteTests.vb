@@ -56,4 +56,24 @@ Public Class SchlagkarteTests
         Assert.Contains("Drainage erneuern", text)
     End Sub
 
+    <Fact>
+    Public Sub SchlagkopfWirdNachDemSeitenumbruchWiederholt()
+        If DModell.ProgrammConfig Is Nothing Then DModell.ProgrammConfig = New ProFluraConfiguration
+        Dim schlag = NeuerSchlag(NeuerBetrieb("Hofmann"), "Langer Acker", 2024, 3, NeueKultur("Mais", "A"))
+        schlag.FLIK = "DEBWLI0599999999"
+        Dim walze As New Betriebsmittel.MineralDuenger(Nothing) With {.Name = "Kalk", .DosierEH = Einheit(2)}
+        For tag = 1 To 40
+            Buchung(schlag, BuchungsBereich.Mineraldüngung, #3/1/2024#.AddDays(tag), New MdDetail(Nothing) With {.Mittel = walze, .Menge = 100 + tag})
+        Next
+
+        Dim seiten = PdfLesen.Seiten(New ProFluraPrint.Schlagkarte("Schlagkarte.pdf").create(
+            New ProFluraPrint.DruckUmfang With {.Schlagliste = New List(Of GrundDaten.Schlaege.Schlag) From {schlag}, .MD = True}))
+
+        Assert.True(seiten.Count > 1, "40 entries fit on one page")
+        Assert.Contains("7 Langer Acker", seiten(1))
+        Assert.Contains("FLIK: DEBWLI0599999999", seiten(1))
+        Assert.Contains("140 kg/ha", seiten.Last())          ' the last entry
+        Assert.Single(seiten.Where(Function(s) s.Contains("02.03.2024")))
+    End Sub
+
 End Class
