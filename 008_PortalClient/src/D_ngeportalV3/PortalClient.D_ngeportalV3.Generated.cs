@@ -1,5 +1,5 @@
-using System = global::System;
 namespace PortalClient.DüngeportalV3 {
+    using System = global::System;
 
 
     [System.CodeDom.Compiler.GeneratedCodeAttribute("NJsonSchema", "9.13.18.0 (Newtonsoft.Json v11.0.0.0)")]

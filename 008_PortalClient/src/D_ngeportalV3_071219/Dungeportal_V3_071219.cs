@@ -1,7 +1,6 @@
-using System = global::System;
-
 namespace PortalClient.DüngeportalV3_071219
 {
+    using System = global::System;
     #pragma warning disable 108 // Hides inherited member.
     #pragma warning disable 162
     #pragma warning disable 219
