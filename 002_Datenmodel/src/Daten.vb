@@ -99,7 +99,7 @@ Partial Public NotInheritable Class Daten
     Public Property Betriebsmittel As New Betriebsmittel.Betriebsmittel
     Public Property Buchungen As New Buchen.Buchungen
     Public Property Lagerung As New Lagerung.Lagerung
-    Public Mysql As New Mysql(DatenbankArt.Mysql, 0, Nothing, Nothing, Nothing, Nothing)
+    Public Mysql As New Datenbank.Mysql(DatenbankArt.Mysql, 0, Nothing, Nothing, Nothing, Nothing)
     Public Access As New Access(DatenbankArt.Access)
     Public AccessALT As Access
     Public altesAccess As Boolean = False
@@ -717,7 +717,7 @@ Partial Public NotInheritable Class Daten
 
         ' The connection is rebuilt with the configured server and the current BetriebsId and
         ' is closed right away. It is reopened below only if some table group uses MySQL.
-        Mysql = New Mysql(DatenbankArt.Mysql, BetriebsId, ProgrammConfig.DBServerPfad, ProgrammConfig.DBServerUser, ProgrammConfig.DBServerPWD, Nothing)
+        Mysql = New Datenbank.Mysql(DatenbankArt.Mysql, BetriebsId, ProgrammConfig.DBServerPfad, ProgrammConfig.DBServerUser, ProgrammConfig.DBServerPWD, Nothing)
         Mysql?.Close()
 
         If SupportConfiguration IsNot Nothing Then
@@ -882,7 +882,7 @@ Partial Public NotInheritable Class Daten
             AccessALT.setConnectionString("")
 
             If AccessALT.DbExist Then
-                Dim x As Data.DataTable = Query(New Query("SELECT Max(Version.VerID) AS Vers FROM Version;", DatenbankArt.AccessAlt, Nothing, False))
+                Dim x As System.Data.DataTable = Query(New Query("SELECT Max(Version.VerID) AS Vers FROM Version;", DatenbankArt.AccessAlt, Nothing, False))
                 If x(0).Item("Vers") < 21 AndAlso Not IstMandantenVersion Then
                     closeAll()
                     Return False
@@ -1021,7 +1021,7 @@ Partial Public NotInheritable Class Daten
             ProgrammConfig.DatenRestBestand = CInt(DatenRestNeu) - 1
             postHttp($"Configuration/PostDBStandort?Appdaten={CInt(ProgrammConfig.DatenAppNeu)}&Restdaten={CInt(ProgrammConfig.DatenRestNeu)}", "", True, Nothing)
 
-            Threading.Thread.Sleep(500)
+            System.Threading.Thread.Sleep(500)
 
             Dim PS As New PreDatenUpdate
             ' The nested Init runs with the new locations, so Bestand equals Neu and it takes
@@ -1254,6 +1254,15 @@ Partial Public NotInheritable Class Daten
             LangZeitTimer = Nothing
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Startet den 15-Minuten-Timer der Inaktivität neu
+    ''' </summary>
+    Public Sub OnTimerStart()
+        OnTimerStop()
+        LangZeitTimer = New System.Windows.Threading.DispatcherTimer With {.Interval = TimeSpan.FromMinutes(15)}
+        LangZeitTimer.Start()
     End Sub
 
     ''' <summary>

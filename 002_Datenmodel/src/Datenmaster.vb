@@ -382,7 +382,13 @@ Public Class DatenMaster
     ''' <summary>
     ''' Returns Nothing both for an unknown id and when no map is bound.
     ''' </summary>
-    Default Public ReadOnly Property GetElement(id As Guid) As DatenElemetMaster
+    Default Public ReadOnly Property Item(id As Guid) As DatenElemetMaster
+        Get
+            Return GetElement(id)
+        End Get
+    End Property
+
+    Public ReadOnly Property GetElement(id As Guid) As DatenElemetMaster
         Get
             If MapObject Is Nothing Then
                 Print.Fehler("Datenmodel -> DatenMaster -> GetElement: MapObject is Nothing bei " & MyType.ToString)

@@ -62,7 +62,7 @@ Public Class MandatenClient
         body &= "}"
         Dim res = Stuff.Http.postHttp("Mandanten/ClientenDaten", body)
         If res.status = Stuff.HttpStatus.ok Then
-            Dim NeuerMandant = New MandantenClient().fromJson(res.data)
+            Dim NeuerMandant = DirectCast(New MandantenClient().fromJson(res.data), MandantenClient)
             ' Each client gets its own folder under <data path>\Mandanten\<Id>.
             If Not Directory.Exists(Path.Combine(MandantenPfad, "Mandanten", NeuerMandant.Id.ToString)) Then
                 Directory.CreateDirectory(Path.Combine(MandantenPfad, "Mandanten", NeuerMandant.Id.ToString))
@@ -113,7 +113,7 @@ Public Class MandatenClient
         Dim res = Stuff.Http.getHttp("Mandanten/MandantenDaten", New Dictionary(Of String, String) From {{"Id", MandID}})
         ' An empty reply means the organisation number is unknown.
         If Not String.IsNullOrWhiteSpace(res.data) Then
-            Dim M = New MandantenClient().fromJson(res.data)
+            Dim M = DirectCast(New MandantenClient().fromJson(res.data), MandantenClient)
             Dim msg = "Soll dem Partner:" & vbNewLine & vbNewLine & M.Name & vbNewLine & M.Firma & vbNewLine & M.PLZ & " " & M.Ort & vbNewLine & vbNewLine & "Zugriff auf meine Daten gewährt werden?"
             msg &= vbNewLine & vbNewLine & "Sie können diesen Zugriff jederzeit wiederrufen."
             If MsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "ProFlura") = MsgBoxResult.Yes Then

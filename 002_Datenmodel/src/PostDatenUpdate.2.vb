@@ -434,8 +434,8 @@ Partial Public Class PostDatenUpdate
             Dim MaschinenKostenListe = Data.Grunddaten.JahreskostenMaschinen.JahresKostenListe.Values.Where(Function(J) J.Jahr = Jahr).ToList
 
             For Each Jahreskosten In MaschinenKostenListe
-                ' Costs match on machine community, cost group and cost type.
-                Dim vorjahr = Data.Grunddaten.JahreskostenMaschinen.JahresKostenListe.Values.FirstOrDefault(Function(J) J.Jahr = (Jahr - 1) AndAlso J.Maschinengemeinschaft = Jahreskosten.Maschinengemeinschaft AndAlso J.Kostengruppe = Jahreskosten.Kostengruppe AndAlso J.Kostenart = Jahreskosten.Kostenart)
+                ' Costs match on the machine.
+                Dim vorjahr = Data.Grunddaten.JahreskostenMaschinen.JahresKostenListe.Values.FirstOrDefault(Function(J) J.Jahr = (Jahr - 1) AndAlso J.Maschine Is Jahreskosten.Maschine)
                 If vorjahr Is Nothing Then
                     ' The missing previous-year entry is a copy with a new Id and the year one
                     ' lower. For example, a 2025 entry with no 2024 match gets a copy for

@@ -106,7 +106,7 @@ Partial Public Class PostDatenUpdate
 
         ' Returns the first crop whose category value matches the group's, or Nothing if none
         ' matches.
-        Return Data.Grunddaten.Kulturen.KulturListe.Values.Where(Function(k) k.KulturKategorie.Wert = value.KulturKategorie.Wert).FirstOrDefault
+        Return Data.Grunddaten.Kulturen.KulturListe.Values.Where(Function(k) k.Kulturgruppe?.KulturKategorie?.Id = value.KulturKategorie?.Id).FirstOrDefault
     End Function
 
     ''' <summary>

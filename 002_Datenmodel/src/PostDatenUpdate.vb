@@ -4,8 +4,8 @@ Imports Datenmodel.Stuff
 
 Partial Public Class PostDatenUpdate
     Private Data As Daten
-    Public Event Progress(ByVal Value As Integer)
-    Public Event CallExtern(ByVal [call] As ExternCall)
+    Public Event Progress As ProgressEventHandler
+    Public Event CallExtern As CallExternEventHandler
     Private querysKO As New List(Of Datenbank.Query)
     Private Kulturliste As Dictionary(Of Guid, UpdateKultur)
     Public Shared Version As Integer = 57
@@ -275,9 +275,8 @@ Partial Public Class PostDatenUpdate
     End Sub
     Public Sub TalveviaRucola19_22()
         Dim kultur = Data.Grunddaten.Kulturen(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Kultur, 116))
-        ' NutzNummer is checked for Nothing before the comparison. Fields without a number are
-        ' left out of the export.
-        Dim schläge = From s In Data.Grunddaten.Schlaege.SchlagListe.Values Where s.Kultur Is kultur AndAlso s.Erntejahr >= 2019 AndAlso Not s.NutzNummer Is Nothing AndAlso s.NutzNummer > 0
+        ' Fields without a number are left out of the export.
+        Dim schläge = From s In Data.Grunddaten.Schlaege.SchlagListe.Values Where s.Hauptkultur Is kultur AndAlso s.Erntejahr >= 2019 AndAlso s.NutzNummer > 0
         ' The view sorts by property name, so the names must match Schlag's properties exactly.
         Dim r As New ListCollectionView(schläge.ToList)
         r.SortDescriptions.Add(New ComponentModel.SortDescription("Erntejahr", ComponentModel.ListSortDirection.Ascending))

@@ -803,7 +803,7 @@ Public Class PreDatenUpdate
 
             Dim Feldnamen As String = ""
             Dim FeldWerte As String = ""
-            For Each Spalte As Datenbank.Spalte In _Daten.Tabelle.spalten.Values
+            For Each Spalte As Spalte In _Daten.Tabelle.spalten.Values
 
                 ' Version is never copied, so the target keeps its own value or its default.
                 If Spalte.Name = "Version" Then

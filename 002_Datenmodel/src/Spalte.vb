@@ -31,7 +31,7 @@ Public Class Spalte
         Name = AccessName
         Me.type = type
         If type Is Datenbank.DatenArt.UUID Then
-            Fehler("Datenmodel -> Datenbank -> Spalte: Für UUIDs ist eine UUIDArt erforderlich")
+            Print.Fehler("Datenmodel -> Datenbank -> Spalte: Für UUIDs ist eine UUIDArt erforderlich")
             Err.Raise(Number:=-2147220991, Source:="Datenmodel -> Datenbank -> Spalte", Description:="Für UUIDs ist eine UUIDArt erforderlich", HelpFile:="", HelpContext:=123)
         End If
     End Sub

@@ -21,12 +21,12 @@ Namespace Betriebsmittel
             MyType = GetType(SortenKlon)
             _datenArt = Stuff.KeyFunktionen.UUIDArt.Klone
 
-            Tabelle = New Datenbank.Tabelle(Me, "Klone", "tblObstMutant", New Dictionary(Of String, Datenbank.Spalte) From {
-                {"Id", New Datenbank.Spalte("MuID", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Klone)},
-                {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                {"Name", New Datenbank.Spalte("Mutant", Datenbank.DatenArt.VARCHAR(30))},
-                {"Kultur", New Datenbank.Spalte("Kultur", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Kultur, "Id")},
-                {"Sorte", New Datenbank.Spalte("Sorte", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Sorte, "Id")}
+            Tabelle = New Datenbank.Tabelle(Me, "Klone", "tblObstMutant", New Dictionary(Of String, Spalte) From {
+                {"Id", New Spalte("MuID", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Klone)},
+                {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                {"Name", New Spalte("Mutant", Datenbank.DatenArt.VARCHAR(30))},
+                {"Kultur", New Spalte("Kultur", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Kultur, "Id")},
+                {"Sorte", New Spalte("Sorte", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Sorte, "Id")}
                                                                     }, False)
 
         End Sub
@@ -60,14 +60,14 @@ Namespace Betriebsmittel
             MyType = GetType(BetriebsmittelJahresStartMenge)
 
             Tabelle = New Datenbank.Tabelle(Me, "BetriebsmittelJahresStart", "tblBetriebsmittelJahresStart",
-                      New Dictionary(Of String, Datenbank.Spalte) From {
-                      {"Id", New Datenbank.Spalte("Id", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Betriebsmittel, Nothing, True)},
-                      {"Mittel", New Datenbank.Spalte("Mittel", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Betriebsmittel, "Id", True, True)},
-                      {"Jahr", New Datenbank.Spalte("Jahr", Datenbank.DatenArt.INT)},
-                      {"Betrieb", New Datenbank.Spalte("Betrieb", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Betrieb, "Id")},
-                      {"Menge", New Datenbank.Spalte("Menge", Datenbank.DatenArt.DOUBLE_)},
-                      {"MengeFix", New Datenbank.Spalte("MengeFix", Datenbank.DatenArt.BOOL)},
-                      {"geloescht", New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)}
+                      New Dictionary(Of String, Spalte) From {
+                      {"Id", New Spalte("Id", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Betriebsmittel, Nothing, True)},
+                      {"Mittel", New Spalte("Mittel", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Betriebsmittel, "Id", True, True)},
+                      {"Jahr", New Spalte("Jahr", Datenbank.DatenArt.INT)},
+                      {"Betrieb", New Spalte("Betrieb", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Betrieb, "Id")},
+                      {"Menge", New Spalte("Menge", Datenbank.DatenArt.DOUBLE_)},
+                      {"MengeFix", New Spalte("MengeFix", Datenbank.DatenArt.BOOL)},
+                      {"geloescht", New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)}
                               }, False)
         End Sub
 
@@ -170,29 +170,29 @@ Namespace Betriebsmittel
             MyType = GetType(MineralDuenger)
             _datenArt = Stuff.KeyFunktionen.UUIDArt.Mineraldünger
 
-            Tabelle = New Datenbank.Tabelle(Me, "Mineralduenger", "tblDüngemittel", New Dictionary(Of String, Datenbank.Spalte) From {
-                {"Id", New Datenbank.Spalte("DüngerID", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Mineraldünger)},
-                {"geloescht", New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
-                {"Standard", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                {"Name", New Datenbank.Spalte("Düngemittel", Datenbank.DatenArt.VARCHAR(50))},
-                {"BWCode", New Datenbank.Spalte("BWCode", Datenbank.DatenArt.VARCHAR(10))},
-                {"GrundPreis", New Datenbank.Spalte("Preis", Datenbank.DatenArt.DOUBLE_)},
-                {"Dichte", New Datenbank.Spalte("SpezGewicht", Datenbank.DatenArt.DOUBLE_)},
-                {"NWirksamkeit", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                {"DosierEH", New Datenbank.Spalte("", Datenbank.DatenArt.INT, KeyFunktionen.UUIDArt.Stammdaten)},
-                {"PreisEH", New Datenbank.Spalte("", Datenbank.DatenArt.INT, KeyFunktionen.UUIDArt.Stammdaten)},
-                {"NGehalt", New Datenbank.Spalte("NGehalt", Datenbank.DatenArt.DOUBLE_)},
-                {"PGehalt", New Datenbank.Spalte("PGehalt", Datenbank.DatenArt.DOUBLE_)},
-                {"KGehalt", New Datenbank.Spalte("KGehalt", Datenbank.DatenArt.DOUBLE_)},
-                {"MgGehalt", New Datenbank.Spalte("MgGehalt", Datenbank.DatenArt.DOUBLE_)},
-                {"CaGehalt", New Datenbank.Spalte("CaGehalt", Datenbank.DatenArt.DOUBLE_)},
-                {"SGehalt", New Datenbank.Spalte("SGehalt", Datenbank.DatenArt.DOUBLE_)},
-                {"BGehalt", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                {"ZnGehalt", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                {"MnGehalt", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                {"Fluessig", New Datenbank.Spalte("Flüssig", Datenbank.DatenArt.BOOL)},
-                {"BlattDuenger", New Datenbank.Spalte("Blattdünger", Datenbank.DatenArt.BOOL)},
-                {"Organisch", New Datenbank.Spalte("OrgDünger", Datenbank.DatenArt.BOOL)}
+            Tabelle = New Datenbank.Tabelle(Me, "Mineralduenger", "tblDüngemittel", New Dictionary(Of String, Spalte) From {
+                {"Id", New Spalte("DüngerID", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Mineraldünger)},
+                {"geloescht", New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+                {"Standard", New Spalte("", Datenbank.DatenArt.BOOL)},
+                {"Name", New Spalte("Düngemittel", Datenbank.DatenArt.VARCHAR(50))},
+                {"BWCode", New Spalte("BWCode", Datenbank.DatenArt.VARCHAR(10))},
+                {"GrundPreis", New Spalte("Preis", Datenbank.DatenArt.DOUBLE_)},
+                {"Dichte", New Spalte("SpezGewicht", Datenbank.DatenArt.DOUBLE_)},
+                {"NWirksamkeit", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                {"DosierEH", New Spalte("", Datenbank.DatenArt.INT, KeyFunktionen.UUIDArt.Stammdaten)},
+                {"PreisEH", New Spalte("", Datenbank.DatenArt.INT, KeyFunktionen.UUIDArt.Stammdaten)},
+                {"NGehalt", New Spalte("NGehalt", Datenbank.DatenArt.DOUBLE_)},
+                {"PGehalt", New Spalte("PGehalt", Datenbank.DatenArt.DOUBLE_)},
+                {"KGehalt", New Spalte("KGehalt", Datenbank.DatenArt.DOUBLE_)},
+                {"MgGehalt", New Spalte("MgGehalt", Datenbank.DatenArt.DOUBLE_)},
+                {"CaGehalt", New Spalte("CaGehalt", Datenbank.DatenArt.DOUBLE_)},
+                {"SGehalt", New Spalte("SGehalt", Datenbank.DatenArt.DOUBLE_)},
+                {"BGehalt", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                {"ZnGehalt", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                {"MnGehalt", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                {"Fluessig", New Spalte("Flüssig", Datenbank.DatenArt.BOOL)},
+                {"BlattDuenger", New Spalte("Blattdünger", Datenbank.DatenArt.BOOL)},
+                {"Organisch", New Spalte("OrgDünger", Datenbank.DatenArt.BOOL)}
                             }, False)
         End Sub
 

@@ -76,30 +76,30 @@ Public Class Pflanzenschutzmittel
         MyType = GetType(PsMittel)
         _datenArt = UUIDArt.Pflanzenschutzmittel
         Tabelle = New Datenbank.Tabelle(Me, "PSMittel", "tblPsMittelliste",
-                      New Dictionary(Of String, Datenbank.Spalte) From
-                      {{"Id", New Datenbank.Spalte("PsNr", Datenbank.DatenArt.UUID, UUIDArt.Pflanzenschutzmittel, Nothing, False, False)},
-                      {"PSNummer", New Datenbank.Spalte("PsNr", Datenbank.DatenArt.VARCHAR(20))},
-                       {"geloescht", New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
-                           {"Name", New Datenbank.Spalte("PsMittelName", Datenbank.DatenArt.VARCHAR(50))},
-                           {"GrundPreis", New Datenbank.Spalte("Preis", Datenbank.DatenArt.DOUBLE_)},
-                          {"DosierEH", New Datenbank.Spalte("", Datenbank.DatenArt.INT, UUIDArt.Stammdaten, Nothing, False, False)},
-                          {"PreisEH", New Datenbank.Spalte("", Datenbank.DatenArt.INT, UUIDArt.Stammdaten, Nothing, False, False)},
-                           {"PSMEndeStatus", New Datenbank.Spalte("", Datenbank.DatenArt.INT, UUIDArt.Stammdaten, Nothing, False, False)},
-                          {"CuGehalt", New Datenbank.Spalte("CuGehalt", Datenbank.DatenArt.DOUBLE_)},
-                          {"ReferenzMittelId", New Datenbank.Spalte("Referenzmittel", Datenbank.DatenArt.UUID, UUIDArt.Pflanzenschutzmittel, Nothing, False, False)},
-                          {"Hersteller", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.Kontakt, "Id", False, False)},
-                          {"EinsatzZeit", New Datenbank.Spalte("EinsatzZeit", Datenbank.DatenArt.INT)},
-                          {"Datenstand", New Datenbank.Spalte("Datenstand", Datenbank.DatenArt.DATETIME)},
-                                                    {"Aufbrauchfrist", New Datenbank.Spalte("", Datenbank.DatenArt.DATETIME)},
-                          {"Zulassungsende", New Datenbank.Spalte("Zulassungsende", Datenbank.DatenArt.DATETIME)},
-                          {"Gefahrenklasse", New Datenbank.Spalte("Gefahrenklasse", Datenbank.DatenArt.INT)},
-                          {"WirkbereichsWert", New Datenbank.Spalte("Wirkungsgruppe", Datenbank.DatenArt.INT)},
-                           {"AusPSMListe", New Datenbank.Spalte("AusPSMListe", Datenbank.DatenArt.BOOL)},
-                                                     {"AppAngelegt", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                           {"Beizmittel", New Datenbank.Spalte("Beizmittel", Datenbank.DatenArt.BOOL)},
-                                                    {"Vorratsschutz", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                                    {"Granulat", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                           {"Anwendungsverbot", New Datenbank.Spalte("Anwendungsverbot", Datenbank.DatenArt.BOOL)}
+                      New Dictionary(Of String, Spalte) From
+                      {{"Id", New Spalte("PsNr", Datenbank.DatenArt.UUID, UUIDArt.Pflanzenschutzmittel, Nothing, False, False)},
+                      {"PSNummer", New Spalte("PsNr", Datenbank.DatenArt.VARCHAR(20))},
+                       {"geloescht", New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+                           {"Name", New Spalte("PsMittelName", Datenbank.DatenArt.VARCHAR(50))},
+                           {"GrundPreis", New Spalte("Preis", Datenbank.DatenArt.DOUBLE_)},
+                          {"DosierEH", New Spalte("", Datenbank.DatenArt.INT, UUIDArt.Stammdaten, Nothing, False, False)},
+                          {"PreisEH", New Spalte("", Datenbank.DatenArt.INT, UUIDArt.Stammdaten, Nothing, False, False)},
+                           {"PSMEndeStatus", New Spalte("", Datenbank.DatenArt.INT, UUIDArt.Stammdaten, Nothing, False, False)},
+                          {"CuGehalt", New Spalte("CuGehalt", Datenbank.DatenArt.DOUBLE_)},
+                          {"ReferenzMittelId", New Spalte("Referenzmittel", Datenbank.DatenArt.UUID, UUIDArt.Pflanzenschutzmittel, Nothing, False, False)},
+                          {"Hersteller", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.Kontakt, "Id", False, False)},
+                          {"EinsatzZeit", New Spalte("EinsatzZeit", Datenbank.DatenArt.INT)},
+                          {"Datenstand", New Spalte("Datenstand", Datenbank.DatenArt.DATETIME)},
+                                                    {"Aufbrauchfrist", New Spalte("", Datenbank.DatenArt.DATETIME)},
+                          {"Zulassungsende", New Spalte("Zulassungsende", Datenbank.DatenArt.DATETIME)},
+                          {"Gefahrenklasse", New Spalte("Gefahrenklasse", Datenbank.DatenArt.INT)},
+                          {"WirkbereichsWert", New Spalte("Wirkungsgruppe", Datenbank.DatenArt.INT)},
+                           {"AusPSMListe", New Spalte("AusPSMListe", Datenbank.DatenArt.BOOL)},
+                                                     {"AppAngelegt", New Spalte("", Datenbank.DatenArt.BOOL)},
+                           {"Beizmittel", New Spalte("Beizmittel", Datenbank.DatenArt.BOOL)},
+                                                    {"Vorratsschutz", New Spalte("", Datenbank.DatenArt.BOOL)},
+                                                    {"Granulat", New Spalte("", Datenbank.DatenArt.BOOL)},
+                           {"Anwendungsverbot", New Spalte("Anwendungsverbot", Datenbank.DatenArt.BOOL)}
                            }, False, Nothing)
 
     End Sub
@@ -124,7 +124,7 @@ Public Class PsMittel
 
 
         If childs Then
-            For Each item In Indikationen
+            For Each item As PsIndikation In Indikationen
                 sl.AddRange(item.Speichern(False, childs, speichernVorgaenger))
             Next
         End If
@@ -184,7 +184,7 @@ Public Class PsMittel
             ' Without an explicit use-up deadline, one is derived only after approval has ended:
             ' 548 days past Zulassungsende. If approval ended 10 days ago, the derived deadline
             ' lies 538 days ahead.
-            If Zulassungsende IsNot Nothing AndAlso Zulassungsende < Now Then Return DateAdd(DateInterval.Day, 548, Zulassungsende)
+            If Zulassungsende IsNot Nothing AndAlso Zulassungsende < Now Then Return DateAdd(DateInterval.Day, 548, Zulassungsende.Value)
             Return Nothing
 
         End Get
@@ -202,7 +202,7 @@ Public Class PsMittel
             End If
 
             If Zulassungsende IsNot Nothing Then
-                Dim tage As Long = DateDiff(DateInterval.Day, Zulassungsende, Now.Date)
+                Dim tage As Long = DateDiff(DateInterval.Day, Zulassungsende.Value, Now.Date)
 
                 ' tage counts days since approval ended, negative while still approved. Ended 600
                 ' days ago gives Red, ended 100 days ago gives Gold, and not yet ended gives

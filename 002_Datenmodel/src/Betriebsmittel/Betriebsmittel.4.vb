@@ -17,7 +17,7 @@ Namespace Betriebsmittel
             Variablenname = "SortenListe"
             MyType = GetType(Sorten.Sorte)
             _datenArt = UUIDArt.Sorte
-            Tabelle = New Tabelle(Me, "Sorte", "tblSorten", New Dictionary(Of String, Spalte)({
+            Tabelle = New Tabelle(Me, "Sorte", "tblSorten", New Dictionary(Of String, Spalte) From {
                                   {"Id", New Spalte("SortenID", DatenArt.UUID, UUIDArt.Sorte, Nothing, False, False)},
                                   {"geloescht", New Spalte("Ausblenden", DatenArt.BOOL)},
                                   {"Name", New Spalte("Bezeichnung", DatenArt.VARCHAR(50))},
@@ -28,7 +28,7 @@ Namespace Betriebsmittel
                                   {"Keimfaehigkeit", New Spalte("KF", DatenArt.DOUBLE_)},
                                   {"Gewichtung", New Spalte("Gewichtung", DatenArt.DOUBLE_)},
                                   {"KulturGruppe", New Spalte("Gruppe", DatenArt.UUID, UUIDArt.KulturGruppe, "Id", False, False)},
-                                  {"Gruppe", New Spalte("Katalog", DatenArt.INT)}}), False, Nothing) ' datenart Integer ist falsch! wegen Fehler in Access... 
+                                  {"Gruppe", New Spalte("Katalog", DatenArt.INT)}}, False, Nothing) ' datenart Integer ist falsch! wegen Fehler in Access... 
         End Sub
 
         Protected Overrides Function ElementIsCreated(o2 As Object, row As DataRow) As Object
@@ -131,14 +131,14 @@ Namespace Betriebsmittel
             Variablenname = "WasserListe"
             MyType = GetType(Datenmodel.Betriebsmittel.Wasser)
             _datenArt = UUIDArt.Wasser
-            Tabelle = New Tabelle(Me, "Wasserherkunft", "tblWasser", New Dictionary(Of String, Spalte)({
+            Tabelle = New Tabelle(Me, "Wasserherkunft", "tblWasser", New Dictionary(Of String, Spalte) From {
                                   {"Id", New Spalte("IDWQ", DatenArt.UUID, UUIDArt.Wasser, Nothing, False, False)},
                                   {"geloescht", New Spalte("Ausblenden", DatenArt.BOOL)},
                                   {"Name", New Spalte("Wasserquelle", DatenArt.VARCHAR(50))},
                                   {"GrundPreis", New Spalte("PreisWasser", DatenArt.DOUBLE_)},
                                   {"DosierEH", New Spalte("", DatenArt.INT, UUIDArt.Stammdaten, Nothing, False, False)},
                                   {"PreisEH", New Spalte("", DatenArt.INT, UUIDArt.Stammdaten, Nothing, False, False)},
-                                  {"Trinkwasser", New Spalte("", DatenArt.BOOL)}}), False, Nothing)
+                                  {"Trinkwasser", New Spalte("", DatenArt.BOOL)}}, False, Nothing)
         End Sub
 
         Protected Overrides Function ElementIsCreated(o2 As Object, row As DataRow) As Object
@@ -191,7 +191,7 @@ Namespace Betriebsmittel
             Variablenname = "WDListe"
             MyType = GetType(WirtschaftsDuenger)
             _datenArt = UUIDArt.Wirtschaftdünger
-            Tabelle = New Tabelle(Me, "", "tblWirtschaftsdünger", New Dictionary(Of String, Spalte)({
+            Tabelle = New Tabelle(Me, "", "tblWirtschaftsdünger", New Dictionary(Of String, Spalte) From {
                                   {"Id", New Spalte("OrgDüngerID", DatenArt.UUID, UUIDArt.Wirtschaftdünger, Nothing, False, False)},
                                   {"geloescht", New Spalte("Ausblenden", DatenArt.BOOL)},
                                   {"Name", New Spalte("OrgDünger", DatenArt.VARCHAR(50))},
@@ -212,7 +212,7 @@ Namespace Betriebsmittel
                                   {"NTier", New Spalte("NTier", DatenArt.DOUBLE_)},
                                   {"NwirkAcker", New Spalte("NVerfügA", DatenArt.DOUBLE_)},
                                   {"NwirkGruenland", New Spalte("NVerfüg", DatenArt.DOUBLE_)},
-                                  {"ReferenzTyp", New Spalte("BWCode", DatenArt.VARCHAR(8), UUIDArt.Stammdaten, Nothing, False, False)}}), False, Nothing)
+                                  {"ReferenzTyp", New Spalte("BWCode", DatenArt.VARCHAR(8), UUIDArt.Stammdaten, Nothing, False, False)}}, False, Nothing)
             ' The table name is the lower-cased type name, set after construction.
             Tabelle.Name = NameOf(WirtschaftsDuenger).ToLower
             ' The check is on the exact type, so a derived list does not register the map or

@@ -13,11 +13,11 @@ Namespace Betriebsmittel
             ' The restriction is referenced through a 10-character Auflage column resolved against
             ' master data, while product and use are referenced by UUID Id.
             Tabelle = New Datenbank.Tabelle(Me, "PSAuflagenZuordnung", "",
-                                            New Dictionary(Of String, Datenbank.Spalte) From {
-                                                {NameOf(PSAuflagenZuordnung.Id), New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.PSAuflage)},
-                                                {NameOf(PSAuflagenZuordnung.PSAuflage), New Datenbank.Spalte("Auflage", Datenbank.DatenArt.VARCHAR(10), Stuff.KeyFunktionen.UUIDArt.Stammdaten)},
-                                                {NameOf(PSAuflagenZuordnung.PSMittel), New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Pflanzenschutzmittel, "Id")},
-                                                {NameOf(PSAuflagenZuordnung.PSIndikation), New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.PSIndikation, "Id")}
+                                            New Dictionary(Of String, Spalte) From {
+                                                {NameOf(PSAuflagenZuordnung.Id), New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.PSAuflage)},
+                                                {NameOf(PSAuflagenZuordnung.PSAuflage), New Spalte("Auflage", Datenbank.DatenArt.VARCHAR(10), Stuff.KeyFunktionen.UUIDArt.Stammdaten)},
+                                                {NameOf(PSAuflagenZuordnung.PSMittel), New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Pflanzenschutzmittel, "Id")},
+                                                {NameOf(PSAuflagenZuordnung.PSIndikation), New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.PSIndikation, "Id")}
                                             }, False)
 
 
@@ -70,7 +70,7 @@ Namespace Betriebsmittel
 
             Public Property PSAuflage As Stammdaten.PSAuflagen.PSAuflage
             Public Property PSMittel As PsMittel
-            Public Property PSIndikation As Pflanzenschutz.PsIndikation
+            Public Property PSIndikation As PsIndikation
 
 
         End Class

@@ -19,13 +19,13 @@ Namespace Betriebsmittel
 
 
             Tabelle = New Datenbank.Tabelle(Me, "PSMauflagen", "",
-                                            New Dictionary(Of String, Datenbank.Spalte) From {
-                                            {NameOf(PSMAuflage.Id), New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.PSMittelAuflage)},
-                                            {NameOf(PSMAuflage.PSKode), New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(20))},
-                                            {NameOf(PSMAuflage.geloescht), New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                            {NameOf(PSMAuflage.Checksumme), New Datenbank.Spalte("", Datenbank.DatenArt.INT)},
-                                            {NameOf(PSMAuflage.Formel), New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(200))},
-                                            {NameOf(PSMAuflage.Name), New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(2000))}
+                                            New Dictionary(Of String, Spalte) From {
+                                            {NameOf(PSMAuflage.Id), New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.PSMittelAuflage)},
+                                            {NameOf(PSMAuflage.PSKode), New Spalte("", Datenbank.DatenArt.VARCHAR(20))},
+                                            {NameOf(PSMAuflage.geloescht), New Spalte("", Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PSMAuflage.Checksumme), New Spalte("", Datenbank.DatenArt.INT)},
+                                            {NameOf(PSMAuflage.Formel), New Spalte("", Datenbank.DatenArt.VARCHAR(200))},
+                                            {NameOf(PSMAuflage.Name), New Spalte("", Datenbank.DatenArt.VARCHAR(2000))}
                                             }, False)
 
         End Sub

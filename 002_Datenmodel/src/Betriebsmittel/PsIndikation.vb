@@ -98,7 +98,7 @@ Namespace Betriebsmittel
                     If Check Then
                         Res.AppendLine()
                     End If
-                    Res.Append(Stammdaten.PSZeitpunkt(Z))
+                    Res.Append(Datenmodel.Stammdaten.PSZeitpunkt(Z))
                     Check = True
                     ' An "OXX" code joins with the following code on the same line as "X bis Y".
                     ' isBis stops the second code of a pair from opening a new range, so the codes
@@ -179,7 +179,7 @@ Namespace Betriebsmittel
                     If Check Then
                         Res.AppendLine()
                     End If
-                    Res.Append(Stammdaten.PSNutzCode(Z))
+                    Res.Append(Datenmodel.Stammdaten.PSNutzCode(Z))
                     Check = True
                 Next
                 Return Res.ToString

@@ -25,7 +25,7 @@ Public Class ArtenGLDetails
     End Sub
     Public Overrides Sub ResetAll()
         ' ValueArray is stored as VARCHAR(120), which limits how many species one row can hold.
-        Tabelle = New Datenbank.Tabelle(Me, "ArtenGLDetail",,
+        Tabelle = New Datenbank.Tabelle(Me, "ArtenGLDetail", "",
                                         New Dictionary(Of String, Spalte) From
                                         {{"Id", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.ArtenGLDetail, Nothing, False)},
                                           {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},

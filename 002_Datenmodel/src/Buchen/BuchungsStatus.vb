@@ -17,5 +17,7 @@ Public Enum BuchungsStatus
     VorschlagAutodokuLaeuft
     VorschlagAutodokuAuftragLaeuft
     MitarbeiterVorlaeufig
+    Erfasst = Gebucht
+    Buchung = Gebucht
 End Enum
 End Namespace

@@ -12,19 +12,19 @@ Public Class BuchungsZuordnungen
         HauptKlasse = True
 
         Tabelle = New Datenbank.Tabelle(Me, "BuchungsZuordnung", "tblBasis",
-                                      New Dictionary(Of String, Datenbank.Spalte) From {
-    {"Id", New Datenbank.Spalte("BasisID", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.BuchungsZuordnung, Nothing, False, False)},
-    {"Schlag", New Datenbank.Spalte("Schlag", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Schlag, "Id", False, False)},
-    {"Satz", New Datenbank.Spalte("Satz", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Satz, "Id", False, False)},
-    {"Teilflaeche", New Datenbank.Spalte("TFläche", Datenbank.DatenArt.DOUBLE_)},
-    {"Datum", New Datenbank.Spalte("Datum", Datenbank.DatenArt.DATETIME)},
-    {"Dauer", New Datenbank.Spalte("Dauer", Datenbank.DatenArt.DOUBLE_)},
-    {"Faktor", New Datenbank.Spalte("Faktor", Datenbank.DatenArt.DOUBLE_)},
-    {"Reihung", New Datenbank.Spalte("", Datenbank.DatenArt.INT)},
-    {"Status", New Datenbank.Spalte("", Datenbank.DatenArt.INT)},
-    {"Wasserfuehrend", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-    {"TSK", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(14))},
-    {"Sammelbuchung", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Sammelbuchung, "Id", False, False)}
+                                      New Dictionary(Of String, Spalte) From {
+    {"Id", New Spalte("BasisID", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.BuchungsZuordnung, Nothing, False, False)},
+    {"Schlag", New Spalte("Schlag", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Schlag, "Id", False, False)},
+    {"Satz", New Spalte("Satz", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Satz, "Id", False, False)},
+    {"Teilflaeche", New Spalte("TFläche", Datenbank.DatenArt.DOUBLE_)},
+    {"Datum", New Spalte("Datum", Datenbank.DatenArt.DATETIME)},
+    {"Dauer", New Spalte("Dauer", Datenbank.DatenArt.DOUBLE_)},
+    {"Faktor", New Spalte("Faktor", Datenbank.DatenArt.DOUBLE_)},
+    {"Reihung", New Spalte("", Datenbank.DatenArt.INT)},
+    {"Status", New Spalte("", Datenbank.DatenArt.INT)},
+    {"Wasserfuehrend", New Spalte("", Datenbank.DatenArt.BOOL)},
+    {"TSK", New Spalte("", Datenbank.DatenArt.VARCHAR(14))},
+    {"Sammelbuchung", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Sammelbuchung, "Id", False, False)}
                                         }, False, Nothing)
 
         ' MapObject is read by reflection from the property named in Variablenname. Renaming

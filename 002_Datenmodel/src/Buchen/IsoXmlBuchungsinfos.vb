@@ -15,14 +15,14 @@ Public Class IsoXmlBuchungsInfos
     _datenArt = UUIDArt.IsoXmlBuchungsInfo
     ' The empty table name and empty column names mean this list has no counterpart in the old
     ' database.
-    Me.Tabelle = New Datenbank.Tabelle(Me, "IsoXmlBuchungsInfo", "", New Dictionary(Of String, Datenbank.Spalte) From {
-      {"Id", New Datenbank.Spalte("", DatenArt.UUID, UUIDArt.IsoXmlBuchungsInfo, Nothing, False, False)},
-      {"Datum", New Datenbank.Spalte("", DatenArt.DATETIME)},
-      {"Status", New Datenbank.Spalte("", DatenArt.INT)},
-      {"TSKHashcode", New Datenbank.Spalte("", DatenArt.INT)},
-      {"UnbekannteSchlaege", New Datenbank.Spalte("", DatenArt.BOOL)},
-      {"UnbekannteMaschine", New Datenbank.Spalte("", DatenArt.BOOL)},
-      {"DateiPfad", New Datenbank.Spalte("", DatenArt.LONGTEXT)}}, False, Nothing)
+    Me.Tabelle = New Datenbank.Tabelle(Me, "IsoXmlBuchungsInfo", "", New Dictionary(Of String, Spalte) From {
+      {"Id", New Spalte("", DatenArt.UUID, UUIDArt.IsoXmlBuchungsInfo, Nothing, False, False)},
+      {"Datum", New Spalte("", DatenArt.DATETIME)},
+      {"Status", New Spalte("", DatenArt.INT)},
+      {"TSKHashcode", New Spalte("", DatenArt.INT)},
+      {"UnbekannteSchlaege", New Spalte("", DatenArt.BOOL)},
+      {"UnbekannteMaschine", New Spalte("", DatenArt.BOOL)},
+      {"DateiPfad", New Spalte("", DatenArt.LONGTEXT)}}, False, Nothing)
   End Sub
 
 

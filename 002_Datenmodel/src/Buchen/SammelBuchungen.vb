@@ -18,14 +18,14 @@ Namespace Buchen
 
 			Tabelle = New Tabelle(Me, "Sammelbuchung", "tblBasis", New Dictionary(Of String, Spalte) From {
 							 {"Id", New Spalte("SammelID", DatenArt.UUID, KeyFunktionen.UUIDArt.Sammelbuchung, Nothing)},
-							{"Name", New Spalte(DatenArt:=DatenArt.VARCHAR(50))},
+							{"Name", New Spalte("", DatenArt.VARCHAR(50))},
 							{"Mitarbeiter", New Spalte("MA", DatenArt.UUID, KeyFunktionen.UUIDArt.Mitarbeiter, "Id")},
 			 {"MaschinenKombi", New Spalte("MaKb", DatenArt.UUID, KeyFunktionen.UUIDArt.MaschinenKombi, "Id")},
 			{"Taetigkeit", New Spalte("Tätigkeit", DatenArt.UUID, KeyFunktionen.UUIDArt.Arbeitsgang, "Id")},
 			 {"VorlageKulturgruppe", New Spalte("", DatenArt.UUID, KeyFunktionen.UUIDArt.KulturGruppe, "Id")},
 			{"IsoXmlBuchungsInfo", New Spalte("", DatenArt.UUID, KeyFunktionen.UUIDArt.IsoXmlBuchungsInfo, "Id")},
 			{"Status", New Spalte("Status", DatenArt.INT)},
-			{"BuchungsHerkunft", New Spalte(DatenArt:=DatenArt.INT)},
+			{"BuchungsHerkunft", New Spalte("", DatenArt.INT)},
 				 {"Bereich", New Spalte("Breich", DatenArt.INT)},
 			{"KostenZuordnung", New Spalte("Zuordnen", DatenArt.INT)},
 			 {"EC", New Spalte("EC", DatenArt.VARCHAR(5))},
@@ -33,8 +33,8 @@ Namespace Buchen
 			{"Zweck", New Spalte("Zweck", DatenArt.INT)},
 			{"HelferStunden", New Spalte("HelferStunden", DatenArt.DOUBLE_)},
 			{"HelferLohn", New Spalte("HelferLohn", DatenArt.DOUBLE_)},
-			{"GesamtDauer", New Spalte(DatenArt:=DatenArt.DOUBLE_)},
-			{"Kommentar", New Spalte(DatenArt:=DatenArt.LONGTEXT)}
+			{"GesamtDauer", New Spalte("", DatenArt.DOUBLE_)},
+			{"Kommentar", New Spalte("", DatenArt.LONGTEXT)}
 		 })
 		End Sub
 

@@ -27,14 +27,14 @@ Namespace Buchen
     Public Overrides Sub ResetAll()
       ' An empty old column name marks a field that has no counterpart in tblZuKosten.
       Tabelle = New Datenbank.Tabelle(Me, "SonstigeDetail", "tblZuKosten",
-      New Dictionary(Of String, Datenbank.Spalte) From {
-      {"Id", New Datenbank.Spalte("KostenID", DatenArt.UUID, UUIDArt.SonstigeKosten, Nothing, False, False)},
-      {"geloescht", New Datenbank.Spalte("", DatenArt.BOOL)},
-      {"GrundPreis", New Datenbank.Spalte("Betrag", DatenArt.DOUBLE_)},
-      {"GesamtMenge", New Datenbank.Spalte("", DatenArt.DOUBLE_)},
-      {"Einnahme", New Datenbank.Spalte("", DatenArt.BOOL)},
-      {"Zweck", New Datenbank.Spalte("Bezeichnung", DatenArt.VARCHAR(50))},
-      {"Sammelbuchung", New Datenbank.Spalte("", DatenArt.UUID, UUIDArt.Sammelbuchung, "Id", False, False)}}, False, Nothing)
+      New Dictionary(Of String, Spalte) From {
+      {"Id", New Spalte("KostenID", DatenArt.UUID, UUIDArt.SonstigeKosten, Nothing, False, False)},
+      {"geloescht", New Spalte("", DatenArt.BOOL)},
+      {"GrundPreis", New Spalte("Betrag", DatenArt.DOUBLE_)},
+      {"GesamtMenge", New Spalte("", DatenArt.DOUBLE_)},
+      {"Einnahme", New Spalte("", DatenArt.BOOL)},
+      {"Zweck", New Spalte("Bezeichnung", DatenArt.VARCHAR(50))},
+      {"Sammelbuchung", New Spalte("", DatenArt.UUID, UUIDArt.Sammelbuchung, "Id", False, False)}}, False, Nothing)
     End Sub
 
     Protected Overrides Function ElementIsCreated(o As Object, row As DataRow) As Object

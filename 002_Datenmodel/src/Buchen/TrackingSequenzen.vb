@@ -21,18 +21,18 @@ Public Class TrackingSequenzen
         _datenArt = Stuff.KeyFunktionen.UUIDArt.TrackingSequenz
 
         Tabelle = New Datenbank.Tabelle(Me, "TrackingSequenz",
-                                        "", New Dictionary(Of String, Datenbank.Spalte) From
+                                        "", New Dictionary(Of String, Spalte) From
                                             {
-                                                   {"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.TrackingSequenz)},
-                                                   {"Sammelbuchung", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung, "Id")},
-                                                   {"Device", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Terminal, "Id")},
-                                                   {"ZeitZuteilung", New Datenbank.Spalte("", Datenbank.DatenArt.INT)},
-                                                   {"ManuelleZeit", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-            {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-            {"abgeschlossen", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-            {"Beginn", New Datenbank.Spalte("", Datenbank.DatenArt.DATETIME)},
-            {"Ende", New Datenbank.Spalte("", Datenbank.DatenArt.DATETIME)},
-            {"hoffahrt", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)}
+                                                   {"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.TrackingSequenz)},
+                                                   {"Sammelbuchung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung, "Id")},
+                                                   {"Device", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Terminal, "Id")},
+                                                   {"ZeitZuteilung", New Spalte("", Datenbank.DatenArt.INT)},
+                                                   {"ManuelleZeit", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+            {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+            {"abgeschlossen", New Spalte("", Datenbank.DatenArt.BOOL)},
+            {"Beginn", New Spalte("", Datenbank.DatenArt.DATETIME)},
+            {"Ende", New Spalte("", Datenbank.DatenArt.DATETIME)},
+            {"hoffahrt", New Spalte("", Datenbank.DatenArt.BOOL)}
         }, False, Nothing)
 
         TrackingPunktTabelle = TrackingPunkt.createTabelle(Datenmodel)

@@ -14,11 +14,11 @@ Namespace Buchen
             MyType = GetType(TrackingSpur)
             _datenArt = Stuff.KeyFunktionen.UUIDArt.TrackingSpur
             Tabelle = New Datenbank.Tabelle(Me, "TrackingSpur", "",
-                                     New Dictionary(Of String, Datenbank.Spalte) From {
-                                     {"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.TrackingSequenz)},
-                                     {"Positionen", New Datenbank.Spalte("", Datenbank.DatenArt.MEDIUMBLOB)},
-                                     {"beaconZuordnungen", New Datenbank.Spalte("", Datenbank.DatenArt.MEDIUMBLOB)},
-                                     {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)}
+                                     New Dictionary(Of String, Spalte) From {
+                                     {"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.TrackingSequenz)},
+                                     {"Positionen", New Spalte("", Datenbank.DatenArt.MEDIUMBLOB)},
+                                     {"beaconZuordnungen", New Spalte("", Datenbank.DatenArt.MEDIUMBLOB)},
+                                     {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)}
                                     })
         End Sub
     End Class

@@ -9,10 +9,10 @@ Namespace Buchen
             MyType = GetType(VerbundBuchung)
             _datenArt = Stuff.KeyFunktionen.UUIDArt.Sammelbuchung
             Tabelle = New Datenbank.Tabelle(Me, "Verbundbuchung", "",
-                                    New Dictionary(Of String, Datenbank.Spalte) From {
-                                    {"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung)},
-                                    {"Sammelbuchung", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung, "Id")},
-                                    {"VerbundeneBuchung", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung, "Id")}
+                                    New Dictionary(Of String, Spalte) From {
+                                    {"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung)},
+                                    {"Sammelbuchung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung, "Id")},
+                                    {"VerbundeneBuchung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung, "Id")}
                                    })
 
         End Sub

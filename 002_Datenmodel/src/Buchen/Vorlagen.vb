@@ -13,13 +13,13 @@ Namespace Buchen
             MyType = GetType(Vorlage)
             _datenArt = KeyFunktionen.UUIDArt.Vorlage
             Tabelle = New Datenbank.Tabelle(Me, "Vorlage", "tblZuVorlage",
-                                    New Dictionary(Of String, Datenbank.Spalte) From {
-                                    {"Id", New Datenbank.Spalte("VorID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Vorlage)},
-                                    {"Name", New Datenbank.Spalte("Name", Datenbank.DatenArt.VARCHAR(50))},
-                                    {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                    {"Jahr", New Datenbank.Spalte("Jahr", Datenbank.DatenArt.INT)},
-                                    {"Kultur", New Datenbank.Spalte("Kultur", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.KulturGruppe, "Id")},
-                                    {"Betrieb", New Datenbank.Spalte("Betrieb", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Betrieb, "Id")}
+                                    New Dictionary(Of String, Spalte) From {
+                                    {"Id", New Spalte("VorID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Vorlage)},
+                                    {"Name", New Spalte("Name", Datenbank.DatenArt.VARCHAR(50))},
+                                    {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                                    {"Jahr", New Spalte("Jahr", Datenbank.DatenArt.INT)},
+                                    {"Kultur", New Spalte("Kultur", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.KulturGruppe, "Id")},
+                                    {"Betrieb", New Spalte("Betrieb", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Betrieb, "Id")}
                                    })
 
         End Sub

@@ -11,14 +11,14 @@ Namespace Buchen
             MapObject = VorlagenDetailListe
             _datenArt = KeyFunktionen.UUIDArt.Vorlage
             Tabelle = New Datenbank.Tabelle(Me, "VorlagenDetail", "tblZuVorlageDetail",
-                                    New Dictionary(Of String, Datenbank.Spalte) From {
-                                    {"Id", New Datenbank.Spalte("VorDetID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Vorlage)},
-                                    {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                    {"Faktor", New Datenbank.Spalte("Faktor", Datenbank.DatenArt.DOUBLE_)},
-                                    {"ProgrammID", New Datenbank.Spalte("PrgID", Datenbank.DatenArt.VARCHAR(40))},
-                                    {"Vorlage", New Datenbank.Spalte("Vorlage", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Vorlage, "Id")},
-                                    {"Schlag", New Datenbank.Spalte("Schlag", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Schlag, "Id")},
-                                    {"Satz", New Datenbank.Spalte("Satz", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Satz, "Id")}
+                                    New Dictionary(Of String, Spalte) From {
+                                    {"Id", New Spalte("VorDetID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Vorlage)},
+                                    {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                                    {"Faktor", New Spalte("Faktor", Datenbank.DatenArt.DOUBLE_)},
+                                    {"ProgrammID", New Spalte("PrgID", Datenbank.DatenArt.VARCHAR(40))},
+                                    {"Vorlage", New Spalte("Vorlage", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Vorlage, "Id")},
+                                    {"Schlag", New Spalte("Schlag", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Schlag, "Id")},
+                                    {"Satz", New Spalte("Satz", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Satz, "Id")}
                                    })
 
         End Sub

@@ -27,14 +27,14 @@ Namespace Buchen
     Public Overrides Sub ResetAll()
       ' Fields with an empty old column name have no counterpart in tblWeidetagebuch.
       Tabelle = New Datenbank.Tabelle(Me, "WeideDetail", "tblWeidetagebuch",
-      New Dictionary(Of String, Datenbank.Spalte) From {
-      {"Id", New Datenbank.Spalte("WeideID", DatenArt.UUID, UUIDArt.WeideDetail, Nothing, False, False)},
-      {"geloescht", New Datenbank.Spalte("", DatenArt.BOOL)},
-      {"Tage", New Datenbank.Spalte("Tage", DatenArt.INT)},
-      {"Tierzahl", New Datenbank.Spalte("Tierzahl", DatenArt.DOUBLE_)},
-      {"Stunden", New Datenbank.Spalte("Stunden", DatenArt.DOUBLE_)},
-      {"Tierart", New Datenbank.Spalte("TierID", DatenArt.INT, UUIDArt.Stammdaten, Nothing, False, False)},
-      {"Sammelbuchung", New Datenbank.Spalte("", DatenArt.UUID, UUIDArt.Sammelbuchung, "Id", False, False)}}, False, Nothing)
+      New Dictionary(Of String, Spalte) From {
+      {"Id", New Spalte("WeideID", DatenArt.UUID, UUIDArt.WeideDetail, Nothing, False, False)},
+      {"geloescht", New Spalte("", DatenArt.BOOL)},
+      {"Tage", New Spalte("Tage", DatenArt.INT)},
+      {"Tierzahl", New Spalte("Tierzahl", DatenArt.DOUBLE_)},
+      {"Stunden", New Spalte("Stunden", DatenArt.DOUBLE_)},
+      {"Tierart", New Spalte("TierID", DatenArt.INT, UUIDArt.Stammdaten, Nothing, False, False)},
+      {"Sammelbuchung", New Spalte("", DatenArt.UUID, UUIDArt.Sammelbuchung, "Id", False, False)}}, False, Nothing)
     End Sub
 
     Protected Overrides Function ElementIsCreated(o As Object, row As DataRow) As Object

@@ -280,6 +280,25 @@ Namespace Datenbank
         Public DatenbankArt As DatenbankArt
         Public parent As DatenMaster
 
+        ''' <summary>Der Befehlstext, gleich eb</summary>
+        Public Property Abfrage As String
+            Get
+                Return eb
+            End Get
+            Set(value As String)
+                eb = value
+            End Set
+        End Property
+        ''' <summary>Der Befehlstext, gleich eb</summary>
+        Public Property kommando As String
+            Get
+                Return eb
+            End Get
+            Set(value As String)
+                eb = value
+            End Set
+        End Property
+
         Public Sub New(Query As String, DatenbankArt As DatenbankArt, Optional parent As DatenMaster = Nothing, Optional join As Boolean = False)
             Me.eb = Query
             Me.DatenbankArt = DatenbankArt

@@ -90,7 +90,7 @@ Namespace Datenbank
         Public Sub setDatenbankArtSync(Nummer As Integer, value As DatenbankArt)
             If DatenbankArten(Nummer) = value Then Exit Sub
             DatenbankArten(Nummer) = value
-            For Each Tab In DatenBankArtStrings(Nummer)
+            For Each Tab As String In DatenBankArtStrings(Nummer)
                 If TabellenListe.ContainsKey(Tab) Then TabellenListe(Tab).DatenbankArt = value
             Next
             If Tabelle IsNot Nothing Then Tabelle.DatenbankArt = value
@@ -103,7 +103,7 @@ Namespace Datenbank
             Tabelle.DatenbankArt = DatenbankArt
             Tabelle.createOrDrop()
             Dim insert As New List(Of Query)
-            For Each Tab In TabellenListe.Keys
+            For Each Tab As String In TabellenListe.Keys
                 If Tab = "TrackingPunkt" Then
                     Continue For
                 Else
@@ -290,7 +290,7 @@ Namespace Datenbank
 
             Dim Service As New List(Of Query)
 
-            For Each Tab In TabellenListe.Values
+            For Each Tab As Tabelle In TabellenListe.Values
                 If Tab.Version IsNot Nothing Then Continue For
                 If Tab.DatenbankArt = Datenbank.DatenbankArt.Access Then
                     Service.AddRange(Tab.InsertQuery())
@@ -309,7 +309,7 @@ Namespace Datenbank
 
         Public Sub setAll()
             ' Tabelle ends up pointing to the last table in the list, not to the version table.
-            For Each Tab In TabellenListe.Values
+            For Each Tab As Tabelle In TabellenListe.Values
                 Me.Tabelle = Tab
                 Tabelle.DatenbankArt = getDatenbankArt(Tabelle.Name)
             Next
@@ -418,7 +418,7 @@ Namespace Datenbank
             ' Without speichern this only reassigns the storage kind, the same as
             ' setDatenbankArtSync.
             If Not speichern Then
-                For Each Tab In DatenBankArtStrings(Nummer)
+                For Each Tab As String In DatenBankArtStrings(Nummer)
                     If TabellenListe.ContainsKey(Tab) Then TabellenListe(Tab).DatenbankArt = value
                 Next
                 If Tabelle IsNot Nothing Then Tabelle.DatenbankArt = value
@@ -453,7 +453,7 @@ Namespace Datenbank
             Dim aufgaben As New List(Of Task)
             ' Each table of the group writes its own data in a separate task. TrackingPunkt is
             ' skipped because its data is backed up separately.
-            For Each Tab In DatenBankArtStrings(Nummer)
+            For Each Tab As String In DatenBankArtStrings(Nummer)
                 If Tab = "trackingpunkt" Then
                 ElseIf Not TabellenListe.ContainsKey(Tab) Then
                     Print.Fehler("Datenmodel -> Tabellen -> setDatenbankArt: " & Tab & " fehlt")
@@ -480,7 +480,7 @@ Namespace Datenbank
             End While
         End Function
 
-        Public Async Function Backup(path As String, trackingPunkte As Boolean) As Task(Of Boolean)
+        Public Async Function Backup(path As String, Optional trackingPunkte As Boolean = True) As Task(Of Boolean)
             Datenmodel.OnRaiseDatenEvent(DatenEventTyp.StartBackup, "Schreibe Daten in Backup-Datei", 0, -1, Nothing)
             Dim time = Now
 

@@ -25,7 +25,7 @@ Public Class Betriebe
         ''' Kontakt des Betrieb
         ''' </summary>
         ''' <returns>Kontakt Objekt</returns>
-        Public Property Kontakt As GrundDaten.Kontakte.Kontakt
+        Public Property Kontakt As Kontakte.Kontakt
 
         ''' <summary>
         ''' Bundesland des Betrieb,
@@ -73,7 +73,7 @@ Public Class Betriebe
         ''' Guid des Betriebsleiters
         ''' </summary>
         Public Property BetriebsleiterId As Guid
-        Public ReadOnly Property Betriebsleiter() As GrundDaten.Mitarbeitende.Mitarbeiter
+        Public ReadOnly Property Betriebsleiter() As Mitarbeitende.Mitarbeiter
             Get
                 ' Looked up on every read, so a change to BetriebsleiterId takes effect right
                 ' away.
@@ -264,7 +264,7 @@ Public Class Betriebe
             'Hauptbetrieb mit Daten aus Betrieb Access Tabelle
         End If
         'Kontakt erstellen
-        Dim KP As New GrundDaten.Kontakte.Kontakt(Datenmodel.Grunddaten.Kontakte, KontakType.Betrieb)
+        Dim KP As New Kontakte.Kontakt(Datenmodel.Grunddaten.Kontakte, KontakType.Betrieb)
         ' The Id must exist before it is used as the key in KontaktListe below.
         KP.CreateNewId()
         KP.Name = getDBItem(row, "Name", Nothing)

@@ -14,15 +14,15 @@ Namespace GrundDaten
             MyType = GetType(Eigner)
             _datenArt = Stuff.KeyFunktionen.UUIDArt.Eigner
             Tabelle = New Datenbank.Tabelle(Me, "Eigentuemer", "tblEigentümer",
-                   New Dictionary(Of String, Datenbank.Spalte) From {
-            {"Id", New Datenbank.Spalte("EigentümerID", Datenbank.DatenArt.UUID, STF.UUIDArt.Eigner, Nothing, False, False)},
-            {"geloescht", New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
-            {"Bank", New Datenbank.Spalte("Bank", Datenbank.DatenArt.VARCHAR(50))},
-            {"BLZ", New Datenbank.Spalte("BLZ", Datenbank.DatenArt.VARCHAR(10))},
-            {"KontoNr", New Datenbank.Spalte("KontoNr", Datenbank.DatenArt.VARCHAR(15))},
-            {"IBAN", New Datenbank.Spalte("IBAN", Datenbank.DatenArt.VARCHAR(25))},
-            {"BIC", New Datenbank.Spalte("BIC", Datenbank.DatenArt.VARCHAR(12))},
-            {"Kontakt", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, STF.UUIDArt.Kontakt, "Id", False, False)}
+                   New Dictionary(Of String, Spalte) From {
+            {"Id", New Spalte("EigentümerID", Datenbank.DatenArt.UUID, STF.UUIDArt.Eigner, Nothing, False, False)},
+            {"geloescht", New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+            {"Bank", New Spalte("Bank", Datenbank.DatenArt.VARCHAR(50))},
+            {"BLZ", New Spalte("BLZ", Datenbank.DatenArt.VARCHAR(10))},
+            {"KontoNr", New Spalte("KontoNr", Datenbank.DatenArt.VARCHAR(15))},
+            {"IBAN", New Spalte("IBAN", Datenbank.DatenArt.VARCHAR(25))},
+            {"BIC", New Spalte("BIC", Datenbank.DatenArt.VARCHAR(12))},
+            {"Kontakt", New Spalte("", Datenbank.DatenArt.UUID, STF.UUIDArt.Kontakt, "Id", False, False)}
             }, False, Nothing)
         End Sub
 

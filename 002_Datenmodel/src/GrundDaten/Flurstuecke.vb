@@ -15,22 +15,22 @@ Namespace GrundDaten
             MyType = GetType(Flurstueck)
             _datenArt = Stuff.KeyFunktionen.UUIDArt.Flurstück
             Tabelle = New Datenbank.Tabelle(Me, "Flurstueck", "tblFlurstücksliste",
-                   New Dictionary(Of String, Datenbank.Spalte) From {
-            {"Id", New Datenbank.Spalte("FlurstücksID", Datenbank.DatenArt.UUID, STF.UUIDArt.Flurstück, Nothing, False, False)},
-            {"geloescht", New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
-            {"FlurNr", New Datenbank.Spalte("FlurNr", Datenbank.DatenArt.INT)},
-            {"FlurstuecksNr", New Datenbank.Spalte("FlurstücksNr", Datenbank.DatenArt.INT)},
-            {"UnterNr", New Datenbank.Spalte("UnterNr", Datenbank.DatenArt.INT)},
-            {"LosNr", New Datenbank.Spalte("LosNr", Datenbank.DatenArt.VARCHAR(8))},
-            {"KatasterFlaeche", New Datenbank.Spalte("Fläche", Datenbank.DatenArt.DOUBLE_)},
-            {"NutzFlaeche", New Datenbank.Spalte("NutzFläche", Datenbank.DatenArt.DOUBLE_)},
-            {"BruttoFlaeche", New Datenbank.Spalte("BruttoFläche", Datenbank.DatenArt.DOUBLE_)},
-            {"Pachtpreis", New Datenbank.Spalte("Pachtpreis", Datenbank.DatenArt.DOUBLE_)},
-            {"Name", New Datenbank.Spalte("Bezeichnung", Datenbank.DatenArt.VARCHAR(50))},
-            {"PachtEnde", New Datenbank.Spalte("Pachtende", Datenbank.DatenArt.DATETIME)},
-            {"Pachtfaelligkeit", New Datenbank.Spalte("Pachtfälligkeit", Datenbank.DatenArt.VARCHAR(20))},
-            {"Gemarkung", New Datenbank.Spalte("Gemarkung", Datenbank.DatenArt.UUID, STF.UUIDArt.Gemarkung, "Id", False, False)},
-          {"Eigentuemer", New Datenbank.Spalte("Eigentümer", Datenbank.DatenArt.UUID, STF.UUIDArt.Eigner, "Id", False, False)}}, False, Nothing)
+                   New Dictionary(Of String, Spalte) From {
+            {"Id", New Spalte("FlurstücksID", Datenbank.DatenArt.UUID, STF.UUIDArt.Flurstück, Nothing, False, False)},
+            {"geloescht", New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+            {"FlurNr", New Spalte("FlurNr", Datenbank.DatenArt.INT)},
+            {"FlurstuecksNr", New Spalte("FlurstücksNr", Datenbank.DatenArt.INT)},
+            {"UnterNr", New Spalte("UnterNr", Datenbank.DatenArt.INT)},
+            {"LosNr", New Spalte("LosNr", Datenbank.DatenArt.VARCHAR(8))},
+            {"KatasterFlaeche", New Spalte("Fläche", Datenbank.DatenArt.DOUBLE_)},
+            {"NutzFlaeche", New Spalte("NutzFläche", Datenbank.DatenArt.DOUBLE_)},
+            {"BruttoFlaeche", New Spalte("BruttoFläche", Datenbank.DatenArt.DOUBLE_)},
+            {"Pachtpreis", New Spalte("Pachtpreis", Datenbank.DatenArt.DOUBLE_)},
+            {"Name", New Spalte("Bezeichnung", Datenbank.DatenArt.VARCHAR(50))},
+            {"PachtEnde", New Spalte("Pachtende", Datenbank.DatenArt.DATETIME)},
+            {"Pachtfaelligkeit", New Spalte("Pachtfälligkeit", Datenbank.DatenArt.VARCHAR(20))},
+            {"Gemarkung", New Spalte("Gemarkung", Datenbank.DatenArt.UUID, STF.UUIDArt.Gemarkung, "Id", False, False)},
+          {"Eigentuemer", New Spalte("Eigentümer", Datenbank.DatenArt.UUID, STF.UUIDArt.Eigner, "Id", False, False)}}, False, Nothing)
 
         End Sub
         Partial Public Class Flurstueck : Inherits DatenElemetMaster

@@ -16,12 +16,12 @@ Namespace GrundDaten
             ' The property names differ from the column names: Name is stored in "Gemarkung",
             ' Bundesland in "BLand", and geloescht in "Ausblenden".
             Tabelle = New Datenbank.Tabelle(Me, "Gemarkung", "tblGemarkung",
-                   New Dictionary(Of String, Datenbank.Spalte) From {
-            {"Id", New Datenbank.Spalte("GemID", Datenbank.DatenArt.UUID, STF.UUIDArt.Gemarkung, Nothing, False, False)},
-            {"geloescht", New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
-            {"Name", New Datenbank.Spalte("Gemarkung", Datenbank.DatenArt.VARCHAR(50))},
-            {"GemarkungsNr", New Datenbank.Spalte("GemarkungsNr", Datenbank.DatenArt.INT)},
-            {"Bundesland", New Datenbank.Spalte("BLand", Datenbank.DatenArt.INT)}}, False, Nothing)
+                   New Dictionary(Of String, Spalte) From {
+            {"Id", New Spalte("GemID", Datenbank.DatenArt.UUID, STF.UUIDArt.Gemarkung, Nothing, False, False)},
+            {"geloescht", New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+            {"Name", New Spalte("Gemarkung", Datenbank.DatenArt.VARCHAR(50))},
+            {"GemarkungsNr", New Spalte("GemarkungsNr", Datenbank.DatenArt.INT)},
+            {"Bundesland", New Spalte("BLand", Datenbank.DatenArt.INT)}}, False, Nothing)
 
         End Sub
 

@@ -18,18 +18,18 @@ Public Class JahresErtragsModelle
         _datenArt = Stuff.KeyFunktionen.UUIDArt.JahresErtragsModell
         ' Kultur and Betrieb are stored as UUID references to the Id of their tables, and Ertrag
         ' is read from the HandErtrag column.
-        Tabelle = New Datenbank.Tabelle(Me, "JahresertragsModell", "tblErtragsWerte", New Dictionary(Of String, Datenbank.Spalte) From {{"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.JahresErtragsModell, Nothing, False, False)},
-                                                                                                                                     {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                                                                                                                     {"RoteZone", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                                                                                                                     {"Vorjahr1", New Datenbank.Spalte("V1Vorjahr", Datenbank.DatenArt.BOOL)},
-                                                                                                                                     {"Vorjahr2", New Datenbank.Spalte("V2Vorjahr", Datenbank.DatenArt.BOOL)},
-                                                                                                                                     {"Vorjahr3", New Datenbank.Spalte("V3Vorjahr", Datenbank.DatenArt.BOOL)},
-                                                                                                                                     {"Vorjahr4", New Datenbank.Spalte("V4Vorjahr", Datenbank.DatenArt.BOOL)},
-                                                                                                                                     {"Vorjahr5", New Datenbank.Spalte("V5Vorjahr", Datenbank.DatenArt.BOOL)},
-                                                                                                                                     {"Jahr", New Datenbank.Spalte("Jahr", Datenbank.DatenArt.INT)},
-                                                                                                                                     {"Ertrag", New Datenbank.Spalte("HandErtrag", Datenbank.DatenArt.DOUBLE_)},
-                                                                                                                                     {"Kultur", New Datenbank.Spalte("Kultur", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Kultur, "Id", False, False)},
-                                                                                                                                     {"Betrieb", New Datenbank.Spalte("Betrieb", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Betrieb, "Id", False, False)}
+        Tabelle = New Datenbank.Tabelle(Me, "JahresertragsModell", "tblErtragsWerte", New Dictionary(Of String, Spalte) From {{"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.JahresErtragsModell, Nothing, False, False)},
+                                                                                                                                     {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                                                                                                                                     {"RoteZone", New Spalte("", Datenbank.DatenArt.BOOL)},
+                                                                                                                                     {"Vorjahr1", New Spalte("V1Vorjahr", Datenbank.DatenArt.BOOL)},
+                                                                                                                                     {"Vorjahr2", New Spalte("V2Vorjahr", Datenbank.DatenArt.BOOL)},
+                                                                                                                                     {"Vorjahr3", New Spalte("V3Vorjahr", Datenbank.DatenArt.BOOL)},
+                                                                                                                                     {"Vorjahr4", New Spalte("V4Vorjahr", Datenbank.DatenArt.BOOL)},
+                                                                                                                                     {"Vorjahr5", New Spalte("V5Vorjahr", Datenbank.DatenArt.BOOL)},
+                                                                                                                                     {"Jahr", New Spalte("Jahr", Datenbank.DatenArt.INT)},
+                                                                                                                                     {"Ertrag", New Spalte("HandErtrag", Datenbank.DatenArt.DOUBLE_)},
+                                                                                                                                     {"Kultur", New Spalte("Kultur", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Kultur, "Id", False, False)},
+                                                                                                                                     {"Betrieb", New Spalte("Betrieb", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Betrieb, "Id", False, False)}
                                                                                                                                      }, False, Nothing)
     End Sub
 

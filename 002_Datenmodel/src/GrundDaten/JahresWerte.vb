@@ -15,19 +15,19 @@ Public Class JahresWerte
         Variablenname = "JahresWertListe"
         MyType = GetType(Jahreswert)
         _datenArt = Stuff.KeyFunktionen.UUIDArt.JahresWert
-        Tabelle = New Datenbank.Tabelle(Me, "Jahreswert", "tblNBErg", New Dictionary(Of String, Datenbank.Spalte) From {{"Id", New Datenbank.Spalte("NeID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.JahresWert, Nothing, False, False)},
-                                                     {"Betrieb", New Datenbank.Spalte("Betrieb", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Betrieb, "Id", False, False)},
-                                                       {"Jahr", New Datenbank.Spalte("", Datenbank.DatenArt.INT)},
-                                                       {"N", New Datenbank.Spalte("", Datenbank.DatenArt.INT)},
-                                                       {"P", New Datenbank.Spalte("", Datenbank.DatenArt.INT)},
-                                                       {"NLeguminosen", New Datenbank.Spalte("", Datenbank.DatenArt.INT)},
-                                                       {"NDeposition", New Datenbank.Spalte("Ndepostition", Datenbank.DatenArt.INT)},
-                                                       {"AckerFutterAnteil", New Datenbank.Spalte("AFuAnteil", Datenbank.DatenArt.INT)},
-                                                       {"GVBesatz", New Datenbank.Spalte("GV", Datenbank.DatenArt.DOUBLE_)},
-                                                       {"WasserBiogas", New Datenbank.Spalte("WasserBiogas", Datenbank.DatenArt.DOUBLE_)},
-                                                       {"WasserGuelle", New Datenbank.Spalte("WasserGülle", Datenbank.DatenArt.DOUBLE_)},
-                                                       {"Simuliert", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                                       {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)}
+        Tabelle = New Datenbank.Tabelle(Me, "Jahreswert", "tblNBErg", New Dictionary(Of String, Spalte) From {{"Id", New Spalte("NeID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.JahresWert, Nothing, False, False)},
+                                                     {"Betrieb", New Spalte("Betrieb", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Betrieb, "Id", False, False)},
+                                                       {"Jahr", New Spalte("", Datenbank.DatenArt.INT)},
+                                                       {"N", New Spalte("", Datenbank.DatenArt.INT)},
+                                                       {"P", New Spalte("", Datenbank.DatenArt.INT)},
+                                                       {"NLeguminosen", New Spalte("", Datenbank.DatenArt.INT)},
+                                                       {"NDeposition", New Spalte("Ndepostition", Datenbank.DatenArt.INT)},
+                                                       {"AckerFutterAnteil", New Spalte("AFuAnteil", Datenbank.DatenArt.INT)},
+                                                       {"GVBesatz", New Spalte("GV", Datenbank.DatenArt.DOUBLE_)},
+                                                       {"WasserBiogas", New Spalte("WasserBiogas", Datenbank.DatenArt.DOUBLE_)},
+                                                       {"WasserGuelle", New Spalte("WasserGülle", Datenbank.DatenArt.DOUBLE_)},
+                                                       {"Simuliert", New Spalte("", Datenbank.DatenArt.BOOL)},
+                                                       {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)}
                                                      }, False, Nothing)
     End Sub
     ''' <summary>
@@ -109,7 +109,7 @@ Public Class JahresWerteNP
         Variablenname = "JahresWertListe"
         MyType = GetType(JahresWerte.Jahreswert)
         _datenArt = Stuff.KeyFunktionen.UUIDArt.JahresWert
-        Tabelle = New Datenbank.Tabelle(Me, "", "tblNBJahre", New Dictionary(Of String, Datenbank.Spalte) From {{"Id", New Datenbank.Spalte("Jahr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.JahresWert, Nothing, False, False)}}, False, Nothing)
+        Tabelle = New Datenbank.Tabelle(Me, "", "tblNBJahre", New Dictionary(Of String, Spalte) From {{"Id", New Spalte("Jahr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.JahresWert, Nothing, False, False)}}, False, Nothing)
     End Sub
     Protected Overrides Function ElementIsCreated(o As Object, row As DataRow) As Object
 

@@ -15,7 +15,7 @@ Namespace GrundDaten
             MyType = GetType(Kontakte.Kontakt)
             _datenArt = KeyFunktionen.UUIDArt.Kontakt
             Tabelle = New Datenbank.Tabelle(Me, "Kontakt", "", New Dictionary(Of String, Spalte) From {
-                {"Id", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.PSIndikation, consolidated:=False, istVeraenderbar:=False)},
+                {"Id", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.PSIndikation)},
                 {"KontaktType", New Spalte("", Datenbank.DatenArt.INT)},
                 {"Anrede", New Spalte("", Datenbank.DatenArt.VARCHAR(10))},
                 {"Vorname", New Spalte("", Datenbank.DatenArt.VARCHAR(50))},

@@ -81,17 +81,17 @@ Namespace GrundDaten
             Tabelle = New Tabelle(Me, "KulturGruppe", "tblKulturGruppe", New Dictionary(Of String, Spalte) From
             {
                 {"Id", New Spalte("KGruppenID", DatenArt.UUID, UUIDArt.KulturGruppe)},
-                {"ArbeitsGruppenID", New Spalte(DatenArt:=DatenArt.UUID, _UUIDArt:=UUIDArt.KulturGruppe, Fremdschlüssel:="Id")},
-                {"KulturKategorie", New Spalte(DatenArt:=DatenArt.INT, _UUIDArt:=UUIDArt.Stammdaten)},
+                {"ArbeitsGruppenID", New Spalte("", DatenArt.UUID, UUIDArt.KulturGruppe, "Id")},
+                {"KulturKategorie", New Spalte("", DatenArt.INT, UUIDArt.Stammdaten)},
                 {"Name", New Spalte("KulturG", DatenArt.VARCHAR(255))},
-                {"Standard", New Spalte(DatenArt:=DatenArt.BOOL)},
-                {"IstContainer", New Spalte(DatenArt:=DatenArt.BOOL)},
+                {"Standard", New Spalte("", DatenArt.BOOL)},
+                {"IstContainer", New Spalte("", DatenArt.BOOL)},
                 {"ECGruppe", New Spalte("ECGRuppe", DatenArt.INT)},
-                {"Humuswirkung", New Spalte(DatenArt:=DatenArt.INT)},
+                {"Humuswirkung", New Spalte("", DatenArt.INT)},
                 {"PSCode", New Spalte("PSCode", DatenArt.VARCHAR(10))},
                 {"SortenCode", New Spalte("SortenCode", DatenArt.VARCHAR(5))},
                 {"Lagern", New Spalte("Lagern", DatenArt.BOOL)},
-                {"VolumenGewicht", New Spalte(DatenArt:=DatenArt.DOUBLE_)},
+                {"VolumenGewicht", New Spalte("", DatenArt.DOUBLE_)},
                 {"HatKatalog", New Spalte("HatKatalog", DatenArt.BOOL)}
         })
 

@@ -29,8 +29,8 @@ Public Class KulturJahesErtraege
         _datenArt = UUIDArt.KulturJahresErtrag
 
         Tabelle = New Tabelle(Me, "KulturJahresertrag", "tblErtragsWerte", New Dictionary(Of String, Spalte) From {
-            {"Id", New Spalte(DatenArt:=DatenArt.UUID, _UUIDArt:=UUIDArt.KulturJahresErtrag)},
-            {"geloescht", New Spalte(DatenArt:=DatenArt.BOOL)},
+            {"Id", New Spalte("", DatenArt.UUID, UUIDArt.KulturJahresErtrag)},
+            {"geloescht", New Spalte("", DatenArt.BOOL)},
              {"Jahr", New Spalte("Jahr", DatenArt.INT)},
              {"Ertrag", New Spalte("HandErtrag", DatenArt.DOUBLE_)},
              {"Kultur", New Spalte("Kultur", DatenArt.UUID, UUIDArt.Kultur, "Id")},

@@ -110,7 +110,7 @@ Partial Public Class LeerDBFuellen
         If speichern Then
             ' With speichern set, nothing is written here: the save queries are only appended to
             ' Querys, without sub-objects, so Querys must already be a list before this runs.
-            Querys.AddRange(Unterlage.Speichern(DirektSpeichern:=False, SpeichereUnterObjekte:=False))
+            Querys.AddRange(Unterlage.Speichern(ausfuehren:=False, childs:=False))
         Else
             ' No query is created in this branch, so in this mode nothing from here reaches the
             ' database.
@@ -171,7 +171,7 @@ Partial Public Class LeerDBFuellen
         ' already be in the catalogue before SortenKlone runs.
         Klon.Sorte = BDaten.Saatgut.Item(Guid.Parse(Sorte))
         If speichern Then
-            Querys.AddRange(Klon.Speichern(DirektSpeichern:=False, SpeichereUnterObjekte:=False))
+            Querys.AddRange(Klon.Speichern(ausfuehren:=False, childs:=False))
         Else
             BDaten.Klone.addToMap(Klon)
         End If

@@ -22,26 +22,26 @@ Namespace GrundDaten
 
             ' SmartKey, StrukurLabel, Behaelterinhalt and Beacon have an empty column name in this
             ' mapping.
-            Tabelle = New Datenbank.Tabelle(Me, "Maschine", "tblMaschinenliste", New Dictionary(Of String, Datenbank.Spalte) From {
-                {"Id", New Datenbank.Spalte("MaschinenID", Datenbank.DatenArt.UUID, UUIDArt.Maschine)},
-                {"geloescht", New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
-                {"Name", New Datenbank.Spalte("Maschinenbezeichnung", Datenbank.DatenArt.VARCHAR(50))},
-                {"Beschreibung", New Datenbank.Spalte("Beschreibung", Datenbank.DatenArt.VARCHAR(250))},
-                {"Hersteller", New Datenbank.Spalte("Hersteller", Datenbank.DatenArt.VARCHAR(30))},
-                {"SmartKey", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.SmartSprayKey)},
-                {"SerienNummer", New Datenbank.Spalte("MaschinenSerienNr", Datenbank.DatenArt.VARCHAR(50))},
-                {"StrukurLabel", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(50))},
-                {"MaschinenTyp", New Datenbank.Spalte("MaschinenTyp", Datenbank.DatenArt.INT, UUIDArt.Stammdaten)},
-                {"Abrechnungsmodus", New Datenbank.Spalte("Abrechnungsmodus", Datenbank.DatenArt.INT, UUIDArt.Stammdaten)},
-                {"Kaufjahr", New Datenbank.Spalte("Kaufjahr", Datenbank.DatenArt.INT)},
-                {"Nutzungsdauer", New Datenbank.Spalte("Nutzungsdauer", Datenbank.DatenArt.INT)},
-                {"Unterbringung", New Datenbank.Spalte("Unterbringung", Datenbank.DatenArt.INT)},
-                {"Arbeitsbreite", New Datenbank.Spalte("Arbeitsbreite", Datenbank.DatenArt.DOUBLE_)},
-                {"Zinssatz", New Datenbank.Spalte("Zinssatz", Datenbank.DatenArt.DOUBLE_)},
-                {"Anschaffungspreis", New Datenbank.Spalte("Anschaffungspreis", Datenbank.DatenArt.DOUBLE_)},
-                {"Restwert", New Datenbank.Spalte("Restwert", Datenbank.DatenArt.DOUBLE_)},
-                {"Behaelterinhalt", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                 {"Beacon", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(12))}
+            Tabelle = New Datenbank.Tabelle(Me, "Maschine", "tblMaschinenliste", New Dictionary(Of String, Spalte) From {
+                {"Id", New Spalte("MaschinenID", Datenbank.DatenArt.UUID, UUIDArt.Maschine)},
+                {"geloescht", New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+                {"Name", New Spalte("Maschinenbezeichnung", Datenbank.DatenArt.VARCHAR(50))},
+                {"Beschreibung", New Spalte("Beschreibung", Datenbank.DatenArt.VARCHAR(250))},
+                {"Hersteller", New Spalte("Hersteller", Datenbank.DatenArt.VARCHAR(30))},
+                {"SmartKey", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.SmartSprayKey)},
+                {"SerienNummer", New Spalte("MaschinenSerienNr", Datenbank.DatenArt.VARCHAR(50))},
+                {"StrukurLabel", New Spalte("", Datenbank.DatenArt.VARCHAR(50))},
+                {"MaschinenTyp", New Spalte("MaschinenTyp", Datenbank.DatenArt.INT, UUIDArt.Stammdaten)},
+                {"Abrechnungsmodus", New Spalte("Abrechnungsmodus", Datenbank.DatenArt.INT, UUIDArt.Stammdaten)},
+                {"Kaufjahr", New Spalte("Kaufjahr", Datenbank.DatenArt.INT)},
+                {"Nutzungsdauer", New Spalte("Nutzungsdauer", Datenbank.DatenArt.INT)},
+                {"Unterbringung", New Spalte("Unterbringung", Datenbank.DatenArt.INT)},
+                {"Arbeitsbreite", New Spalte("Arbeitsbreite", Datenbank.DatenArt.DOUBLE_)},
+                {"Zinssatz", New Spalte("Zinssatz", Datenbank.DatenArt.DOUBLE_)},
+                {"Anschaffungspreis", New Spalte("Anschaffungspreis", Datenbank.DatenArt.DOUBLE_)},
+                {"Restwert", New Spalte("Restwert", Datenbank.DatenArt.DOUBLE_)},
+                {"Behaelterinhalt", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                 {"Beacon", New Spalte("", Datenbank.DatenArt.VARCHAR(12))}
                                       }, False, Nothing)
 
         End Sub
@@ -164,11 +164,11 @@ Namespace GrundDaten
             MyType = GetType(MaschinenEinsatz)
             _datenArt = UUIDArt.MaschinenEinsatz
 
-            Tabelle = New Datenbank.Tabelle(Me, "MaschinenZuordnung", "tblMaschineneinsatz", New Dictionary(Of String, Datenbank.Spalte) From {
-                {"Id", New Datenbank.Spalte("MEinsatz", Datenbank.DatenArt.UUID, UUIDArt.MaschinenEinsatz)},
-                {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                {"Maschine", New Datenbank.Spalte("MaschinenNr", Datenbank.DatenArt.UUID, UUIDArt.Maschine, "Id")},
-                {"Kombination", New Datenbank.Spalte("MaschinenSatzNr", Datenbank.DatenArt.UUID, UUIDArt.MaschinenKombi, "Id")}
+            Tabelle = New Datenbank.Tabelle(Me, "MaschinenZuordnung", "tblMaschineneinsatz", New Dictionary(Of String, Spalte) From {
+                {"Id", New Spalte("MEinsatz", Datenbank.DatenArt.UUID, UUIDArt.MaschinenEinsatz)},
+                {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                {"Maschine", New Spalte("MaschinenNr", Datenbank.DatenArt.UUID, UUIDArt.Maschine, "Id")},
+                {"Kombination", New Spalte("MaschinenSatzNr", Datenbank.DatenArt.UUID, UUIDArt.MaschinenKombi, "Id")}
                                       }, False, Nothing)
 
 

@@ -8,19 +8,19 @@ Public Class MaschinenKombinationen
         MyType = GetType(MaschinenKombi)
         _datenArt = Stuff.KeyFunktionen.UUIDArt.MaschinenKombi
         HauptKlasse = True
-        Tabelle = New Datenbank.Tabelle(Me, "MaschinenKombi", "tblMaschinensatz", New Dictionary(Of String, Datenbank.Spalte) From {
-         {"Id", New Datenbank.Spalte("MaschinenSatzNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.MaschinenKombi)},
-         {"geloescht", New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
-         {"Entfaellt", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-         {"Dienstleister", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-         {"Handarbeit", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-         {"KannDungAusbringen", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-         {"Name", New Datenbank.Spalte("MaschinenKombination", Datenbank.DatenArt.VARCHAR(50))},
-         {"Einsatzbereich", New Datenbank.Spalte("Bereich", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten)},
-         {"Filter", New Datenbank.Spalte("Filter", Datenbank.DatenArt.INT)},
-         {"Standardtaetigkeit", New Datenbank.Spalte("Standarttätigkeit", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Arbeitsgang, "Id")},
-         {"IstDynamisch", New Datenbank.Spalte("IstDynamisch", Datenbank.DatenArt.BOOL)},
-         {"Standardzeit", New Datenbank.Spalte("Standartzeit", Datenbank.DatenArt.DOUBLE_)}
+        Tabelle = New Datenbank.Tabelle(Me, "MaschinenKombi", "tblMaschinensatz", New Dictionary(Of String, Spalte) From {
+         {"Id", New Spalte("MaschinenSatzNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.MaschinenKombi)},
+         {"geloescht", New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+         {"Entfaellt", New Spalte("", Datenbank.DatenArt.BOOL)},
+         {"Dienstleister", New Spalte("", Datenbank.DatenArt.BOOL)},
+         {"Handarbeit", New Spalte("", Datenbank.DatenArt.BOOL)},
+         {"KannDungAusbringen", New Spalte("", Datenbank.DatenArt.BOOL)},
+         {"Name", New Spalte("MaschinenKombination", Datenbank.DatenArt.VARCHAR(50))},
+         {"Einsatzbereich", New Spalte("Bereich", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten)},
+         {"Filter", New Spalte("Filter", Datenbank.DatenArt.INT)},
+         {"Standardtaetigkeit", New Spalte("Standarttätigkeit", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Arbeitsgang, "Id")},
+         {"IstDynamisch", New Spalte("IstDynamisch", Datenbank.DatenArt.BOOL)},
+         {"Standardzeit", New Spalte("Standartzeit", Datenbank.DatenArt.DOUBLE_)}
         })
 
     End Sub

@@ -20,22 +20,22 @@ Namespace GrundDaten
 
             Tabelle = New Tabelle(Me, "Mitarbeiter", "tblMitarbeiter",
                                   New Dictionary(Of String, Spalte) From {
-                                                        {"Id", New Spalte("MaID", DatenArt.UUID, DatenArt:=KeyFunktionen.UUIDArt.Mitarbeiter)},
+                                                        {"Id", New Spalte("MaID", DatenArt.UUID, KeyFunktionen.UUIDArt.Mitarbeiter)},
                                                         {"geloescht", New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
                                                         {"PSRecht", New Spalte("", Datenbank.DatenArt.BOOL)},
                                                         {"IstAdmin", New Spalte("", Datenbank.DatenArt.BOOL)},
                                                         {"Universal", New Spalte("", Datenbank.DatenArt.BOOL)},
                                                         {"Passwort", New Spalte("", Datenbank.DatenArt.VARCHAR(20))},
-                                                        {"MitarbeiterQualifikation", New Spalte("", Datenbank.DatenArt.INT, DatenArt:=KeyFunktionen.UUIDArt.Stammdaten)},
+                                                        {"MitarbeiterQualifikation", New Spalte("", Datenbank.DatenArt.INT, KeyFunktionen.UUIDArt.Stammdaten)},
                                                         {"OnlineRechte", New Spalte("", DatenArt.INT)},
                                                         {"RechteJSON", New Spalte("", Datenbank.DatenArt.LONGTEXT)},
-                                                        {"SmartKey", New Spalte("", Datenbank.DatenArt.UUID, DatenArt:=KeyFunktionen.UUIDArt.SmartSprayKey)},
+                                                        {"SmartKey", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.SmartSprayKey)},
                                                         {"Einstelldatum", New Spalte("Einstelldatum", DatenArt.DATETIME)},
                                                         {"Austrittdatum", New Spalte("Austrittsdatum", DatenArt.DATETIME)},
                                                         {"PSQualDatum", New Spalte("PSQualDatum", DatenArt.DATETIME)},
                                                         {"Lohn", New Spalte("Lohn", DatenArt.DOUBLE_)},
-                                                        {"MitarbeiterFunktion", New Spalte("", Datenbank.DatenArt.INT, DatenArt:=KeyFunktionen.UUIDArt.Stammdaten)},
-                                                        {"Kontakt", New Spalte("", Datenbank.DatenArt.UUID, DatenArt:=KeyFunktionen.UUIDArt.Kontakt, FremdTabelleColumn:="Id")}
+                                                        {"MitarbeiterFunktion", New Spalte("", Datenbank.DatenArt.INT, KeyFunktionen.UUIDArt.Stammdaten)},
+                                                        {"Kontakt", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Kontakt, "Id")}
                                    })
         End Sub
 

@@ -132,7 +132,7 @@ Namespace GrundDaten
 		End Function
 
 		Public Class Satz
-			Inherits Stuff.Buchungssystem.SchlagSatzMaster
+			Inherits SchlagSatzMaster
 
 
 			Public Sub New(P As DatenMaster)
@@ -525,7 +525,7 @@ Namespace GrundDaten
 					End With
 					' A sum above 1000 in N, P or K, or an N+P+K total of 0 or less, yields
 					' Nothing. For example, N 120, P 30 and K -150 sum to 0.
-					If Math.Abs(erg.NBedarf100) > 1000 OrElse (erg.PBedarf IsNot Nothing AndAlso Math.Abs(erg.PBedarf) > 1000) OrElse (erg.KBedarf IsNot Nothing AndAlso Math.Abs(erg.KBedarf) > 1000) Then
+					If Math.Abs(erg.NBedarf100) > 1000 OrElse (erg.PBedarf IsNot Nothing AndAlso Math.Abs(erg.PBedarf.Value) > 1000) OrElse (erg.KBedarf IsNot Nothing AndAlso Math.Abs(erg.KBedarf.Value) > 1000) Then
 						Return Nothing
 					Else
 						If erg.NBedarf100 + erg.PBedarf + erg.KBedarf > 0 Then

@@ -119,7 +119,7 @@ Partial Public Class Schlaege
 
 
 #Region "Saätze"
-        Public Property SatzListe As ObservableCollection(Of Satz)
+        Public Property SatzListe As ObservableCollection(Of Saetze.Satz)
 
         Public Property BioDiversitaet As ObstBiodiversitaet.BiodivData
 
@@ -130,7 +130,7 @@ Partial Public Class Schlaege
                 ' Deletable only when no booking assignment is live, i.e. every assignment is
                 ' itself deleted or its collective booking is deleted. An empty dictionary counts
                 ' as deletable.
-                Return BuchungsZuordnungen.Values.Count(Function(B) B.geloescht = False AndAlso B.Sammelbuchung.geloescht = False) = 0
+                Return BuchungsZuordnungen.Values.Where(Function(B) B.geloescht = False AndAlso B.Sammelbuchung.geloescht = False).Count = 0
             End Get
         End Property
         Public Property PlanSorte As Sorten.Sorte
@@ -484,7 +484,7 @@ Partial Public Class Schlaege
                 aktBUWert.MgGehalt = Mg / Anzahl
                 aktBUWert.phWert = pH / Anzahl
 
-                Dim Boog As Stammdaten.BodenartGruppe
+                Dim Boog As StammdatenMaster.StammdatenElement
                 If Bodenart IsNot Nothing Then
                     Boog = Bodenart.Bodenartgruppe
                 Else

@@ -113,7 +113,7 @@ Namespace GrundDaten
             ''' one in enumeration order wins.
             ''' </summary>
             Public Function ZwischenfruchtAnbau() As ZwischenfruchtAnbau
-                Dim Ergebnis As ZwischenfruchtAnbau = Datenmodel.ZwischenfruchtAnbau.keine
+                Dim Ergebnis As ZwischenfruchtAnbau = Global.Datenmodel.ZwischenfruchtAnbau.keine
 
                 For Each BE As BuchungsZuordnung In BuchungsZuordnungen.Values.Where(Function(Z) Z.Anzeigen AndAlso Z.Sammelbuchung.Bereich = Buchen.BuchungsBereich.Bestellung)
                     For Each Det As BuchungsDetailElementMaster In BE.Sammelbuchung.Details
@@ -126,9 +126,9 @@ Namespace GrundDaten
                                 If ZFDet.ZwischenfruchtAbfuhr Then
                                     ' -- gemäht
                                     If Produkt.IstLegumiose Then
-                                        Ergebnis = Datenmodel.ZwischenfruchtAnbau.Leguminose_mit_Nutzung
+                                        Ergebnis = Global.Datenmodel.ZwischenfruchtAnbau.Leguminose_mit_Nutzung
                                     Else
-                                        Ergebnis = Datenmodel.ZwischenfruchtAnbau.NichtLegu_mit_Nutzung
+                                        Ergebnis = Global.Datenmodel.ZwischenfruchtAnbau.NichtLegu_mit_Nutzung
                                     End If
                                 Else
                                     ' Noch nicht als Gemäht angelegt
@@ -144,16 +144,16 @@ Namespace GrundDaten
                                     If Einarbeidatum Is Nothing Then
                                         If Produkt.Winterhart Then
                                             If Produkt.IstLegumiose Then
-                                                Ergebnis = Datenmodel.ZwischenfruchtAnbau.Leguminose_eingearbeitet_Frühjahr
+                                                Ergebnis = Global.Datenmodel.ZwischenfruchtAnbau.Leguminose_eingearbeitet_Frühjahr
                                             Else
-                                                Ergebnis = Datenmodel.ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Frühjahr
+                                                Ergebnis = Global.Datenmodel.ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Frühjahr
                                             End If
                                         Else
                                             ' Gefroren im Winter -> Ohne Einarbeitung
                                             If Produkt.IstLegumiose Then
-                                                Ergebnis = Datenmodel.ZwischenfruchtAnbau.Leguminose_abgefroren
+                                                Ergebnis = Global.Datenmodel.ZwischenfruchtAnbau.Leguminose_abgefroren
                                             Else
-                                                Ergebnis = Datenmodel.ZwischenfruchtAnbau.NichtLegu_abgefroren
+                                                Ergebnis = Global.Datenmodel.ZwischenfruchtAnbau.NichtLegu_abgefroren
                                             End If
                                         End If
                                     Else
@@ -179,17 +179,17 @@ Namespace GrundDaten
                                                     End If
                                                 Else
                                                     If Produkt.IstLegumiose Then
-                                                        Ergebnis = Datenmodel.ZwischenfruchtAnbau.Leguminose_eingearbeitet_Frühjahr
+                                                        Ergebnis = Global.Datenmodel.ZwischenfruchtAnbau.Leguminose_eingearbeitet_Frühjahr
                                                     Else
-                                                        Ergebnis = Datenmodel.ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Frühjahr
+                                                        Ergebnis = Global.Datenmodel.ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Frühjahr
                                                     End If
                                                 End If
                                             ' July to December counts as autumn incorporation.
                                             Case 7 To 12
                                                 If Produkt.IstLegumiose Then
-                                                    Ergebnis = Datenmodel.ZwischenfruchtAnbau.Legumionse_eingearbeitet_Herbst
+                                                    Ergebnis = Global.Datenmodel.ZwischenfruchtAnbau.Legumionse_eingearbeitet_Herbst
                                                 Else
-                                                    Ergebnis = Datenmodel.ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Herbst
+                                                    Ergebnis = Global.Datenmodel.ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Herbst
                                                 End If
                                             Case Else
                                                 If Produkt.IstLegumiose Then

@@ -1,10 +1,10 @@
 Imports System.Collections.ObjectModel
 Imports System.ComponentModel
 Imports System.Runtime.CompilerServices
-Imports Datenmodel.BodenuntersuchungsZuordnungen
+Imports Datenmodel.GrundDaten.BodenuntersuchungsZuordnungen
 Imports Datenmodel.Buchungen
 Imports Datenmodel.Datenbank
-Imports Datenmodel.SchlagFlurstueckeZuOrdnungen
+Imports Datenmodel.GrundDaten.SchlagFlurstueckeZuOrdnungen
 Imports Datenmodel.Stammdaten
 Imports Datenmodel.Stammdaten.Bodenarten
 Imports Datenmodel.Stammdaten.Hangneigungen

@@ -9,12 +9,12 @@ Public Class SchlagFlurstueckeZuOrdnungen
         MyType = GetType(SchlagFlurstueckZuordnung)
         _datenArt = Stuff.KeyFunktionen.UUIDArt.SchlagFlurstück
         Tabelle = New Datenbank.Tabelle(Me, "SchlagFlurstueckZuordnung", "tblSchlagdefinition",
-        New Dictionary(Of String, Datenbank.Spalte) From {
-            {"Id", New Datenbank.Spalte("SchlagdefinitionsID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.SchlagFlurstück)},
-            {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-            {"Schlag", New Datenbank.Spalte("SchlagNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Schlag, "Id")},
-            {"Flurstueck", New Datenbank.Spalte("FlurStücksNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Flurstück, "Id")},
-            {"Flaeche", New Datenbank.Spalte("Fläche", Datenbank.DatenArt.DOUBLE_)}
+        New Dictionary(Of String, Spalte) From {
+            {"Id", New Spalte("SchlagdefinitionsID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.SchlagFlurstück)},
+            {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+            {"Schlag", New Spalte("SchlagNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Schlag, "Id")},
+            {"Flurstueck", New Spalte("FlurStücksNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Flurstück, "Id")},
+            {"Flaeche", New Spalte("Fläche", Datenbank.DatenArt.DOUBLE_)}
         })
     End Sub
 

@@ -10,7 +10,7 @@ Public MustInherit Class SchlagSatzMaster
     Inherits DatenElemetMaster
     Protected Sub New()
     End Sub
-    Public Property GeoDaten As GeoData
+    Public Property GeoDaten As GeoDaten.GeoData
     Public Property QSNummer As Integer
     Public Property Name As String
     Public Property Unterglas As Boolean

@@ -9,14 +9,14 @@ Public Class SpritzDuesen
         MyType = GetType(SpritzDuese)
         _datenArt = Stuff.KeyFunktionen.UUIDArt.SpritzDüse
         Tabelle = New Datenbank.Tabelle(Me, "SpritzDuese", "tblPSMDüsen",
-        New Dictionary(Of String, Datenbank.Spalte) From {
-            {"Id", New Datenbank.Spalte("DüsenID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Maschine)},
-            {"geloescht", New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
-            {"Fabrikat", New Datenbank.Spalte("Hersteller", Datenbank.DatenArt.VARCHAR(30))},
-            {"NennWeite", New Datenbank.Spalte("Bezeichnung", Datenbank.DatenArt.VARCHAR(30))},
-            {"Maschine", New Datenbank.Spalte("GeräteID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Maschine, "Id")},
-          {"Abdriftklasse", New Datenbank.Spalte("Abdriftklasse", Datenbank.DatenArt.INT)},
-            {"Standard", New Datenbank.Spalte("Standart", Datenbank.DatenArt.BOOL)}
+        New Dictionary(Of String, Spalte) From {
+            {"Id", New Spalte("DüsenID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Maschine)},
+            {"geloescht", New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+            {"Fabrikat", New Spalte("Hersteller", Datenbank.DatenArt.VARCHAR(30))},
+            {"NennWeite", New Spalte("Bezeichnung", Datenbank.DatenArt.VARCHAR(30))},
+            {"Maschine", New Spalte("GeräteID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Maschine, "Id")},
+          {"Abdriftklasse", New Spalte("Abdriftklasse", Datenbank.DatenArt.INT)},
+            {"Standard", New Spalte("Standart", Datenbank.DatenArt.BOOL)}
         })
     End Sub
 

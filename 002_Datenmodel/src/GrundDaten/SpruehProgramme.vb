@@ -9,14 +9,14 @@ Public Class SpruehProgramme
         MyType = GetType(SpruehProgramm)
         _datenArt = Stuff.KeyFunktionen.UUIDArt.SpritzProgramm
         Tabelle = New Datenbank.Tabelle(Me, "SpruehProgramm", "tblSprühprogramm",
-        New Dictionary(Of String, Datenbank.Spalte) From {
-            {"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.CeresId)},
-            {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-            {"Name", New Datenbank.Spalte("ProgrammName", Datenbank.DatenArt.VARCHAR(100))},
-            {"Druck", New Datenbank.Spalte("Druck", Datenbank.DatenArt.DOUBLE_)},
-            {"Geschwindigkeit", New Datenbank.Spalte("Geschwindigkeit", Datenbank.DatenArt.DOUBLE_)},
-                {"MaschinenID", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.CeresId)},
-            {"Wassermenge", New Datenbank.Spalte("Wassermenge", Datenbank.DatenArt.INT)}
+        New Dictionary(Of String, Spalte) From {
+            {"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.CeresId)},
+            {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+            {"Name", New Spalte("ProgrammName", Datenbank.DatenArt.VARCHAR(100))},
+            {"Druck", New Spalte("Druck", Datenbank.DatenArt.DOUBLE_)},
+            {"Geschwindigkeit", New Spalte("Geschwindigkeit", Datenbank.DatenArt.DOUBLE_)},
+                {"MaschinenID", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.CeresId)},
+            {"Wassermenge", New Spalte("Wassermenge", Datenbank.DatenArt.INT)}
         })
     End Sub
 

@@ -11,21 +11,21 @@ Public Class StoffStromBuchungen
         MyType = GetType(StoffStromBuchung)
         _datenArt = Stuff.KeyFunktionen.UUIDArt.StoffstromBuchung
         Tabelle = New Datenbank.Tabelle(Me, "StoffStromBuchung", "tblStoffStrom",
-     New Dictionary(Of String, Datenbank.Spalte) From {
-            {NameOf(StoffStromBuchung.Id), New Datenbank.Spalte("StoID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.StoffstromBuchung,)},
-            {NameOf(StoffStromBuchung.geloescht), New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-            {NameOf(StoffStromBuchung.Datum), New Datenbank.Spalte("Datum", Datenbank.DatenArt.DATETIME)},
-            {NameOf(StoffStromBuchung.Abgabe), New Datenbank.Spalte("Abgabe", Datenbank.DatenArt.BOOL)},
-            {NameOf(StoffStromBuchung.RechnungsDatum), New Datenbank.Spalte("ReDatum", Datenbank.DatenArt.DATETIME)},
-            {NameOf(StoffStromBuchung.StoffStromTyp), New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(5), Stuff.KeyFunktionen.UUIDArt.Stammdaten,)},
-            {NameOf(StoffStromBuchung.DosierEH), New Datenbank.Spalte("", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten,)},
-            {NameOf(StoffStromBuchung.EigenStoff), New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.StoffstromEigenmaterial, "Id",)},
-            {NameOf(StoffStromBuchung.Betrieb), New Datenbank.Spalte("Betrieb", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Betrieb, "Id",)},
-            {NameOf(StoffStromBuchung.Bereich), New Datenbank.Spalte("Bereich", Datenbank.DatenArt.INT)},
-            {NameOf(StoffStromBuchung.GrundMenge), New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-            {NameOf(StoffStromBuchung.Preis), New Datenbank.Spalte("Preis", Datenbank.DatenArt.DOUBLE_)},
-            {NameOf(StoffStromBuchung.DetailWert), New Datenbank.Spalte("Detail1", Datenbank.DatenArt.DOUBLE_)},
-            {NameOf(StoffStromBuchung.BioGas), New Datenbank.Spalte("BioGas", Datenbank.DatenArt.BOOL)}
+     New Dictionary(Of String, Spalte) From {
+            {NameOf(StoffStromBuchung.Id), New Spalte("StoID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.StoffstromBuchung,)},
+            {NameOf(StoffStromBuchung.geloescht), New Spalte("", Datenbank.DatenArt.BOOL)},
+            {NameOf(StoffStromBuchung.Datum), New Spalte("Datum", Datenbank.DatenArt.DATETIME)},
+            {NameOf(StoffStromBuchung.Abgabe), New Spalte("Abgabe", Datenbank.DatenArt.BOOL)},
+            {NameOf(StoffStromBuchung.RechnungsDatum), New Spalte("ReDatum", Datenbank.DatenArt.DATETIME)},
+            {NameOf(StoffStromBuchung.StoffStromTyp), New Spalte("", Datenbank.DatenArt.VARCHAR(5), Stuff.KeyFunktionen.UUIDArt.Stammdaten,)},
+            {NameOf(StoffStromBuchung.DosierEH), New Spalte("", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten,)},
+            {NameOf(StoffStromBuchung.EigenStoff), New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.StoffstromEigenmaterial, "Id",)},
+            {NameOf(StoffStromBuchung.Betrieb), New Spalte("Betrieb", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Betrieb, "Id",)},
+            {NameOf(StoffStromBuchung.Bereich), New Spalte("Bereich", Datenbank.DatenArt.INT)},
+            {NameOf(StoffStromBuchung.GrundMenge), New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+            {NameOf(StoffStromBuchung.Preis), New Spalte("Preis", Datenbank.DatenArt.DOUBLE_)},
+            {NameOf(StoffStromBuchung.DetailWert), New Spalte("Detail1", Datenbank.DatenArt.DOUBLE_)},
+            {NameOf(StoffStromBuchung.BioGas), New Spalte("BioGas", Datenbank.DatenArt.BOOL)}
        })
 
     End Sub

@@ -14,18 +14,18 @@ Public Class StoffStromEigenmaterialien
         MyType = GetType(StoffStromEingenmaterial)
         _datenArt = Stuff.KeyFunktionen.UUIDArt.StoffstromEigenmaterial
         Tabelle = New Datenbank.Tabelle(Me, "StoffStromEigenmaterial", "tblStoffStromEigenMaterial",
-     New Dictionary(Of String, Datenbank.Spalte) From {
-            {NameOf(StoffStromEingenmaterial.Id), New Datenbank.Spalte("StoffID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.StoffstromEigenmaterial,)},
-            {NameOf(StoffStromEingenmaterial.geloescht), New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
-            {NameOf(StoffStromEingenmaterial.Name), New Datenbank.Spalte("Bezeichnung", Datenbank.DatenArt.VARCHAR(50))},
-            {NameOf(StoffStromEingenmaterial.StoffStromTyp), New Datenbank.Spalte("Kategorie", Datenbank.DatenArt.VARCHAR(5), Stuff.KeyFunktionen.UUIDArt.Stammdaten,)},
-            {NameOf(StoffStromEingenmaterial.NGehalt), New Datenbank.Spalte("NGehalt", Datenbank.DatenArt.DOUBLE_)},
-            {NameOf(StoffStromEingenmaterial.PGehalt), New Datenbank.Spalte("PGehalt", Datenbank.DatenArt.DOUBLE_)},
-            {NameOf(StoffStromEingenmaterial.KGehalt), New Datenbank.Spalte("KGehalt", Datenbank.DatenArt.DOUBLE_)},
-            {NameOf(StoffStromEingenmaterial.MgGehalt), New Datenbank.Spalte("MgGehalt", Datenbank.DatenArt.DOUBLE_)},
-            {NameOf(StoffStromEingenmaterial.CaGehalt), New Datenbank.Spalte("CaGehalt", Datenbank.DatenArt.DOUBLE_)},
-            {NameOf(StoffStromEingenmaterial.TSGehalt), New Datenbank.Spalte("TSGehalt", Datenbank.DatenArt.DOUBLE_)},
-            {NameOf(StoffStromEingenmaterial.GrobFutter), New Datenbank.Spalte("GrobFu", Datenbank.DatenArt.BOOL)}
+     New Dictionary(Of String, Spalte) From {
+            {NameOf(StoffStromEingenmaterial.Id), New Spalte("StoffID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.StoffstromEigenmaterial,)},
+            {NameOf(StoffStromEingenmaterial.geloescht), New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+            {NameOf(StoffStromEingenmaterial.Name), New Spalte("Bezeichnung", Datenbank.DatenArt.VARCHAR(50))},
+            {NameOf(StoffStromEingenmaterial.StoffStromTyp), New Spalte("Kategorie", Datenbank.DatenArt.VARCHAR(5), Stuff.KeyFunktionen.UUIDArt.Stammdaten,)},
+            {NameOf(StoffStromEingenmaterial.NGehalt), New Spalte("NGehalt", Datenbank.DatenArt.DOUBLE_)},
+            {NameOf(StoffStromEingenmaterial.PGehalt), New Spalte("PGehalt", Datenbank.DatenArt.DOUBLE_)},
+            {NameOf(StoffStromEingenmaterial.KGehalt), New Spalte("KGehalt", Datenbank.DatenArt.DOUBLE_)},
+            {NameOf(StoffStromEingenmaterial.MgGehalt), New Spalte("MgGehalt", Datenbank.DatenArt.DOUBLE_)},
+            {NameOf(StoffStromEingenmaterial.CaGehalt), New Spalte("CaGehalt", Datenbank.DatenArt.DOUBLE_)},
+            {NameOf(StoffStromEingenmaterial.TSGehalt), New Spalte("TSGehalt", Datenbank.DatenArt.DOUBLE_)},
+            {NameOf(StoffStromEingenmaterial.GrobFutter), New Spalte("GrobFu", Datenbank.DatenArt.BOOL)}
                               })
     End Sub
 

@@ -14,17 +14,17 @@ Public Class Terminals
         MyType = GetType(Terminal)
         _datenArt = Stuff.KeyFunktionen.UUIDArt.Terminal
         Tabelle = New Datenbank.Tabelle(Me, "Terminal", "tblMopad",
-     New Dictionary(Of String, Datenbank.Spalte) From {
-            {NameOf(Terminal.Id), New Datenbank.Spalte("MopID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Terminal,)},
-             {NameOf(Terminal.geloescht), New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
-    {NameOf(Terminal.KeineZuordnung), New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-    {NameOf(Terminal.Mitarbeiter), New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter, "Id",)},
-            {NameOf(Terminal.Maschine), New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Maschine, "Id",)},
-           {NameOf(Terminal.GeraeteTyp), New Datenbank.Spalte("", Datenbank.DatenArt.INT)},
-           {NameOf(Terminal.zeitpunkt), New Datenbank.Spalte("", Datenbank.DatenArt.INT)},
-{NameOf(Terminal.FarbValue), New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(10))},
-{NameOf(Terminal.Kennung), New Datenbank.Spalte("Kennung", Datenbank.DatenArt.VARCHAR(50))},
-          {NameOf(Terminal.Name), New Datenbank.Spalte("Beschreibung", Datenbank.DatenArt.VARCHAR(100))}
+     New Dictionary(Of String, Spalte) From {
+            {NameOf(Terminal.Id), New Spalte("MopID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Terminal,)},
+             {NameOf(Terminal.geloescht), New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+    {NameOf(Terminal.KeineZuordnung), New Spalte("", Datenbank.DatenArt.BOOL)},
+    {NameOf(Terminal.Mitarbeiter), New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter, "Id",)},
+            {NameOf(Terminal.Maschine), New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Maschine, "Id",)},
+           {NameOf(Terminal.GeraeteTyp), New Spalte("", Datenbank.DatenArt.INT)},
+           {NameOf(Terminal.zeitpunkt), New Spalte("", Datenbank.DatenArt.INT)},
+{NameOf(Terminal.FarbValue), New Spalte("", Datenbank.DatenArt.VARCHAR(10))},
+{NameOf(Terminal.Kennung), New Spalte("Kennung", Datenbank.DatenArt.VARCHAR(50))},
+          {NameOf(Terminal.Name), New Spalte("Beschreibung", Datenbank.DatenArt.VARCHAR(100))}
        })
     End Sub
 

@@ -13,17 +13,17 @@ Public Class Tierbestandsdaten
         ' column name, which does not always match. Anzahl is stored in StückGülle and
         ' Haltungsform in StückStroh, so renaming a property means changing its key here.
         Tabelle = New Datenbank.Tabelle(Me, "Tierbestand", "tblTierbestand",
-       New Dictionary(Of String, Datenbank.Spalte) From {
-                    {"Id", New Datenbank.Spalte("IDTiere", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Tierbestand, Nothing, False, False)},
-                    {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                    {"Tierart", New Datenbank.Spalte("Tiergattung", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten, Nothing, False, False)},
-                    {"Anzahl", New Datenbank.Spalte("StückGülle", Datenbank.DatenArt.DOUBLE_)},
-                    {"Haltungsform", New Datenbank.Spalte("StückStroh", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten, Nothing, False, False)},
-                    {"BioGas", New Datenbank.Spalte("BioGas", Datenbank.DatenArt.BOOL)},
-                    {"Betrieb", New Datenbank.Spalte("Betrieb", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Betrieb, "Id", False, False)},
-                    {"Jahr", New Datenbank.Spalte("Jahr", Datenbank.DatenArt.INT)},
-                    {"Weidestunden", New Datenbank.Spalte("Weidestunden", Datenbank.DatenArt.DOUBLE_)},
-                    {"Weidetage", New Datenbank.Spalte("Weidetage", Datenbank.DatenArt.INT)}
+       New Dictionary(Of String, Spalte) From {
+                    {"Id", New Spalte("IDTiere", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Tierbestand, Nothing, False, False)},
+                    {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                    {"Tierart", New Spalte("Tiergattung", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten, Nothing, False, False)},
+                    {"Anzahl", New Spalte("StückGülle", Datenbank.DatenArt.DOUBLE_)},
+                    {"Haltungsform", New Spalte("StückStroh", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten, Nothing, False, False)},
+                    {"BioGas", New Spalte("BioGas", Datenbank.DatenArt.BOOL)},
+                    {"Betrieb", New Spalte("Betrieb", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Betrieb, "Id", False, False)},
+                    {"Jahr", New Spalte("Jahr", Datenbank.DatenArt.INT)},
+                    {"Weidestunden", New Spalte("Weidestunden", Datenbank.DatenArt.DOUBLE_)},
+                    {"Weidetage", New Spalte("Weidetage", Datenbank.DatenArt.INT)}
                     }, False, Nothing
         )
 

@@ -11,7 +11,7 @@ Namespace Lagerung
     ''' sorted into.
     ''' </summary>
     Public Class LagerAktionMaster
-        Inherits Datenbank.DatenElemetMaster
+        Inherits DatenElemetMaster
 
 
         Public Property Datum As DateTime

@@ -10,7 +10,7 @@ Namespace Lagerung
     ''' LagerBehandlung table.
     ''' </summary>
     Public Class LagerBehandlungen
-        Inherits Datenbank.DatenMaster
+        Inherits DatenMaster
 
 
         Public Property BehandlungsListe As New ObservableDictionary(Of Guid, LagerBehandlung)
@@ -46,14 +46,14 @@ Namespace Lagerung
             ' Column keys match the property names Grund, Mittel, Menge and the shared fields.
             ' Mittel is stored as the UUID of the agent.
             Tabelle = New Datenbank.Tabelle(Me, "LagerBehandlung", "",
-            New Dictionary(Of String, Datenbank.Spalte) From {{"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerReinigung, Nothing)},
-                                        {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                        {"LagerNutzung", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerNutzung)},
-                                        {"Mitarbeiter", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter)},
-                                        {"Datum", New Datenbank.Spalte("", Datenbank.DatenArt.DATETIME)},
-                                        {"Mittel", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Pflanzenschutzmittel)},
-                                        {"Menge", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                                        {"Grund", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(50))}
+            New Dictionary(Of String, Spalte) From {{"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerReinigung, Nothing)},
+                                        {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                                        {"LagerNutzung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerNutzung)},
+                                        {"Mitarbeiter", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter)},
+                                        {"Datum", New Spalte("", Datenbank.DatenArt.DATETIME)},
+                                        {"Mittel", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Pflanzenschutzmittel)},
+                                        {"Menge", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                                        {"Grund", New Spalte("", Datenbank.DatenArt.VARCHAR(50))}
         })
         End Sub
         '################################'

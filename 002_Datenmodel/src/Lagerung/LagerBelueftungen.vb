@@ -10,7 +10,7 @@ Namespace Lagerung
     ''' LagerBelueftung table.
     ''' </summary>
     Public Class LagerBelueftungen
-        Inherits Datenbank.DatenMaster
+        Inherits DatenMaster
 
 
         Public Property LueftungsListe As New ObservableDictionary(Of Guid, LagerBelueftung)
@@ -49,14 +49,14 @@ Namespace Lagerung
             ' Column keys match the property names of LagerBelueftung and the shared fields, so
             ' renaming a property means renaming its key.
             Tabelle = New Datenbank.Tabelle(Me, "LagerBelueftung", "",
-            New Dictionary(Of String, Datenbank.Spalte) From {{"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerBelueftung, Nothing)},
-                                        {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                        {"LagerNutzung", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerNutzung)},
-                                        {"Mitarbeiter", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter)},
-                                        {"Dauer", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                                         {"Datum", New Datenbank.Spalte("", Datenbank.DatenArt.DATETIME)},
-                                        {"ATemperatur", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                                        {"PTemperatur", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)}
+            New Dictionary(Of String, Spalte) From {{"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerBelueftung, Nothing)},
+                                        {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                                        {"LagerNutzung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerNutzung)},
+                                        {"Mitarbeiter", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter)},
+                                        {"Dauer", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                                         {"Datum", New Spalte("", Datenbank.DatenArt.DATETIME)},
+                                        {"ATemperatur", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                                        {"PTemperatur", New Spalte("", Datenbank.DatenArt.DOUBLE_)}
         })
         End Sub
         '################################'

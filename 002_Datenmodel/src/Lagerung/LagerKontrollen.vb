@@ -10,7 +10,7 @@ Namespace Lagerung
     ''' table.
     ''' </summary>
     Public Class LagerKontrollen
-        Inherits Datenbank.DatenMaster
+        Inherits DatenMaster
 
         Public Property TemperaturListe As New ObservableDictionary(Of Guid, LagerKontrolle)
 
@@ -51,16 +51,16 @@ Namespace Lagerung
             _datenArt = Stuff.KeyFunktionen.UUIDArt.LagerTemperatur
             ' Column keys match the property names of LagerKontrolle and the shared fields.
             Tabelle = New Datenbank.Tabelle(Me, "LagerKontrolle", "",
-            New Dictionary(Of String, Datenbank.Spalte) From {{"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Einlagerung, Nothing)},
-                                        {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                        {"LagerNutzung", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerNutzung)},
-                                        {"Mitarbeiter", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter)},
-                                        {"Datum", New Datenbank.Spalte("", Datenbank.DatenArt.DATETIME)},
-                                        {"Temperatur", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                                        {"Feuchte", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                                        {"CO2Gehalt", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                                        {"O2Gehalt", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                                        {"Bemerkung", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(50))}
+            New Dictionary(Of String, Spalte) From {{"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Einlagerung, Nothing)},
+                                        {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                                        {"LagerNutzung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerNutzung)},
+                                        {"Mitarbeiter", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter)},
+                                        {"Datum", New Spalte("", Datenbank.DatenArt.DATETIME)},
+                                        {"Temperatur", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                                        {"Feuchte", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                                        {"CO2Gehalt", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                                        {"O2Gehalt", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                                        {"Bemerkung", New Spalte("", Datenbank.DatenArt.VARCHAR(50))}
         })
         End Sub
         '################################'

@@ -17,16 +17,16 @@ Namespace Lagerung
             _datenArt = UUIDArt.LagerNutzung
             ' Apart from Id and geloescht, the column keys carry the same names as the
             ' LagerNutzung properties.
-            Tabelle = New Datenbank.Tabelle(Me, "LagerNutzung", "", New Dictionary(Of String, Datenbank.Spalte) From {
-                {"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerNutzung, Nothing)},
-                {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                {"NutzungsEnde", New Datenbank.Spalte("", Datenbank.DatenArt.DATETIME)},
-                {"LagerZelle", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerZelle, "Id")},
-                {"FolgeNutzungsID", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerZelle)},
-                {"ProduktId", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.KulturGruppe)},
-                {"Detail", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(50))},
-                {"VolumenGewicht", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                {"ProduktTyp", New Datenbank.Spalte("", Datenbank.DatenArt.INT)}
+            Tabelle = New Datenbank.Tabelle(Me, "LagerNutzung", "", New Dictionary(Of String, Spalte) From {
+                {"Id", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerNutzung, Nothing)},
+                {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                {"NutzungsEnde", New Spalte("", Datenbank.DatenArt.DATETIME)},
+                {"LagerZelle", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerZelle, "Id")},
+                {"FolgeNutzungsID", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerZelle)},
+                {"ProduktId", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.KulturGruppe)},
+                {"Detail", New Spalte("", Datenbank.DatenArt.VARCHAR(50))},
+                {"VolumenGewicht", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                {"ProduktTyp", New Spalte("", Datenbank.DatenArt.INT)}
             }, False)
         End Sub
         Public Class LagerNutzung

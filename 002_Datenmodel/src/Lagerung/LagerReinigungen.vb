@@ -11,7 +11,7 @@ Namespace Lagerung
     ''' table.
     ''' </summary>
     Public Class LagerReinigungen
-        Inherits Datenbank.DatenMaster
+        Inherits DatenMaster
 
 
         Public Property ReinigungsListe As New ObservableDictionary(Of Guid, LagerReinigung)
@@ -43,12 +43,12 @@ Namespace Lagerung
             _datenArt = Stuff.KeyFunktionen.UUIDArt.LagerReinigung
             ' Column keys match the property names of LagerReinigung and the shared fields.
             Tabelle = New Datenbank.Tabelle(Me, "LagerReinigung", "",
-            New Dictionary(Of String, Datenbank.Spalte) From {{"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerReinigung, Nothing)},
-                                        {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                        {"LagerNutzung", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerNutzung)},
-                                        {"Mitarbeiter", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter)},
-                                        {"Datum", New Datenbank.Spalte("", Datenbank.DatenArt.DATETIME)},
-                                        {"Reinigungsverfahren", New Datenbank.Spalte("", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten, Nothing)}
+            New Dictionary(Of String, Spalte) From {{"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerReinigung, Nothing)},
+                                        {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                                        {"LagerNutzung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerNutzung)},
+                                        {"Mitarbeiter", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter)},
+                                        {"Datum", New Spalte("", Datenbank.DatenArt.DATETIME)},
+                                        {"Reinigungsverfahren", New Spalte("", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten, Nothing)}
         })
         End Sub
         '################################'

@@ -10,14 +10,14 @@ Namespace Lagerung
             Variablenname = NameOf(SchaedlingsListe)
             MyType = GetType(LagerSchaedling)
             _datenArt = UUIDArt.LagerSchaedling
-            Tabelle = New Datenbank.Tabelle(Me, "LagerSchaedling", "", New Dictionary(Of String, Datenbank.Spalte) From {
-                {"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerSchaedling, Nothing)},
-                {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                {"LagerNutzung", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerNutzung, "Id")},
-                {"Mitarbeiter", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.Mitarbeiter, "Id")},
-                {"Datum", New Datenbank.Spalte("", Datenbank.DatenArt.DATETIME)},
-                {"Befall", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                {"Massnahme", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(50))}
+            Tabelle = New Datenbank.Tabelle(Me, "LagerSchaedling", "", New Dictionary(Of String, Spalte) From {
+                {"Id", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerSchaedling, Nothing)},
+                {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                {"LagerNutzung", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerNutzung, "Id")},
+                {"Mitarbeiter", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.Mitarbeiter, "Id")},
+                {"Datum", New Spalte("", Datenbank.DatenArt.DATETIME)},
+                {"Befall", New Spalte("", Datenbank.DatenArt.BOOL)},
+                {"Massnahme", New Spalte("", Datenbank.DatenArt.VARCHAR(50))}
             }, False)
         End Sub
 

@@ -13,12 +13,12 @@ Namespace Lagerung
             Variablenname = NameOf(LagerListe)
             MyType = GetType(LagerStandort)
             _datenArt = UUIDArt.LagerStandort
-            Tabelle = New Datenbank.Tabelle(Me, "Lagerstandort", "", New Dictionary(Of String, Datenbank.Spalte) From {
-                {"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerStandort, Nothing)},
-                {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                {"Name", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(50))},
-                {"Betrieb", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.Betrieb, "Id")},
-                {"FarbValue", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(10))}
+            Tabelle = New Datenbank.Tabelle(Me, "Lagerstandort", "", New Dictionary(Of String, Spalte) From {
+                {"Id", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerStandort, Nothing)},
+                {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                {"Name", New Spalte("", Datenbank.DatenArt.VARCHAR(50))},
+                {"Betrieb", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.Betrieb, "Id")},
+                {"FarbValue", New Spalte("", Datenbank.DatenArt.VARCHAR(10))}
             }, False)
         End Sub
         Public Class LagerStandort

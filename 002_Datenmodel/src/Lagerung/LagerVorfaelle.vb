@@ -9,14 +9,14 @@ Namespace Lagerung
             Variablenname = NameOf(VorfallListe)
             MyType = GetType(LagerVorfall)
             _datenArt = UUIDArt.LagerVorfall
-            Tabelle = New Datenbank.Tabelle(Me, "LagerVorfall", "", New Dictionary(Of String, Datenbank.Spalte) From {
-                {"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerVorfall, Nothing)},
-                {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                {"LagerNutzung", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerNutzung, "Id")},
-                {"Mitarbeiter", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, UUIDArt.Mitarbeiter, "Id")},
-                {"Datum", New Datenbank.Spalte("", Datenbank.DatenArt.DATETIME)},
-                {"Vorfall", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(50))},
-                {"Auswirkung", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(50))}
+            Tabelle = New Datenbank.Tabelle(Me, "LagerVorfall", "", New Dictionary(Of String, Spalte) From {
+                {"Id", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerVorfall, Nothing)},
+                {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+                {"LagerNutzung", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.LagerNutzung, "Id")},
+                {"Mitarbeiter", New Spalte("", Datenbank.DatenArt.UUID, UUIDArt.Mitarbeiter, "Id")},
+                {"Datum", New Spalte("", Datenbank.DatenArt.DATETIME)},
+                {"Vorfall", New Spalte("", Datenbank.DatenArt.VARCHAR(50))},
+                {"Auswirkung", New Spalte("", Datenbank.DatenArt.VARCHAR(50))}
             }, False)
         End Sub
 

@@ -12,13 +12,13 @@ Namespace Lagerung
             _datenArt = Stuff.KeyFunktionen.UUIDArt.LagerZelle
 
 
-            Me.Tabelle = New Datenbank.Tabelle(Me, "LagerZelle", "", New Dictionary(Of String, Datenbank.Spalte) From {
-             {"Id", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerZelle)},
-             {"geloescht", New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-              {"Name", New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(50))},
-                  {"Kapazitaet", New Datenbank.Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                  {"Lager", New Datenbank.Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerStandort, "Id")},
-                   {"LagerEinheit", New Datenbank.Spalte("", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten)}
+            Me.Tabelle = New Datenbank.Tabelle(Me, "LagerZelle", "", New Dictionary(Of String, Spalte) From {
+             {"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerZelle)},
+             {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
+              {"Name", New Spalte("", Datenbank.DatenArt.VARCHAR(50))},
+                  {"Kapazitaet", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
+                  {"Lager", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerStandort, "Id")},
+                   {"LagerEinheit", New Spalte("", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten)}
              }, False)
         End Sub
         Protected Overrides Function ElementIsCreated(o As Object, row As DataRow) As Object

@@ -15,13 +15,13 @@ Namespace Lagerung
             MyType = GetType(Umlagerungen.Umlagerung)
             _datenArt = KeyFunktionen.UUIDArt.Umlagerung
             Tabelle = New Datenbank.Tabelle(Me, "Umlagerung", "", New Dictionary(Of String, Spalte) From {
-                {"Id", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Umlagerung, consolidated:=False, istVeraenderbar:=False)},
+                {"Id", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Umlagerung)},
                 {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
                 {"LagerNutzung", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.LagerNutzung, "Id")},
                 {"Mitarbeiter", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Mitarbeiter, "Id")},
                 {"Datum", New Spalte("", Datenbank.DatenArt.DATETIME)},
                 {"Menge", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                {"ProduktId", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Betriebsmittel, consolidated:=False, istVeraenderbar:=False)},
+                {"ProduktId", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Betriebsmittel)},
                 {"ProduktTyp", New Spalte("", Datenbank.DatenArt.INT)},
                 {"ZielLager", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.LagerNutzung, "Id")}
                                     })

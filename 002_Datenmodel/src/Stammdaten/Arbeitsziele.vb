@@ -9,7 +9,7 @@ Namespace Stammdaten
 
 
         Public Class Arbeitsziel
-            Inherits Stammdaten.StammdatenMaster.StammdatenElement
+            Inherits StammdatenMaster.StammdatenElement
 
             Public Property Arbeitsgang As Integer
             Public Property Grund As Integer

@@ -4,7 +4,7 @@ Imports System.IO
 Imports Newtonsoft.Json
 
 Namespace Stuff
-Public Class Http
+Public Module Http
 
     Private Enum Method As Integer
         Get2
@@ -12,30 +12,30 @@ Public Class Http
         xwwwform
     End Enum
 
-    Private Shared Function getDorreTecServerUrl(url As String) As String
+    Private Function getDorreTecServerUrl(url As String) As String
         Return $"https://server.example/api/{url}"
     End Function
 
-    Public Shared Function getHttpAsync(url As String, data As Dictionary(Of String, String), Optional dorreTecServer As Boolean = True, Optional token As String = Nothing) As Task(Of HttpResult)
+    Public Function getHttpAsync(url As String, data As Dictionary(Of String, String), Optional dorreTecServer As Boolean = True, Optional token As String = Nothing) As Task(Of HttpResult)
         Return Task.Run(Function() getHttp(url, data, dorreTecServer, token))
     End Function
 
-    Public Shared Function getHttp(url As String, Optional data As Dictionary(Of String, String) = Nothing, Optional dorreTecServer As Boolean = True, Optional token As String = Nothing) As HttpResult
+    Public Function getHttp(url As String, Optional data As Dictionary(Of String, String) = Nothing, Optional dorreTecServer As Boolean = True, Optional token As String = Nothing) As HttpResult
         If data IsNot Nothing Then
             url += "?" & _getUrlString(data)
         End If
         Return _getHttp(String.Format("{0}", url), Method.Get2, token, "", dorreTecServer)
     End Function
 
-    Public Shared Function postHttp(url As String, data As Dictionary(Of String, String), Optional dorreTecServer As Boolean = True, Optional token As String = Nothing) As HttpResult
+    Public Function postHttp(url As String, data As Dictionary(Of String, String), Optional dorreTecServer As Boolean = True, Optional token As String = Nothing) As HttpResult
         Return _getHttp(url, Method.post, token, If(data Is Nothing, "", JsonConvert.SerializeObject(data)), dorreTecServer)
     End Function
 
-    Public Shared Function postHttp(url As String, data As String, Optional dorreTecServer As Boolean = True, Optional token As String = Nothing) As HttpResult
+    Public Function postHttp(url As String, data As String, Optional dorreTecServer As Boolean = True, Optional token As String = Nothing) As HttpResult
         Return _getHttp(url, Method.post, token, data, dorreTecServer)
     End Function
 
-    Public Shared Function getAuthentication(data As Dictionary(Of String, String)) As Tuple(Of DorreTecConfiguration, HttpResult)
+    Public Function getAuthentication(data As Dictionary(Of String, String)) As Tuple(Of DorreTecConfiguration, HttpResult)
         data("pcName") = Environment.MachineName
         Dim result As HttpResult = postHttp("Authentication", data)
         If result.status <> HttpStatus.ok Then
@@ -52,15 +52,15 @@ Public Class Http
         Return New Tuple(Of DorreTecConfiguration, HttpResult)(config, result)
     End Function
 
-    Public Shared Function getHttpAgriRouter(url As String, Optional data As Dictionary(Of String, String) = Nothing, Optional token As String = Nothing) As HttpResult
+    Public Function getHttpAgriRouter(url As String, Optional data As Dictionary(Of String, String) = Nothing, Optional token As String = Nothing) As HttpResult
         Return _getHttp($"https://portal.example/{url}?{_getUrlString(data)}", Method.Get2, token, "", False)
     End Function
 
-    Public Shared Function xWwwFormHttpAgriRouter(url As String, data As Dictionary(Of String, String), Optional token As String = Nothing) As HttpResult
+    Public Function xWwwFormHttpAgriRouter(url As String, data As Dictionary(Of String, String), Optional token As String = Nothing) As HttpResult
         Return _getHttp($"https://portal.example/{url}", Method.xwwwform, token, _getXWWWstring(data), False)
     End Function
 
-    Private Shared Function _parseServerData(data As String) As HttpResult
+    Private Function _parseServerData(data As String) As HttpResult
         Try
 
             Dim data2 As New Dictionary(Of String, Object)()
@@ -91,11 +91,11 @@ Public Class Http
         End Try
     End Function
 
-    Private Shared Function getMapData(data2 As Dictionary(Of String, Object), name As String) As String
+    Private Function getMapData(data2 As Dictionary(Of String, Object), name As String) As String
         Return If(data2.ContainsKey(name), data2(name).ToString(), Nothing)
     End Function
 
-    Private Shared Function _getUrlString(data As Dictionary(Of String, String)) As String
+    Private Function _getUrlString(data As Dictionary(Of String, String)) As String
         If data Is Nothing Then
             Return ""
         End If
@@ -110,7 +110,7 @@ Public Class Http
         Return result
     End Function
 
-    Private Shared Function _getHttp(url As String, requestMethod As Method, token As String, data As String, dorreTecServer As Boolean) As HttpResult
+    Private Function _getHttp(url As String, requestMethod As Method, token As String, data As String, dorreTecServer As Boolean) As HttpResult
         If data Is Nothing Then
             data = ""
         End If
@@ -160,7 +160,7 @@ Public Class Http
         End Try
     End Function
 
-    Private Shared Function _getXWWWstring(data As Dictionary(Of String, String)) As String
+    Private Function _getXWWWstring(data As Dictionary(Of String, String)) As String
         Dim result As String = ""
         If data IsNot Nothing Then
             Dim first = True
@@ -174,5 +174,5 @@ Public Class Http
         Return result
     End Function
 
-End Class
+End Module
 End Namespace

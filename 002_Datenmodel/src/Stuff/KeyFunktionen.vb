@@ -3,9 +3,9 @@ Imports System.Security.Cryptography
 Imports System.Math
 
 Namespace Stuff
-Public Class KeyFunktionen
+Public Module KeyFunktionen
 
-	Private Shared _EMPTYUUIDs As New Dictionary(Of UUIDArt, Guid)
+	Private _EMPTYUUIDs As New Dictionary(Of UUIDArt, Guid)
 
 #Region "Shared ENUM's"
 
@@ -128,7 +128,7 @@ Public Class KeyFunktionen
 	''' </summary>
 	''' <param name="val"></param>
 	''' <returns>Object als Integer , Zeichenfolge oder Guid</returns>
-	Public Shared Function GetValueFromUUID(val As Guid) As Object
+	Public Function GetValueFromUUID(val As Guid) As Object
 		Try
 			Dim teile() As String = val.ToString.Split("-")
 			If IsNumeric(teile(4)) Then
@@ -148,13 +148,13 @@ Public Class KeyFunktionen
 	''' </summary>
 	''' <param name="art"></param>
 	''' <returns>EMPTY Guid</returns>
-	Public Shared Function GetEMPTYUUID(art As UUIDArt) As Guid
+	Public Function GetEMPTYUUID(art As UUIDArt) As Guid
 		If _EMPTYUUIDs.ContainsKey(art) Then Return _EMPTYUUIDs(art)
 		_EMPTYUUIDs(art) = GetUUIDfromValue(art, 0)
 		Return _EMPTYUUIDs(art)
 	End Function
 
-	Public Shared Function GetUUIDArt(val As Guid) As UUIDArt
+	Public Function GetUUIDArt(val As Guid) As UUIDArt
 		Return CInt(val.ToString.Split("-")(3))
 	End Function
 
@@ -164,7 +164,7 @@ Public Class KeyFunktionen
 	''' <param name="art">Art des Ids wichtig wegen der Deklaration in UUID</param>
 	''' <param name="value">Eine Integer wert</param>
 	''' <returns>Guid</returns>
-	Private Shared Function GetUUIDfromValueInt(art As UUIDArt, value As Integer?) As Guid?
+	Private Function GetUUIDfromValueInt(art As UUIDArt, value As Integer?) As Guid?
 		If value < 0 Then value = 100000000 - value
 		Dim artNr As Integer = CInt(art)
 		Dim sart As String = artNr.ToString.PadLeft(4, "0")
@@ -180,7 +180,7 @@ Public Class KeyFunktionen
 	''' <param name="value">Eine Wert , dieser wird als Integer oder Zeichenfolge behandelt</param>
 	''' <param name="value2">Ein weiterer Wert der dann als zweiter Schlüssel mit kodiert , wie im Falle von Aufälligkeiten auf Prophylaxe Mitteln (Im Element2)</param>
 	''' <returns>Guid</returns>
-	Public Shared Function GetUUIDfromValue(art As UUIDArt, value As Object, Optional value2 As Object = Nothing) As Guid?
+	Public Function GetUUIDfromValue(art As UUIDArt, value As Object, Optional value2 As Object = Nothing) As Guid?
 		If value Is Nothing Then Return GetEMPTYUUID(art)
 		If TypeOf value Is Integer Then
 			Return GetUUIDfromValueInt(art, CType(value, Integer?))
@@ -191,7 +191,7 @@ Public Class KeyFunktionen
 		Return Nothing
 	End Function
 
-	Public Shared Function ImportGuid(Gemarkung As String, Flur As String, FSNummer As String, UnterNr As String, Art As UUIDArt) As Guid
+	Public Function ImportGuid(Gemarkung As String, Flur As String, FSNummer As String, UnterNr As String, Art As UUIDArt) As Guid
 		Dim s As String
 		Dim gemkey As String = Gemarkung
 		gemkey = gemkey.PadLeft(8, "A")
@@ -208,7 +208,7 @@ Public Class KeyFunktionen
 		Return Guid.Parse(s)
 
 	End Function
-	Private Shared Function GetUUIDfromValueString(art As UUIDArt, value As String, value2 As Object) As Guid?
+	Private Function GetUUIDfromValueString(art As UUIDArt, value As String, value2 As Object) As Guid?
 		If String.IsNullOrWhiteSpace(value) Then Return Nothing
 		Dim erster As String = ""
 		Dim letzter As String
@@ -311,7 +311,7 @@ Public Class KeyFunktionen
 		Return ret
 	End Function
 
-	Private Shared Function GetCodeValue(value As String) As Integer
+	Private Function GetCodeValue(value As String) As Integer
 		Dim s As String = "0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ .-/"
 		Return s.IndexOf(value) + 1
 	End Function
@@ -321,7 +321,7 @@ Public Class KeyFunktionen
 	''' </summary>
 	''' <param name="val"></param>
 	''' <returns>Schlüssel als Zeichenfolge</returns>
-	Public Shared Function GetPSCodeFromUUID(val As Guid) As String
+	Public Function GetPSCodeFromUUID(val As Guid) As String
 		Dim teile() As String = val.ToString.Split("-")
 		Dim s1 As String = teile(0)
 		Dim s3 As String = teile(4)
@@ -364,19 +364,19 @@ Public Class KeyFunktionen
 	End Function
 
 	'uuid --> short + hex
-	Public Shared Function GetShortUUIDFromUUID(val As Guid?) As String
+	Public Function GetShortUUIDFromUUID(val As Guid?) As String
 		If Not val.HasValue Then Return ""
 		Return val.ToString.Replace("-", "")
 	End Function
 
 	'short + hex --> uuid
-	Public Shared Function GetUUIDFromShortUUID(val As String) As Guid
+	Public Function GetUUIDFromShortUUID(val As String) As Guid
 		Dim ret As New Guid(GetStringFromShortUUID(val))
 		Return ret
 	End Function
 
 	'zeichenkette + 8 Bytes --> zeichenkette
-	Public Shared Function GetStringFromShortUUID(val As String) As String
+	Public Function GetStringFromShortUUID(val As String) As String
 		If val.Length < 16 Then
 			val = val.PadRight(16, " ")
 		End If
@@ -388,20 +388,20 @@ Public Class KeyFunktionen
 		Return ret
 	End Function
 
-	Private Shared Function getStringFromChar(c As Char) As String
+	Private Function getStringFromChar(c As Char) As String
 		Dim i As Short = Asc(c)
 		Dim iL As Short = CShort(Floor(i / 16))
 		Dim iR As Short = i Mod 16
 		Return Chr(If(iL < 10, iL + 48, iL + 87)) & Chr(If(iR < 10, iR + 48, iR + 87))
 	End Function
 
-	Private Shared Function getCharFromChars(a As Char, b As Char) As Char
+	Private Function getCharFromChars(a As Char, b As Char) As Char
 		Dim iL As Short = Convert.ToInt16(a)
 		Dim iR As Short = Convert.ToInt16(b)
 		Return Chr((If(iL < 95, iL - 48, iL - 87) * 16) + If(iR < 95, iR - 48, iR - 87))
 	End Function
 
-	Public Shared Function GetUUIDfrom32String(val As String) As Guid?
+	Public Function GetUUIDfrom32String(val As String) As Guid?
 		If Not val Is Nothing AndAlso val.Length = 32 Then
 			Dim u As Guid
 			Guid.TryParse(val, u)
@@ -411,7 +411,7 @@ Public Class KeyFunktionen
 		Return Nothing
 	End Function
 
-	Public Shared Function CodeToHex_M(code As String) As String
+	Public Function CodeToHex_M(code As String) As String
 		Dim res As ULong
 		For i = 0 To code.Length - 1
 			Dim s As Integer = Asc(code.Substring(i, 1))
@@ -434,5 +434,5 @@ Public Class KeyFunktionen
 
 #End Region
 
-End Class
+End Module
 End Namespace
