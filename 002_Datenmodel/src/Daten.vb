@@ -883,7 +883,7 @@ Partial Public NotInheritable Class Daten
 
             If AccessALT.DbExist Then
                 Dim x As System.Data.DataTable = Query(New Query("SELECT Max(Version.VerID) AS Vers FROM Version;", DatenbankArt.AccessAlt, Nothing, False))
-                If x(0).Item("Vers") < 21 AndAlso Not IstMandantenVersion Then
+                If x.Rows(0).Item("Vers") < 21 AndAlso Not IstMandantenVersion Then
                     closeAll()
                     Return False
                 End If

@@ -1,0 +1,18 @@
+Namespace Stammdaten
+Public Class WirtschaftsduengerTypen
+	Inherits StammdatenMaster
+	''' <summary>
+	''' -999 pflanzliche Biogassubstrate (NaWaRo), -998 Werte nach Analyse, 0 Richtwerte,
+	''' 99 unbekannt, 104 Gärrest der eigenen Biogasanlage.
+	''' </summary>
+	Public Sub New()
+		Add(-999, "NaWaRo")
+		Add(-998, "nach Analyse")
+		Add(0, "Richtwert")
+		Add(3, "eigener Wirtschaftsdünger")
+		Add(4, "eigener Wirtschaftsdünger (Jahreswert)")
+		Add(99, "unbekannt")
+		Add(104, "Gärrest eigene Biogasanlage")
+	End Sub
+End Class
+End Namespace
