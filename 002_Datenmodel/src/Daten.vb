@@ -82,6 +82,15 @@ Partial Public NotInheritable Class Daten
         End Get
     End Property
 
+    ''' <summary>
+    ''' Die gemeinsame Instanz, wie Instance
+    ''' </summary>
+    Public Shared ReadOnly Property Hauptdaten As Daten
+        Get
+            Return Instance
+        End Get
+    End Property
+
     Public Shared ReadOnly Property isServer As Boolean
         Get
             Return _instance.Value.IstServer
@@ -160,7 +169,16 @@ Partial Public NotInheritable Class Daten
 
     Public Event RaisError(ex As Exception, Aufrufhierachie As String, Relefanz As Integer)
     Public Dispatcher As System.Windows.Threading.Dispatcher
+    ' Held as Object, so Daten loads where the WPF assemblies are missing.
+    Private _MainWindow As Object
     Public Property MainWindow As Window
+        Get
+            Return _MainWindow
+        End Get
+        Set(value As Window)
+            _MainWindow = value
+        End Set
+    End Property
     Dim BinAmLaden As Boolean
 #End Region
 
@@ -1214,7 +1232,7 @@ Partial Public NotInheritable Class Daten
         Fehler
     End Enum
 
-    Public Sub OnPrint(ByVal Msg As String, ByVal MsgTyp As MsgTyps)
+    Public Sub OnPrint(ByVal Msg As String, Optional ByVal MsgTyp As MsgTyps = MsgTyps.LogLokal)
 
         Select Case MsgTyp
             Case MsgTyps.LogLokal

@@ -6,4 +6,8 @@ Public Enum EditModi
     PWDwechsel
     Edit
     Delete
+    Neu = Neuanlage
+    Ändern = Edit
+    Update = Edit
+    Löschen = Delete
 End Enum

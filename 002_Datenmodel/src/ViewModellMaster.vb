@@ -23,3 +23,10 @@ Public Class ViewModellMaster
         Return If(attributes IsNot Nothing AndAlso attributes.Length > 0, attributes(0).Description, e.ToString())
     End Function
 End Class
+
+''' <summary>
+''' Dieselbe Basis der ViewModels unter dem Namen, den ImExport verwendet
+''' </summary>
+Public Class ViewModelMaster
+    Inherits ViewModellMaster
+End Class

@@ -110,6 +110,16 @@ End Class
 Public Class PsMittel
     Inherits BetriebsmittelElementMaster
 
+    ''' <summary>
+    ''' Bits von WirkbereichsWert, gleich den Ids in Stammdaten.PSWirkbereiche
+    ''' </summary>
+    <Flags>
+    Public Enum Wirkbereichswerte
+        Herbizid = 1
+        Fungizid = 2
+        Insektizid = 4
+    End Enum
+
 
     Sub New(P As DatenMaster)
 

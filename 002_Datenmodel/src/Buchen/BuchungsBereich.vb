@@ -1,7 +1,7 @@
 Namespace Buchen
 ''' <summary>
-''' Mechanisch = 1 runs to Ernte = 7. Zwischenfrucht follows PSRahmen and is therefore 11. The other
-''' values are explicit.
+''' Mechanisch = 1 runs to Ernte = 7. Zwischenfrucht follows PSRahmen and is therefore 11, the three
+''' detail areas of a work order follow as 12 to 14. The other values are explicit.
 ''' </summary>
 Public Enum BuchungsBereich
     Unbekannt = 0
@@ -14,6 +14,9 @@ Public Enum BuchungsBereich
     Ernte
     PSRahmen = 10
     Zwischenfrucht
+    PSRahmendetail
+    Pflanznahrung
+    Behälterspülung
     Weide = 20
     SonstigeKosten = 21
     NminWert = 22

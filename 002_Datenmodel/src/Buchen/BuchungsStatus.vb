@@ -17,7 +17,5 @@ Public Enum BuchungsStatus
     VorschlagAutodokuLaeuft
     VorschlagAutodokuAuftragLaeuft
     MitarbeiterVorlaeufig
-    Erfasst = Gebucht
-    Buchung = Gebucht
 End Enum
 End Namespace

@@ -9,5 +9,7 @@ Public Enum Buchungsherkuenfte
     Autodokumentation = 11
     ISOXML = 12
     SmartSpray
+    ISO11783 = ISOXML
+    IsoXmlLesen = ISOXML
 End Enum
 End Namespace

@@ -8,5 +8,6 @@ Public Enum DatenbankArt
     MysqlPrivat
     AccessAlt
     MysqlGlobal
+    Server = MysqlGlobal
 End Enum
 End Namespace

@@ -54,6 +54,12 @@ Namespace GrundDaten
             Public Sub New(P As DatenMaster)
                 parent = P
             End Sub
+            ''' <summary>
+            ''' Werte von EigentumTyp
+            ''' </summary>
+            Public Enum EigentumsFormen
+                Verpächter = 0
+            End Enum
             Public Property Kontakt As Kontakte.Kontakt
             Public Property BLZ As String
             Public Property KontoNr As String

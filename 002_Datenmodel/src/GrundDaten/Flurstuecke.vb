@@ -37,6 +37,12 @@ Namespace GrundDaten
             Public Sub New(P As DatenMaster)
                 parent = P
             End Sub
+            ''' <summary>
+            ''' Werte von EigentumTyp
+            ''' </summary>
+            Public Enum EigentumsTypen
+                Verpächterflurstück = 3
+            End Enum
             Public Property Gemarkung As Gemarkungen.Gemarkung
 
             Public Property FlurNr As Integer?

@@ -756,6 +756,7 @@ Namespace GrundDaten
             Unbekannt
             Uhrzeiger
             GegenUhrzeiger
+            Uhrzeigersinn = Uhrzeiger
         End Enum
 
     End Class

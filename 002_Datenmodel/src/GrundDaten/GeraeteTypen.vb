@@ -9,5 +9,10 @@ Public Enum GeraeteTypen
     Trackingbox
     AppTracking
     TeltonikaBox
+    MoPad
+    Nichts = Keine
+    USB = USBstick
+    Cloud = AgriRouter
+    AndroidPhone = AppTracking
 End Enum
 End Namespace

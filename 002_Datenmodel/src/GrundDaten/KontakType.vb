@@ -8,5 +8,6 @@ Public Enum KontakType
     Eigentuemer
     Mitarbeiter
     PSHersteller
+    Eigentümer = Eigentuemer
 End Enum
 End Namespace

@@ -23,6 +23,13 @@ Namespace GrundDaten
             Public Property Name As String
             Public Property ECGruppe As Integer
             Public Property Humuswirkung As Integer
+            ''' <summary>
+            ''' Werte von Humuswirkung; 0 ist neutral
+            ''' </summary>
+            Public Enum Humuswirkungen
+                Negativ = -1
+                Positiv = 1
+            End Enum
             Public Property Lagern As Boolean
             Public Property HatKatalog As Boolean
             Public Property PSCode As String

@@ -18,7 +18,7 @@ Namespace GrundDaten
                         ' A booking counts as completed only if the assignment and its
                         ' Sammelbuchung are both visible, the status is Buchung and it belongs to
                         ' this field's Id.
-                        Dim Erledigt = From B In BuchungsZuordnungen.DataCollection Where B.Anzeigen AndAlso B.Sammelbuchung.Anzeigen AndAlso B.Sammelbuchung.Status = BuchungsStatus.Buchung AndAlso B.Schlag.Id = Me.Id
+                        Dim Erledigt = From B In BuchungsZuordnungen.DataCollection Where B.Anzeigen AndAlso B.Sammelbuchung.Anzeigen AndAlso B.Sammelbuchung.Status = BuchungsStatus.Gebucht AndAlso B.Schlag.Id = Me.Id
                         ' Grouping only yields areas that have at least one booking, so areas
                         ' without one keep their default values from New BuchungsAnzahlen. For
                         ' example, 3 visible harvest bookings and 1 water booking give ER.Real = 3

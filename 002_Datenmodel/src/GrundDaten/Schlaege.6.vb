@@ -59,14 +59,14 @@ Namespace GrundDaten
                     ' Returns Nothing unless at least one displayed irrigation booking has status
                     ' Erfasst; the date below is then taken over all displayed irrigation
                     ' bookings.
-                    If (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Status = BuchungsStatus.Erfasst AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe).Count = 0 Then Return Nothing
+                    If (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Status = BuchungsStatus.Gebucht AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe).Count = 0 Then Return Nothing
                     Return (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe Select W.Datum).Max
                 End Get
             End Property
 
             Public ReadOnly Property BewaseerungLetzteMenge As Double?
                 Get
-                    If (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Status = BuchungsStatus.Erfasst AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe).Count = 0 Then Return Nothing
+                    If (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Status = BuchungsStatus.Gebucht AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe).Count = 0 Then Return Nothing
                     ' Takes the newest irrigation booking by Datum and reports only the quantity
                     ' of its first detail. Returns Nothing if that booking has no details.
                     Dim schl = (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe Order By W.Datum Descending).FirstOrDefault
@@ -84,7 +84,7 @@ Namespace GrundDaten
             Public Function LetzteMechanischeBuchung(Auftrag As Boolean) As BuchungsZuordnung
                 ' True selects orders and False selects recorded bookings. The Anzeigen flag is
                 ' not checked. Returns Nothing if no mechanical booking matches.
-                Return (From B In BuchungsZuordnungen.Values Where (B.Sammelbuchung.Status = If(Auftrag, BuchungsStatus.Auftrag, BuchungsStatus.Erfasst)) And B.Sammelbuchung.Bereich = BuchungsBereich.Mechanisch Order By B.Datum Descending).FirstOrDefault
+                Return (From B In BuchungsZuordnungen.Values Where (B.Sammelbuchung.Status = If(Auftrag, BuchungsStatus.Auftrag, BuchungsStatus.Gebucht)) And B.Sammelbuchung.Bereich = BuchungsBereich.Mechanisch Order By B.Datum Descending).FirstOrDefault
 
             End Function
 

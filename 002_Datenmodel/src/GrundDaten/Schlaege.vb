@@ -24,6 +24,9 @@ Namespace GrundDaten
 Partial Public Class Schlaege
     Inherits DatenMaster
     Public Property SchlagListe As ObservableDictionary(Of Guid, Schlag) = New ObservableDictionary(Of Guid, Schlag)
+    Public Function GetSchlag(id As Guid) As Schlag
+        Return GetElement(id)
+    End Function
     Private _FlurStueckeVerwenden As Object = False
     Public Property FlurStueckeVerwenden As Boolean
         Get

@@ -13,5 +13,11 @@ Public Enum LagerAktionsTyp
     Schädling
     Umlagerung
     Einlagern
+    Belueftung = Luft
+    Belüftung = Luft
+    Lüftung = Luft
+    Schaedling = Schädling
+    Schädlinge = Schädling
+    Schädlingskontrolle = Schädling
 End Enum
 End Namespace

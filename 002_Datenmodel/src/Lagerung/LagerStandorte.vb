@@ -44,10 +44,10 @@ Namespace Lagerung
                 End Set
             End Property
             ''' <summary>
-            ''' Nullable so a site with no colour yet reads as Transparent, which is stored as
-            ''' "#00FFFFFF".
+            ''' Nothing until set, so a site with no colour yet reads as Transparent, which is stored as
+            ''' "#00FFFFFF". Held as Object, so the class loads where the WPF assemblies are missing.
             ''' </summary>
-            Private _Farbe As Color?
+            Private _Farbe As Object
             Public Property Farbe As Color
                 Get
                     If _Farbe Is Nothing Then

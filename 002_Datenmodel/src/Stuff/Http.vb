@@ -12,8 +12,13 @@ Public Module Http
         xwwwform
     End Enum
 
+    ''' <summary>
+    ''' Adresse des Programmservers, aus der Einstellung ProFluraServerUrl der Programmkonfiguration
+    ''' </summary>
+    Public Property ServerUrl As String = If(System.Configuration.ConfigurationManager.AppSettings("ProFluraServerUrl"), "https://server.example/api/")
+
     Private Function getDorreTecServerUrl(url As String) As String
-        Return $"https://server.example/api/{url}"
+        Return ServerUrl & url
     End Function
 
     Public Function getHttpAsync(url As String, data As Dictionary(Of String, String), Optional dorreTecServer As Boolean = True, Optional token As String = Nothing) As Task(Of HttpResult)

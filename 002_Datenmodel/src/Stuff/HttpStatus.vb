@@ -6,5 +6,7 @@ Public Enum HttpStatus
     ok
     keinInternet
     fehler
+    Ready = ok
+    Err = fehler
 End Enum
 End Namespace

@@ -117,6 +117,45 @@ Public Module KeyFunktionen
 		TrackingPoint = 214
 		BeaconZuordnung = 215
 		TrackingSpur = 216
+
+		' Namen, unter denen andere Teile dieselben Arten nennen
+		Kulturen = Kultur
+		Kulturart = Kultur
+		KulturKey = Kultur
+		KulturGruppen = KulturGruppe
+		Kulturgrup = KulturGruppe
+		Betriebe = Betrieb
+		BetriebID = Betrieb
+		SchlagID = Schlag
+		Eigentuemer = Eigner
+		Adresse = Eigner
+		Flurstueck = Flurstück
+		GeodatenMitID = GeoDaten
+		MA = Mitarbeiter
+		MitarbeiterID = Mitarbeiter
+		Taetigkeit = Arbeitsgang
+		Arbeitsgaenge = Arbeitsgang
+		ArbeitsGänge_Allgemein = Arbeitsgang
+		Indikation = PSIndikation
+		KulturZuordnung = KulturZO
+		Kontrollwerte = Kontrolle
+		tUBoStufe = BUStufe
+		Terminaltyp = Terminal
+		WDTyp = NaWaRo
+	End Enum
+
+	''' <summary>
+	''' Ids in Stammdaten.MitarbeiterFunktion
+	''' </summary>
+	Public Enum MitarbeiteFunktionsArt
+		Dienstleister = 44
+	End Enum
+
+	''' <summary>
+	''' Ids in Stammdaten.MitarbeiterQualifikation
+	''' </summary>
+	Public Enum MitarbeiterQualiArt
+		ohne = 0
 	End Enum
 
 #End Region
