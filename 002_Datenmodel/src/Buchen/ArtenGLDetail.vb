@@ -11,7 +11,7 @@ Public Class ArtenGLDetails
     ''' On the server each call builds a new instance from the given model. Elsewhere one shared
     ''' instance bound to Daten.Instance() is returned and the argument is ignored.
     ''' </summary>
-    Public Shared Function Instance(datenmodel As Daten) As ArtenGLDetails
+    Public Shared Function Instance(Optional datenmodel As Daten = Nothing) As ArtenGLDetails
         If Daten.isServer Then Return New ArtenGLDetails(datenmodel)
         Return _instance.Value
     End Function

@@ -64,7 +64,7 @@ Public Class BEDetails
     ''' On the server every call builds a fresh instance. Otherwise one shared instance bound to
     ''' Daten.Instance is returned and the argument is ignored.
     ''' </summary>
-    Public Shared Function Instance(datenmodel As Daten) As BEDetails
+    Public Shared Function Instance(Optional datenmodel As Daten = Nothing) As BEDetails
         If Daten.isServer Then
             Return New BEDetails(datenmodel)
         End If

@@ -10,7 +10,7 @@ Namespace Buchen
     ''' On the server every call builds a new list for the given model. Elsewhere one shared list,
     ''' bound to Daten.Instance(0), is returned and the argument is ignored.
     ''' </summary>
-    Public Shared Overloads Function Instance(datenmodel As Daten) As SonstigeDetails
+    Public Shared Overloads Function Instance(Optional datenmodel As Daten = Nothing) As SonstigeDetails
       If Daten.isServer Then Return New SonstigeDetails(datenmodel)
       Return _instance.Value
     End Function

@@ -12,7 +12,7 @@ Public Class WDDetails
     ''' datenmodel argument is ignored.
     ''' </summary>
     Private Shared ReadOnly _instance As New Lazy(Of WDDetails)(Function() New WDDetails(Daten.Instance), System.Threading.LazyThreadSafetyMode.ExecutionAndPublication)
-    Public Shared Function Instance(datenmodel As Daten) As WDDetails
+    Public Shared Function Instance(Optional datenmodel As Daten = Nothing) As WDDetails
 
         ' On the server, every call builds a new instance for the given model.
         If Daten.isServer Then

@@ -47,7 +47,7 @@ Namespace Buchen
         ''' Same rule as WDDetails: one shared instance on desktop, a new one per call on the
         ''' server.
         ''' </summary>
-        Public Shared Function Instance(datenmodel As Daten) As PSRahmenDetails
+        Public Shared Function Instance(Optional datenmodel As Daten = Nothing) As PSRahmenDetails
 
             If Daten.isServer Then
                 'Für Web
