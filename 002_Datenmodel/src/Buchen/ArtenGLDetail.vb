@@ -11,7 +11,7 @@ Public Class ArtenGLDetails
     ''' On the server each call builds a new instance from the given model. Elsewhere one shared
     ''' instance bound to Daten.Instance() is returned and the argument is ignored.
     ''' </summary>
-    Public Shared Function Instance(datenmodel As Daten) As ArtenGLDetails
+    Public Shared Function Instance(Optional datenmodel As Daten = Nothing) As ArtenGLDetails
         If Daten.isServer Then Return New ArtenGLDetails(datenmodel)
         Return _instance.Value
     End Function
@@ -25,7 +25,7 @@ Public Class ArtenGLDetails
     End Sub
     Public Overrides Sub ResetAll()
         ' ValueArray is stored as VARCHAR(120), which limits how many species one row can hold.
-        Tabelle = New Datenbank.Tabelle(Me, "ArtenGLDetail",,
+        Tabelle = New Datenbank.Tabelle(Me, "ArtenGLDetail", "",
                                         New Dictionary(Of String, Spalte) From
                                         {{"Id", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.ArtenGLDetail, Nothing, False)},
                                           {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
