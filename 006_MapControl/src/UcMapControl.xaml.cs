@@ -4,11 +4,11 @@ using System.Windows.Controls;
 using System.Windows.Input;
 using System.Windows.Media;
 using System.Windows.Shapes;
-using Datenmodel.BasisDaten;
-using Datenmodel.GrundDaten.Schlaege;
+using static Datenmodel.GrundDaten.Schlaege;
 using GMap.NET;
 using GMap.NET.MapProviders;
 using GMap.NET.WindowsPresentation;
+using Path = System.Windows.Shapes.Path;
 
 namespace MapControl
 {

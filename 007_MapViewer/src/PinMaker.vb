@@ -9,7 +9,7 @@ Public Class PinMaker
 ''' <summary>
 ''' Plakete als Marker
 ''' </summary>
-	Public Function CreatePlakete(ByVal Text As String) As Drawing.Image
+	Public Function CreatePlakete(ByVal Text As String) As System.Drawing.Image
 		Dim f As Font = New Font("Arial", 14.0F, FontStyle.Bold, GraphicsUnit.Pixel)
 		Dim internText As String = Text
 		' This throwaway bitmap only supplies a Graphics for measuring the text. The circle is at
@@ -41,7 +41,7 @@ Public Class PinMaker
 ''' <summary>
 ''' Vertex in Tools
 ''' </summary>
-	Public Function CreatePoint() As Drawing.Image
+	Public Function CreatePoint() As System.Drawing.Image
 		' 9x9 crosshair: orange corner squares, then a black cross through the centre pixel 4,4.
 		Dim bmp = New Bitmap(9, 9, PixelFormat.Format32bppArgb)
 		Dim g As Graphics = Graphics.FromImage(bmp)
@@ -62,7 +62,7 @@ Public Class PinMaker
 ''' <summary>
 ''' Start/Ziel als Marker
 ''' </summary>
-	Public Function CreatPin(ByVal Text As String, Optional UpPin As Boolean = False) As Drawing.Image
+	Public Function CreatPin(ByVal Text As String, Optional UpPin As Boolean = False) As System.Drawing.Image
 		Dim f As Font = New Font("Arial", 14.0F, FontStyle.Bold, GraphicsUnit.Pixel)
 		Dim internText As String = Text
 		Dim RichtungsPin As Boolean = False
@@ -208,13 +208,13 @@ Public Class PinMaker
 ''' <summary>
 ''' Endmarker Routen
 ''' </summary>
-	Public Function CreatEndePin(ByVal DFarbe As System.Windows.Media.Color) As Drawing.Image
+	Public Function CreatEndePin(ByVal DFarbe As System.Windows.Media.Color) As System.Drawing.Image
 		Dim f As Font = New Font("Arial", 22.0F, FontStyle.Bold, GraphicsUnit.Pixel)
 		Dim br As New System.Drawing.ColorConverter()
 		Dim brus As New System.Windows.Media.BrushConverter()
 
 		' Converts the WPF colour to a GDI+ colour through its text form.
-		Dim Farbe As Drawing.Brush = New SolidBrush(CType(br.ConvertFromString(brus.ConvertToString(DFarbe)), System.Drawing.Color))
+		Dim Farbe As System.Drawing.Brush = New SolidBrush(CType(br.ConvertFromString(brus.ConvertToString(DFarbe)), System.Drawing.Color))
 
 		Dim bmp = New Bitmap(29, 39, PixelFormat.Format32bppArgb)
 		Dim g As Graphics = Graphics.FromImage(bmp)
@@ -234,7 +234,7 @@ Public Class PinMaker
 ''' <summary>
 ''' Nicht definierter Marker
 ''' </summary>
-	Public Function CreatUnkownPin() As Drawing.Image
+	Public Function CreatUnkownPin() As System.Drawing.Image
 		Dim f As Font = New Font("Arial", 22.0F, FontStyle.Bold, GraphicsUnit.Pixel)
 		Dim bmp = New Bitmap(29, 39, PixelFormat.Format32bppArgb)
 		Dim g As Graphics = Graphics.FromImage(bmp)

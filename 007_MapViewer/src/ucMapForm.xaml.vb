@@ -445,9 +445,9 @@ Public Class ucMapForm
     ''' </summary>
     Public Sub DrawPin(p As Datenmodel.Punkt, PunktTyp As DM.GrundDaten.GeoDaten.GeoDetailTyp, Text As String)
         Dim gt As GMarkerGoogleType
-        If PunktTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Fahrtrichtung Then
+        If PunktTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.GuidanceReferenceA Then
             gt = GMarkerGoogleType.green
-        ElseIf PunktTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Einfahrt Then
+        ElseIf PunktTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.PointFieldEntryPoint Then
             gt = GMarkerGoogleType.yellow
         Else
             gt = GMarkerGoogleType.red
@@ -499,13 +499,13 @@ Public Class ucMapForm
 
         ' True for Einfahrt, Fahrtrichtung and Zentrum: these are single pins, dot variants while
         ' editing.
-        If Not (GData.LinienTyp <> DM.GrundDaten.GeoDaten.GeoDetailTyp.Einfahrt AndAlso GData.LinienTyp <> DM.GrundDaten.GeoDaten.GeoDetailTyp.Fahrtrichtung) OrElse GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Zentrum Then
+        If Not (GData.LinienTyp <> DM.GrundDaten.GeoDaten.GeoDetailTyp.PointFieldEntryPoint AndAlso GData.LinienTyp <> DM.GrundDaten.GeoDaten.GeoDetailTyp.GuidanceReferenceA) OrElse GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.GuidanceReferenceCenter Then
             Dim Point As DM.Punkt = GData.Punkt
             Dim _Maker As GMarkerGoogle
             Dim _Type As GMarkerGoogleType
-            If GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Fahrtrichtung Then
+            If GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.GuidanceReferenceA Then
                 _Type = If(InEdit, GMarkerGoogleType.green_dot, GMarkerGoogleType.green)
-            ElseIf GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Einfahrt Then
+            ElseIf GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.PointFieldEntryPoint Then
                 _Type = If(InEdit, GMarkerGoogleType.yellow_dot, GMarkerGoogleType.yellow)
             Else
                 _Type = If(InEdit, GMarkerGoogleType.red_dot, GMarkerGoogleType.red)
@@ -522,9 +522,9 @@ Public Class ucMapForm
             _Maker.ToolTipMode = MarkerTooltipMode.OnMouseOver
             _Maker.Tag = GData.Id
             SkizzenOverL.Markers.Add(_Maker)
-        ElseIf GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Messen_Position OrElse GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Messen_Kanten Then
+        ElseIf GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.FlagArea OrElse GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.ObstacleArea Then
             Dim _Color As System.Drawing.Color
-            If GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Messen_Kanten Then
+            If GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.ObstacleArea Then
                 _Color = System.Drawing.Color.Red
             Else
                 _Color = System.Drawing.Color.Yellow
@@ -544,7 +544,7 @@ Public Class ucMapForm
                 Dim eps As New List(Of PointLatLng)
                 Dim _farbe As System.Drawing.Color
                 If InEdit = True Then
-                    _farbe = If(GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Messen_Kanten, System.Drawing.Color.MistyRose, System.Drawing.Color.LightGoldenrodYellow)
+                    _farbe = If(GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.ObstacleArea, System.Drawing.Color.MistyRose, System.Drawing.Color.LightGoldenrodYellow)
                 Else
                     _farbe = _Color
                 End If
@@ -563,11 +563,11 @@ Public Class ucMapForm
             Next
             Dim _Farbe As Windows.Media.Color
             Select Case GData.LinienTyp
-                Case DM.GrundDaten.GeoDaten.GeoDetailTyp.Grenze_Aussen
+                Case DM.GrundDaten.GeoDaten.GeoDetailTyp.PolygonExterior
                     _Farbe = Colors.Orange
-                Case DM.GrundDaten.GeoDaten.GeoDetailTyp.Grenze_Innen
+                Case DM.GrundDaten.GeoDaten.GeoDetailTyp.PolygonInterior
                     _Farbe = Colors.Blue
-                Case DM.GrundDaten.GeoDaten.GeoDetailTyp.Rand
+                Case DM.GrundDaten.GeoDaten.GeoDetailTyp.Fence
                     _Farbe = Colors.Yellow
                 Case Else
                     _Farbe = Colors.Red
@@ -1170,7 +1170,7 @@ Public Class ucMapForm
 
 
         ' Only GeoDaten with LinienTyp kein are drawn; others add nothing.
-        If value.GeoDaten.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.kein Then
+        If value.GeoDaten.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Polygon Then
             Dim ist_aussen As Boolean = True
             For Each sp As DM.Punkt In value.GeoDaten.Polygon
                 If ist_aussen = True Then
@@ -1234,7 +1234,7 @@ Public Class ucMapForm
     Private Sub AddSatzSkizze(ByVal value As DM.GrundDaten.Saetze.Satz, HitTest As Boolean, FarbIntensität As Integer)
 
         If value.GeoDaten IsNot Nothing Then
-            If value.GeoDaten.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Einzelpunkt Then
+            If value.GeoDaten.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.PointOther Then
                 ' Pin text: KW first, then QSNummer above 0, then the trimmed name cut to six
                 ' characters ("Weizen Nord" gives "Weizen"), else "S " with a running count.
                 Dim Nr As String = ""

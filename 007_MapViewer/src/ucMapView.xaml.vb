@@ -20,7 +20,7 @@ Public Class ucMapView
 
         ProvierListeErstllen()
 
-        mapControl.MapProvider = GMapProviders.GoogleSatelliteMapProvider.Instance
+        mapControl.MapProvider = GoogleSatelliteMapProvider.Instance
         mapControl.MinZoom = 10
         mapControl.MaxZoom = 21
         mapControl.Zoom = 17
@@ -123,19 +123,19 @@ Public Class ucMapView
     End Sub
 
     Private Sub ProvierListeErstllen()
-        cmbMapProvider.Items.Add(GMapProviders.GoogleMapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.GoogleTerrainMapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.GoogleSatelliteMapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.GoogleHybridMapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.BingMapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.BingSatelliteMapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.BingHybridMapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.OpenCycleLandscapeMapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.OpenCycleTransportMapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.WikiMapiaMapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.ArcGIS_StreetMap_World_2D_MapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.ArcGIS_World_Street_MapProvider.Instance)
-        cmbMapProvider.Items.Add(GMapProviders.ArcGIS_World_Topo_MapProvider.Instance)
+        cmbMapProvider.Items.Add(GoogleMapProvider.Instance)
+        cmbMapProvider.Items.Add(GoogleTerrainMapProvider.Instance)
+        cmbMapProvider.Items.Add(GoogleSatelliteMapProvider.Instance)
+        cmbMapProvider.Items.Add(GoogleHybridMapProvider.Instance)
+        cmbMapProvider.Items.Add(BingMapProvider.Instance)
+        cmbMapProvider.Items.Add(BingSatelliteMapProvider.Instance)
+        cmbMapProvider.Items.Add(BingHybridMapProvider.Instance)
+        cmbMapProvider.Items.Add(OpenCycleLandscapeMapProvider.Instance)
+        cmbMapProvider.Items.Add(OpenCycleTransportMapProvider.Instance)
+        cmbMapProvider.Items.Add(WikiMapiaMapProvider.Instance)
+        cmbMapProvider.Items.Add(ArcGIS_StreetMap_World_2D_MapProvider.Instance)
+        cmbMapProvider.Items.Add(ArcGIS_World_Street_MapProvider.Instance)
+        cmbMapProvider.Items.Add(ArcGIS_World_Topo_MapProvider.Instance)
 
         ' Index 2 is GoogleSatelliteMapProvider in the list above, so reordering the list changes
         ' the default map.

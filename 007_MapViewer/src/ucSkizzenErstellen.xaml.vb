@@ -60,7 +60,7 @@ Public Class ucSkizzenErstellen
             ' Callers get Nothing for a point without data or a polygon with fewer than four
             ' entries.
             If (_GeoDaten Is Nothing) Then Return Nothing
-            If (_GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Punkt) Then
+            If (_GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.PointOther) Then
                 If (String.IsNullOrWhiteSpace(_GeoDaten.GData)) Then Return Nothing
             ElseIf (_GeoDaten.Polygon.Count < 4) Then
                 Return Nothing
@@ -74,16 +74,16 @@ Public Class ucSkizzenErstellen
             If (IstInitailsiert = False) Then
                 IstInitailsiert = True
                 If (_GeoDaten IsNot Nothing) Then
-                    If (_GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Skizze) Then
+                    If (_GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Polygon) Then
                         Dim tmpPoint As ClickPos
                         For Each item As Datenmodel.Punkt In _GeoDaten.PolyLine
-                            tmpPoint = New ClickPos(item.X, item.Y)
+                            tmpPoint = New ClickPos(item.Y, item.X)
                             SkizzenPunktListe.Add(tmpPoint)
                             Points.Add(New Point(item.X, item.Y))
                         Next
                         lbFlaeche.Text = $"{_GeoDaten.Flaeche:0.0000} ha"
                         Fläche = Math.Round(_GeoDaten.Flaeche, 4)
-                    ElseIf (_GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Punkt) Then
+                    ElseIf (_GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.PointOther) Then
                         AktiverModus = ZeichenModus.Punkt
                         ' The enum value is used directly as the tab index.
                         tabModus.SelectedIndex = ZeichenModus.Punkt
@@ -110,7 +110,7 @@ Public Class ucSkizzenErstellen
                 End If
                 Mapview.OnAktuellerSchlag(Schlag, False, strId)
                 If (_GeoDaten IsNot Nothing) Then
-                    If (_GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Skizze) Then
+                    If (_GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Polygon) Then
                         ' A single point is not drawn.
                         If (Points.Count > 1) Then
                             Mapview.DrawSkizze(Points)
@@ -140,7 +140,7 @@ Public Class ucSkizzenErstellen
             End If
             If (AktiverModus = ZeichenModus.Punkt) Then
                 If (PunktErfassen) Then
-                    _GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Punkt
+                    _GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.PointOther
                     ' Commas from decimal-comma cultures become dots, so the comma stays the only
                     ' separator. For example, 8,5 becomes "8.5".
                     _GeoDaten.GData = $"{Y.ToString.Replace(",", ".")},{X.ToString.Replace(",", ".")}"
@@ -151,7 +151,7 @@ Public Class ucSkizzenErstellen
 
                 If (SkizzenAufzeichnen) Then
                     SkizzeChanged = True
-                    _GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Skizze
+                    _GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Polygon
                     Dim tmpPoint = New ClickPos(X, Y)
                     SkizzenPunktListe.Add(tmpPoint)
                     Points.Add(New Point(Y, X))
