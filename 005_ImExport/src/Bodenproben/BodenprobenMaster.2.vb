@@ -6,14 +6,14 @@ Namespace Bodenproben
     ''' Für die Auswahl bei der Agrarförderung der Bodenbeprobung. Auswahl aus dem Schlangnamen möglich.
     ''' </summary>
     Public Class AckerGLMapping 'Helferklasse für die Verwaltung 
-        Inherits Datenmodel.ViewModelMaster
+        Inherits ViewModelMaster
         Property ProbenWert As String 'AG Text im Schlagnamen
         Property AktuellerAGTyp As Datenmodel.Stammdaten.StammdatenMaster.StammdatenElement 'Auswahl des passenden Stammdatenelements
 
     End Class
 
     Public Class BodenartMapping
-        Inherits Datenmodel.ViewModelMaster
+        Inherits ViewModelMaster
         Property ProbenWert As String
         Property AktuelleBodenart As Datenmodel.Stammdaten.Bodenarten.Bodenart
 

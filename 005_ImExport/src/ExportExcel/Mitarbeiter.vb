@@ -6,7 +6,7 @@ Public Class Mitarbeiter
 
     Inherits ViewModelMaster
 
-    Sub New(ByVal xWS As Object, ByVal Modell As ImExport.ZeitModell)
+    Sub New(ByVal xWS As Object, ByVal Modell As Global.ImExport.ZeitModell)
 
         Dim Mit As Datenmodel.GrundDaten.Mitarbeitende.Mitarbeiter = Modell.Element
 

@@ -6,7 +6,7 @@ Imports Datenmodel.Betriebsmittel
 Namespace ExportExcel
 
 	Friend Class ObstSortiment
-		Inherits Datenmodel.ViewModelMaster
+		Inherits ViewModelMaster
 
 		Sub New(xWS As Object)
 
@@ -51,7 +51,7 @@ Namespace ExportExcel
 
 
 	Friend Class ObstSortenPS
-		Inherits Datenmodel.ViewModelMaster
+		Inherits ViewModelMaster
 
 		Private Sorten As Dictionary(Of Datenmodel.GrundDaten.Saetze.Satz, SortenMittel) = New Dictionary(Of Datenmodel.GrundDaten.Saetze.Satz, SortenMittel)
 

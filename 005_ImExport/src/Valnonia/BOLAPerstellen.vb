@@ -260,7 +260,7 @@ Public Class BOLAPerstellen
         ' characters plus "-Satz 10" gives 23, which keeps only "-Sat". The cut ID also becomes
         ' the file name and the log's Datei.
         If IdString.Length > 20 Then IdString = IdString.Substring(0, 20)
-        Auftrag.Betrieb = New ImExport.Valnonia.Auftrag.Betrieb
+        Auftrag.Betrieb = New Global.ImExport.Valnonia.Auftrag.Betrieb
         Auftrag.Betrieb.AuftragsNr = IdString
 
         Auftrag.Betrieb.Name = DModell.AktuellerBetrieb.Name
@@ -275,7 +275,7 @@ Public Class BOLAPerstellen
         If Probe.RechnungAnSydelix Then Auftrag.Betrieb.Rechnungsempfaenger = "Symedex für Obst und Gemüse e.G."
 
 
-        Auftrag.Schlag = New ImExport.Valnonia.Auftrag.Schlag
+        Auftrag.Schlag = New Global.ImExport.Valnonia.Auftrag.Schlag
         Auftrag.Schlag.Schlagbezeichnung = probeSchlag.Name
         Auftrag.Schlag.Schlaggroesse = probeSchlag.Flaeche
         Auftrag.Schlag.PlanNr = probeSchlag.SchlagNr
@@ -305,13 +305,13 @@ Public Class BOLAPerstellen
         ' when its geometry is an area, and the field polygon otherwise.
         If probeSatz?.GeoDaten Is Nothing = False Then
 
-            Auftrag.Schlag.KoordinatenEinzelpunkt = New ImExport.Valnonia.Auftrag.KoordinatenEinzelpunkt()
+            Auftrag.Schlag.KoordinatenEinzelpunkt = New Global.ImExport.Valnonia.Auftrag.KoordinatenEinzelpunkt()
             Dim punkt = probeSatz.GeoDaten.CenterPoint
             ' Nord takes the Y coordinate and Ost takes the X coordinate.
             Auftrag.Schlag.KoordinatenEinzelpunkt.Nord = punkt.Y
             Auftrag.Schlag.KoordinatenEinzelpunkt.Ost = punkt.X
             If probeSatz.GeoDaten.LinienTyp = GrundDaten.GeoDaten.GeoDetailTyp.Flaeche Then
-                Dim Flächenkoordinaten As New ImExport.Valnonia.Ergebnis.KoordinatenFlaeche()
+                Dim Flächenkoordinaten As New Global.ImExport.Valnonia.Ergebnis.KoordinatenFlaeche()
                 Auftrag.Schlag.KoordinatenFlaeche = Flächenkoordinaten
                 For Each Gp In probeSatz.GeoDaten.Polygon
                     punkt = Gp
@@ -321,7 +321,7 @@ Public Class BOLAPerstellen
 
             Else
                 If probeSchlag.GeoDaten IsNot Nothing Then
-                    Dim Flächenkoordinaten As New ImExport.Valnonia.Ergebnis.KoordinatenFlaeche()
+                    Dim Flächenkoordinaten As New Global.ImExport.Valnonia.Ergebnis.KoordinatenFlaeche()
                     Auftrag.Schlag.KoordinatenFlaeche = Flächenkoordinaten
                     For Each Gp In probeSchlag.GeoDaten.Polygon
                         punkt = Gp
@@ -334,7 +334,7 @@ Public Class BOLAPerstellen
             ' When there is no planting, only the field polygon is sent and no single point is
             ' set.
             If probeSchlag.GeoDaten IsNot Nothing Then
-                Dim Flächenkoordinaten As New ImExport.Valnonia.Ergebnis.KoordinatenFlaeche()
+                Dim Flächenkoordinaten As New Global.ImExport.Valnonia.Ergebnis.KoordinatenFlaeche()
                 Auftrag.Schlag.KoordinatenFlaeche = Flächenkoordinaten
                 For Each Gp In probeSchlag.GeoDaten.Polygon
                     Dim punkt = Gp
@@ -344,7 +344,7 @@ Public Class BOLAPerstellen
             End If
         End If
 
-        Auftrag.Probezeitraum = New ImExport.Valnonia.Auftrag.Probezeitraum()
+        Auftrag.Probezeitraum = New Global.ImExport.Valnonia.Auftrag.Probezeitraum()
         Auftrag.Probezeitraum.ProbenahmeVom = Probe.ProbeDatumAm.ToShortDateString
         Auftrag.Probezeitraum.ProbenahmeBis = Probe.ProbeDatumBis.ToShortDateString
         Auftrag.Probezeitraum.ErgebnisAm = Probe.ProbeErgebnis.ToShortDateString
@@ -368,22 +368,22 @@ Public Class BOLAPerstellen
                 Kultur = Probe.ValnoniaKultur.Kultur
                 Unterkultur = Probe.ValnoniaKultur.Name
             End If
-            Auftrag.Probenarten = New ImExport.Valnonia.Auftrag.Probenart()
+            Auftrag.Probenarten = New Global.ImExport.Valnonia.Auftrag.Probenart()
 
             If Probe.ProbenArt = ValnoniaProbenArt.Bodenprobe Then
-                Auftrag.Probenarten.Boden = New ImExport.Valnonia.Auftrag.Boden()
+                Auftrag.Probenarten.Boden = New Global.ImExport.Valnonia.Auftrag.Boden()
                 ' ProbeNahme is one setting shared by every sample of the dialog.
                 Auftrag.Probenarten.Boden.Probenahme = ProbeNahme
                 Auftrag.Probenarten.Boden.Probenahmetiefe = Probe.ProbenTiefe
                 If Probe.Nmin Then
                     bodenprobe = True
-                    Auftrag.Probenarten.Boden.Stickstoff = New ImExport.Valnonia.Auftrag.Stickstoff()
+                    Auftrag.Probenarten.Boden.Stickstoff = New Global.ImExport.Valnonia.Auftrag.Stickstoff()
                     With Auftrag.Probenarten.Boden.Stickstoff
                         ' Nitrate is always requested with Nmin, and ammonium only on request.
                         .NO3N = True
                         .NH4N = Probe.NH4Probe
                         If Probe.ValnoniaKultur IsNot Nothing Then
-                            Dim nmin = New ImExport.Valnonia.Auftrag.KulturNmin
+                            Dim nmin = New Global.ImExport.Valnonia.Auftrag.KulturNmin
                             nmin.Kultur = Kultur
                             nmin.Unterkultur = Unterkultur
                             If Probe.Pflanzdatum.HasValue Then nmin.PflanzSaatDatum = Probe.Pflanzdatum.Value.ToShortDateString
@@ -404,18 +404,18 @@ Public Class BOLAPerstellen
                             ' array filled.
                             If Probe.MinDungListe.Count > 0 OrElse Probe.OrgDungListe.Count > 0 Then
 
-                                .Duengemittel = New ImExport.Valnonia.Auftrag.Duengemittel
-                                Dim Min As New List(Of ImExport.Valnonia.Auftrag.Mineralisch)
+                                .Duengemittel = New Global.ImExport.Valnonia.Auftrag.Duengemittel
+                                Dim Min As New List(Of Global.ImExport.Valnonia.Auftrag.Mineralisch)
                                 For Each MinDung In Probe.MinDungListe
                                     ' Math.Round uses banker's rounding at one decimal: 12.34
                                     ' becomes 12.3 and 12.25 becomes 12.2.
-                                    Min.Add(New ImExport.Valnonia.Auftrag.Mineralisch With {.Datum = MinDung.Datum.ToShortDateString, .Name = MinDung.Name, .NGehalt = MinDung.NGehalt, .Wert = Math.Round(MinDung.NWert, 1)})
+                                    Min.Add(New Global.ImExport.Valnonia.Auftrag.Mineralisch With {.Datum = MinDung.Datum.ToShortDateString, .Name = MinDung.Name, .NGehalt = MinDung.NGehalt, .Wert = Math.Round(MinDung.NWert, 1)})
                                 Next
                                 If Min.Count > 0 Then .Duengemittel.Mineralisch = Min.ToArray
                                 If Probe.IstBedarfsrechnung Then
-                                    Dim Org As New List(Of ImExport.Valnonia.Auftrag.Organisch)
+                                    Dim Org As New List(Of Global.ImExport.Valnonia.Auftrag.Organisch)
                                     For Each OrgDung In Probe.OrgDungListe
-                                        Org.Add(New ImExport.Valnonia.Auftrag.Organisch With {.Datum = OrgDung.Datum.ToShortDateString, .Art = OrgDung.Art, .Einheit = OrgDung.Einheit, .Menge = OrgDung.Menge, .Wert = Math.Round(OrgDung.NWert, 1)})
+                                        Org.Add(New Global.ImExport.Valnonia.Auftrag.Organisch With {.Datum = OrgDung.Datum.ToShortDateString, .Art = OrgDung.Art, .Einheit = OrgDung.Einheit, .Menge = OrgDung.Menge, .Wert = Math.Round(OrgDung.NWert, 1)})
                                     Next
                                     If Org.Count > 0 Then
                                         .Duengemittel.Organisch = Org.ToArray
@@ -431,7 +431,7 @@ Public Class BOLAPerstellen
                             ' fertilisers.
                             If Probe.AlternativKultur.ValnoniaKultur IsNot Nothing Then
 
-                                Dim nmin2 = New ImExport.Valnonia.Auftrag.KulturNmin
+                                Dim nmin2 = New Global.ImExport.Valnonia.Auftrag.KulturNmin
 
                                 nmin2.Unterkultur = Probe.AlternativKultur.ValnoniaKultur.Name
                                 nmin2.Kultur = Probe.AlternativKultur.ValnoniaKultur.Kultur
@@ -448,13 +448,13 @@ Public Class BOLAPerstellen
                         ' Deductions for catch crop and previous crop are sent only when
                         ' NutzNummer is 0.
                         If probeSchlag.NutzNummer = 0 Then
-                            .Abschlaege = New ImExport.Valnonia.Auftrag.Abschlaege
+                            .Abschlaege = New Global.ImExport.Valnonia.Auftrag.Abschlaege
 
 
                             Dim Zfrucht As Boolean
                             Dim zfrosterDüngung = probeSchlag.ZwischenfruchtAnbau()
                             If zfrosterDüngung <> ZwischenfruchtAnbau.Kein Then
-                                .Abschlaege.Zwischenfrucht = New ImExport.Valnonia.Auftrag.Zwischenfrucht
+                                .Abschlaege.Zwischenfrucht = New Global.ImExport.Valnonia.Auftrag.Zwischenfrucht
                                 Zfrucht = True
                                 With .Abschlaege.Zwischenfrucht
                                     Select Case probeSchlag.ZwischenfruchtAnbau
@@ -479,7 +479,7 @@ Public Class BOLAPerstellen
 
                             End If
                             Dim Vorfrucht = probeSchlag.OrganischeVorjahresduengung(Zfrucht)
-                            .Abschlaege.Vorfrucht = New ImExport.Valnonia.Auftrag.Vorfrucht
+                            .Abschlaege.Vorfrucht = New Global.ImExport.Valnonia.Auftrag.Vorfrucht
 
                             ' The previous crop is the main culture of Vorschlag when that is set,
                             ' and Vorkultur otherwise. It must not be Nothing, because its
@@ -570,15 +570,15 @@ Public Class BOLAPerstellen
 
                 If Probe.Bodenanalyse Then
                     analyse = True
-                    Auftrag.Probenarten.Boden.Bodenanalyse = New ImExport.Valnonia.Auftrag.Bodenanalyse()
+                    Auftrag.Probenarten.Boden.Bodenanalyse = New Global.ImExport.Valnonia.Auftrag.Bodenanalyse()
 
 
                     With Auftrag.Probenarten.Boden.Bodenanalyse
 
                         ' Always exactly one PK culture entry.
-                        .KulturPK = {New ImExport.Valnonia.Auftrag.KulturPK With {.ErnteresteStrohabfuhr = Probe.ErnterestStroh, .Unterkultur = Unterkultur}}
+                        .KulturPK = {New Global.ImExport.Valnonia.Auftrag.KulturPK With {.ErnteresteStrohabfuhr = Probe.ErnterestStroh, .Unterkultur = Unterkultur}}
                         If Probe.PKMG Then
-                            .Grundnaehrstoffe = New ImExport.Valnonia.Auftrag.Grundnaehrstoffe
+                            .Grundnaehrstoffe = New Global.ImExport.Valnonia.Auftrag.Grundnaehrstoffe
                             .Grundnaehrstoffe.phWertPKMg = True
 
                         End If
@@ -587,7 +587,7 @@ Public Class BOLAPerstellen
                         If Probe.Humus Or Probe.Smin Or Probe.Sges Or Probe.Nges Or
                                   Probe.Kalkgemessen Or Probe.Kalkgeschaetzt Or Probe.Salzgehalt Or Probe.CNver Or
                                   Not String.IsNullOrWhiteSpace(Probe.Sonstiges) Then
-                            .Sonstige = New ImExport.Valnonia.Auftrag.Sonstige
+                            .Sonstige = New Global.ImExport.Valnonia.Auftrag.Sonstige
                             .Sonstige.Humus = Probe.Humus
                             .Sonstige.Smin = Probe.Smin
                             .Sonstige.SGesamt = Probe.Sges
@@ -600,7 +600,7 @@ Public Class BOLAPerstellen
                         End If
                         If Probe.Bor Or Probe.Ca Or Probe.Eisen Or Probe.Cu Or Probe.Mangan Or Probe.Molybdaen Or Probe.Natrium Or Probe.Selen Or Probe.Zink Or
                                    Not String.IsNullOrWhiteSpace(Probe.Sonstiges) Then
-                            .Spurennaehrstoffe = New ImExport.Valnonia.Auftrag.Spurennaehrstoffe
+                            .Spurennaehrstoffe = New Global.ImExport.Valnonia.Auftrag.Spurennaehrstoffe
                             .Spurennaehrstoffe.Bor = Probe.Bor
                             .Spurennaehrstoffe.CalciumPflanzenverfuegbar = Probe.Ca
                             .Spurennaehrstoffe.Eisen = Probe.Eisen
@@ -617,7 +617,7 @@ Public Class BOLAPerstellen
 
             ElseIf Probe.ProbenArt = ValnoniaProbenArt.Rueckstandsprobe Then
                 rueckstand = True
-                Auftrag.Probenarten.Rueckstand = New ImExport.Valnonia.Auftrag.Rueckstand()
+                Auftrag.Probenarten.Rueckstand = New Global.ImExport.Valnonia.Auftrag.Rueckstand()
                 With Auftrag.Probenarten.Rueckstand
                     .Kultur = Kultur
                     .Unterkultur = Unterkultur
@@ -631,24 +631,24 @@ Public Class BOLAPerstellen
                     If DModell.AktuellerBetrieb.BetriebsTyp.Id = 2 Then .Bio = "Ja"
 
                     If Probe.HDE Or Probe.Chainfood Or Probe.QS Then
-                        .Datenbank = New ImExport.Valnonia.Auftrag.Datenbank
+                        .Datenbank = New Global.ImExport.Valnonia.Auftrag.Datenbank
                         .Datenbank.Chainfood = Probe.Chainfood
                         .Datenbank.HDE = Probe.HDE
                         .Datenbank.QS = Probe.QS
                     End If
 
                     ' The QS block is always sent with QSProbenart, even when Probe.QS is off.
-                    .QS = New ImExport.Valnonia.Auftrag.QS
+                    .QS = New Global.ImExport.Valnonia.Auftrag.QS
 
                     .QS.QSProbenart = Probe.QSProbenart
 
-                    .Untersuchungsspektrum = New ImExport.Valnonia.Auftrag.Untersuchungsspektrum()
-                    .Untersuchungsspektrum.Multimethode = New ImExport.Valnonia.Auftrag.Multimethode()
+                    .Untersuchungsspektrum = New Global.ImExport.Valnonia.Auftrag.Untersuchungsspektrum()
+                    .Untersuchungsspektrum.Multimethode = New Global.ImExport.Valnonia.Auftrag.Multimethode()
                     .Untersuchungsspektrum.Multimethode.QSSpektrum = Probe.QSSpektrum
                     If Probe.Blei Or Probe.Brix Or Probe.Bromid Or Probe.Cadmium Or Probe.ChloratPerchlorat Or Probe.Chlormequat Or
                         Probe.Dithianon Or Probe.Dithicarbamate Or Probe.Ethephon Or Probe.Glyphosat Or Probe.Kupfer Or Probe.Maleinsäure Or Probe.Nitrat Or
                         Probe.Phosphonsäure Or Not String.IsNullOrWhiteSpace(Probe.Sonstiges) Then
-                        .Untersuchungsspektrum.Sondermethoden = New ImExport.Valnonia.Auftrag.Sondermethode()
+                        .Untersuchungsspektrum.Sondermethoden = New Global.ImExport.Valnonia.Auftrag.Sondermethode()
                         With .Untersuchungsspektrum.Sondermethoden
                             .Blei = Probe.Blei
                             .Brix = Probe.Brix

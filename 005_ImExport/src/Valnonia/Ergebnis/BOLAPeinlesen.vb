@@ -368,7 +368,7 @@ Namespace Valnonia.Ergebnis
         ''' A residue result is only logged and no values are stored. It needs a PDF with the same
         ''' base name and a QS number, otherwise the function returns Nothing.
         ''' </summary>
-        Public Function RueckstandProbeAuswerten(ByVal erg As ImExport.Valnonia.Ergebnis.Rueckstand.ErgebnisRueckstand, ByVal Datei As String) As List(Of String)
+        Public Function RueckstandProbeAuswerten(ByVal erg As Global.ImExport.Valnonia.Ergebnis.Rueckstand.ErgebnisRueckstand, ByVal Datei As String) As List(Of String)
             Dim Slg As Schlag = Nothing
             Dim Satz As Datenmodel.GrundDaten.Saetze.Satz = Nothing
             Dim PDF = Datei.Replace(".json", ".pdf")
