@@ -565,7 +565,7 @@ Public Class InvekosReader
     ''' <summary>
     ''' Returns Nothing when the dialog is cancelled.
     ''' </summary>
-    Private Function DateiOeffnen() As String
+    Friend Function DateiOeffnen() As String
         Dim FD As New System.Windows.Forms.OpenFileDialog
 
         ' The base filter has five entries, so FilterIndex 6 (one-based) selects the first entry

@@ -23,7 +23,7 @@ Namespace Invekos
         Private FSMap As Dictionary(Of Guid, Datenmodel.GrundDaten.Flurstuecke.Flurstueck) = New Dictionary(Of Guid, Datenmodel.GrundDaten.Flurstuecke.Flurstueck)
         Public IstLea As Boolean ' In dem fall Nutzungszeiträume Chache einlesen? Nein
         Private _Datei As String
-        Public Property Datei As String
+        Public Property Datei As String Implements IExtendedInvekosImort.Datei
             Get
                 Return _Datei
             End Get
@@ -73,12 +73,14 @@ Namespace Invekos
 
         Public Property Ueberspringen As Boolean Implements IExtendedInvekosImort.Ueberspringen
 
-        Public Event Daten1Geladen(Importer As IExtendedInvekosImort) Implements IExtendedInvekosImort.Daten1Geladen
+        Public Event Daten1Geladen() Implements IExtendedInvekosImort.Daten1Geladen
         ''' <summary>
         ''' Fields are matched on Erntejahr = Jahr. Left at 0, it matches only fields with harvest
         ''' year 0.
         ''' </summary>
-        Public Jahr As Integer
+        Public Property Jahr As Integer Implements IExtendedInvekosImort.Jahr
+
+        Public Property ImportSchlaege As New List(Of SchlagImport) Implements IExtendedInvekosImort.SchlagListe
 
         Public Sub OnImport() Implements IExtendedInvekosImort.OnImport
             If IstLea = True Then

@@ -24,7 +24,7 @@ Public Class VmAMAimport
 
     Public Property SchlagListe As New List(Of Invekos.SchlagImport) Implements IInvekosImort.SchlagListe
     Public bAktuellesJahr As Boolean
-    Public Property Jahr As Integer
+    Public Property Jahr As Integer Implements IExtendedInvekosImort.Jahr
     ''' <summary>
     ''' Der Import wurde durch den Benutzer abgebrochen
     ''' </summary>
@@ -347,7 +347,7 @@ Public Class VmAMAimport
     ''' Looks for geometrien\teilschlaege.shp beside the XML file and asks the user otherwise.
     ''' Returns Nothing if the dialog is cancelled.
     ''' </summary>
-    Public Function SHPname() As String
+    Public Function SHPname() As String Implements IExtendedInvekosImort.SHPname
         Dim Pfad As String = IO.Path.GetDirectoryName(Datei)
 
         Dim shpDatei As String = IO.Path.Combine(Pfad, "geometrien", "teilschlaege.shp")

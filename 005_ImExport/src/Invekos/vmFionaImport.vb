@@ -22,6 +22,8 @@ Public Class vmFionaImport
 
     Public Property Jahr As Integer Implements IExtendedInvekosImort.Jahr
 
+    Public Property ImportSchlaege As New List(Of SchlagImport) Implements IExtendedInvekosImort.SchlagListe
+
     Public Property fFiona As fwpFionaImport
     Public Function ShowForm() As Boolean Implements IExtendedInvekosImort.ShowForm
         ' Rows read in January or February still belong to the previous year's application, so the
@@ -48,12 +50,12 @@ Public Class vmFionaImport
         ModusListe.Add(-1, "Fertig bearbeitete Antragsdaten")
     End Sub
 
-    Public Property EnableImport As Boolean Implements IExtendedInvekosImort.EnableImport
+    Public Property EnableImport As Boolean
 
-    Public Property ShowProgress As Boolean Implements IExtendedInvekosImort.ShowProgress
+    Public Property ShowProgress As Boolean
 
     Private _Schritt As String
-    Public Property Schritt As String Implements IExtendedInvekosImort.Schritt
+    Public Property Schritt As String
         Get
             Return _Schritt
         End Get
@@ -78,7 +80,7 @@ Public Class vmFionaImport
 
     Public Property Ueberspringen As Boolean Implements IExtendedInvekosImort.Ueberspringen
 
-    Public Sub OnPfadsuchen() Implements IExtendedInvekosImort.OnPfadsuchen
+    Public Sub OnPfadsuchen()
         Dim openFileDlg As New OpenFileDialog With {
             .Filter = "CSV-Dateien *.csv|*.csv|Daten-Dateien *.daten|*.daten",
             .FilterIndex = 0
