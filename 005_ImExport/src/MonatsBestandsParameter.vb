@@ -10,6 +10,11 @@ Public Class MonatsBestandsParameter
         Mineraldünger
         Saatgut
         Zwischenfruch
+        ' Names the menus use for the same kinds.
+        Pflanzenschutzmittel = PSMittel
+        PflanzSchutz = PSMittel
+        Masterdünger = Mineraldünger
+        MineralDueng = Mineraldünger
     End Enum
 
     Public MittelTyp As MittelTypen

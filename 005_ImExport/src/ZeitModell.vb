@@ -14,7 +14,7 @@ Public Class ZeitModell
     ''' <summary>
     ''' Defaults to Undefiniert, and Von and Bis default to Date.MinValue.
     ''' </summary>
-    Public Property Umfang As ExportUmfang = ExportUmfang.Undefiniert
+    Public Property Umfang As ExportExcel.ExportUmfang = ExportExcel.ExportUmfang.Undefiniert
 End Class
 Public Class Zeitspanne
 
