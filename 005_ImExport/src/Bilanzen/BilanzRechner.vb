@@ -9,7 +9,7 @@ Public Class BilanzRechner
     Inherits ViewModelMaster
 
     Dim xBilz As New BilanzBerechnungWsRequest
-    <ComponentModel.TypeConverter(GetType(EnumDescriptionTypeConverter))>
+    <ComponentModel.TypeConverter(GetType(Datenmodel.EnumDescriptionTypeConverter))>
     Public Enum AufAbnahmeModi As Integer
         <ComponentModel.Description("Alle")>
         Alle = 0

@@ -316,7 +316,7 @@ Public Class BilanzenVW
     Friend Sub OnAlleWählen()
         For Each MDsTyp In MDWerte.VerwendeteMineralduengeListe
             ' Only fertilisers recorded as application-only get supply set equal to application.
-            If MDsTyp.Mengenwert = MengenWerte.NurAusbringung Then
+            If MDsTyp.Mengenwert = VmMDjahr.MengenWerte.NurAusbringung Then
                 If MDsTyp.ZugangGleichAusbringung = False Then
                     MDsTyp.ZugangGleichAusbringung = True
                 End If

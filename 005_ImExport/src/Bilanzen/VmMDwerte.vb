@@ -385,8 +385,8 @@ Public Class VmMDwerte
         MDOK = True
         If DModell.AktuelleSettings.Stoffstrombilanz Then
             For Each v As VmMDjahr In VerwendeteMineralduengeListe
-                If v.Mengenwert = MengenWerte.ZugangZuwenig OrElse
-                    (v.Mengenwert = MengenWerte.NurAusbringung AndAlso Not v.ZugangGleichAusbringung) Then
+                If v.Mengenwert = VmMDjahr.MengenWerte.ZugangZuwenig OrElse
+                    (v.Mengenwert = VmMDjahr.MengenWerte.NurAusbringung AndAlso Not v.ZugangGleichAusbringung) Then
                     MDOK = False
                     Exit For
                 End If

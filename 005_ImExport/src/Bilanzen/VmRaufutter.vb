@@ -158,7 +158,7 @@ Public Class VmRaufutterItem
             Select Case columnName
                 Case "Menge"
                     ' An empty amount is accepted.
-                    bMenge = Prüfen.WertCheck(Menge, Text, nulloderleerok:=True)
+                    bMenge = Prüfen.WertCheck(Menge, Text, LeerWerteErlaubt:=True)
                 Case "RauFutter"
                     If RauFutter Is Nothing Then
                         bRF = False

@@ -66,7 +66,7 @@ Public Class VmStoffBasis
                     bGV = Prüfen.WertCheck(GVBesatz, Text)
                 Case "NDeposition"
                     ' An empty deposition value is accepted, unlike livestock density.
-                    bNdepo = Prüfen.WertCheck(NDeposition, Text, nulloderleerok:=True)
+                    bNdepo = Prüfen.WertCheck(NDeposition, Text, LeerWerteErlaubt:=True)
             End Select
             OnPropertyChanged("DatenOK")
             Parent.DatenPrüfen()
