@@ -1,4 +1,4 @@
-Imports ImExport.ISOXML.Element
+﻿Imports ImExport.ISOXML.Element
 Imports ImExport.ISOXML.Lesen.TLGinfo
 Imports ImExport.ISOXML.NodeTrees
 
@@ -25,6 +25,21 @@ Namespace ISOXML.Lesen
         End Sub
 
         Public Property DVCinfo As DVCinfo
+
+        ''' <summary>The quantity a process value measures, from its DDI (DetailArt).</summary>
+        Public Enum DetailTyp
+            Unbekannt
+            Fläche
+            Liter
+            Gewicht
+            Feuchte
+            Ertrag
+            Diesel
+            DieselIneffektiv
+            Anzahl
+            Strecke
+            Dauer
+        End Enum
 
         Public ReadOnly Property DetailArt As DetailTyp
             Get
