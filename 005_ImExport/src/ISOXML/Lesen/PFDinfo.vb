@@ -22,7 +22,7 @@ Public Class PFDinfo
             ' At least three points are needed because the first pass compares the first three
             ' corners.
             If SchlagKontur IsNot Nothing AndAlso SchlagKontur.Count > 2 Then
-                Dim tList = Datenmodel.Daten.Hauptdaten.Grunddaten.Schlaege.TrackingSchlaege
+                Dim tList = Datenmodel.Daten.Instance.Grunddaten.Schlaege.TrackingSchlaege
                 ' First pass: the first field whose polygon starts with the same three points, in
                 ' the same order, wins, and later fields are not checked.
                 For Each Item In tList

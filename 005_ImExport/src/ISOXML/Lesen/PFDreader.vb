@@ -132,7 +132,7 @@ Namespace ISOXML.Lesen
                             ElseIf Pfad = "-PFD-GGP-GPN-LSG" Then
                                 xGPN.PunktListe.Add(New PFDinfo.PNT With {.PunktTyp = CType(aa, GeoDetailTyp), .Punkt = New Drawing.Point(CInt(x), CInt(y))})
                             Else
-                                Datenmodel.Print.Print("PFDreader -> unbekannter Pfad " & Pfad)
+                                Datenmodel.Print.Log("PFDreader -> unbekannter Pfad " & Pfad)
                             End If
                         Case "GGP"
                             If Parent.ReadGuidLines Then

@@ -4,7 +4,6 @@ Imports ImExport.ISOXML.Element
 Imports ImExport.ISOXML.Lesen.DetailValue
 Imports ImExport.ISOXML.Lesen.TLGinfo
 Imports Datenmodel
-Imports ImExport.ISOXML.Lesen.TLGinfo.BinValue
 Imports Datenmodel.GrundDaten.MaschinenKombinationen
 Imports Datenmodel.Stammdaten
 Imports Datenmodel.Buchen

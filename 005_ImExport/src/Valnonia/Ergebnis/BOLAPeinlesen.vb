@@ -8,7 +8,7 @@ Imports Datenmodel.GrundDaten.Saetze
 Imports Datenmodel.GrundDaten.Schlaege
 Imports Datenmodel.Stammdaten.BodenProbeFarben
 Imports Datenmodel.Stammdaten.DokumentTypen
-Imports ImExport.Valnonia.Ergebnis.Rueckstand
+Imports ErgebnisRueckstand = ImExport.Valnonia.Ergebnis.Rueckstand.ErgebnisRueckstand
 Imports Newtonsoft.Json
 
 Namespace Valnonia.Ergebnis
