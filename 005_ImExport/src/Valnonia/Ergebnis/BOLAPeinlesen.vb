@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports Datenmodel
 Imports Datenmodel.Buchen
 Imports Datenmodel.Datenbank
@@ -42,7 +42,8 @@ Namespace Valnonia.Ergebnis
                 DModell.Query(querys, False, False)
             End If
         End Sub
-        Public Sub ReadProbe(ByVal Pfad As String)
+        ''' <summary>Returns the names of the files handled (see BodenProbeAuswerten), or Nothing.</summary>
+        Public Function ReadProbe(ByVal Pfad As String) As List(Of String)
             ' Result files are read as ISO-8859-1.
             Dim e As System.Text.Encoding = System.Text.Encoding.GetEncoding("ISO-8859-1")
             Dim f As New IO.StreamReader(Pfad, e)
@@ -53,12 +54,13 @@ Namespace Valnonia.Ergebnis
             Dim erg = JsonConvert.DeserializeObject(Of Ergbenis)(s)
             If erg?.Kopf Is Nothing Then
                 Dim erg2 = JsonConvert.DeserializeObject(Of ErgebnisRueckstand)(s)
-                If erg2?.Betrieb IsNot Nothing Then RueckstandProbeAuswerten(erg2, datei)
+                If erg2?.Betrieb IsNot Nothing Then Return RueckstandProbeAuswerten(erg2, datei)
             Else
-                If erg.Kopf IsNot Nothing Then BodenProbeAuswerten(erg, datei)
+                If erg.Kopf IsNot Nothing Then Return BodenProbeAuswerten(erg, datei)
 
             End If
-        End Sub
+            Return Nothing
+        End Function
         ''' <summary>
         ''' Returns the names of the files that were handled, or Nothing on any exception. Queries
         ''' added before the exception stay in querys.
