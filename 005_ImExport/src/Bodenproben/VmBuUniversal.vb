@@ -8,7 +8,7 @@ Namespace Bodenproben
 Public Class VmBuUniversal
     Inherits ViewModelMaster
     Implements IBodenProbenErgebnis
-    Implements ComponentModel.IDataErrorInfo
+    Implements System.ComponentModel.IDataErrorInfo
 
     Dim fBUuni As fwpBodenprobeUniversal
 
@@ -306,7 +306,7 @@ Public Class VmBuUniversal
 
     Public Property HatAckerGruenland As Boolean
 
-    Default Public ReadOnly Property Item(columnName As String) As String Implements ComponentModel.IDataErrorInfo.Item
+    Default Public ReadOnly Property Item(columnName As String) As String Implements System.ComponentModel.IDataErrorInfo.Item
         Get
             Dim Gehler As String = ""
             Select Case columnName
@@ -328,7 +328,7 @@ Public Class VmBuUniversal
         End Get
     End Property
 
-    Public ReadOnly Property [Error] As String Implements ComponentModel.IDataErrorInfo.[Error]
+    Public ReadOnly Property [Error] As String Implements System.ComponentModel.IDataErrorInfo.[Error]
         Get
             Return ""
         End Get

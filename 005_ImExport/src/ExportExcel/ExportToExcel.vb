@@ -257,7 +257,7 @@ Public Class ExportToExcel
         Catch ex As Exception
             ' The error is reported and swallowed, so the completion events below fire after a
             ' failure too.
-            FehlerWindow(ex, "ImExport -> ExportToExcel -> _Exportieren", 81, False, Nothing)
+            Datenmodel.Print.FehlerWindow(ex, "ImExport -> ExportToExcel -> _Exportieren", 81, False, Nothing)
         End Try
         ' Excel is only made visible after the exporter has written the sheet. The field keeps the
         ' instance from the last OpenExcel call, even across calls.

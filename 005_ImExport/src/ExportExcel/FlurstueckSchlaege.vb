@@ -15,13 +15,13 @@ Namespace ExportExcel
         ''' </summary>
         Public Sub New(xWS As Object)
 
-            xWS.range("B1").Value = AktuellerBetrieb.Name
-            xWS.range("B2").Value = AktuellerBetrieb.Kontakt.Strasse
-            xWS.range("B4").Value = AktuellerBetrieb.Kontakt.PLZ & " " & AktuellerBetrieb.Kontakt.Ort
+            xWS.range("B1").Value = DModell.AktuellerBetrieb.Name
+            xWS.range("B2").Value = DModell.AktuellerBetrieb.Kontakt.Strasse
+            xWS.range("B4").Value = DModell.AktuellerBetrieb.Kontakt.PLZ & " " & AktuellerBetrieb.Kontakt.Ort
 
             ' Deferred query: it is re-evaluated for every parcel in the loop below.
-            Dim xSchlagListeBetrieb = From S In Grunddaten.Schlaege.SchlagListe.Values Where S.Erntejahr = AktuellesJahr AndAlso S.Betrieb Is AktuellerBetrieb AndAlso S.Anzeigen AndAlso S.NutzNummer = 0
-            Dim xFlurstueckListe = From F In Grunddaten.Flurstuecke.FlurstuecksListe.Values Where F.Anzeigen Select F
+            Dim xSchlagListeBetrieb = From S In DModell.Grunddaten.Schlaege.SchlagListe.Values Where S.Erntejahr = DModell.AktuellesJahr AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Anzeigen AndAlso S.NutzNummer = 0
+            Dim xFlurstueckListe = From F In DModell.Grunddaten.Flurstuecke.FlurstuecksListe.Values Where F.Anzeigen Select F
 
             ' Sorting by district number first keeps each district's parcels adjacent, which the
             ' header check below relies on.

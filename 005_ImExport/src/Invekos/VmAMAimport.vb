@@ -80,7 +80,7 @@ Public Class VmAMAimport
                             Case "feldstueck nummer", "grundstuecksanteile feldstueck nummer"
                                 SI = New SchlagImport
                                 SchlagListe.Add(SI)
-                                Schlag = New Grunddaten.Schlaege.Schlag(Grunddaten.Schlaege)
+                                Schlag = New Grunddaten.Schlaege.Schlag(DModell.Grunddaten.Schlaege)
                                 SI.Schlag = Schlag
                                 SI.Schlag.CreateNewId()
                                 SI.Schlag.SchlagNr = reader.Value
@@ -127,7 +127,7 @@ Public Class VmAMAimport
                                 ' example field 12 with sub-plot 3 gives 123.
                                 If reader.Value > 1 Then
                                     Dim shad As New SchlagImport
-                                    shad.Schlag = New Grunddaten.Schlaege.Schlag(Grunddaten.Schlaege)
+                                    shad.Schlag = New Grunddaten.Schlaege.Schlag(DModell.Grunddaten.Schlaege)
                                     shad.Schlag.CreateNewId()
                                     shad.Schlag.SchlagNr = Schlag.SchlagNr * 10 + reader.Value
                                     shad.Schlag.Name = BetrName
@@ -190,15 +190,15 @@ Public Class VmAMAimport
             For Each SI In SchlagListe
                 Dim Sc As Grunddaten.Schlaege.Schlag = SI.Schlag
                 Sc.Ertrag = 0
-                Sc.Humusgehalt = AktuelleSettings.HumusAckerland
-                Sc.Durchwurzelungstiefe = AktuelleSettings.Durchwurzelungstiefe
+                Sc.Humusgehalt = DModell.AktuelleSettings.HumusAckerland
+                Sc.Durchwurzelungstiefe = DModell.AktuelleSettings.Durchwurzelungstiefe
                 Sc.Bodenwertzahl = 45
-                Sc.Bodenart = Stammdaten.Bodenart.GetElement("sL")
+                Sc.Bodenart = DModell.Stammdaten.Bodenart.GetElement("sL")
                 Sc.Erntejahr = Jahr
-                Sc.Betrieb = AktuellerBetrieb
+                Sc.Betrieb = DModell.AktuellerBetrieb
 
                 Sc.Hauptkultur = GetKultur(SI.Kultur)
-                Sc.Betrieb = AktuellerBetrieb
+                Sc.Betrieb = DModell.AktuellerBetrieb
 
                 ' Unknown crop codes give Nothing here. Those fields fall back to Weide for the
                 ' main crop and both previous crops.
@@ -208,7 +208,7 @@ Public Class VmAMAimport
 
                         ' Grassland crops use the grassland humus default instead of the arable
                         ' one set above.
-                        If .Kulturgruppe.KulturKategorie.Key = "G" Then Sc.Humusgehalt = AktuelleSettings.HumusGruenland
+                        If .Kulturgruppe.KulturKategorie.Key = "G" Then Sc.Humusgehalt = DModell.AktuelleSettings.HumusGruenland
 
                         ' A permanent crop is its own previous crop. Any other crop gets Weide.
                         If .Dauerkultur Then
@@ -233,7 +233,7 @@ Public Class VmAMAimport
                     Dim FS As GrundDaten.Flurstuecke.Flurstueck = GrundDaten.Flurstuecke.FlurstuecksListe.Values.Where(Function(F) F.FlurstuecksNr = KI.Nummer AndAlso F.UnterNr = KI.UnterNr AndAlso F.Gemarkung Is GetGemeinde(KI.Gemarkung)).FirstOrDefault
 
                     If FS Is Nothing Then
-                        FS = New GrundDaten.Flurstuecke.Flurstueck(GrundDaten.Flurstuecke)
+                        FS = New GrundDaten.Flurstuecke.Flurstueck(DModell.Grunddaten.Flurstuecke)
                         FS.CreateNewId()
                         FS.Gemarkung = GetGemeinde(KI.Gemarkung)
                         FS.Name = "FS " & KI.FSNummer
@@ -257,7 +257,7 @@ Public Class VmAMAimport
 
 
                     'Jetzt Flurstücke zuordnen
-                    Dim SFZ As New GrundDaten.SchlagFlurstueckeZuOrdnungen.SchlagFlurstueckZuordnung(GrundDaten.SchlagFlurstueckZuordnung)
+                    Dim SFZ As New GrundDaten.SchlagFlurstueckeZuOrdnungen.SchlagFlurstueckZuordnung(DModell.Grunddaten.SchlagFlurstueckZuordnung)
                     SFZ.CreateNewId()
                     SFZ.Schlag = Sc
                     SFZ.Flaeche = KI.Fläche
@@ -287,7 +287,7 @@ Public Class VmAMAimport
         If GemListe.ContainsKey(Nummer) = False Then
             ' Liste enthält die Gemarkung nicht
 
-            Dim Gem As New GrundDaten.Gemarkungen.Gemarkung(GrundDaten.Gemarkungen)
+            Dim Gem As New GrundDaten.Gemarkungen.Gemarkung(DModell.Grunddaten.Gemarkungen)
 
             Gem.GemarkungsNr = Nummer
             Gem.Name = "Gemeinde " & Nummer
@@ -334,7 +334,7 @@ Public Class VmAMAimport
                 Return Nothing
         End Select
 
-        Return Grunddaten.Kulturen.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Kulturen, HNR))
+        Return DModell.Grunddaten.Kulturen.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Kulturen, HNR))
 
     End Function
 

@@ -78,7 +78,7 @@ Public Class SmartSprayClient
                 End If
                 Return SmSpray
             Catch ex As Exception
-                FehlerWindow(ex, "ImExport -> SmartSprayClient -> SmartSpray", 6, False, Nothing)
+                Datenmodel.Print.FehlerWindow(ex, "ImExport -> SmartSprayClient -> SmartSpray", 6, False, Nothing)
                 Return Nothing
             End Try
         End Get
@@ -114,7 +114,7 @@ Public Class SmartSprayClient
             End If
 
         Catch ex As Exception
-            FehlerWindow(ex, "ImExport -> SmartSprayClient -> WriteFahrerDaten", 7, False, Nothing)
+            Datenmodel.Print.FehlerWindow(ex, "ImExport -> SmartSprayClient -> WriteFahrerDaten", 7, False, Nothing)
         Finally
 
         End Try
@@ -491,7 +491,7 @@ Public Class SmartSprayClient
                 _BetriebID = Guid.Parse(TeilStringg)
 
             Catch ex As Exception
-                FehlerWindow(ex, "ImExport -> SmartSprayClient -> GetAccessToken", 5, False, Nothing)
+                Datenmodel.Print.FehlerWindow(ex, "ImExport -> SmartSprayClient -> GetAccessToken", 5, False, Nothing)
             End Try
             '*** BetriebID ermitteln ***
 
@@ -504,7 +504,7 @@ Public Class SmartSprayClient
                 MsgBox("Zugangsdaten zu Smartspray sind ungültig!", vbOKOnly + vbInformation, "ProFlura - Smartspray")
                 Return ""
             Else
-                FehlerWindow(ex, "ImExport -> SmartSprayClient -> GetAccessToken", 4, False, Nothing)
+                Datenmodel.Print.FehlerWindow(ex, "ImExport -> SmartSprayClient -> GetAccessToken", 4, False, Nothing)
                 Return ex.ToString
             End If
         End Try

@@ -170,7 +170,7 @@ Public Class PSErweitern
             OnPropertyChanged("ButtonText")
             Resultat = True
         Catch ex As Exception
-            FehlerWindow(ex)
+            Datenmodel.Print.FehlerWindow(ex)
         End Try
     End Sub
 

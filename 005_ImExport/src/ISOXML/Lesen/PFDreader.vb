@@ -127,10 +127,10 @@ Namespace ISOXML.Lesen
                                 ' so type 2 becomes 102; guidance points keep the raw type.
                                 xPF.PunktTyp = CType(aa + 100, GeoDetailTyp)
                                 ' CInt rounds the coordinates to whole numbers.
-                                xPF.Punkt = New Drawing.Point(CInt(x), CInt(y))
+                                xPF.Punkt = New System.Drawing.Point(CInt(x), CInt(y))
                                 xPFDinfo.PNTS.Add(xPF)
                             ElseIf Pfad = "-PFD-GGP-GPN-LSG" Then
-                                xGPN.PunktListe.Add(New PFDinfo.PNT With {.PunktTyp = CType(aa, GeoDetailTyp), .Punkt = New Drawing.Point(CInt(x), CInt(y))})
+                                xGPN.PunktListe.Add(New PFDinfo.PNT With {.PunktTyp = CType(aa, GeoDetailTyp), .Punkt = New System.Drawing.Point(CInt(x), CInt(y))})
                             Else
                                 Datenmodel.Print.Log("PFDreader -> unbekannter Pfad " & Pfad)
                             End If

@@ -746,8 +746,8 @@ Namespace ISOXML.Lesen
                 Dim MaKombi As Datenmodel.GrundDaten.MaschinenKombinationen.MaschinenKombi
                 MaKombi = TryCast(item, Datenmodel.GrundDaten.MaschinenKombinationen.MaschinenKombi)
                 If MaKombi IsNot Nothing AndAlso MaKombi.Anzeigen Then
-                    For Each ms In MaKombi.MaschinenEinsatzListe
-                        If RelevanteMaschinen.Contains(ms.Maschine) Then
+                    For Each MaEinsatz In MaKombi.MaschinenEinsatzListe
+                        If RelevanteMaschinen.Contains(MaEinsatz.Maschine) Then
                             Return True
                         End If
                     Next
