@@ -1,4 +1,4 @@
-﻿Imports ImExport.ISOXML.Element
+Imports ImExport.ISOXML.Element
 Imports ImExport.ISOXML.Lesen.TLGinfo
 Imports ImExport.ISOXML.NodeTrees
 
