@@ -97,6 +97,7 @@ Namespace Bodenproben
             ''' Values are set explicitly, so adding a new type does not shift the numbers of
             ''' existing ones.
             ''' </summary>
+            Keine = 0
             Name = 1
             Nummer = 2
             Datum = 3

@@ -94,6 +94,13 @@ Namespace Bodenproben
         Private Sub Speichern_0() Implements IBodenProbenErgebnis.Speichern
             Speichern()
         End Sub
+        ''' <summary>
+        ''' Shows the recognised results for checking; True when the user takes them.
+        ''' </summary>
+        Private Function Show_0() As Boolean Implements IBodenProbenErgebnis.Show
+            Dim F As New fwpProbenImport With {.DataContext = Me}
+            Return F.ShowDialog = True
+        End Function
         Public Property ProbenDatum As Date?
 
         Public ReadOnly Property [Error] As String Implements IDataErrorInfo.Error
