@@ -14,6 +14,10 @@ Imports System.Web
 Namespace LiviningLogic
     Public Class MoPadFuehrung
         Inherits ViewModelMaster
+        ''' <summary>
+        ''' Base address of the device's web service: app setting "MoPadUrl", else the device's fixed address.
+        ''' </summary>
+        Public Shared Property BasisUrl As String = If(System.Configuration.ConfigurationManager.AppSettings("MoPadUrl"), "http://203.0.113.10:8081/GeoData/web/")
         Private _AKey As String
 
         Private LastCall As Date
@@ -57,7 +61,7 @@ Namespace LiviningLogic
                 Dim M As New NameValueCollection
                 M.Clear()
                 M.Add("polygons", MyJson)
-                Dim AH = WRequest("http://203.0.113.10:8081/GeoData/web/einsatzplan.htm", "POST", M)
+                Dim AH = WRequest(BasisUrl & "einsatzplan.htm", "POST", M)
                 Dim sP() As String = AH.Split(" "c)
                 If sP(0).ToLower = "ok" Then
                     MsgBox("Daten erfolgreich übertragen!")
@@ -76,7 +80,7 @@ Namespace LiviningLogic
             Try
                 Dim M As New NameValueCollection
                 M.Clear()
-                Dim AH = WRequest("http://203.0.113.10:8081/GeoData/web/registerDevice.htm?gids=" & Device, "POST", M)
+                Dim AH = WRequest(BasisUrl & "registerDevice.htm?gids=" & Device, "POST", M)
                 Return AH
             Catch ex As Exception
                 Datenmodel.Print.FehlerWindow(ex, "ImExport -> MoPadFuehrung -> RegistSend", 52, False, Nothing)
@@ -88,7 +92,7 @@ Namespace LiviningLogic
             Try
                 Dim M As New NameValueCollection
                 M.Clear()
-                Dim AH = WRequest("http://203.0.113.10:8081/GeoData/web/registerDevice.htm?gids=" & Device & "&service=PROFLURA", "POST", M)
+                Dim AH = WRequest(BasisUrl & "registerDevice.htm?gids=" & Device & "&service=PROFLURA", "POST", M)
                 Return AH
             Catch ex As Exception
                 Datenmodel.Print.FehlerWindow(ex, "ImExport -> MoPadFuehrung -> Registget", 54, False, Nothing)
@@ -100,7 +104,7 @@ Namespace LiviningLogic
             Try
                 Dim M As New NameValueCollection
                 M.Clear()
-                Dim AH = WRequest("http://203.0.113.10:8081/GeoData/web/dbService.htm?pName=IS_REGISTERED&gid=" & Device & "&access_key_gps=" & Key & "&service=PROFLURA", "POST", M)
+                Dim AH = WRequest(BasisUrl & "dbService.htm?pName=IS_REGISTERED&gid=" & Device & "&access_key_gps=" & Key & "&service=PROFLURA", "POST", M)
                 Return CInt(AH)
             Catch ex As Exception
                 Datenmodel.Print.FehlerWindow(ex, "ImExport -> MoPadFuehrung -> CheckKeyAllowget", 55, False, Nothing)
@@ -112,7 +116,7 @@ Namespace LiviningLogic
             Try
                 Dim M As New NameValueCollection
                 M.Clear()
-                Dim AH = WRequest("http://203.0.113.10:8081/GeoData/web/dbService.htm?pName=IS_REGISTERED&gid=" & Device & "&access_key=" & Key, "POST", M)
+                Dim AH = WRequest(BasisUrl & "dbService.htm?pName=IS_REGISTERED&gid=" & Device & "&access_key=" & Key, "POST", M)
                 Return CInt(AH)
             Catch ex As Exception
                 Datenmodel.Print.FehlerWindow(ex, "ImExport -> MoPadFuehrung -> CheckAllowSend", 56, False, Nothing)
@@ -126,7 +130,7 @@ Namespace LiviningLogic
             Try
                 Dim M As New NameValueCollection
                 M.Clear()
-                AH = WRequest("http://203.0.113.10:8081/GeoData/web/dbService.htm?pName=IS_REGISTERED&gid=" & Device & "&access_key_gps=" & GetKey & "&service=PROFLURA&access_key=" & SendKey, "POST", M)
+                AH = WRequest(BasisUrl & "dbService.htm?pName=IS_REGISTERED&gid=" & Device & "&access_key_gps=" & GetKey & "&service=PROFLURA&access_key=" & SendKey, "POST", M)
 
                 If Not String.IsNullOrEmpty(AH) Then Return CInt(AH)
 
@@ -180,7 +184,7 @@ Namespace LiviningLogic
             Dim M As New NameValueCollection
             M.Clear()
             M.Add("files", P)
-            Dim Ziel As String = "http://203.0.113.10:8081/GeoData/web/comlinkDataDone.htm?service=" & ServiceName()
+            Dim Ziel As String = BasisUrl & "comlinkDataDone.htm?service=" & ServiceName()
             If AccessKey <> "" Then Ziel &= "&accesskey=" & AccessKey
             Dim AH = WRequest(Ziel, "POST", M)
             Return AH
@@ -197,7 +201,7 @@ Namespace LiviningLogic
         Public Function DatenAbrufen(Device As Terminal, AccessKey As String, LastDate As Date) As String
             Dim M As New NameValueCollection
             M.Clear()
-            Dim Ziel As String = "http://203.0.113.10:8081/GeoData/web/comlinkData.htm?gids=" & Trim(Device.Kennung) & "&type=reduce&service=" & ServiceName() & "&max=50&von=" & LastDate.ToString("dd.MM.yyyy HH:mm:ss")
+            Dim Ziel As String = BasisUrl & "comlinkData.htm?gids=" & Trim(Device.Kennung) & "&type=reduce&service=" & ServiceName() & "&max=50&von=" & LastDate.ToString("dd.MM.yyyy HH:mm:ss")
             If Not String.IsNullOrWhiteSpace(AccessKey) Then Ziel &= "&accesskey=" & AccessKey
             If ForceVon Then Ziel &= "&forcevon=true"
             Return WRequest(Ziel, "POST", M)
