@@ -1,0 +1,68 @@
+Imports Datenmodel
+
+''' <summary>
+''' Client of the data-exchange portal (ucFADEclient): the connection made by onboarding
+''' (FADE.FADEeinrichten), the files received, which are read as task data, and log-out.
+''' The portal's address is the one Datenmodel.Stuff.Http uses for it.
+''' </summary>
+Public Class AgriRouterClient
+    Inherits ViewModelMaster
+
+    ''' <summary>Connection data of the onboarding; Nothing while not connected.</summary>
+    Public Property Verbindung As FADEdata
+    Public Property Eingang As New FADE.DateiInfo
+
+    Public Function GetControl() As ucFADEclient
+        If Verbindung Is Nothing Then
+            Dim Einrichten As New FADE.FADEeinrichten With {.Client = Me}
+            Einrichten.ShowEinrichten()
+        End If
+        Return New ucFADEclient With {.DataContext = Me}
+    End Function
+
+    ''' <summary>A received task-data file is read and booked by the ISOXML import.</summary>
+    Public Sub OnVerarbeiten(param As Object)
+        Dim Datei = TryCast(param, FADE.DateiItem)
+        If Datei Is Nothing Then Exit Sub
+        Dim Analyse As New ISOXML.Lesen.TaskDataAnalyse With {.TaskDataPfad = Datei.Name}
+        Analyse.ShowAuslesen()
+        Datei.Status = FADE.DateiStatus.Verarbeitet
+        OnPropertyChanged("Eingang")
+    End Sub
+
+    Public Sub OnLogOut()
+        Verbindung = Nothing
+        Eingang.DateiListe.Clear()
+        OnPropertyChanged("Verbindung")
+        OnPropertyChanged("Eingang")
+    End Sub
+End Class
+
+Namespace FADE
+    ''' <summary>
+    ''' Onboarding at the data-exchange portal (fwpConnectToFADE): the registration code is sent,
+    ''' the portal answers with the connection data (key, certificate, address).
+    ''' </summary>
+    Public Class FADEeinrichten
+        Inherits ViewModelMaster
+
+        Public Property Client As AgriRouterClient
+        Public Property RegistrierungsCode As String
+        Public Property Fehler As String
+
+        Public Function ShowEinrichten() As Boolean
+            Dim F As New fwpConnectToFADE With {.DataContext = Me}
+            Return F.ShowDialog = True
+        End Function
+
+        Public Sub OnOnbording()
+            Dim Antwort = Stuff.Http.xWwwFormHttpAgriRouter("onboard", New Datenmodel.Dictionary(Of String, String) From {{"registrationCode", RegistrierungsCode}})
+            If Antwort.status = Stuff.HttpStatus.ok AndAlso Not String.IsNullOrEmpty(Antwort.data) Then
+                Client.Verbindung = Newtonsoft.Json.JsonConvert.DeserializeObject(Of FADEdata)(Antwort.data)
+            Else
+                Fehler = Antwort.message
+                OnPropertyChanged("Fehler")
+            End If
+        End Sub
+    End Class
+End Namespace
