@@ -12,7 +12,7 @@ Public Class AgriRouterClient
     Public Property Verbindung As FADEdata
     Public Property Eingang As New FADE.DateiInfo
 
-    Public Function GetControl() As ucFADEclient
+    Public Function GetControl() As System.Windows.Controls.UserControl
         If Verbindung Is Nothing Then
             Dim Einrichten As New FADE.FADEeinrichten With {.Client = Me}
             Einrichten.ShowEinrichten()

@@ -1,4 +1,3 @@
-Imports ImExport.Bodenproben.IBodenProbenErgebnis
 Imports System.Windows.Forms
 Namespace Bodenproben
 ''' <summary>

@@ -30,7 +30,7 @@ Namespace ExportExcel
 
         Public Sub Wochenmeldung()
             MeldungsView.Clear()
-            Dim Sätze = DModell.Grunddaten.Saetze.SatzListe.Values.Where(Function(S) S.Schlag IsNot Nothing AndAlso S.Schlag.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Schlag.Erntejahr = DModell.AktuellesJahr)
+            Dim Sätze = DModell.Grunddaten.SatzDaten.SatzListe.Values.Where(Function(S) S.Schlag IsNot Nothing AndAlso S.Schlag.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Schlag.Erntejahr = DModell.AktuellesJahr)
             For Each S In Sätze
                 If Not AllesMelden AndAlso If(S.Version, Date.MinValue) < Now.AddDays(-7) Then Continue For
                 Dim D As New MeldeDetail With {.QS = S.QSNummer, .Parzelle = S.Schlag.Name, .Satznummer = S.SatzCode, .Kultur = S.Kultur?.Name,

@@ -170,7 +170,7 @@ Public Class PSErweitern
             OnPropertyChanged("ButtonText")
             Resultat = True
         Catch ex As Exception
-            Datenmodel.Print.FehlerWindow(ex)
+            Datenmodel.Print.FehlerWindow(ex, "ImExport -> PSErweitern -> Einpflegen", 0)
         End Try
     End Sub
 
