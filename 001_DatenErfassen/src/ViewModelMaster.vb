@@ -24,7 +24,7 @@ Partial Public Class ViewModelMaster
             If _DModell Is Nothing Then
                 _DModell = Daten.Instance(Mandanten)
                 ' Logged only once, when the model is first fetched.
-                If _DModell.LogErweitert Then _DModell.OnPrint($"ViewModellmaster -> New {ToString()}", Daten.MsgTyps.Proto)
+                If _DModell.LogErweitert Then _DModell.OnPrint($"ViewModellmaster -> New {ToString()}", Daten.MsgTyps.LogLokal)
             End If
             Return _DModell
         End Get
