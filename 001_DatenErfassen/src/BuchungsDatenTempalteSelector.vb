@@ -17,28 +17,28 @@ Public Class BuchungsDatenTempalteSelector
             ' Each key must exist as a resource reachable from the container, since FindResource
             ' throws when the key is not found.
             Select Case BM.Sammelbuchung.Bereich
-                Case BuchungsBereich.Düngung
+                Case BuchungsBereich.Mechanisch
                     CName = "MMTemplate"
                 Case BuchungsBereich.Ernte
                     CName = "ERTemplate"
-                Case BuchungsBereich.Spritzung
+                Case BuchungsBereich.Pflanzenschutz
                     CName = "PSTemplate"
-                Case BuchungsBereich.Nmin
+                Case BuchungsBereich.NminWert
                     CName = "NminTemplate"
 
-                Case BuchungsBereich.Waschdatum
+                Case BuchungsBereich.Wirtschaftsdünger
                     CName = "WDTemplate"
                 Case BuchungsBereich.Weide
                     CName = "WeideTemplate"
-                Case BuchungsBereich.Grasuntersaat
+                Case BuchungsBereich.Kontrolle
                     CName = "KOTemplate"
-                Case BuchungsBereich.BeratBesuch
+                Case BuchungsBereich.Beratung
                     CName = "BeratTemplate"
-                Case BuchungsBereich.Sonstige
+                Case BuchungsBereich.SonstigeKosten
                     CName = "SonstigeTemplate"
-                Case BuchungsBereich.AufDüngenLeer
+                Case BuchungsBereich.UndefiniertAD
                     CName = "ADleerTemplate"
-                Case BuchungsBereich.AufDüngenGLÖ
+                Case BuchungsBereich.ArtenReichtum
                     CName = "AGLTemplate"
                 ' Areas without their own template, including any added to BuchungsBereich later,
                 ' use NormalTemplate.

@@ -101,3 +101,11 @@ Public Enum NminModi
         MitWert
 
     End Enum
+
+''' <summary>
+''' Ids of the standard work operations (Arbeitsgang) that bookings preset.
+''' </summary>
+Public Enum Arbeitstaetigkeit
+    DüngerStreuen = 35
+    WasserBerechnung = 80
+End Enum

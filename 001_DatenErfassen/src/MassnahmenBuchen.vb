@@ -50,31 +50,31 @@ Public Class MassnahmenBuchen
     End Sub
     Public Function OnBuchungEdit(AltBuchung As Sammelbuchung, Optional Bereich As BuchungsBereich = Nothing, Optional SchlagListe As System.Collections.ObjectModel.ObservableCollection(Of Schlag) = Nothing, Optional StartKultur As Kultur = Nothing, Optional ZuordnungsListe As List(Of BuchungsZuordnung) = Nothing, Optional BDatum As Date? = Nothing, Optional NeuerSatz As VmNeuerSatz = Nothing) As Boolean
         If AltBuchung IsNot Nothing Then
-            ' Bookings that are Übernommen, Getrackt, Vorbelegt or Plan are released first. If a
-            ' tracking run is attached, the booking can only be released once that run has
-            ' finished.
-            If Not (AltBuchung.Status <> BuchungsStatus.Übernommen AndAlso AltBuchung.Status <> BuchungsStatus.Getrackt AndAlso AltBuchung.Status <> BuchungsStatus.Vorbelegt) OrElse AltBuchung.Status = BuchungsStatus.Plan Then
+            ' Proposals from task data, auto-documentation or the data router and provisional
+            ' employee bookings are released (booked) first. If a tracking run is attached, the
+            ' booking can only be released once that run has finished.
+            If Not (AltBuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagTaskdata AndAlso AltBuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku AndAlso AltBuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAgriRouter) OrElse AltBuchung.Status = Datenmodel.Buchen.BuchungsStatus.MitarbeiterVorlaeufig Then
                 If AltBuchung.TrackingSequenz IsNot Nothing Then
                     If AltBuchung.TrackingSequenz.abgeschlossen = False Then
                         MsgBox("Das Tracking für diese Buchung ist noch nicht abgeschlossen." & vbCrLf & vbCrLf & "Deshalb kann die Buchung noch nicht bearbeitet / finalisiert werden.", MsgBoxStyle.Critical, "DorreTec")
                         Return False
                     Else
-                        AltBuchung.Status = BuchungsStatus.Freigegeben
+                        AltBuchung.Status = Datenmodel.Buchen.BuchungsStatus.Gebucht
 
                     End If
                 Else
-                    AltBuchung.Status = BuchungsStatus.Freigegeben
+                    AltBuchung.Status = Datenmodel.Buchen.BuchungsStatus.Gebucht
                 End If
-            ElseIf AltBuchung.Status = BuchungsStatus.Freigegeben AndAlso AltBuchung.Bereich = Nothing Then
+            ElseIf AltBuchung.Status = Datenmodel.Buchen.BuchungsStatus.Gebucht AndAlso AltBuchung.Bereich = Nothing Then
                 Dim fwpbereich As New fwpDokBereich
                 If fwpbereich.ShowDialog = True Then
                     AltBuchung.Bereich = fwpbereich.Befehl
-                    AltBuchung.Status = BuchungsStatus.inBearbeitung
+                    AltBuchung.Status = Datenmodel.Buchen.BuchungsStatus.Gebucht
                 Else
                     Return False
                 End If
-            ElseIf Not (AltBuchung.Status <> BuchungsStatus.Freigegeben AndAlso AltBuchung.Status <> BuchungsStatus.Abgeschlossen) OrElse AltBuchung.Status = BuchungsStatus.Prüfung Then
-                AltBuchung.Status = BuchungsStatus.inBearbeitung
+            ElseIf Not (AltBuchung.Status <> Datenmodel.Buchen.BuchungsStatus.Gebucht AndAlso AltBuchung.Status <> Datenmodel.Buchen.BuchungsStatus.Gebucht) OrElse AltBuchung.Status = Datenmodel.Buchen.BuchungsStatus.Gebucht Then
+                AltBuchung.Status = Datenmodel.Buchen.BuchungsStatus.Gebucht
             End If
         End If
 
@@ -100,7 +100,7 @@ Public Class MassnahmenBuchen
             xBuchung = New VMBuchen(Auftrag) With {.IstMultibetieb = DModell.ProgrammConfig.Mutibetrieb, .Bereich = Bereich, .BuchungBereich = Bereich, .Jahr = Jahr}
             ' For harvest with ShowLetztmals, fields with the latest BestellBeginn come first,
             ' then they are ordered by field number.
-            If Bereich = BuchungsBereich.Ernte AndAlso DModell.AktuelleSettings.ShowLetztmals = True Then
+            If Bereich = BuchungsBereich.Wassergabe AndAlso DModell.AktuelleSettings.ShowLetztmals = True Then
                 xBuchung.SchlagView.SortDescriptions.Clear()
                 xBuchung.SchlagView.SortDescriptions.Add(New ComponentModel.SortDescription("Daten.BestellBeginn", System.ComponentModel.ListSortDirection.Descending))
                 xBuchung.SchlagView.SortDescriptions.Add(New ComponentModel.SortDescription("Daten.SchlagNr", System.ComponentModel.ListSortDirection.Ascending))
@@ -112,7 +112,7 @@ Public Class MassnahmenBuchen
 
                 xBuchung.IstNeuBuchung = True
                 xBuchung.Daten = New Sammelbuchung(DModell.Buchungen.Sammelbuchungen, Bereich)
-                xBuchung.Daten.BuchungsHerkunft = Buchungsherkuenfte.Ruht
+                xBuchung.Daten.BuchungsHerkunft = Buchungsherkuenfte.Loakale
 
                 If NeuerSatz IsNot Nothing Then
                     NeuerSatz.Parent = xBuchung
@@ -131,7 +131,7 @@ Public Class MassnahmenBuchen
                 ' Mode values above 2 are stored with an offset of 20, so 21 becomes mode 1. Crop
                 ' protection and the multi-nutrient areas always use mode 2 in that case.
                 If DModell.AktuelleSettings.BuchungsModus > 2 Then
-                    If Bereich = BuchungsBereich.Pflanzenschutz OrElse Bereich = BuchungsBereich.MDmulti OrElse Bereich = BuchungsBereich.WDmulti Then
+                    If Bereich = BuchungsBereich.Pflanzenschutz OrElse Bereich = BuchungsBereich.Mineraldüngung OrElse Bereich = BuchungsBereich.Wirtschaftsdünger Then
                         xBuchung.AktuellerModus = 2
                     Else
                         xBuchung.AktuellerModus = DModell.AktuelleSettings.BuchungsModus - 20
@@ -139,7 +139,7 @@ Public Class MassnahmenBuchen
 
                 Else
                     ' These areas have no field selection mode and always use mode 0.
-                    If Bereich = BuchungsBereich.Grunddaten OrElse Bereich = BuchungsBereich.Sonstiges OrElse Bereich = BuchungsBereich.NMin OrElse Bereich = BuchungsBereich.Kundendaten Then
+                    If Bereich = BuchungsBereich.Weide OrElse Bereich = BuchungsBereich.SonstigeKosten OrElse Bereich = BuchungsBereich.NminWert OrElse Bereich = BuchungsBereich.Kontrolle Then
                         xBuchung.AktuellerModus = 0
                     Else
                         xBuchung.AktuellerModus = DModell.AktuelleSettings.BuchungsModus
@@ -161,7 +161,7 @@ Public Class MassnahmenBuchen
                                 If NKW.KulturGruppe.IstContainer = False Then
                                     xBuchung.AktuelleKultur = NKW
                                 Else
-                                    If Bereich = BuchungsBereich.Allgemein1 OrElse Bereich = BuchungsBereich.MDmulti OrElse Bereich = BuchungsBereich.WDmulti Then xBuchung.AktuelleKultur = NKW
+                                    If Bereich = BuchungsBereich.Mechanisch OrElse Bereich = BuchungsBereich.Mineraldüngung OrElse Bereich = BuchungsBereich.Wirtschaftsdünger Then xBuchung.AktuelleKultur = NKW
                                 End If
 
                             Else
@@ -288,7 +288,7 @@ Public Class MassnahmenBuchen
                 If Auftrag IsNot Nothing Then
                     xBuchung.IstNeuBuchung = True
                 End If
-                If Bereich = BuchungsBereich.BeMittel Then
+                If Bereich = BuchungsBereich.Bestellung Then
                     Dim xBE As BEDetail = Nothing
                     For Each D In xBuchung.Daten.Details
                         If TypeOf D Is BEDetail Then xBE = D
@@ -411,17 +411,17 @@ Public Class MassnahmenBuchen
             End If
 
             Select Case Bereich
-                Case BuchungsBereich.Allgemein1 : xUC = New ucMM
-                Case BuchungsBereich.BeMittel : xUC = New ucBEv2
+                Case BuchungsBereich.Mechanisch : xUC = New ucMM
+                Case BuchungsBereich.Bestellung : xUC = New ucBEv2
                 Case BuchungsBereich.Pflanzenschutz : xUC = New ucPS
-                Case BuchungsBereich.MDmulti : xUC = New ucMD
-                Case BuchungsBereich.WDmulti : xUC = New ucWD
-                Case BuchungsBereich.Ernte : xUC = New ucWA
-                Case BuchungsBereich.BeGeraet : xUC = New ucKO
-                Case BuchungsBereich.Vorernte : xUC = New ucERcontainer
+                Case BuchungsBereich.Mineraldüngung : xUC = New ucMD
+                Case BuchungsBereich.Wirtschaftsdünger : xUC = New ucWD
+                Case BuchungsBereich.Wassergabe : xUC = New ucWA
+                Case BuchungsBereich.Kontrolle : xUC = New ucKO
+                Case BuchungsBereich.Ernte : xUC = New ucERcontainer
                 ' NMin and Sonstiges use the short base-data header.
-                Case BuchungsBereich.NMin : xUC = New ucNmin() : Kopf = True
-                Case BuchungsBereich.Sonstiges : xUC = New ucSonstige() : Kopf = True
+                Case BuchungsBereich.NminWert : xUC = New ucNmin() : Kopf = True
+                Case BuchungsBereich.SonstigeKosten : xUC = New ucSonstige() : Kopf = True
             End Select
             fwpErfassung.panDetail.Children.Add(xUC)
             If Kopf Then
@@ -536,7 +536,7 @@ Public Class MassnahmenBuchen
                     Next
                 End If
 
-                If Bereich = BuchungsBereich.BeMittel Then
+                If Bereich = BuchungsBereich.Bestellung Then
                     Dim xBE As BEDetail = Nothing
 
                     For Each D In xBuchung.Daten.Details
@@ -558,7 +558,7 @@ Public Class MassnahmenBuchen
                             End If
                         Next
                     End If
-                ElseIf Bereich = BuchungsBereich.Vorernte Then
+                ElseIf Bereich = BuchungsBereich.Ernte Then
                     If DModell.AktuelleSettings.VorernteDokumentation Then
                         Dim xer As vmER = TryCast(xBuchung.Detail, vmER)
                         If xer IsNot Nothing Then
@@ -577,9 +577,9 @@ Public Class MassnahmenBuchen
                     End If
                 End If
 
-                ' An order still inBestellung is treated as in progress once saved.
-                If xBuchung.Daten.Status = BuchungsStatus.inBestellung Then _
-                        xBuchung.Daten.Status = BuchungsStatus.inBearbeitung
+                ' A booking whose auto-documented order is still running is booked once saved.
+                If xBuchung.Daten.Status = Datenmodel.Buchen.BuchungsStatus.VorschlagAutodokuAuftragLaeuft Then _
+                        xBuchung.Daten.Status = Datenmodel.Buchen.BuchungsStatus.Gebucht
 
                 ' Helper wages above 1 become the new default in the settings.
                 If xBuchung.ZeigeHelferstunden AndAlso xBuchung.Daten.HelferLohn > 1 Then
@@ -590,10 +590,10 @@ Public Class MassnahmenBuchen
                 ' A status change made in the dialog splits the order. Only the assignments ticked
                 ' in the dialog move into a new linked booking, and the rest stay in AltBuchung.
                 ' StatusBeiEditBeginn 0 skips the split. The edited booking then gets Status 1 if
-                ' it became Bestellt, otherwise 0 with its Name cleared.
+                ' it became an order (mode 21), otherwise 0 with its Name cleared.
                 If xBuchung.StatusBeiEditBeginn > 0 AndAlso xBuchung.StatusBeiEditBeginn <> xBuchung.Daten.Status Then
                     Dim ObStatus As Integer = 0
-                    If xBuchung.Daten.Status = BuchungsStatus.Bestellt Then ObStatus = 1 Else xBuchung.Daten.Name = Nothing
+                    If xBuchung.ZeigeAuftragName Then ObStatus = 1 Else xBuchung.Daten.Name = Nothing
 
                     xBuchung.Daten.Status = ObStatus
                     Dim rest As New List(Of BuchungsZuordnung)
@@ -698,16 +698,16 @@ Public Class MassnahmenBuchen
                     xBuchung.Daten.Speichern(True, True, Nothing)
                 End If
                 ' An order goes to the terminal only if it is new, the setting is on, its status
-                ' is Offen and a device other than "keine" is chosen.
-                If xBuchung.IstNeuBuchung AndAlso DModell.AktuelleSettings.AuftragAnTerminal AndAlso xBuchung.Daten.Status = BuchungsStatus.Offen AndAlso xBuchung.AktuellesDevice.Kennung <> "keine" Then
+                ' is Auftrag and a device other than "keine" is chosen.
+                If xBuchung.IstNeuBuchung AndAlso DModell.AktuelleSettings.AuftragAnTerminal AndAlso xBuchung.Daten.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag AndAlso xBuchung.AktuellesDevice.Kennung <> "keine" Then
                     ' Assigning a new instance to the WithEvents field moves the Handles binding
                     ' to it, so SendToAgrirouter from this writer is still forwarded.
                     _Taskwriter = New TaskWriter
                     _Taskwriter.AuftragToTask(xBuchung.Daten, xBuchung.AktuellesDevice, DModell.AktuelleSettings.ISOXMLVersion, False)
                 End If
-                If Auftrag IsNot Nothing AndAlso xBuchung.Daten.Status = BuchungsStatus.Offen Then
+                If Auftrag IsNot Nothing AndAlso xBuchung.Daten.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag Then
                     ' This only applies to orders built from imported task data.
-                    If xBuchung.AktuellesDevice.GeraeteTyp = GeraeteTypen.USB Then
+                    If xBuchung.AktuellesDevice.GeraeteTyp = GeraeteTypen.USBstick Then
 
                         Dim diaFol As New FolderBrowserDialog
                         If diaFol.ShowDialog = DialogResult.OK Then
@@ -723,7 +723,7 @@ Public Class MassnahmenBuchen
                 End If
                 ' The spray job gets one entry for each ticked set on each field, together with
                 ' its spray programme. An empty job is not sent.
-                If DModell.ProgrammConfig.SmartSpray AndAlso xBuchung.Daten.Status = BuchungsStatus.Offen AndAlso xBuchung.Bereich = BuchungsBereich.Pflanzenschutz Then
+                If DModell.ProgrammConfig.SmartSpray AndAlso xBuchung.Daten.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag AndAlso xBuchung.Bereich = BuchungsBereich.Pflanzenschutz Then
                     Dim xPS As vmPS = TryCast(xBuchung.Detail, vmPS)
 
                     If xPS IsNot Nothing AndAlso xPS.ZeigeProgramm = True Then
@@ -748,9 +748,8 @@ Public Class MassnahmenBuchen
                 ' xBuchung.Daten and AktuelleKultur after this returns.
                 xUC = Nothing
                 fwpErfassung = Nothing
-                ' An imported task file is reported as booked only once the booking has left
-                ' inBearbeitung.
-                If xBuchung.Daten.IsoXmlBuchungsInfo IsNot Nothing AndAlso xBuchung.Daten.Status <> BuchungsStatus.inBearbeitung Then
+                ' An imported task file is reported unless its booking was saved as booked.
+                If xBuchung.Daten.IsoXmlBuchungsInfo IsNot Nothing AndAlso xBuchung.Daten.Status <> Datenmodel.Buchen.BuchungsStatus.Gebucht Then
                     RaiseEvent IsoXMLGebucht(xBuchung.Daten.IsoXmlBuchungsInfo.DateiPfad)
                 End If
                 If xBuchung.AuftragAusdrucken = True Then
@@ -784,8 +783,8 @@ Public Class MassnahmenBuchen
         If fwp.ShowDialog = True Then
             Dim QueryList As New List(Of DatenBank.Query)
             For Each s As Sammelbuchung In SBuchungen
-                s.Status = BuchungsStatus.Abgeschlossen
-                s.IsoXmlBuchungsInfo.Status = IsoXmlBuchungsStatus.InBearbeitung
+                s.Status = Datenmodel.Buchen.BuchungsStatus.Gebucht
+                s.IsoXmlBuchungsInfo.Status = IsoXmlBuchungsStatus.Gebucht
                 QueryList.AddRange(s.Speichern(False, True, Nothing))
             Next
             DModell.Query(QueryList, False, False)
@@ -807,11 +806,11 @@ Public Class MassnahmenBuchen
         ReadXML(value.XML.DocumentElement)
         Dim S1 As New Sammelbuchung(DModell.Buchungen.Sammelbuchungen)
         S1.CreateNewId()
-        S1.Status = BuchungsStatus.Offen
+        S1.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag
 
         ' If either product is seed, the whole booking becomes a seed booking.
         If Auftrag.Bereich1 = 2 OrElse Auftrag.Bereich2 = 2 Then
-            S1.Bereich = BuchungsBereich.BeMittel
+            S1.Bereich = BuchungsBereich.Bestellung
         Else
             S1.Bereich = Auftrag.Bereich1
         End If
@@ -917,7 +916,7 @@ Public Class MassnahmenBuchen
             Next
             If Auftrag.Worker IsNot Nothing Then Auftrag.Worker.NameAttribute.Value = xBuchung.Daten.Mitarbeiter.Name
             If Auftrag.Kultur IsNot Nothing Then Auftrag.Kultur.NameAttribute.Value = xBuchung.AktuelleKultur.KulturGruppe.Name
-            If S1.Bereich = BuchungsBereich.BeMittel Then
+            If S1.Bereich = BuchungsBereich.Bestellung Then
                 For Each dt In xBuchung.Daten.Details
                     If TypeOf dt Is BEDetail Then
                         If Auftrag.Sorte IsNot Nothing Then Auftrag.Sorte.NameAttribute.Value = dt.Mittel.Name
@@ -949,7 +948,7 @@ Public Class MassnahmenBuchen
                 ElseIf Auftrag.Bereich2 = 3 Then
                     Auftrag.Produkt2.NameAttribute.Value = "Brühe"
                 End If
-            ElseIf S1.Bereich = BuchungsBereich.MDmulti Or S1.Bereich = BuchungsBereich.WDmulti Then
+            ElseIf S1.Bereich = BuchungsBereich.Mineraldüngung Or S1.Bereich = BuchungsBereich.Wirtschaftsdünger Then
                 ' For multi-nutrient bookings, the first detail's product names Produkt1.
                 Auftrag.Produkt1.NameAttribute.Value = xBuchung.Daten.Details(0).Mittel.Name
             End If
@@ -1065,19 +1064,19 @@ Public Class MassnahmenBuchen
                         If B2 = "Cropprotection" Then
                             xBereich = BuchungsBereich.Pflanzenschutz
                         ElseIf B2 = "Fertilizer" Then
-                            xBereich = BuchungsBereich.MDmulti
+                            xBereich = BuchungsBereich.Mineraldüngung
                         ElseIf B2 = "Seeds" Then
-                            xBereich = BuchungsBereich.BeMittel
+                            xBereich = BuchungsBereich.Bestellung
                         End If
 
                         If B1.EndsWith("1") Then
                             Auftrag.Bereich1 = xBereich
-                            If Auftrag.GülleEH AndAlso Auftrag.Bereich1 = BuchungsBereich.MDmulti Then Auftrag.Bereich1 = BuchungsBereich.WDmulti
+                            If Auftrag.GülleEH AndAlso Auftrag.Bereich1 = BuchungsBereich.Mineraldüngung Then Auftrag.Bereich1 = BuchungsBereich.Wirtschaftsdünger
 
 
                         Else
                             Auftrag.Bereich2 = xBereich
-                            If Auftrag.GülleEH AndAlso Auftrag.Bereich2 = BuchungsBereich.MDmulti Then Auftrag.Bereich2 = BuchungsBereich.WDmulti
+                            If Auftrag.GülleEH AndAlso Auftrag.Bereich2 = BuchungsBereich.Mineraldüngung Then Auftrag.Bereich2 = BuchungsBereich.Wirtschaftsdünger
 
                         End If
                     Case "VPN"
@@ -1090,7 +1089,7 @@ Public Class MassnahmenBuchen
                         ' while PGP nodes read later convert either area themselves.
                         If E.Contains("m³") Then Auftrag.GülleEH = True
                         If Auftrag.GülleEH Then
-                            If Auftrag.Bereich1 = BuchungsBereich.MDmulti Then Auftrag.Bereich1 = BuchungsBereich.WDmulti
+                            If Auftrag.Bereich1 = BuchungsBereich.Mineraldüngung Then Auftrag.Bereich1 = BuchungsBereich.Wirtschaftsdünger
 
                         End If
                 End Select

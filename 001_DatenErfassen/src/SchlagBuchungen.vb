@@ -318,11 +318,11 @@ Public Class SchlagBuchungen
 	Public Sub OnEdit()
 		If AktuelleBuchung IsNot Nothing Then
 			' Soil-sample bookings are deliberately not opened here.
-			If AktuelleBuchung.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Bodenprobe Then
+			If AktuelleBuchung.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.NminWert Then
 			ElseIf AktuelleBuchung.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Weide Then
 				Dim Vmw As New vmWeide(Me)
 				Vmw.EditBeweidung(AktuelleBuchung.Sammelbuchung, Nothing)
-			ElseIf AktuelleBuchung.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Artenreich Then
+			ElseIf AktuelleBuchung.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.ArtenReichtum Then
 				Dim AV As New VmArtenreich(Me)
 				AV.EditArtenreichtum(AktuelleBuchung.Sammelbuchung, Nothing)
 			Else
@@ -345,7 +345,7 @@ Public Class SchlagBuchungen
 					AktuelleBuchung.Sammelbuchung.GesammtbuchungLoeschen()
 					' After deleting a soil-sample booking, the map of the current field is
 					' redrawn.
-					If AktuelleBuchung IsNot Nothing AndAlso AktuelleBuchung.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Bodenprobe Then MapView.OnAktuellerSchlag(_AktuellerSchlag, True, Nothing)
+					If AktuelleBuchung IsNot Nothing AndAlso AktuelleBuchung.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.NminWert Then MapView.OnAktuellerSchlag(_AktuellerSchlag, True, Nothing)
 				End If
 			Else
 				Dim Dlg As New fwpBuchungLöschen
@@ -358,7 +358,7 @@ Public Class SchlagBuchungen
 
 	Public Sub OnEdit2()
 		If AktuelleBuchung IsNot Nothing Then
-			If AktuelleBuchung.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Nmin Then
+			If AktuelleBuchung.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.NminWert Then
 				' Only Nmin bookings carry a file, and it is taken from the first detail, so
 				' at least one detail must exist.
 				Dim Detail = TryCast(AktuelleBuchung.Sammelbuchung.Details(0), Datenmodel.Buchen.NminDetail)
@@ -742,7 +742,7 @@ Public Class SchlagBuchungen
 			If _AktuellerSchlag IsNot Nothing Then
 				' Only recomputed when a field is set. With Nothing, IstApfel keeps its
 				' previous value.
-				IstApfel = AktuellerSchlag.Hauptkultur Is DModell.Grunddaten.Kulturen.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.Kulturart, 401, Nothing))
+				IstApfel = AktuellerSchlag.Hauptkultur Is DModell.Grunddaten.Kulturen.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.Kultur, 401, Nothing))
 			End If
 			OnPropertyChanged("IstApfel")
 
@@ -1346,7 +1346,7 @@ Public Class SchlagBuchungen
 			Sammel.Zuordnungen.Add(ZO)
 		Next
 
-		Dim Terminal As DatenElemetMaster = DModell.Grunddaten.Terminal.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.Terminaltyp, 1, Nothing))
+		Dim Terminal As DatenElemetMaster = DModell.Grunddaten.Terminal.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.Terminal, 1, Nothing))
 
 		Dim task As New ImExport.ISOXML.TaskWriter()
 		task.AuftragToTask(Sammel, Terminal, DModell.AktuelleSettings.ISOXMLVersion, True)
@@ -1996,7 +1996,7 @@ Public Class SchlagBuchungen
 		Select Case Befehl
 			' The range depends on the order of SchlagEventTyp values. Assignments are cloned
 			' before being handed to booking.
-			Case SchlagEventTyp.BuchenAussaat To SchlagEventTyp.BuchenWeide, SchlagEventTyp.BuchenKO
+			Case SchlagEventTyp.BuchenMM To SchlagEventTyp.BuchenWeide, SchlagEventTyp.BuchenKO
 				'Bis auf weiteres wird überall mit einer Liste aus Zuordnungen gearbeitet
 				Buchen.Jahr = AktuellesJahr
 				Dim KopierteZuordnungen As New List(Of Datenmodel.Buchen.BuchungsZuordnung)
@@ -2032,7 +2032,7 @@ Public Class SchlagBuchungen
 		Select Case Eintrag
 			' Select Case takes the first matching case, so the later BuchenArtenreich and
 			' BuchenWeide cases only run for values outside this range.
-			Case SchlagEventTyp.BuchenAussaat To SchlagEventTyp.Kompostierung, SchlagEventTyp.BuchenKO
+			Case SchlagEventTyp.BuchenMM To SchlagEventTyp.BuchenER, SchlagEventTyp.BuchenKO
 				If AktuellerSchlag IsNot Nothing Then
 					If ZuordnungsListe().Count = 0 Then
 						Dim SL As New ObjectModel.ObservableCollection(Of Schlaege.Schlag) From {_AktuellerSchlag}
@@ -2048,11 +2048,11 @@ Public Class SchlagBuchungen
 			Case SchlagEventTyp.BuchenWeide
 				Dim Vmw As New vmWeide(Me)
 				Vmw.EditBeweidung(Nothing, AktuellerSchlag)
-			Case SchlagEventTyp.DüngeTeilen
+			Case SchlagEventTyp.Teilen
 				Dim sT As New DatenVerwaltung.Anbauplan.SchlagTeilen
 				sT.OnSchlagTeilen(_AktuellerSchlag)
 				AuswahlAuswerten()
-			Case SchlagEventTyp.Folgenutzung
+			Case SchlagEventTyp.WeiterNutzung
 				Dim AV As New DatenVerwaltung.Anbauplan.AnbauVW With {.ErnteJahr = AktuellesJahr}
 				If AV.WeiterNutzungFrage() Then
 					If MultiSelection Then
@@ -2068,24 +2068,24 @@ Public Class SchlagBuchungen
 							f.NutzNummer += 1
 						End If
 						f.BuchungsZuordnungen.Clear()
-						f.Hauptkultur = DModell.Grunddaten.Kulturen.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.Kulturart, 219, Nothing))
+						f.Hauptkultur = DModell.Grunddaten.Kulturen.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.Kultur, 219, Nothing))
 						If f.SatzListe IsNot Nothing Then f.SatzListe.Clear()
 						AV.OnAnbauEdit(f, True)
 					End If
 				End If
-			Case SchlagEventTyp.Zweinutzung
+			Case SchlagEventTyp.MakeInNextYear
 				' The copy gets use number 0 and the next harvest year, with bookings and sets
 				' cleared.
 				Dim f = _AktuellerSchlag.FolgeKopie(False)
 				f.NutzNummer = 0
 				f.BuchungsZuordnungen.Clear()
-				f.Hauptkultur = DModell.Grunddaten.Kulturen.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.Kulturart, 219, Nothing))
+				f.Hauptkultur = DModell.Grunddaten.Kulturen.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.Kultur, 219, Nothing))
 				If f.SatzListe IsNot Nothing Then f.SatzListe.Clear()
 				f.Erntejahr = AktuellesJahr + 1
 				Dim AV As New DatenVerwaltung.Anbauplan.AnbauVW With {.ErnteJahr = AktuellesJahr + 1}
 				AV.OnAnbauEdit(f, True)
 			Case SchlagEventTyp.Anbauplan
-			Case SchlagEventTyp.SchlagKarteDrucken
+			Case SchlagEventTyp.KarteDrucken
 				RaiseEvent SchlagKarteDrucken()
 			Case SchlagEventTyp.Anbau
 				Dim AV As New DatenVerwaltung.Anbauplan.AnbauVW With {.ErnteJahr = AktuellesJahr, .Betrieb = DModell.AktuellerBetrieb}
@@ -2094,7 +2094,7 @@ Public Class SchlagBuchungen
 				If sc IsNot Nothing Then AktuellerSchlag = sc
 				AuswahlAuswerten()
 			Case SchlagEventTyp.Varianten
-			Case SchlagEventTyp.DungeBedarf, SchlagEventTyp.DüngebedarfAuswahl
+			Case SchlagEventTyp.Düngebedarf, SchlagEventTyp.DüngebedarfAuswahl
 				If MultiSelection Then
 					OnSammelDungebedarf()
 				Else
@@ -2102,7 +2102,7 @@ Public Class SchlagBuchungen
 				End If
 			Case SchlagEventTyp.ExakteKosten
 				RaiseEvent ExakteKosten()
-			Case SchlagEventTyp.Zusammenlegung
+			Case SchlagEventTyp.Zusammenlegen
 				Dim AV As New DatenVerwaltung.Anbauplan.SchlagZusammenlegen
 				AV.OnSchlagZusammenlegen(DModell.AktuellerBetrieb, AktuellesJahr, GewaehlteSchlaege)
 
@@ -2112,7 +2112,7 @@ Public Class SchlagBuchungen
 				'Not Used
 			Case SchlagEventTyp.SchlagZuKill
 				'Not Used
-			Case SchlagEventTyp.SchlagListeToExcel
+			Case SchlagEventTyp.ListeDrucken
 				Dim vl As New List(Of Schlaege.Schlag)
 				For Each s As Datenmodel.GrundDaten.Schlaege.Schlag In SchlagView
 					vl.Add(s)
@@ -2124,7 +2124,7 @@ Public Class SchlagBuchungen
 				'Not Used
 			Case SchlagEventTyp.GelieligkeitszeitenSperren
 				'Not Used
-			Case SchlagEventTyp.SchlagListeOptionen
+			Case SchlagEventTyp.ListenOptionen
 				Dim S As New fwpListedarstellung
 				S.Owner = DModell.MainWindow
 				' Options are copied into the dialog from the settings, then read back and
@@ -2140,7 +2140,7 @@ Public Class SchlagBuchungen
 
 				DModell.AktuelleSettings.Speichern(True, True, Nothing)
 
-			Case SchlagEventTyp.KulturFarbZuweisen
+			Case SchlagEventTyp.KulturFarben
 				Dim kl As New List(Of Datenmodel.GrundDaten.Kulturen.Kultur)
 				AktuelleKulturen = New ObjectModel.ObservableCollection(Of Datenmodel.GrundDaten.Kulturen.Kultur)
 				' The cultures of all farms for the year are listed. The clones keep the old
@@ -2169,7 +2169,7 @@ Public Class SchlagBuchungen
 				End If
 
 				AktuelleKulturen = Nothing
-			Case SchlagEventTyp.ValnoniaProbeBestellen
+			Case SchlagEventTyp.ExportValnonia
 				Dim B As New ImExport.Valnonia.BOLAPerstellen
 				B.ProbeBestellen(AktuellerSchlag)
 			Case Else
@@ -2212,7 +2212,7 @@ Public Class SchlagBuchungen
 		Satz.Wasserfuehrung = RefSchlag.Wasserfuehrung
 
 		Dim ObVM As New VmNeuerSatz(Satz)
-		Buchen.OnBuchungEdit(Nothing, Datenmodel.Buchen.BuchungsBereich.Satz, Nothing, RefSchlag.AngebauteKultur(), New List(Of Datenmodel.Buchen.BuchungsZuordnung) From {New Datenmodel.Buchen.BuchungsZuordnung(DModell.Buchungen.BuchungsZuordnungen) With {.Schlag = RefSchlag, .Satz = Satz}}, Nothing, ObVM)
+		Buchen.OnBuchungEdit(Nothing, Datenmodel.Buchen.BuchungsBereich.Bestellung, Nothing, RefSchlag.AngebauteKultur(), New List(Of Datenmodel.Buchen.BuchungsZuordnung) From {New Datenmodel.Buchen.BuchungsZuordnung(DModell.Buchungen.BuchungsZuordnungen) With {.Schlag = RefSchlag, .Satz = Satz}}, Nothing, ObVM)
 		OnPropertyChanged("SatzView")
 	End Sub
 	Public Sub OnSatzEdit(Neu As Boolean, RefSchlag As Schlaege.Schlag)
@@ -2233,7 +2233,7 @@ Public Class SchlagBuchungen
 			' group found by value 67.
 			If RefSchlag.NutzNummer > 0 AndAlso RefSchlag.Vorschlag IsNot Nothing Then
 				If RefSchlag.Vorschlag.Hauptkultur.Kulturgruppe.KulturKategorie.Key <> "G" Then
-					If RefSchlag.Vorschlag.Hauptkultur.Kulturgruppe.Id = Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.Kulturgrup, 67, Nothing) Then
+					If RefSchlag.Vorschlag.Hauptkultur.Kulturgruppe.Id = Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.KulturGruppe, 67, Nothing) Then
 						Satz.Daten.Vorkultur = RefSchlag.Vorschlag.Hauptkultur
 					End If
 				Else

@@ -93,5 +93,30 @@ End Enum
     ExportISOschlag
     ShowMaschinenInfo
     Abschliessen
+    ''' <summary>
+    ''' Further field menu entries.
+    ''' </summary>
+    Anbau
+    Anbauplan
+    Varianten
+    RestSchlagTeilen
+    VerschiebenSchlagkartei
+    SchlagZuKill
+    ElementDaten
+    EintragEntfernen
+    GelieligkeitszeitenSperren
+    ''' <summary>
+    ''' Auto-documentation: the kinds a track sequence can be given (fwpDokBereich), closing a
+    ''' sequence, and the area dialog itself.
+    ''' </summary>
+    Rasten
+    Befüllung
+    FeldArbeit
+    Wendestelle
+    Rangieren
+    Neuladen
+    trenner
+    AbschliessenSequenz
+    Bereich
 
 End Enum

@@ -20,10 +20,10 @@ Class SchlagFilter
                     If(SFilter.ZeigeBetriebe, SFilter.AktuelleBetriebe.Contains(SChl.Betrieb), SChl.Betrieb Is Betrieb) Then
                 ' Fields whose main crop is the culture looked up by key 219 show only with
                 ' OhneAnbau. Category "X" fields, excluding that culture, show only with XSchläge.
-                If Not SFilter.OhneAnbau AndAlso SChl.Hauptkultur Is DModell.Grunddaten.Kulturen.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(Datenmodel.Stuff.KeyFunktionen.UUIDArt.Kulturen, 219, Nothing)) Then
+                If Not SFilter.OhneAnbau AndAlso SChl.Hauptkultur Is DModell.Grunddaten.Kulturen.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(Datenmodel.Stuff.KeyFunktionen.UUIDArt.Kultur, 219, Nothing)) Then
                     Return False
                 ElseIf Not SFilter.XSchläge AndAlso SChl.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "X" AndAlso
-                        SChl.Hauptkultur IsNot DModell.Grunddaten.Kulturen.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(Datenmodel.Stuff.KeyFunktionen.UUIDArt.Kulturen, 219, Nothing)) Then
+                        SChl.Hauptkultur IsNot DModell.Grunddaten.Kulturen.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(Datenmodel.Stuff.KeyFunktionen.UUIDArt.Kultur, 219, Nothing)) Then
                     Return False
                 Else
                     ' The crop, water zone, Nmin, area, detail and count filters apply only while

@@ -14,11 +14,11 @@ Public Class TimeLineDatenTemplateSelector
         If t IsNot Nothing Then
             Select Case t.Sammelbuchung.Bereich
                 ' These three areas share the empty template.
-                Case BuchungsBereich.phasenOL, BuchungsBereich.anbauplanung, BuchungsBereich.SystemLeer
+                Case BuchungsBereich.Unbekannt, BuchungsBereich.Kommentar, BuchungsBereich.UndefiniertAD
                     ' FindResource searches upward from the container and throws if the key is not
                     ' found.
                     Return TryCast(Element.FindResource("LeerTemplate"), DataTemplate)
-                Case BuchungsBereich.phasenBeratung
+                Case BuchungsBereich.Beratung
                     Return TryCast(Element.FindResource("BeratungTemplate"), DataTemplate)
                 Case Else
                     Return TryCast(Element.FindResource("StandardTemplate"), DataTemplate)

@@ -70,7 +70,7 @@ Partial Public Class VMBuchen
                     SchlagListe.Add(NeuerSchlag)
 
                     ' Nmin1 bookings get plots without variety rows.
-                    If Bereich <> Datenmodel.Buchen.BuchungsBereich.Nmin1 Then
+                    If Bereich <> Datenmodel.Buchen.BuchungsBereich.NminWert Then
                         If Sch.SatzListe IsNot Nothing Then
 
                             For Each S In Sch.SatzListe
@@ -159,10 +159,10 @@ Partial Public Class VMBuchen
             MaFilter.RefMitarbeiter = Value.Mitarbeiter
             MaschinenFilter.RefMachKombi = Value.maschinenKombi
             Select Case _Daten.Bereich
-                Case Datenmodel.Buchen.BuchungsBereich.Maschinenarbeiten
+                Case Datenmodel.Buchen.BuchungsBereich.Mechanisch
                     Detail = New vmMM(Me)
 
-                Case Datenmodel.Buchen.BuchungsBereich.Bodenbearbeitung
+                Case Datenmodel.Buchen.BuchungsBereich.Bestellung
                     Detail = New vmBE(Me)
                     If Daten.MaschinenKombi IsNot Nothing Then
                         Detail.MaschinenKombi(Daten.MaschinenKombi)
@@ -178,29 +178,29 @@ Partial Public Class VMBuchen
                         _Daten.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(Datenmodel.Stuff.KeyFunktionen.UUIDArt.Arbeitsgang, 41, Nothing).Value)
                     End If
 
-                Case Datenmodel.Buchen.BuchungsBereich.Düngung
+                Case Datenmodel.Buchen.BuchungsBereich.Mineraldüngung
                     Detail = New vmMD(Me)
 
-                Case Datenmodel.Buchen.BuchungsBereich.Wiegen_Düngung
+                Case Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger
                     Detail = New vmWD(Me)
 
-                Case Datenmodel.Buchen.BuchungsBereich.Wiegen_Ausfahrt
+                Case Datenmodel.Buchen.BuchungsBereich.Wassergabe
                     Detail = New vmWA(Me)
 
                 Case Datenmodel.Buchen.BuchungsBereich.Ernte
                     Detail = New vmER(Me)
 
-                Case Datenmodel.Buchen.BuchungsBereich.Wiegen_Ernte
+                Case Datenmodel.Buchen.BuchungsBereich.Kontrolle
                     Detail = New vmKO(Me)
 
                 ' Sonstiges creates no detail model, so Detail keeps its previous value, which is
                 ' Nothing on first assignment.
-                Case Datenmodel.Buchen.BuchungsBereich.Sonstiges
-                Case Datenmodel.Buchen.BuchungsBereich.Nmin1
+                Case Datenmodel.Buchen.BuchungsBereich.Weide
+                Case Datenmodel.Buchen.BuchungsBereich.NminWert
                     Detail = New vmNmin(Me)
                     ReduzierteBasisdaten = True
 
-                Case Datenmodel.Buchen.BuchungsBereich.Andere
+                Case Datenmodel.Buchen.BuchungsBereich.SonstigeKosten
                     Detail = New vmSonstige(Me)
                     ReduzierteBasisdaten = True
 
@@ -240,7 +240,7 @@ Partial Public Class VMBuchen
                         KulturListe.Add(LVM)
                     End If
 
-                    If LVM.KulturGruppe.IstContainer AndAlso ((Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Maschinenarbeiten OrElse Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Düngung) OrElse Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Wiegen_Düngung) Then
+                    If LVM.KulturGruppe.IstContainer AndAlso ((Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Mechanisch OrElse Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldüngung) OrElse Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger) Then
                         KulturListe.Add(LVM)
                     End If
                 Else
@@ -274,7 +274,7 @@ Partial Public Class VMBuchen
 
             ' Universal employees are offered for new bookings; the flag must be set before
             ' FilterMitarbeiter runs.
-            If Daten.Status = Datenmodel.Buchen.BuchungsStatus.Neu Then
+            If Daten.Status = Datenmodel.Buchen.BuchungsStatus.Gebucht Then
                 MaFilter.Universal = True
             End If
 
@@ -1412,7 +1412,7 @@ Partial Public Class VMBuchen
             If Daten.TrackingSequenz IsNot Nothing Then
                 Return Daten.TrackingSequenz.ZeitZuteilung
             Else
-                Return Datenmodel.Buchen.ZeitZuteilungAutodokumentation.Prozentual
+                Return Datenmodel.Buchen.ZeitZuteilungAutodokumentation.GesamtzeitAnteilig
             End If
 
         End Get
@@ -1565,7 +1565,7 @@ Partial Public Class VMBuchen
     Public Property ZeigeKopf As Boolean = True
     Public ReadOnly Property ZeigeVorlauefig As Boolean
         Get
-            Return Daten.Status = Datenmodel.Buchen.BuchungsStatus.Vorgang
+            Return Daten.Status = Datenmodel.Buchen.BuchungsStatus.MitarbeiterVorlaeufig
         End Get
     End Property
 
@@ -1627,8 +1627,8 @@ Partial Public Class VMBuchen
             ' second area.
             Dim Zweitbereich As Datenmodel.Buchen.BuchungsBereich = Nothing
             If Erfassungsmodus = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz Then
-                Zweitbereich = Datenmodel.Buchen.BuchungsBereich.Düngung
-            ElseIf Erfassungsmodus = Datenmodel.Buchen.BuchungsBereich.Düngung Then
+                Zweitbereich = Datenmodel.Buchen.BuchungsBereich.Mineraldüngung
+            ElseIf Erfassungsmodus = Datenmodel.Buchen.BuchungsBereich.Mineraldüngung Then
                 Zweitbereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz
             End If
             Dim MK = TryCast(Item, Datenmodel.GrundDaten.MaschinenKombinationen.MaschinenKombi)
@@ -1679,16 +1679,16 @@ Partial Public Class VMBuchen
             If T IsNot Nothing Then
                 ' Receivers and Web4Tim terminals are never offered, and WebClient terminals
                 ' always are. Other types follow Anzeigen.
-                If T.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.Empfänger Then
+                If T.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.Trackingbox Then
                     Return False
 
-                ElseIf T.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.Web4Tim Then
+                ElseIf T.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.TeltonikaBox Then
                     Return False
 
-                ElseIf T.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.Nichts Then
+                ElseIf T.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.Keine Then
                     Return Not ZeigeNichtSchreiben
 
-                ElseIf T.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.WebClient Then
+                ElseIf T.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.AppTracking Then
                     Return True
                 Else
                     Return T.Anzeigen

@@ -18,11 +18,11 @@ Public Class VmTagebuchansicht
         ' Newest bookings come first, sorted by FirstDate.
         KalenderView.SortDescriptions.Add(New System.ComponentModel.SortDescription("FirstDate", System.ComponentModel.ListSortDirection.Descending))
         ' Every area listed here starts selected and enters the filter. Areas not listed, such as
-        ' Stallhaltung, never pass KalenderFilter.
-        Dim BereichsKeys As New List(Of BuchungsBereich) From {BuchungsBereich.MaschinenbedarfMaschinen, BuchungsBereich.Ernte, BuchungsBereich.Pflegen,
-            BuchungsBereich.Sonstiges, BuchungsBereich.Stallfreiestallmistung, BuchungsBereich.Unterhalt, BuchungsBereich.Beweidung,
-            BuchungsBereich.Gemeinschaftsdienst, BuchungsBereich.Ernterueckstandeinarbeitung, BuchungsBereich.Aufstallung, BuchungsBereich.Boxenruhe,
-            BuchungsBereich.Weide
+        ' Kommentar, never pass KalenderFilter.
+        Dim BereichsKeys As New List(Of BuchungsBereich) From {BuchungsBereich.Mechanisch, BuchungsBereich.Ernte, BuchungsBereich.Pflanzenschutz,
+            BuchungsBereich.SonstigeKosten, BuchungsBereich.Wirtschaftsdünger, BuchungsBereich.Mineraldüngung, BuchungsBereich.Weide,
+            BuchungsBereich.Kontrolle, BuchungsBereich.Bestellung, BuchungsBereich.Wassergabe, BuchungsBereich.ArtenReichtum,
+            BuchungsBereich.NminWert
         }
         For Each BereichsKey In BereichsKeys
             CreateBereich(BereichsKey)
@@ -113,9 +113,9 @@ Public Class VmTagebuchansicht
     Public Sub OnBuchungEdit()
         If _AktuelleSammelBuchung IsNot Nothing Then
             ' Boxenruhe bookings have no editor here and are left unchanged.
-            If AktuelleSammelBuchung.Bereich = BuchungsBereich.Boxenruhe Then
+            If AktuelleSammelBuchung.Bereich = BuchungsBereich.ArtenReichtum Then
 
-            ElseIf AktuelleSammelBuchung.Bereich = BuchungsBereich.Beweidung Then
+            ElseIf AktuelleSammelBuchung.Bereich = BuchungsBereich.Weide Then
                 Dim WeideVm As New vmWeide(Parent)
                 WeideVm.EditBeweidung(AktuelleSammelBuchung, Nothing)
             Else
@@ -262,14 +262,14 @@ Public Class FilterSatzBuchungen
     Public Satz As GrundDaten.Saetze.Satz
 
     ''' <summary>
-    ''' Passes only proposed or planned allocations that are not deleted and not in stable or
-    ''' pasture areas. An allocation without a Satz matches every Satz.
+    ''' Passes only proposed or planned allocations that are not deleted and not grazing
+    ''' bookings. An allocation without a Satz matches every Satz.
     ''' </summary>
     Public Function Filter(item As Object) As Boolean
         Dim BZ As BuchungsZuordnung = TryCast(item, BuchungsZuordnung)
         If BZ IsNot Nothing AndAlso Not BZ.geloescht AndAlso Not BZ.Sammelbuchung.geloescht Then
-            If BZ.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.Vorgeschlagen OrElse BZ.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.Geplant Then
-                If BZ.Sammelbuchung.Bereich <> BuchungsBereich.Aufstallung AndAlso BZ.Sammelbuchung.Bereich <> BuchungsBereich.Stallhaltung AndAlso BZ.Sammelbuchung.Bereich <> BuchungsBereich.Weide Then
+            If BZ.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku OrElse BZ.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.Planung Then
+                If BZ.Sammelbuchung.Bereich <> BuchungsBereich.Weide Then
                     Return If(BZ.Satz Is Nothing OrElse BZ.Satz Is Satz, True, False)
                 End If
             End If

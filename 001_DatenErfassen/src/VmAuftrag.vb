@@ -41,15 +41,15 @@ Public Class vmAuftrag
 
             Dim Auftr As Datenmodel.Buchen.Sammelbuchung = TryCast(item, Datenmodel.Buchen.Sammelbuchung)
             ' Only released orders marked Anzeigen are shown at all.
-            If Auftr IsNot Nothing AndAlso Auftr.Anzeigen AndAlso Auftr.Status = Datenmodel.Buchen.BuchungsStatus.Freigegeben Then
+            If Auftr IsNot Nothing AndAlso Auftr.Anzeigen AndAlso Auftr.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag Then
                 Dim Anzeigen = True
                 ' Undefiniert means no area filter, so every area passes.
-                If Bereich <> Datenmodel.Buchen.BuchungsBereich.Undefiniert Then
+                If Bereich <> Datenmodel.Buchen.BuchungsBereich.Unbekannt Then
                     Anzeigen = (Auftr.Bereich = Bereich)
                 End If
 
                 ' Orders of area Arbeits are always hidden, even when that area is selected.
-                If Auftr.Bereich = Datenmodel.Buchen.BuchungsBereich.Arbeits Then
+                If Auftr.Bereich = Datenmodel.Buchen.BuchungsBereich.UndefiniertAD Then
                     Anzeigen = False
                 End If
 
@@ -99,7 +99,7 @@ Public Class vmAuftrag
             Datenmodel.Print.Fehler("Datenmodell: " & DModell.Buchungen.Sammelbuchungen.SammelbuchungsListe(AktuellerAuftrag.Id).GetHashCode)
         End If
         If Parent Is Nothing Then MsgBox("Parent ist Nothing", MsgBoxStyle.Critical, "DorreTec") : Exit Sub
-        Parent.Buchen.OnBuchungEdit(AktuellerAuftrag.Clone(Nothing), Datenmodel.Buchen.BuchungsBereich.Undefiniert, Nothing, Nothing, Nothing, Nothing, Nothing)
+        Parent.Buchen.OnBuchungEdit(AktuellerAuftrag.Clone(Nothing), Datenmodel.Buchen.BuchungsBereich.Unbekannt, Nothing, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub OnItemDelete()

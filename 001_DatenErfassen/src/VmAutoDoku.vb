@@ -29,7 +29,7 @@ Public Class VmAutoDoku
                 Else
                     ' Without Alle, only sequences with a booking in status Verarbeitet,
                     ' Georeferenziert, AltdatenÜbernommen or Vorbereitet are listed.
-                    Return Item_.Sammelbuchung IsNot Nothing AndAlso (Not (Item_.Sammelbuchung.Status <> BuchungsStatus.Verarbeitet AndAlso Item_.Sammelbuchung.Status <> BuchungsStatus.Georeferenziert AndAlso Item_.Sammelbuchung.Status <> BuchungsStatus.AltdatenÜbernommen) OrElse Item_.Sammelbuchung.Status = BuchungsStatus.Vorbereitet)
+                    Return Item_.Sammelbuchung IsNot Nothing AndAlso (Not (Item_.Sammelbuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku AndAlso Item_.Sammelbuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodouUnberechnet AndAlso Item_.Sammelbuchung.Status <> Datenmodel.Buchen.BuchungsStatus.ZeigerAufAltauftragsdaten) OrElse Item_.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku)
                 End If
             Else
                 Return False
@@ -46,7 +46,7 @@ Public Class VmAutoDoku
             Dim Item_ As Terminal = TryCast(item, Terminal)
             ' Only drones, track switches and controllers that are marked Anzeigen appear in
             ' the device list.
-            Return Item_ IsNot Nothing AndAlso (Item_.GeraeteTyp = GeraeteTypen.Drohne OrElse Item_.GeraeteTyp = GeraeteTypen.Spurschalter OrElse Item_.GeraeteTyp = GeraeteTypen.Steuerung) AndAlso Item_.Anzeigen
+            Return Item_ IsNot Nothing AndAlso (Item_.GeraeteTyp = GeraeteTypen.Trackingbox OrElse Item_.GeraeteTyp = GeraeteTypen.AppTracking OrElse Item_.GeraeteTyp = GeraeteTypen.TeltonikaBox) AndAlso Item_.Anzeigen
         End Function
     End Class
     Public Property IstMultiWahl As Boolean
@@ -102,8 +102,8 @@ Public Class VmAutoDoku
             MapView.OnBasisClear()
             Dim SchlagListe As New List(Of Schlag)
             If _AktuelleSequenz?.Sammelbuchung IsNot Nothing Then
-                DirektBuchen = _AktuelleSequenz.Sammelbuchung.Status <> BuchungsStatus.Verarbeitet
-                If DirektBuchen = False AndAlso _AktuelleSequenz.Sammelbuchung.Status = BuchungsStatus.Vorbereitet AndAlso _AktuelleSequenz.Ende.HasValue = False Then
+                DirektBuchen = _AktuelleSequenz.Sammelbuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku
+                If DirektBuchen = False AndAlso _AktuelleSequenz.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku AndAlso _AktuelleSequenz.Ende.HasValue = False Then
                     DirektBuchen = True
                 End If
                 OnPropertyChanged("DirektBuchen")
@@ -234,7 +234,7 @@ Public Class VmAutoDoku
                         d.geloescht = True
                     Next
                     ' After the details are flagged, the booking falls back to the Auto area.
-                    AktuelleSequenz.Sammelbuchung.Bereich = BuchungsBereich.Auto
+                    AktuelleSequenz.Sammelbuchung.Bereich = BuchungsBereich.UndefiniertAD
                     AktuelleSequenz.Sammelbuchung.Speichern()
                 End If
             Case SchlagEventTyp.Delete
@@ -245,7 +245,7 @@ Public Class VmAutoDoku
                 If MultiWahlListe IsNot Nothing Then
                     For Each SQ As TrackingSequenzen.TrackingSequenz In MultiWahlListe
                         If SQ.Sammelbuchung IsNot Nothing Then
-                            If SQ.Sammelbuchung.Status <> BuchungsStatus.Verarbeitet Then Continue For
+                            If SQ.Sammelbuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku Then Continue For
                             DeleteSequenz(SQ)
                         Else
                             DeleteSequenz(SQ)

@@ -91,7 +91,7 @@ Public Class VmSorteBestellung
             If Not Kul Is Nothing Then
                 ' The area is derived only for density units, total-amount mode and both spacings
                 ' present. Otherwise the user types the area.
-                If Kul.DosierEH.EHTyp = Einheiten.Einheit.EinheitTyp.Saatdichte AndAlso _HaBezug = False AndAlso Not Kul.Pflanzabstand Is Nothing AndAlso Not Kul.Reihenabstand Is Nothing Then
+                If Kul.DosierEH.EHTyp = Einheiten.Einheit.EinheitTyp.Pflanzen AndAlso _HaBezug = False AndAlso Not Kul.Pflanzabstand Is Nothing AndAlso Not Kul.Reihenabstand Is Nothing Then
                     FlaecheEditable = False
                     ' Plants per area from the spacings. For example, spacing 0.25 and row spacing
                     ' 0.5 give 1/0.25/0.5 = 8, times 10000 = 80000. An empty share of 10 % leaves
@@ -269,7 +269,7 @@ Public Class VmSorteBestellung
             ng = Parent.Parent.NeuerSatz.IsOpenGeoselet
             Parent.Parent.NeuerSatz.IsOpenGeoselet = False
         End If
-        Me.Parent.OnDatenVerwalten(BuchungsBereich.Sorten)
+        Me.Parent.OnDatenVerwalten(BuchungsBereich.Bestellung)
         If ng Then Parent.Parent.NeuerSatz.IsOpenGeoselet = ng
     End Sub
 End Class

@@ -100,7 +100,7 @@ Public Class VmSpurTrennen
                     Dim NeueSammelbuchung As New Sammelbuchung(DModell.Buchungen.Sammelbuchungen)
                     NeueSammelbuchung.CreateNewId()
                     NeueSequenz.Sammelbuchung = NeueSammelbuchung
-                    NeueSammelbuchung.Status = BuchungsStatus.Bearbeiten
+                    NeueSammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.VorschlagAutodouUnberechnet
 
                     Dim ListeBuchungen1 As New List(Of Schlag)
                     For Each HD As SequensDetail In ML1

@@ -50,7 +50,7 @@ Public Class VmUngebuchteTSK
             Dim iso = TryCast(item, IsoXmlBuchungsInfo)
             If iso Is Nothing Then Return False
             If iso.Anzeigen = False Then Return False
-            If iso.Status <> IsoXmlBuchungsStatus.NichtBearbeitet Then Return False
+            If iso.Status <> IsoXmlBuchungsStatus.UngebuchtFehlerhaft Then Return False
             If System.IO.File.Exists(iso.DateiPfad) = False Then Return False
             Return True
 

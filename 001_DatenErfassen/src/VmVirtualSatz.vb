@@ -79,7 +79,7 @@ Public Class VmVirtualSatz
     ''' Applies the status shown in the field header, as the booking list does.
     ''' </summary>
     Public Sub OnBuchungenFiltern()
-        BFilter.Status = SBuchung.SchlagKopf.BuchungsTypenAnzeige
+        If SBuchung IsNot Nothing Then BFilter.Status = SBuchung.SchlagKopf.BuchungsTypenAnzeige
         BuchungsView.Filter = AddressOf BFilter.Filter
     End Sub
 

@@ -6,7 +6,7 @@ Imports Datenmodel.GrundDaten.KulturGruppen
 
 Public Class VorlagenFilter
     Public KulturGruppe As KulturGruppe
-    Public Bereich As BuchungsBereich = BuchungsBereich.undefiniert
+    Public Bereich As BuchungsBereich = BuchungsBereich.Unbekannt
 
     Public Function Filter(item As Object) As Boolean
         Dim Buchung As Sammelbuchung = TryCast(item, Sammelbuchung)

@@ -12,6 +12,6 @@ Public Class fwpMDwaehlen
     Private Sub btNew_Click(sender As Object, e As RoutedEventArgs) Handles btNew.Click
         ' DataContext must be a vmMdDetail with Parent set.
         Dim vm As vmMdDetail = TryCast(Me.DataContext, vmMdDetail)
-        vm.Parent.OnDatenVerwalten(BuchungsBereich.Masterdaten)
+        vm.Parent.OnDatenVerwalten(BuchungsBereich.Mineraldüngung)
     End Sub
 End Class

@@ -47,7 +47,7 @@ Partial Public Class ucAutoDoku
         If sequenz IsNot Nothing Then
             ' Only bookings in status Vorbereitet are opened by double click; other states are
             ' ignored.
-            If sequenz.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.Vorbereitet Then
+            If sequenz.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku Then
                 vm.OnBuchen(sequenz.Sammelbuchung?.Bereich)
             End If
         End If
@@ -89,9 +89,9 @@ Partial Public Class ucAutoDoku
         End If
         ' The menu is offered only for these five states. Without a Sammelbuchung every comparison
         ' yields Nothing, which If treats as false, so the menu still opens.
-        If vm.AktuelleSequenz.Sammelbuchung?.Status <> Datenmodel.Buchen.BuchungsStatus.Vorbereitet AndAlso vm.AktuelleSequenz.Sammelbuchung?.Status <> Datenmodel.Buchen.BuchungsStatus.Neu AndAlso
-          vm.AktuelleSequenz.Sammelbuchung?.Status <> Datenmodel.Buchen.BuchungsStatus.Duplikat AndAlso
-          vm.AktuelleSequenz.Sammelbuchung?.Status <> Datenmodel.Buchen.BuchungsStatus.Aufgehoben AndAlso vm.AktuelleSequenz.Sammelbuchung?.Status <> Datenmodel.Buchen.BuchungsStatus.Uebertragen Then
+        If vm.AktuelleSequenz.Sammelbuchung?.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku AndAlso vm.AktuelleSequenz.Sammelbuchung?.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodouUnberechnet AndAlso
+          vm.AktuelleSequenz.Sammelbuchung?.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodokuUnberechnetAuftrag AndAlso
+          vm.AktuelleSequenz.Sammelbuchung?.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodokuLaeuft AndAlso vm.AktuelleSequenz.Sammelbuchung?.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodokuAuftragLaeuft Then
             e.Handled = True
         End If
         ' Closed sequences hide the Abschliessen entry. Visibility is updated even when the menu

@@ -29,7 +29,7 @@ Public Class ucBE
 
     Private Sub btNewSorte_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btNewSorte.Click
         Dim tmp = TryCast(DataContext, DetailMaster)
-        tmp.OnDatenVerwalten(BuchungsBereich.Sorte)
+        tmp.OnDatenVerwalten(BuchungsBereich.Bestellung)
     End Sub
 
     Private Sub btAddBeize_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btAddBeize.Click
@@ -50,6 +50,6 @@ Public Class ucBE
 
     Private Sub btNewZF_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btNewZF.Click
         Dim tmp = TryCast(DataContext, DetailMaster)
-        tmp.OnDatenVerwalten(BuchungsBereich.Zweitfrucht)
+        tmp.OnDatenVerwalten(BuchungsBereich.Zwischenfrucht)
     End Sub
 End Class

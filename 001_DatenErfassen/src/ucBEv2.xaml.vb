@@ -40,7 +40,7 @@ Partial Public Class ucBEv2
     Private Sub btNewSorte_Click(sender As Object, e As RoutedEventArgs) Handles btNewSorte.Click
         Dim DtMaster As DetailMaster
         DtMaster = TryCast(Me.DataContext, DetailMaster)
-        DtMaster.OnDatenVerwalten(BuchungsBereich.Sorte)
+        DtMaster.OnDatenVerwalten(BuchungsBereich.Bestellung)
     End Sub
 
     Private Sub btAddBeize_Click(sender As Object, e As RoutedEventArgs) Handles btAddBeize.Click
@@ -76,7 +76,7 @@ Partial Public Class ucBEv2
     Private Sub btNewZF_Click(sender As Object, e As RoutedEventArgs) Handles btNewZF.Click
         Dim DtMaster As DetailMaster
         DtMaster = TryCast(Me.DataContext, DetailMaster)
-        DtMaster.OnDatenVerwalten(BuchungsBereich.Zugferg)
+        DtMaster.OnDatenVerwalten(BuchungsBereich.Zwischenfrucht)
     End Sub
 
 End Class

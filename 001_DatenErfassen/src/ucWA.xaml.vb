@@ -27,7 +27,7 @@ Public Class ucWA
         ' Cast to the base type, because OnDatenVerwalten is declared on DetailMaster rather than
         ' on vmWA.
         Dim vm As DetailMaster = TryCast(Me.DataContext, DetailMaster)
-        vm.OnDatenVerwalten(Buchen.BuchungsBereich.Wasser)
+        vm.OnDatenVerwalten(Buchen.BuchungsBereich.Wassergabe)
     End Sub
 
     Private Sub btVorlageErstellen_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btVorlageErstellen.Click

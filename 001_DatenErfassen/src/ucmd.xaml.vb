@@ -7,7 +7,7 @@ Public Class ucMD
     Private Sub btNew_Click(sender As Object, e As RoutedEventArgs) Handles btNew.Click
         ' DataContext must be a DetailMaster, called directly rather than through Parent.
         Dim vm As DetailMaster = TryCast(Me.DataContext, DetailMaster)
-        vm.OnDatenVerwalten(BuchungsBereich.Masterdaten)
+        vm.OnDatenVerwalten(BuchungsBereich.Mineraldüngung)
     End Sub
 
 End Class

@@ -127,13 +127,13 @@ Public Class VmArtenreich
             End If
 
             SBuchungsDaten = New Buchen.Sammelbuchung(DModell.Buchungen.Sammelbuchungen)
-            SBuchungsDaten.Bereich = Buchen.BuchungsBereich.GrünlandBereich
+            SBuchungsDaten.Bereich = Buchen.BuchungsBereich.ArtenReichtum
             ZuordnungsDaten = New Buchen.BuchungsZuordnung(DModell.Buchungen.BuchungsZuordnungen)
             ZuordnungsDaten.Datum = Now.Date
             ZuordnungsDaten.Schlag = Schlag
             SBuchungsDaten.Zuordnungen.Add(ZuordnungsDaten)
             ZuordnungsDaten.Sammelbuchung = SBuchungsDaten
-            SBuchungsDaten.BuchungsHerkunft = Buchen.Buchungsherkuenfte.Eigen
+            SBuchungsDaten.BuchungsHerkunft = Buchen.Buchungsherkuenfte.Loakale
 
             ' An empty value string means the section starts with no species ticked.
             Abschnitt1.ArtenDaten = New Buchen.ArtenGLDetail(Buchen.ArtenGLDetails.Instance)

@@ -126,7 +126,7 @@ Public Class vmBE
         ZeigeBeizOptionen = False
 
       Else
-        ZeigeKF = _AktuellesMittel IsNot Nothing AndAlso _AktuellesMittel.DosierEH.EHTyp = Stammdaten.Einheiten.Einheit.EinheitTyp._1Einheiten
+        ZeigeKF = _AktuellesMittel IsNot Nothing AndAlso _AktuellesMittel.DosierEH.EHTyp = Stammdaten.Einheiten.Einheit.EinheitTyp.Korn
         ZeigeBeizOptionen = True
       End If
 

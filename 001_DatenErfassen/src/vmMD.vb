@@ -105,8 +105,8 @@ Public Class vmMD
                 If _AktBuchung Is Nothing Then
                     _AktBuchung = New MdDetail(MDDetails.Instance(Nothing))
                     Parent.Daten.Details.Add(_AktBuchung)
-                    Parent.Daten.Bereich = BuchungsBereich.Mineralduengung
-                    Parent.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgaenge, 35, Nothing))
+                    Parent.Daten.Bereich = BuchungsBereich.Mineraldüngung
+                    Parent.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 35, Nothing))
                 End If
                 ' The filter is applied after RefMD is set so that a hidden stored product stays
                 ' in the view.

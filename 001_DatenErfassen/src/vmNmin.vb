@@ -34,7 +34,7 @@ Public Class vmNmin
             If _AktuelleBuchung Is Nothing Then
                 _AktuelleBuchung = New NminDetail(NminDetails.Instance(Nothing))
                 Parent.Daten.Details.Add(_AktuelleBuchung)
-                Parent.Daten.Bereich = BuchungsBereich.Nmin
+                Parent.Daten.Bereich = BuchungsBereich.NminWert
             End If
             Return _AktuelleBuchung
         End Get

@@ -459,7 +459,7 @@ Public Class vmPS
     Private IstStreifenspritzung As Boolean
     Public Overrides Sub TaetigkeitAnwenden(value As Arbeitsgang)
         Dim StrSpr As Boolean = False
-        If value.Id = KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.S, 43, Nothing) Then StrSpr = True
+        If value.Id = KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 43, Nothing) Then StrSpr = True
         ' Acts only when the strip-spraying state changes, so repeated calls with the same kind of
         ' activity leave Sorte.Faktor unchanged.
         If StrSpr <> IstStreifenspritzung Then
@@ -624,7 +624,7 @@ Public Class vmPS
                 NeuVorlage.Anzeigen = True
                 ' Kommentar holds the template name, which is also the sort key of VorlagenView.
                 NeuVorlage.Kommentar = VorlageName
-                NeuVorlage.Bereich = BuchungsBereich.Vorlage_erstellt
+                NeuVorlage.Bereich = BuchungsBereich.VorlagePflanzenschutz
                 NeuVorlage.VorlageKulturgruppe = KultGruppen(0)
                 NeuVorlage.Speichern(True, True, Nothing)
             End If

@@ -50,7 +50,7 @@ Public Class vmSonstige
                 _AktuelleBuchung = New SonstigeDetail(SonstigeDetails.Instance())
                 Parent.Daten.Details.Add(_AktuelleBuchung)
 
-                Parent.Daten.Bereich = BuchungsBereich.sonstige
+                Parent.Daten.Bereich = BuchungsBereich.SonstigeKosten
             End If
 
             Return _AktuelleBuchung

@@ -103,9 +103,9 @@ Public Class vmWA
                     ' switched to the water area and the water activity.
                     _AktBuchung = New Buchen.WaDetail(Buchen.WADetails.Instance(Nothing))
                     Parent.Daten.Details.Add(_AktBuchung)
-                    Parent.Daten.Bereich = Buchen.BuchungsBereich.Wasser
+                    Parent.Daten.Bereich = Buchen.BuchungsBereich.Wassergabe
                     Parent.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(
- KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Taetigkeit, Arbeitstaetigkeit.WasserBerechnung, Nothing))
+ KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, Arbeitstaetigkeit.WasserBerechnung, Nothing))
 
                 End If
                 FiltereWasser()
@@ -258,7 +258,7 @@ Public Class vmWA
             End If
             Parent.Daten.Details.Add(vm.AktuelleBuchung)
             Parent.Daten.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(
-                KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Taetigkeit, Arbeitstaetigkeit.DüngerStreuen, Nothing))
+                KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, Arbeitstaetigkeit.DüngerStreuen, Nothing))
         End If
         OnPropertyChanged("HatMittel")
     End Sub
@@ -297,7 +297,7 @@ Public Class vmWA
                 S.Zuordnungen.Clear()
                 S.Anzeigen = True
                 S.Kommentar = VorlageName
-                S.Bereich = Buchen.BuchungsBereich.Vorlage
+                S.Bereich = Buchen.BuchungsBereich.VorlageFertigation
                 S.VorlageKulturgruppe = KultGruppen(0)
                 S.Speichern(True, True, Nothing)
             End If
@@ -356,7 +356,7 @@ Public Class vmWA
     Private VorlagenFilt As New VorlagenFilter
     Private Sub VorlagenFilterAnwenden()
 
-        VorlagenFilt.Bereich = Buchen.BuchungsBereich.Vorlage
+        VorlagenFilt.Bereich = Buchen.BuchungsBereich.VorlageFertigation
         ' Assigning Filter makes the view re-run it, which refreshes the list and HatVorlagen.
         VorlagenView.Filter = AddressOf VorlagenFilt.Filter
         OnPropertyChanged("HatVorlagen")

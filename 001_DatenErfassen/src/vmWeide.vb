@@ -271,14 +271,14 @@ Public Class vmWeide
         If Buchung Is Nothing Then
             SBuchungsDaten = New Datenmodel.Buchen.Sammelbuchung(DModell.Buchungen.Sammelbuchungen)
             SBuchungsDaten.Bereich = BuchungsBereich.Weide
-            SBuchungsDaten.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.ArbeitsGänge_Allgemein, 303, Nothing).Value)
+            SBuchungsDaten.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.Arbeitsgang, 303, Nothing).Value)
             ' Zuordnung erzeugen
             ZuordnungsDaten = New Datenmodel.Buchen.BuchungsZuordnung(DModell.Buchungen.BuchungsZuordnungen)
             ' The assignment and the collective booking reference each other.
             SBuchungsDaten.Zuordnungen.Add(ZuordnungsDaten)
             ZuordnungsDaten.Sammelbuchung = SBuchungsDaten
 
-            SBuchungsDaten.BuchungsHerkunft = Buchen.Buchungsherkuenfte.Erfassung
+            SBuchungsDaten.BuchungsHerkunft = Buchen.Buchungsherkuenfte.Loakale
             IstNeubuchung = True
             ' A reference field is preselected only if its main crop is pasture.
             If RefSchlag IsNot Nothing AndAlso RefSchlag.Hauptkultur.Weide Then

@@ -89,8 +89,8 @@ Public Class vmWD
             If _AktBuchung Is Nothing Then
                 _AktBuchung = New WdDetail(WDDetails.Instance)
                 Parent.Daten.Details.Add(_AktBuchung)
-                Parent.Daten.Bereich = BuchungsBereich.Wirtschaftsduenger
-                Parent.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.VerfahrenID, 30))
+                Parent.Daten.Bereich = BuchungsBereich.Wirtschaftsdünger
+                Parent.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 30))
             End If
             FiltereWD()
             Return _AktBuchung
