@@ -34,6 +34,11 @@ Public MustInherit Class DetailMaster
     Public Property AktuellerSatz As Saetze.Satz
 
     ''' <summary>
+    ''' Crop of the last chosen planting, set by VMSchlag.
+    ''' </summary>
+    Public Property Satzkultur As Kulturen.Kultur
+
+    ''' <summary>
     ''' The detail record the booking stores for this area.
     ''' </summary>
     Public MustOverride ReadOnly Property Detail As BuchungsDetailElementMaster

@@ -102,8 +102,8 @@ Public Class MassnahmenBuchen
             ' then they are ordered by field number.
             If Bereich = BuchungsBereich.Wassergabe AndAlso DModell.AktuelleSettings.ShowLetztmals = True Then
                 xBuchung.SchlagView.SortDescriptions.Clear()
-                xBuchung.SchlagView.SortDescriptions.Add(New ComponentModel.SortDescription("Daten.BestellBeginn", System.ComponentModel.ListSortDirection.Descending))
-                xBuchung.SchlagView.SortDescriptions.Add(New ComponentModel.SortDescription("Daten.SchlagNr", System.ComponentModel.ListSortDirection.Ascending))
+                xBuchung.SchlagView.SortDescriptions.Add(New System.ComponentModel.SortDescription("Daten.BestellBeginn", System.ComponentModel.ListSortDirection.Descending))
+                xBuchung.SchlagView.SortDescriptions.Add(New System.ComponentModel.SortDescription("Daten.SchlagNr", System.ComponentModel.ListSortDirection.Ascending))
             End If
             ' Calculation stays off while fields and crops are preselected. It is switched on
             ' again just before the single FlächeRechnen call.
@@ -153,11 +153,11 @@ Public Class MassnahmenBuchen
                         ' picks the current crop.
                         If kw.KulturGruppe.Id = SchlagListe(0).Hauptkultur.Kulturgruppe.Id Then xBuchung.AktuelleKultur = kw
                     Next
-                    For Each MS In SchlagListe
-                        If xBuchung.AktiveKulturGruppen.Contains(MS.Hauptkultur.Kulturgruppe) = False Then
+                    For Each MSchlag In SchlagListe
+                        If xBuchung.AktiveKulturGruppen.Contains(MSchlag.Hauptkultur.Kulturgruppe) = False Then
                             If xBuchung.AktiveKulturGruppen.Count = 0 Then
                                 'Keine Kulturgruppe ist gewählt
-                                Dim NKW As New VMKulturwahl With {.KulturGruppe = MS.Hauptkultur.Kulturgruppe, .Gewählt = True}
+                                Dim NKW As New VMKulturwahl With {.KulturGruppe = MSchlag.Hauptkultur.Kulturgruppe, .Gewählt = True}
                                 If NKW.KulturGruppe.IstContainer = False Then
                                     xBuchung.AktuelleKultur = NKW
                                 Else
@@ -168,20 +168,20 @@ Public Class MassnahmenBuchen
                                 'Es gibt schon eine gewählte Kulturgruppe, also: Feld als nicht gewählt selektieren
                                 If xBuchung.MultiWahl = False Then xBuchung.MultiWahl = True
                                 For Each KW In xBuchung.KulturListe
-                                    If KW.KulturGruppe.Id = MS.Hauptkultur.Kulturgruppe.Id AndAlso Not KW.Gewählt Then KW.Gewählt = True
+                                    If KW.KulturGruppe.Id = MSchlag.Hauptkultur.Kulturgruppe.Id AndAlso Not KW.Gewählt Then KW.Gewählt = True
                                 Next
                             End If
 
                             For Each vms As VMSchlag In xBuchung.SchlagView
-                                If vms.Daten.Id = MS.Id Then vms.AlleGewählt = True
+                                If vms.Daten.Id = MSchlag.Id Then vms.AlleGewählt = True
                             Next
                         End If
 
                         For Each kw In xBuchung.KulturListe
-                            If kw.KulturGruppe.Id = MS.Hauptkultur.Kulturgruppe.Id AndAlso Not kw.Gewählt Then kw.Gewählt = True
+                            If kw.KulturGruppe.Id = MSchlag.Hauptkultur.Kulturgruppe.Id AndAlso Not kw.Gewählt Then kw.Gewählt = True
                         Next
                         For Each vms As VMSchlag In xBuchung.SchlagView
-                            If vms.Daten.Id = MS.Id Then vms.AlleGewählt = True
+                            If vms.Daten.Id = MSchlag.Id Then vms.AlleGewählt = True
                         Next
                     Next
                     If xBuchung.KulturListe.Count > 0 AndAlso xBuchung.AktuelleKultur Is Nothing Then xBuchung.AktuelleKultur = xBuchung.KulturListe(0)
@@ -382,7 +382,7 @@ Public Class MassnahmenBuchen
                                     ' added here, so that it shows as ticked.
                                     If SortExists = False Then
                                         Dim SatzDaten As Saetze.Satz = xvm.Daten.SatzListe.Where(Function(S) S.Id = Z.Satz.Id).FirstOrDefault
-                                        Dim NeueSorte As New VmBestellungSorte With {.Daten = SatzDaten, .ParentSchlag = xvm, .Wählbar = True, .WasserFührungSichtbar = (Bereich = BuchungsBereich.Pflanzenschutz AndAlso DModell.AktuelleSettings.WasserFuehrung AndAlso CType(SatzDaten.Wasserfuehrung, Stammdaten.StammdatenMaster.StammdatenElement).Id > 0)}
+                                        Dim NeueSorte As New VmBestellungSorte With {.Daten = SatzDaten, .ParentSchlag = xvm, .Wählbar = True, .WasserFührungSichtbar = (Bereich = BuchungsBereich.Pflanzenschutz AndAlso DModell.AktuelleSettings.WasserFuehrung AndAlso CType(SatzDaten.Wasserfuehrung, Datenmodel.Stammdaten.StammdatenMaster.StammdatenElement).Id > 0)}
                                         If DModell.ProgrammConfig.SmartSpray = True Then NeueSorte.SprühPrgView = New System.Windows.Data.ListCollectionView(DModell.Grunddaten.SpruehProgramme.ProgrammListe.DataCollection)
                                         NeueSorte.Zuordnung = Z
                                         NeueSorte.TFgewählt = (Z.Teilflaeche <> Nothing AndAlso Z.Teilflaeche <> SatzDaten.Flaeche)
@@ -511,7 +511,7 @@ Public Class MassnahmenBuchen
                             If xBuchung.Dauer IsNot Nothing Then
                                 ' Math.Round rounds to a whole number using banker's rounding, so
                                 ' 10 h / 4 ha = 2.5 is stored as 2 and 3.5 as 4.
-                                xBuchung.Daten.KostenLU = Math.Round(xBuchung.Dauer / xBuchung.EinsatzFläche)
+                                xBuchung.Daten.KostenLU = Math.Round(CDbl(xBuchung.Dauer / xBuchung.EinsatzFläche))
                             End If
                         Else
                             xBuchung.Daten.KostenLU = xBuchung.Dauer
@@ -858,10 +858,10 @@ Public Class MassnahmenBuchen
 
         ' Fields are matched through the link table first, from the imported id to GeoDaten.Id.
         ' Guid.Parse throws on a malformed linked value.
-        For Each ms In Auftrag.SchlagListe
+        For Each MSchlag In Auftrag.SchlagListe
             Dim Found As Boolean = False
             For Each FB As KeyValuePair(Of String, String) In value.SchlagVerlinkung
-                If ms.FarmblickID = FB.Key Then
+                If MSchlag.FarmblickID = FB.Key Then
                     For Each mse In DModell.Grunddaten.Schlaege.TrackingSchlaege
                         If mse.GeoDaten?.Id = System.Guid.Parse(FB.Value) Then
                             Found = True
@@ -870,8 +870,8 @@ Public Class MassnahmenBuchen
                             NewZO.Sammelbuchung = S1
                             NewZO.Datum = Now.Date
                             S1.Zuordnungen.Add(NewZO)
-                            ms.Zugeordnet = True
-                            ms.Schlag = mse
+                            MSchlag.Zugeordnet = True
+                            MSchlag.Schlag = mse
                             Exit For
                         End If
                     Next
@@ -888,14 +888,14 @@ Public Class MassnahmenBuchen
                 For Each trSchlag In DModell.Grunddaten.Schlaege.TrackingSchlaege
                     If trSchlag.GeoDaten IsNot Nothing Then
                         Dim P As New Windows.Point(Math.Round(trSchlag.GeoDaten.Polygon(0).X, 6), Math.Round(trSchlag.GeoDaten.Polygon(0).Y, 6))
-                        If P = ms.Punkte(0) Then
+                        If P = MSchlag.Punkte(0) Then
                             Dim NewZO As New BuchungsZuordnung(DModell.Buchungen.BuchungsZuordnungen) With {.Schlag = trSchlag, .Sammelbuchung = S1}
                             NewZO.CreateNewId()
                             NewZO.Datum = Now.Date
                             NewZO.Sammelbuchung = S1
                             S1.Zuordnungen.Add(NewZO)
-                            ms.Schlag = trSchlag
-                            ms.Zugeordnet = True
+                            MSchlag.Schlag = trSchlag
+                            MSchlag.Zugeordnet = True
 
                         End If
 
@@ -911,8 +911,8 @@ Public Class MassnahmenBuchen
         ' After saving, the names in the task file are overwritten with the names chosen in the
         ' dialog before the file is written back.
         If Ergebnis = True Then
-            For Each ms In Auftrag.SchlagListe
-                If ms.Schlag IsNot Nothing Then ms.NameAttribute.Value = ms.Schlag.Name
+            For Each MSchlag In Auftrag.SchlagListe
+                If MSchlag.Schlag IsNot Nothing Then MSchlag.NameAttribute.Value = MSchlag.Schlag.Name
             Next
             If Auftrag.Worker IsNot Nothing Then Auftrag.Worker.NameAttribute.Value = xBuchung.Daten.Mitarbeiter.Name
             If Auftrag.Kultur IsNot Nothing Then Auftrag.Kultur.NameAttribute.Value = xBuchung.AktuelleKultur.KulturGruppe.Name

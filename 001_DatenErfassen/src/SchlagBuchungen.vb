@@ -987,14 +987,14 @@ Public Class SchlagBuchungen
 		RaiseEvent Fortschritt(Meldung, Aktuell, Gesamt)
 	End Sub
 
-	Public Property AkutelleBedarf As GrundDaten.DungBedarfswerte.DuengeBedarf
+	Public Property AkutelleBedarf As Datenmodel.GrundDaten.DungBedarfswerte.DuengeBedarf
 
 	''' <summary>
 	''' Errors, for example an unknown Id, are swallowed, and nothing opens.
 	''' </summary>
 	Public Sub OnPdfN(Id As Guid)
 		Try
-			Dim Bedarf As GrundDaten.DungBedarfswerte.DuengeBedarf = DModell.Grunddaten.DuengeBedarfsWerte.GetElement(Id)
+			Dim Bedarf As Datenmodel.GrundDaten.DungBedarfswerte.DuengeBedarf = DModell.Grunddaten.DuengeBedarfsWerte.GetElement(Id)
 			ShowFile(Bedarf.PdfN)
 		Catch ex As Exception
 		End Try
@@ -1014,7 +1014,7 @@ Public Class SchlagBuchungen
 
 	Public Sub OnPdfPK(id As Guid)
 		Try
-			Dim Bedarf As GrundDaten.DungBedarfswerte.DuengeBedarf = DModell.Grunddaten.DuengeBedarfsWerte.GetElement(id)
+			Dim Bedarf As Datenmodel.GrundDaten.DungBedarfswerte.DuengeBedarf = DModell.Grunddaten.DuengeBedarfsWerte.GetElement(id)
 			ShowFile(Bedarf.PdfPK)
 		Catch ex As Exception
 
@@ -1064,7 +1064,7 @@ Public Class SchlagBuchungen
 		' Nothing is deleted without confirmation.
 		If Not Prüfen.Rückfrage(Nothing) Then Exit Sub
 
-		Dim Bedarf As GrundDaten.DungBedarfswerte.DuengeBedarf = DModell.Grunddaten.DuengeBedarfsWerte.GetElement(Id)
+		Dim Bedarf As Datenmodel.GrundDaten.DungBedarfswerte.DuengeBedarf = DModell.Grunddaten.DuengeBedarfsWerte.GetElement(Id)
 		' Server copies are removed only with central storage. Local copies in the Düngebedarf
 		' folder under the user's Personal folder are removed either way.
 		If DModell.ProgrammConfig.ZentraleDatenablage Then
@@ -1201,7 +1201,7 @@ Public Class SchlagBuchungen
 	End Sub
 
 
-	Private Sub _DuengeBedarf_RechenErgebnis(sender As Object, value As GrundDaten.DungBedarfswerte.DuengeBedarf) Handles _DuengeBedarf.RechenErgebnis
+	Private Sub _DuengeBedarf_RechenErgebnis(sender As Object, value As Datenmodel.GrundDaten.DungBedarfswerte.DuengeBedarf) Handles _DuengeBedarf.RechenErgebnis
 
 	End Sub
 	Private Sub _DuengeBedarf_ShwoErtragswerte() Handles _DuengeBedarf.ShwoErtragswerte
@@ -1654,14 +1654,14 @@ Public Class SchlagBuchungen
 #Region "Komentar/Beschreibung"
 
 	Private Sub _DModell_ElementUpdated(o As Object) Handles _DModell.ElementUpdated
-		If TypeOf o Is GrundDaten.Schlaege.Schlag Then
+		If TypeOf o Is Datenmodel.GrundDaten.Schlaege.Schlag Then
 			' Reassigning runs the full setter, so pending comment edits are saved first and
 			' the header and views are rebuilt for the updated field.
 			If LetzteSchlagId.HasValue AndAlso LetzteSchlagId = CType(o.Id, Guid?) Then
 				AktuellerSchlag = CType(o, Schlaege.Schlag)
 			End If
 			OnPropertyChanged("SchlagView")
-		ElseIf TypeOf o Is GrundDaten.Saetze.Satz Then
+		ElseIf TypeOf o Is Datenmodel.GrundDaten.Saetze.Satz Then
 			If LetzteSatzID.HasValue AndAlso LetzteSatzID = CType(o.Id, Guid?) Then
 				AktuellerSatz = CType(o, Saetze.Satz)
 			End If

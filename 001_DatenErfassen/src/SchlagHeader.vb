@@ -36,7 +36,7 @@ Public Class SchlagHeader
             ' The display mode is saved each time it changes.
             DModell.AktuelleSettings.Speichern()
             BuchungFilter.Status = value
-            SchlagBuchungen.TagebuchAnsicht.AnzeigeModus = value
+            SchlagBuchungen.TagebuchAnsicht.AnzeigeModus(value)
             FiltereBuchungen()
             ' HeaderColor depends on the status, so bindings must be told it changed.
             OnPropertyChanged("HeaderColor")

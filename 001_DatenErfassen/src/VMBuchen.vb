@@ -1045,6 +1045,12 @@ Partial Public Class VMBuchen
         End Get
     End Property
 
+    Public ReadOnly Property [Error] As String Implements ComponentModel.IDataErrorInfo.Error
+        Get
+            Return ""
+        End Get
+    End Property
+
     Public Function ItemCheck(columnName As String) As String
         Dim Fehler As String = ""
         Select Case columnName

@@ -127,7 +127,7 @@ Public Class VmTagebuchansicht
     ''' Expects a selected booking; deletion happens only after Rückfrage confirms.
     ''' </summary>
     Public Sub OnBuchungDelete()
-        If Rückfrage(Nothing) Then
+        If Prüfen.Rückfrage(Nothing) Then
             AktuelleSammelBuchung.GesammtbuchungLoeschen()
         End If
     End Sub

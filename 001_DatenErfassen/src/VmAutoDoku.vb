@@ -487,7 +487,7 @@ Public Class VmAutoDoku
         Return T
     End Function
     Public Sub ShowTracking()
-        Dim fAutoDoku As New Datenmodel.fwpLeerContainer
+        Dim fAutoDoku As New fwpLeerContainer
         fAutoDoku.ChildContainer.Children.Add(GetControl)
         fAutoDoku.Title = "Automatische Dokumentation"
         fAutoDoku.Owner = DModell.MainWindow

@@ -136,14 +136,14 @@ Public Class VmArtenreich
             SBuchungsDaten.BuchungsHerkunft = Buchen.Buchungsherkuenfte.Loakale
 
             ' An empty value string means the section starts with no species ticked.
-            Abschnitt1.ArtenDaten = New Buchen.ArtenGLDetail(Buchen.ArtenGLDetails.Instance)
+            Abschnitt1.ArtenDaten = New Buchen.ArtenGLDetail(Buchen.ArtenGLDetails.Instance(DModell))
             Abschnitt1.ArtenDaten.ValueArray = ""
             Abschnitt1.ArtenDaten.Sammelbuchung = SBuchungsDaten
             Abschnitt1.ArtenDaten.Abschnitt = 1
             SBuchungsDaten.Details.Add(Abschnitt1.ArtenDaten)
             AbschnittsListe.Add(Abschnitt1)
 
-            Abschnitt2.ArtenDaten = New Buchen.ArtenGLDetail(Buchen.ArtenGLDetails.Instance)
+            Abschnitt2.ArtenDaten = New Buchen.ArtenGLDetail(Buchen.ArtenGLDetails.Instance(DModell))
             Abschnitt2.ArtenDaten.ValueArray = ""
             Abschnitt2.ArtenDaten.Sammelbuchung = SBuchungsDaten
             Abschnitt2.ArtenDaten.Abschnitt = 2
@@ -154,7 +154,7 @@ Public Class VmArtenreich
             ' Abschnitt3 stays Nothing for smaller plots, so every later use checks it first.
             If Schlag.Flaeche >= 1 Then
                 Abschnitt3 = New VMAbschnitte
-                Abschnitt3.ArtenDaten = New Buchen.ArtenGLDetail(Buchen.ArtenGLDetails.Instance)
+                Abschnitt3.ArtenDaten = New Buchen.ArtenGLDetail(Buchen.ArtenGLDetails.Instance(DModell))
                 Abschnitt3.ArtenDaten.ValueArray = ""
                 Abschnitt3.ArtenDaten.Sammelbuchung = SBuchungsDaten
                 Abschnitt3.ArtenDaten.Abschnitt = 3

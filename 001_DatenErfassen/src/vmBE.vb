@@ -33,7 +33,7 @@ Public Class vmBE
     Dim Filter As New VerfahrenFilter()
     VerfahrenView.Filter = AddressOf Filter.Filter
 
-    SaatgutTypView = New ListCollectionView(DirectCast(DModell.Stammdaten.SaatgutTyp, Stammdaten.StammdatenMaster).GetList)
+    SaatgutTypView = New ListCollectionView(DirectCast(DModell.Stammdaten.SaatgutTyp, Datenmodel.Stammdaten.StammdatenMaster).GetList)
     ' Keys 1 to 3 are the values Beizwahl returns and accepts.
     BeizWahlListe.Add(1, "Fremdbeizung")
     BeizWahlListe.Add(2, "Ungebeizt")
@@ -105,8 +105,8 @@ Public Class vmBE
       Return Not Daten.IstZwischenfrucht
     End Get
   End Property
-  Dim _AktuellesMittel As Betriebsmittel.BetriebsmittelElementMaster = Nothing
-  Public Property AktuellesMittel As Betriebsmittel.BetriebsmittelElementMaster
+  Dim _AktuellesMittel As Datenmodel.Betriebsmittel.BetriebsmittelElementMaster = Nothing
+  Public Property AktuellesMittel As Datenmodel.Betriebsmittel.BetriebsmittelElementMaster
     Get
       If _AktuellesMittel Is Nothing Then
         ' Lazily takes the Mittel of the last BeDetail in Details.
@@ -118,7 +118,7 @@ Public Class vmBE
       End If
       Return _AktuellesMittel
     End Get
-    Set(value As Betriebsmittel.BetriebsmittelElementMaster)
+    Set(value As Datenmodel.Betriebsmittel.BetriebsmittelElementMaster)
       _AktuellesMittel = value
       Daten.Mittel = _AktuellesMittel
       If IstZwischenfrucht Then
@@ -126,7 +126,7 @@ Public Class vmBE
         ZeigeBeizOptionen = False
 
       Else
-        ZeigeKF = _AktuellesMittel IsNot Nothing AndAlso _AktuellesMittel.DosierEH.EHTyp = Stammdaten.Einheiten.Einheit.EinheitTyp.Korn
+        ZeigeKF = _AktuellesMittel IsNot Nothing AndAlso _AktuellesMittel.DosierEH.EHTyp = Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.Korn
         ZeigeBeizOptionen = True
       End If
 
@@ -722,7 +722,7 @@ Public Class vmBE
           ' Seeds per m² = Menge / TKG * Keimfähigkeit / unit factor, rounded to one place. Menge
           ' 180, TKG 48, Keimfähigkeit 98 and factor 1 give 367.5. The result is 0 when any input
           ' is missing or not positive.
-          Return Math.Round(Daten.Menge / Daten.TKG * Daten.Keimfaehigkeit / DirectCast(DModell.Stammdaten.DosierEH, Stammdaten.Einheiten).getEinheit(_AktuellesMittel.DosierEH.Id).Faktor, 1)
+          Return Math.Round(CDbl(Daten.Menge / Daten.TKG * Daten.Keimfaehigkeit / DirectCast(DModell.Stammdaten.DosierEH, Datenmodel.Stammdaten.Einheiten).getEinheit(_AktuellesMittel.DosierEH.Id).Faktor), 1)
         Else : Return 0
         End If
       End If
@@ -739,13 +739,13 @@ Public Class vmBE
       If Parent.HatXmlAuftrag AndAlso KörnerJeM2 > 0 Then
         If Parent.AktuelleKultur?.KulturGruppe.ECGruppe = 1 Then
           If Daten.Keimfaehigkeit IsNot Nothing AndAlso Daten.TKG IsNot Nothing Then
-            Daten.Menge = KörnerJeM2 / Daten.Keimfaehigkeit * Daten.TKG * DirectCast(DModell.Stammdaten.DosierEH, Stammdaten.Einheiten).getEinheit(_AktuellesMittel.DosierEH.Id).Faktor
+            Daten.Menge = KörnerJeM2 / Daten.Keimfaehigkeit * Daten.TKG * DirectCast(DModell.Stammdaten.DosierEH, Datenmodel.Stammdaten.Einheiten).getEinheit(_AktuellesMittel.DosierEH.Id).Faktor
 
           Else
             ' Same defaults for germination and thousand-kernel weight as in AktuellesMittel.
             Daten.Menge = KörnerJeM2 / 98 * 48
             If _AktuellesMittel IsNot Nothing Then
-              Daten.Menge *= DirectCast(DModell.Stammdaten.DosierEH, Stammdaten.Einheiten).getEinheit(_AktuellesMittel.DosierEH.Id).Faktor
+              Daten.Menge *= DirectCast(DModell.Stammdaten.DosierEH, Datenmodel.Stammdaten.Einheiten).getEinheit(_AktuellesMittel.DosierEH.Id).Faktor
             End If
           End If
           Daten.Menge = Math.Round(Daten.Menge, 1)

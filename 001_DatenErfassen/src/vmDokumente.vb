@@ -107,7 +107,7 @@ Public Class VmDokumente
     Public Property DokumentListe As New ObservableCollection(Of Dokument)
 
     Private WithEvents KomLog As KommunikationsLogs = DModell.Grunddaten.KommunikationsLog
-    Private WithEvents DuBedarf As GrundDaten.DungBedarfswerte = DModell.Grunddaten.DuengeBedarfsWerte
+    Private WithEvents DuBedarf As Datenmodel.GrundDaten.DungBedarfswerte = DModell.Grunddaten.DuengeBedarfsWerte
 
     Private SchlagSpezifisch As Boolean
     Public Property UControl As ucDokumente
@@ -304,7 +304,7 @@ Public Class VmDokumente
     ''' Holds the current filter values and decides which documents the view shows.
     ''' </summary>
     Private Class DokumentFilter
-        Public Betrieb As GrundDaten.Betriebe.Betrieb
+        Public Betrieb As Datenmodel.GrundDaten.Betriebe.Betrieb
         Public Schlag As Datenmodel.GrundDaten.Schlaege.Schlag
         Public Satz As Datenmodel.GrundDaten.Saetze.Satz
 

@@ -71,15 +71,6 @@ Public Class vmER
         OnPropertyChanged("RefKultur")
     End Sub
 
-    ''' <summary>
-    ''' The crop of the set that VMBuchen found first among the chosen varieties.
-    ''' </summary>
-    Public ReadOnly Property Satzkultur As Kulturen.Kultur
-        Get
-            Return AktuellerSatz?.Kultur
-        End Get
-    End Property
-
     Public ReadOnly Property Fläche As Double
         Get
             Return Parent.EinsatzFläche

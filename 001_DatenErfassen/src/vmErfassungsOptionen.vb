@@ -17,12 +17,12 @@ Public Class vmErfassungsOptionen
 	''' Resolved once, when the view model is constructed; every template created by
 	''' VorlageEintragen is assigned to this Betrieb.
 	''' </summary>
-	Public Property Betrieb As GrundDaten.Betriebe.Betrieb = CType(DModell.Grunddaten.Betriebe.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(CType(9, Datenmodel.Stuff.KeyFunktionen.UUIDArt), 1, Nothing).Value), GrundDaten.Betriebe.Betrieb)
+	Public Property Betrieb As Datenmodel.GrundDaten.Betriebe.Betrieb = CType(DModell.Grunddaten.Betriebe.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(CType(9, Datenmodel.Stuff.KeyFunktionen.UUIDArt), 1, Nothing).Value), Datenmodel.GrundDaten.Betriebe.Betrieb)
 	Private fLeer As fwpLeerContainer
 	Private IstGespeichert As Boolean = False
 	Private _KulturModell As KulturObjekt
 	Private _ErfassungsBereich As ErfassungsObjekt
-	Private _AktuelleVorlage As GrundDaten.ErfassungsVorlagen.ErfassungsVorlage
+	Private _AktuelleVorlage As Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage
 
 	Public Sub New()
 	End Sub
@@ -35,7 +35,7 @@ Public Class vmErfassungsOptionen
 				MyEinsatzBereichListe.Add(New ErfassungsObjekt With {.ErfassungsBereich = EBerich, .Parent = Me})
 			End If
 		Next
-		Dim GList As New List(Of GrundDaten.KulturGruppen.KulturGruppe)
+		Dim GList As New List(Of Datenmodel.GrundDaten.KulturGruppen.KulturGruppe)
 
 		For Each Kat As StammdatenMaster.StammdatenElement In DModell.Stammdaten.KulturKategorie.GetList
 			Dim KO As New KulturObjekt With {.KulturKategorie = CType(Kat, Datenmodel.Stammdaten.KulturKategorien.KulturKategorie), .EinsatzbereichListe = MyEinsatzBereichListe, .AktuelleVorlage = AktuelleVorlage, .Parent = Me}
@@ -45,8 +45,8 @@ Public Class vmErfassungsOptionen
 				KategorieListe.Add(KO)
 			End If
 		Next
-		For Each EinstellungsOption As GrundDaten.ErfassungsVorlagen.ErfassungsVorlage In DModell.Grunddaten.ErfassungsVorlagen.VorlagenListe.Values
-			OptionenListe.Add(CType(EinstellungsOption.Clone(Nothing), GrundDaten.ErfassungsVorlagen.ErfassungsVorlage))
+		For Each EinstellungsOption As Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage In DModell.Grunddaten.ErfassungsVorlagen.VorlagenListe.Values
+			OptionenListe.Add(CType(EinstellungsOption.Clone(Nothing), Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage))
 			If EinstellungsOption.Kulturgruppe IsNot Nothing Then
 				' Several templates (one per work area) can share a crop group, so GList keeps one
 				' row per group.
@@ -105,7 +105,7 @@ Public Class vmErfassungsOptionen
 		End If
 		ChangeList.Add(_AktuelleVorlage)
 
-        For Each Eintrag As GrundDaten.ErfassungsVorlagen.ErfassungsVorlage In ChangeList
+        For Each Eintrag As Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage In ChangeList
             If Eintrag IsNot Nothing Then
                 QList.AddRange(Eintrag.Speichern(False, True, Nothing))
             End If
@@ -228,17 +228,17 @@ Public Class vmErfassungsOptionen
 		End Set
 	End Property
 
-	Public Property AktuelleVorlage As GrundDaten.ErfassungsVorlagen.ErfassungsVorlage
+	Public Property AktuelleVorlage As Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage
 		Get
 			Return _AktuelleVorlage
 		End Get
-		Set(Wert As GrundDaten.ErfassungsVorlagen.ErfassungsVorlage)
+		Set(Wert As Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage)
 			_AktuelleVorlage = Wert
 
 		End Set
 	End Property
 
-	Public Property NeueKGruppe As GrundDaten.KulturGruppen.KulturGruppe
+	Public Property NeueKGruppe As Datenmodel.GrundDaten.KulturGruppen.KulturGruppe
 
 	Public Property KulturGruppenView As ListCollectionView
 
@@ -248,7 +248,7 @@ Public Class vmErfassungsOptionen
 				' KulturModell.Key is the category key, even for a group row, so crops are matched
 				' by category.
 				Dim kuListe = DModell.Grunddaten.Kulturen.KulturListe.Values.Where(Function(K) K.Anzeigen AndAlso K.Kulturgruppe?.KulturKategorie IsNot Nothing AndAlso K.Kulturgruppe.KulturKategorie.Key = KulturModell.Key)
-				Dim motl As New List(Of GrundDaten.KulturGruppen.KulturGruppe)
+				Dim motl As New List(Of Datenmodel.GrundDaten.KulturGruppen.KulturGruppe)
 				For Each kult In kuListe
 					If Not motl.Contains(kult.Kulturgruppe) Then
 						motl.Add(kult.Kulturgruppe)
@@ -263,7 +263,7 @@ Public Class vmErfassungsOptionen
 					NeueKGruppe = KulturGruppenView(0)
 					Dim GNeuWin = New fwpNeuEGruppe With {.DataContext = Me, .Owner = DModell.MainWindow}
 					If GNeuWin.ShowDialog Then
-						Dim VorlagenListe As List(Of GrundDaten.ErfassungsVorlagen.ErfassungsVorlage)
+						Dim VorlagenListe As List(Of Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage)
 						' Copies are taken from DModell's VorlagenListe, one per template of the
 						' selected category or group.
 						If KulturModell.KGruppe Is Nothing Then
@@ -272,7 +272,7 @@ Public Class vmErfassungsOptionen
 							VorlagenListe = DModell.Grunddaten.ErfassungsVorlagen.VorlagenListe.Values.Where(Function(EO) EO.Kulturgruppe Is KulturModell.KGruppe).ToList
 						End If
 						For Each EO In VorlagenListe
-							Dim NeueOption As GrundDaten.ErfassungsVorlagen.ErfassungsVorlage = CType(EO.Clone(Nothing), GrundDaten.ErfassungsVorlagen.ErfassungsVorlage)
+							Dim NeueOption As Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage = CType(EO.Clone(Nothing), Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage)
 							' Each copy gets its own Id and belongs only to the new group, not to
 							' a category. VorlageEintragen looks up group rows by Kulturgruppe
 							' alone.
@@ -318,7 +318,7 @@ Public Class vmErfassungsOptionen
 		' If no template exists for this pair, a new one is created. It is added to ChangeList so
 		' it is saved, and to OptionenListe so it is found on the next selection.
 		If AktuelleVorlage Is Nothing Then
-			AktuelleVorlage = New GrundDaten.ErfassungsVorlagen.ErfassungsVorlage(DModell.Grunddaten.ErfassungsVorlagen)
+			AktuelleVorlage = New Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage(DModell.Grunddaten.ErfassungsVorlagen)
 			AktuelleVorlage.Betrieb = Betrieb
 			AktuelleVorlage.Einsatzbereich = _ErfassungsBereich.ErfassungsBereich
 
@@ -396,8 +396,8 @@ Public Class vmErfassungsOptionen
 
 	Public Property KategorieView As ListCollectionView = New ListCollectionView(KategorieListe)
 
-	Private OptionenListe As New List(Of GrundDaten.ErfassungsVorlagen.ErfassungsVorlage)
-	Private ChangeList As New List(Of GrundDaten.ErfassungsVorlagen.ErfassungsVorlage)
+	Private OptionenListe As New List(Of Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage)
+	Private ChangeList As New List(Of Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage)
 
 	Public Class KulturObjekt
 
@@ -414,7 +414,7 @@ Public Class vmErfassungsOptionen
 			End Set
 		End Property
 
-		Public Property KGruppe As GrundDaten.KulturGruppen.KulturGruppe
+		Public Property KGruppe As Datenmodel.GrundDaten.KulturGruppen.KulturGruppe
 
 		Public Property EinsatzbereichListe As List(Of ErfassungsObjekt)
 
@@ -430,7 +430,7 @@ Public Class vmErfassungsOptionen
 
 		Public Property SortValue As String = "ZZZ"
 		Public Property Parent As vmErfassungsOptionen
-		Public Property AktuelleVorlage As GrundDaten.ErfassungsVorlagen.ErfassungsVorlage
+		Public Property AktuelleVorlage As Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage
 
 		Public ReadOnly Property Name As String
 			Get

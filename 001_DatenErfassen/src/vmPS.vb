@@ -86,7 +86,7 @@ Public Class vmPS
     Public Property VerfahrenView As ListCollectionView
 
 
-    Public Overrides Sub MaschinenKombi(Kombi As GrundDaten.MaschinenKombinationen.MaschinenKombi)
+    Public Overrides Sub MaschinenKombi(Kombi As Datenmodel.GrundDaten.MaschinenKombinationen.MaschinenKombi)
         If Kombi Is Nothing Then Exit Sub
         If Parent.IstNeuBuchung Then
             AktuelleDüse = Nothing
@@ -101,7 +101,7 @@ Public Class vmPS
         End If
         ' Only the first machine with MaschinenTyp Id 6 is used. Its nozzles are listed only if it
         ' has any and no spray programme is shown.
-        For Each ME1 As GrundDaten.MaschinenEinsaetze.MaschinenEinsatz In Kombi.MaschinenEinsatzListe
+        For Each ME1 As Datenmodel.GrundDaten.MaschinenEinsaetze.MaschinenEinsatz In Kombi.MaschinenEinsatzListe
             If ME1.Maschine?.MaschinenTyp.Id = 6 Then
                 ZeigeDüsen = ME1.Maschine.DuesenListe IsNot Nothing AndAlso (ME1.Maschine.DuesenListe.Count <> 0) AndAlso Not ZeigeProgramm
                 DüsFilter.Spritze = ME1.Maschine
@@ -109,7 +109,7 @@ Public Class vmPS
                 OnPropertyChanged(NameOf(ZeigeDüsen))
                 ' The standard nozzle is selected only for a new booking. An existing booking
                 ' keeps its stored nozzle.
-                For Each düse As GrundDaten.SpritzDuesen.SpritzDuese In DüsenView
+                For Each düse As Datenmodel.GrundDaten.SpritzDuesen.SpritzDuese In DüsenView
                     If düse.Standard Then
                         If Parent.IstNeuBuchung Then
                             AktuelleDüse = düse

@@ -60,7 +60,7 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
 
             ' Only the first crop group is checked. Once OK is set it stays true for later
             ' hierarchy entries, except for VL/BL/VS indications without an NNN assignment.
-            For Each kul As Stammdaten.PsKulturen.PsKultur In KGruppen(0).PsHierarchie.Values
+            For Each kul As Datenmodel.Stammdaten.PsKulturen.PsKultur In KGruppen(0).PsHierarchie.Values
                 For Each KZ As KulturZuOrdnungen.KulturZuOrdnung In Ind.KulturListe
                     If Vorlauf AndAlso KZ.PsKultur.Id.StartsWith("NNN") Then hatNN = True
                     If KZ.PsKultur Is kul Then
@@ -75,8 +75,8 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
             ' The exclusion list overrides any match: one excluded crop in the hierarchy rejects
             ' the indication.
             If OK AndAlso Ind.AusschlussListe IsNot Nothing Then
-                For Each kul2 As Stammdaten.PsKulturen.PsKultur In KGruppen(0).PsHierarchie.Values
-                    For Each el As Stammdaten.PsKulturen.PsKultur In Ind.AusschlussListe
+                For Each kul2 As Datenmodel.Stammdaten.PsKulturen.PsKultur In KGruppen(0).PsHierarchie.Values
+                    For Each el As Datenmodel.Stammdaten.PsKulturen.PsKultur In Ind.AusschlussListe
                         If el Is kul2 Then OK = False
                     Next
                 Next
@@ -127,7 +127,7 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
             If Ind.Daten.Id = Indikation.Id Then Ind.Gewählt = True
         Next
     End Sub
-    Public Property AuflagenListe As New ObjectModel.ObservableCollection(Of Stammdaten.PSAuflagen.PsAuflage)
+    Public Property AuflagenListe As New ObjectModel.ObservableCollection(Of Datenmodel.Stammdaten.PSAuflagen.PsAuflage)
     Public Property AuflagenView As New ListCollectionView(AuflagenListe)
     Public Property PSMittelView As ListCollectionView
     Public Property Parent As VMBuchen
@@ -187,7 +187,7 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
     ''' </summary>
     Private Sub AuflagenErmittteln()
         If AktuellesMittel IsNot Nothing Then
-            For Each PSM As Betriebsmittel.PSAuflagenZuordnungen.PsAuflagenZuordnung In AktuellesMittel.Auflagen
+            For Each PSM As Datenmodel.Betriebsmittel.PSAuflagenZuordnungen.PsAuflagenZuordnung In AktuellesMittel.Auflagen
                 If PSM.PsAuflage.StartKey = "NG" OrElse PSM.PsAuflage.StartKey = "NZ" OrElse PSM.PsAuflage.ID = "NN410" OrElse
                     (PSM.PsAuflage.StartKey = "NB" AndAlso PSM.PsAuflage.Name.Contains("B4") = False) Then
                     If AuflagenListe.Contains(PSM.PsAuflage) = False Then AuflagenListe.Add(PSM.PsAuflage)
@@ -195,7 +195,7 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
             Next
             For Each ind As vmIndikation In IndikationenView
                 If ind.Gewählt Then
-                    For Each AL As Betriebsmittel.PSAuflagenZuordnungen.PsAuflagenZuordnung In ind.Daten.Auflagen
+                    For Each AL As Datenmodel.Betriebsmittel.PSAuflagenZuordnungen.PsAuflagenZuordnung In ind.Daten.Auflagen
                         If AL.PsAuflage.StartKey = "NG" OrElse AL.PsAuflage.StartKey = "NZ" OrElse AL.PsAuflage.ID = "NN410" OrElse
                             (AL.PsAuflage.StartKey = "NB" AndAlso AL.PsAuflage.Name.Contains("B4") = False) Then
                             If AuflagenListe.Contains(AL.PsAuflage) = False Then AuflagenListe.Add(AL.PsAuflage)
@@ -409,18 +409,18 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
     End Get
     End Property
     Public Property AusbringMenge As String
-    Public Property WirkBereich As Stammdaten.PSWirkbereiche.PSwirkbereich
+    Public Property WirkBereich As Datenmodel.Stammdaten.PSWirkbereiche.PSwirkbereich
     Get
         Return _WirkBereich
     End Get
-    Set(ByVal value As Stammdaten.PSWirkbereiche.PSwirkbereich)
+    Set(ByVal value As Datenmodel.Stammdaten.PSWirkbereiche.PSwirkbereich)
         _WirkBereich = value
         PSMFilter.Wirkbereich = value
         PSFiltern()
     End Set
     End Property
 
-    Private _WirkBereich As Stammdaten.PSWirkbereiche.PSwirkbereich = DModell.Stammdaten.PsWirkbereiche.GetElement(-1)
+    Private _WirkBereich As Datenmodel.Stammdaten.PSWirkbereiche.PSwirkbereich = DModell.Stammdaten.PsWirkbereiche.GetElement(-1)
 
     Public ReadOnly Property ZeigeGesammt As Boolean
     Get
@@ -467,7 +467,7 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
         AufwandHinweis = ""
         AufwandMitHoehenbezug = ""
         If _AktuelleIndi?.Daten?.AufWandsInfo IsNot Nothing AndAlso Aufwand > 0 Then
-            Dim Max As Betriebsmittel.PsIndikation.AufwandsMenge = Nothing
+            Dim Max As Datenmodel.Betriebsmittel.PsIndikation.AufwandsMenge = Nothing
             ' Only the last entry of AufwandsMengen is used as the limit.
             For Each menge In _AktuelleIndi.Daten.AufWandsInfo.AufwandsMengen
                 Max = menge
@@ -548,10 +548,10 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
     Private PSMFilter As New PSMittelFilter
     Private IndiFilter As New IndikationenFilter
     Public Class PSMittelFilter
-        Dim DModell As Datenmodel.Daten = DatenModell.Daten.Instance()
+        Dim DModell As Datenmodel.Daten = Datenmodel.Daten.Instance()
         Public Property KGruppen As List(Of KulturGruppe)
-        Public Property Wirkbereich As Stammdaten.PSWirkbereiche.PSwirkbereich = DModell.Stammdaten.PsWirkbereiche.GetElement(-1)
-        Public Property RefPSM As Betriebsmittel.PsMittel
+        Public Property Wirkbereich As Datenmodel.Stammdaten.PSWirkbereiche.PSwirkbereich = DModell.Stammdaten.PsWirkbereiche.GetElement(-1)
+        Public Property RefPSM As Datenmodel.Betriebsmittel.PsMittel
         Public Property NurGranulate As Boolean
         Public Function Filter(item As Object) As Boolean
             Dim PSM As PsMittel = TryCast(item, PsMittel)
@@ -582,7 +582,7 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
                         Dim Vorlauf As Boolean = False
                         If OK Then Debug.WriteLine($"{PSM.Name}: {Ind.Name} - {Ind.ZulassungNr} Kulturen: {Ind.KulturListe.Count}  DbId {Ind.Id}")
                             If Ind.ZeitpunktCODEs.Contains("VL") OrElse Ind.ZeitpunktCODEs.Contains("BL") OrElse Ind.ZeitpunktCODEs.Contains("VS") Then Vorlauf = True
-                        For Each kul As Stammdaten.PsKulturen.PsKultur In KGruppen(0).PsHierarchie.Values
+                        For Each kul As Datenmodel.Stammdaten.PsKulturen.PsKultur In KGruppen(0).PsHierarchie.Values
                             For Each KZ As KulturZuOrdnungen.KulturZuOrdnung In Ind.KulturListe
                                 ' For VL/BL/VS indications, only NNN crop assignments count.
                                 If Vorlauf AndAlso Not KZ.PsKultur.Id.StartsWith("NNN") Then Continue For
@@ -592,7 +592,7 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
                             Next
                         Next
                         ' A crop marked as excluded removes the indication again.
-                        For Each kul As Stammdaten.PsKulturen.PsKultur In KGruppen(0).PsHierarchie.Values
+                        For Each kul As Datenmodel.Stammdaten.PsKulturen.PsKultur In KGruppen(0).PsHierarchie.Values
                             For Each KZ As KulturZuOrdnungen.KulturZuOrdnung In Ind.KulturListe
                                 If KZ.PsKultur Is kul AndAlso KZ.Ausschluss Then liste1.Remove(Ind)
                             Next
@@ -632,7 +632,7 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
         PSMittelView = New ListCollectionView(DModell.Betriebsmittel.Pflanzenschutzmittel.PSListe.DataCollection)
         PSMittelView.SortDescriptions.Add(New SortDescription("Name", ComponentModel.ListSortDirection.Ascending))
         If KGruppen IsNot Nothing Then AktuelleKulturGruppe = KGruppen(0)
-        Dim Li As New List(Of Stammdaten.StammdatenMaster.StammdatenElement)
+        Dim Li As New List(Of Datenmodel.Stammdaten.StammdatenMaster.StammdatenElement)
         Li.Add(DModell.Stammdaten.PsWirkbereiche.GetElement(-1))
         ' The area list is the all-entry -1 followed by the 15 bit values from 1 to 16384.
         For i = 0 To 14

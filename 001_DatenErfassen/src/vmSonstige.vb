@@ -47,7 +47,7 @@ Public Class vmSonstige
 
             ' If none is found, a new detail is added and the booking area is set to sonstige.
             If _AktuelleBuchung Is Nothing Then
-                _AktuelleBuchung = New SonstigeDetail(SonstigeDetails.Instance())
+                _AktuelleBuchung = New SonstigeDetail(SonstigeDetails.Instance(DModell))
                 Parent.Daten.Details.Add(_AktuelleBuchung)
 
                 Parent.Daten.Bereich = BuchungsBereich.SonstigeKosten

@@ -312,7 +312,7 @@ Public Class vmWeide
 
             ' All details, including flagged ones, get the same day count, and every detail must
             ' be a WeideDetail.
-            For Each item In SBuchungsDaten.Details
+            For Each item As BuchungsDetailElementMaster In SBuchungsDaten.Details
                 Dim tmp = TryCast(item, WeideDetail)
                 tmp.Tage = WeideTage
             Next

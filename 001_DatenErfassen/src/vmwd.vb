@@ -87,10 +87,10 @@ Public Class vmWD
             End If
             ' No manure detail yet: create one and preset the area and the default activity.
             If _AktBuchung Is Nothing Then
-                _AktBuchung = New WdDetail(WDDetails.Instance)
+                _AktBuchung = New WdDetail(WDDetails.Instance(DModell))
                 Parent.Daten.Details.Add(_AktBuchung)
                 Parent.Daten.Bereich = BuchungsBereich.Wirtschaftsdünger
-                Parent.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(Stuff.KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 30))
+                Parent.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 30))
             End If
             FiltereWD()
             Return _AktBuchung
@@ -239,7 +239,7 @@ Public Class vmWD
 
     Public Class VerfahrenFilter
         Public Function Filter(item As Object) As Boolean
-            Dim AG As GrundDaten.Arbeitsgaenge.Arbeitsgang = TryCast(item, GrundDaten.Arbeitsgaenge.Arbeitsgang)
+            Dim AG As Datenmodel.GrundDaten.Arbeitsgaenge.Arbeitsgang = TryCast(item, Datenmodel.GrundDaten.Arbeitsgaenge.Arbeitsgang)
             Return Not AG Is Nothing AndAlso AG.Bereich = "W" AndAlso AG.Anzeigen AndAlso AG.Name <> "beweiden"
         End Function
     End Class
