@@ -2087,7 +2087,7 @@ Public Class SchlagBuchungen
 			Case SchlagEventTyp.Anbauplan
 			Case SchlagEventTyp.KarteDrucken
 				RaiseEvent SchlagKarteDrucken()
-			Case SchlagEventTyp.Anbau
+			Case SchlagEventTyp.Edit
 				Dim AV As New DatenVerwaltung.Anbauplan.AnbauVW With {.ErnteJahr = AktuellesJahr, .Betrieb = DModell.AktuellerBetrieb}
 				Dim sc = AV.OnAnbauEdit(_AktuellerSchlag, True)
 				' The field returned by the edit becomes current when it is not Nothing.

@@ -96,7 +96,6 @@ End Enum
     ''' <summary>
     ''' Further field menu entries.
     ''' </summary>
-    Anbau
     Anbauplan
     Varianten
     RestSchlagTeilen
