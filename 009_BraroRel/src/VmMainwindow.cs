@@ -1,10 +1,8 @@
 using Datenmodel;
-using Datenmodel.DataTransferObject;
-using Datenmodel.Daten;
-using Datenmodel.DM_Settings;
-using Datenmodel.GrundDaten.Betriebe;
-using Datenmodel.GrundDaten.Terminals;
-using Datenmodel.GrundDaten.UserSettings;
+using static Datenmodel.Daten;
+using static Datenmodel.GrundDaten.Betriebe;
+using static Datenmodel.GrundDaten.Terminals;
+using static Datenmodel.GrundDaten.UserSettings;
 using DatenVerwaltung;
 using ImExport;
 using ImExport.Valnonia;
@@ -26,8 +24,6 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Data;
 using System.Windows.Threading;
-using updateSystemDotNet.Controller;
-using DataUtils = ImExport.DataUtils;
 
 
 namespace BraroRel

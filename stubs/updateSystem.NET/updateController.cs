@@ -80,19 +80,19 @@ namespace updateSystemDotNet
             throw new InvalidOperationException("Kein Update geladen.");
         }
     }
-}
 
-namespace updateSystemDotNet.appEventArgs
-{
-    public class updateFoundEventArgs : EventArgs
+    public static class appEventArgs
     {
-        public updateFoundEventArgs(updateResult result) { Result = result; }
-        public updateResult Result { get; }
-    }
+        public class updateFoundEventArgs : EventArgs
+        {
+            public updateFoundEventArgs(updateResult result) { Result = result; }
+            public updateResult Result { get; }
+        }
 
-    public class downloadUpdatesProgressChangedEventArgs : EventArgs
-    {
-        public downloadUpdatesProgressChangedEventArgs(int percentage) { ProgressPercentage = percentage; }
-        public int ProgressPercentage { get; }
+        public class downloadUpdatesProgressChangedEventArgs : EventArgs
+        {
+            public downloadUpdatesProgressChangedEventArgs(int percentage) { ProgressPercentage = percentage; }
+            public int ProgressPercentage { get; }
+        }
     }
 }

@@ -1,4 +1,3 @@
-using BraroRel.Tools;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Media;

@@ -1,5 +1,4 @@
 using Datenmodel;
-using FluraRes.Properties;
 using System.Windows;
 
 namespace BraroRel.Formulare

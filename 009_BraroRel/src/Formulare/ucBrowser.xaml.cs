@@ -1,11 +1,6 @@
-using ASSWControls;
 using Datenmodel;
-using Datenmodel.Standort;
-using GMap.NET;
-using ImExport.geoEigenschaft;
 using Microsoft.Win32;
 using Microsoft.Web.WebView2.Wpf;
-using BraroRel.Datenfelder;
 using BraroRel.Formulare.Mandanten;
 using BraroRel.Menu;
 using BraroRel.Modelle;

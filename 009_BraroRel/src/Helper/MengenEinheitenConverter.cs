@@ -1,6 +1,5 @@
 using Datenmodel;
 using Datenmodel.Buchen;
-using Datenmodel.Flächen;
 using System;
 using System.Linq;
 using System.Windows;

@@ -2,7 +2,6 @@ using System.Collections.ObjectModel;
 using System.Windows;
 using DatenVerwaltung;
 using Datenmodel;
-using Datenmodel.Flurstuecke;
 using BraroRel.Modelle;
 using System.Windows.Controls;
 

@@ -1,6 +1,5 @@
 using BraroRel.Ansichten.Biogas;
 using BraroRel.Ansichten.Schlag;
-using BraroRel.Ansichten.Smart;
 using BraroRel.Helper;
 using BraroRel.Modelle;
 using System.Windows;

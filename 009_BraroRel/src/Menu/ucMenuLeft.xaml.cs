@@ -1,7 +1,6 @@
 using BraroRel.Ansichten.Biogas;
 using BraroRel.Ansichten.Lager;
 using BraroRel.Ansichten.Schlag;
-using BraroRel.Ansichten.Smart;
 using BraroRel.Controls;
 using BraroRel.Modelle;
 using System.Windows;

@@ -6,13 +6,13 @@ using System.Windows;
 using System.Windows.Data;
 using BraroRel.Ansichten.Biogas;
 using ProFluraPrint;
-using DatenVerwaltung.Betriebsdaten.BetriebeVW;
+using static DatenVerwaltung.Betriebsdaten.BetriebeVW;
 using System.Diagnostics;
-using Datenmodel.Betriebsmittel.ZuAbgaengeMengen;
-using Datenmodel.Betriebsmittel.WDZuAbgaengeMengen;
+using static Datenmodel.Betriebsmittel.ZuAbgaengeMengen;
+using static Datenmodel.Betriebsmittel.WDZuAbgaengeMengen;
 using Datenmodel;
-using Datenmodel.GrundDaten.Betriebe;
-using Datenmodel.GrundDaten.Kontakte;
+using static Datenmodel.GrundDaten.Betriebe;
+using static Datenmodel.GrundDaten.Kontakte;
 
 namespace BraroRel.Modelle
 {

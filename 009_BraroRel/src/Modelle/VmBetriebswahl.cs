@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 using System.Linq;
-using Datenmodel.GrundDaten.Betriebe;
+using static Datenmodel.GrundDaten.Betriebe;
 
 namespace BraroRel.Modelle
 {

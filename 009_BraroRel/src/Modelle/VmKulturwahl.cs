@@ -1,8 +1,8 @@
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows;
-using Datenmodel.GrundDaten.Kulturen;
-using Datenmodel.GrundDaten.Schlaege;
+using static Datenmodel.GrundDaten.Kulturen;
+using static Datenmodel.GrundDaten.Schlaege;
 using DatenVerwaltung;
 using BraroRel.Formulare;
 

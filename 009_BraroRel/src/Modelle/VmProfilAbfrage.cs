@@ -1,4 +1,4 @@
-using Datenmodel.GrundDaten.UserSettings;
+using static Datenmodel.GrundDaten.UserSettings;
 using BraroRel.Formulare;
 using System;
 

@@ -1,9 +1,8 @@
 using Datenmodel;
-using Datenmodel.GrundDaten.Betriebe;
-using Datenmodel.GrundDaten.UserSettings;
-using Datenmodel.Helfer;
+using static Datenmodel.GrundDaten.Betriebe;
+using static Datenmodel.GrundDaten.UserSettings;
 using Datenmodel.Stammdaten;
-using Datenmodel.Stammdaten.DuengeModelle;
+using static Datenmodel.Stammdaten.DuengeModelle;
 using BraroRel.Formulare;
 using System;
 using System.Collections.Generic;

@@ -1,5 +1,5 @@
 using Datenmodel;
-using Datenmodel.GrundDaten.KommunikationsLogs;
+using static Datenmodel.GrundDaten.KommunikationsLogs;
 using ImExport.ExportExcel;
 using System;
 using System.Collections.ObjectModel;

@@ -1,6 +1,5 @@
 using DatenErfassen;
 using ImExport;
-using BraroRel.NFW;
 using ProFluraRes;
 using System.ComponentModel;
 using System.Windows;

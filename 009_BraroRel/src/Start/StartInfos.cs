@@ -1,4 +1,3 @@
-using Datenmodel.PropertyChanged;
 using System.Windows.Media;
 
 namespace BraroRel.Start

@@ -1,6 +1,6 @@
 using Datenmodel;
-using Datenmodel.GrundDaten.Kulturen;
-using Datenmodel.GrundDaten.Schlaege;
+using static Datenmodel.GrundDaten.Kulturen;
+using static Datenmodel.GrundDaten.Schlaege;
 using System.Collections.Generic;
 using System.Windows.Media;
 

@@ -1,6 +1,5 @@
 using System.ComponentModel;
 using System.Linq;
-using Datenmodel.PropertyChanged;
 using Datenmodel;
 using FluentFTP.Helpers;
 using ImExport;

@@ -1,8 +1,8 @@
 using Datenmodel;
 using Datenmodel.Betriebsmittel;
-using Datenmodel.Betriebsmittel.ZuAbgaengeMengen;
-using Datenmodel.Betriebsmittel.WDZuAbgaengeMengen;
-using Datenmodel.GrundDaten.Betriebe;
+using static Datenmodel.Betriebsmittel.ZuAbgaengeMengen;
+using static Datenmodel.Betriebsmittel.WDZuAbgaengeMengen;
+using static Datenmodel.GrundDaten.Betriebe;
 using DatenVerwaltung.Biogas;
 using BraroRel.Controls;
 using System;

@@ -1,4 +1,3 @@
-using BraroRel.Adressen;
 using BraroRel.Ansichten;
 using BraroRel.Menu;
 using System;

@@ -1,6 +1,5 @@
 using Datenmodel;
 using ImExport;
-using DorreTecWPF.Views;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Controls.Primitives;

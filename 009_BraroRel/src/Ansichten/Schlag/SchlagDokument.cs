@@ -1,6 +1,5 @@
 using Datenmodel;
-using Datenmodel.GrundDaten.KommunikationsLogs;
-using Datenmodel.Wetter;
+using static Datenmodel.GrundDaten.KommunikationsLogs;
 using System.IO;
 using System.Windows.Media.Imaging;
 

@@ -8,10 +8,8 @@ using System.Windows.Data;
 using System.Windows.Documents;
 using Datenmodel;
 using Datenmodel.Buchen;
-using Datenmodel.GrundDaten.Kulturen;
-using Datenmodel.GrundDaten.Schlaege;
-using BraroRel.Ansichten.Buchen;
-using BraroRel.Kern;
+using static Datenmodel.GrundDaten.Kulturen;
+using static Datenmodel.GrundDaten.Schlaege;
 using MapControl;
 
 namespace BraroRel.Ansichten.Schlag;

@@ -1,4 +1,3 @@
-using DatenVewaltung;
 using Datenmodel;
 using Datenmodel.Buchen;
 using MapControl;
@@ -12,8 +11,8 @@ using System.Windows.Controls;
 using System.Windows.Data;
 using System.Windows.Media;
 using System.Windows.Media.Animation;
-using Datenmodel.GrundDaten.Mitarbeitende;
-using Datenmodel.GrundDaten.Maschinen;
+using static Datenmodel.GrundDaten.Mitarbeitende;
+using static Datenmodel.GrundDaten.Maschinen;
 
 
 namespace BraroRel.Ansichten.Schlag

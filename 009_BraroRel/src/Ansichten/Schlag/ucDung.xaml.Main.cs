@@ -1,6 +1,4 @@
-using Kartenhandling;
 
-using ProFluraManagerWpf;
 
 using System;
 using System.Windows;

@@ -1,6 +1,5 @@
 using BraroRel.Menu;
 
-using ProFluraManagerWpf;
 
 using System.Windows;
 

@@ -1,7 +1,6 @@
 using Datenmodel;
 using BraroRel.Menu;
 
-using ProFlura.Datenmodel;
 
 using System.Windows;
 using System.Windows.Controls;

@@ -1,4 +1,3 @@
-using Datenmodel.Physis;
 using System;
 using System.Windows;
 using System.Windows.Controls;

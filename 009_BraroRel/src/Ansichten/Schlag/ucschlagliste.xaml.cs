@@ -1,5 +1,5 @@
-using Datenmodel.GrundDaten.Betriebe;
-using Datenmodel.GrundDaten.Schlaege;
+using static Datenmodel.GrundDaten.Betriebe;
+using static Datenmodel.GrundDaten.Schlaege;
 using BraroRel.Menu;
 using System.Collections.ObjectModel;
 using System.Linq;

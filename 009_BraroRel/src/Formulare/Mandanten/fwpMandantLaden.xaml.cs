@@ -1,6 +1,4 @@
-using DatenVewaltung;
 using BraroRel.Modelle;
-using BraroRel.Tools;
 using System.Windows;
 using System.Windows.Controls;
 

@@ -1,4 +1,3 @@
-using ProFlura;
 using System.Windows.Controls;
 
 namespace BraroRel.Ansichten.Schlag.Details

@@ -1,4 +1,3 @@
-using DatenVewaltung;
 using ImExport;
 using System.Windows.Controls;
 

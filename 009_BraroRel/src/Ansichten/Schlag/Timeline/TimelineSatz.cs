@@ -1,8 +1,8 @@
 using Datenmodel;
 using Datenmodel.Buchen;
 using Datenmodel.GrundDaten;
-using Datenmodel.GrundDaten.Saetze;
-using Datenmodel.GrundDaten.Schlaege;
+using static Datenmodel.GrundDaten.Saetze;
+using static Datenmodel.GrundDaten.Schlaege;
 using System;
 using System.ComponentModel;
 using System.Windows;

@@ -1,6 +1,6 @@
 using Datenmodel;
-using Datenmodel.GrundDaten.Saetze;
-using Datenmodel.GrundDaten.Schlaege;
+using static Datenmodel.GrundDaten.Saetze;
+using static Datenmodel.GrundDaten.Schlaege;
 using System.Collections.Generic;
 using System.Windows;
 using System.Windows.Data;

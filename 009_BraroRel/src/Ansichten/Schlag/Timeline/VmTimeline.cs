@@ -1,9 +1,9 @@
 using Datenmodel;
 using Datenmodel.Buchen;
 using Datenmodel.GrundDaten;
-using Datenmodel.GrundDaten.Kulturen;
-using Datenmodel.GrundDaten.Saetze;
-using Datenmodel.GrundDaten.Schlaege;
+using static Datenmodel.GrundDaten.Kulturen;
+using static Datenmodel.GrundDaten.Saetze;
+using static Datenmodel.GrundDaten.Schlaege;
 using Microsoft.VisualBasic;
 using System;
 using System.Collections.Generic;

@@ -1,4 +1,3 @@
-using DatenVewaltung;
 using System;
 using System.Windows;
 using System.Windows.Controls;
