@@ -1,4 +1,5 @@
 using Datenmodel;
+using Datenmodel.GrundDaten;
 using static Datenmodel.Daten;
 using static Datenmodel.GrundDaten.Betriebe;
 using static Datenmodel.GrundDaten.Terminals;
@@ -45,27 +46,27 @@ namespace BraroRel
         {
             switch (value)
             {
-                case ExternCall.PSMelden:
+                case ExternCall.Pflanzenschutzmittel:
                     PSautoUpdate p = new PSautoUpdate();
                     p.UpdateStarten(true);
                     break;
 
-                case ExternCall.WestpsNachpflegen:
+                case ExternCall.WirkstoffeNachpflegen:
                     PSautoUpdate t = new PSautoUpdate();
                     t.WirkstoffeNachpflegen();
                     break;
 
-                case ExternCall.CheckSTV2025:
+                case ExternCall.DatenZentralAblageCheck:
                     DateienZentralAblage d = new DateienZentralAblage();
                     d.Check2025();
                     break;
 
-                case ExternCall.PSAbgelaufeneMelden:
+                case ExternCall.AbgelaufenePSMittel:
                     PSautoUpdate ps= new PSautoUpdate();
                     ps.AbgelaufeneIndikationen();
                     break;
 
-                case ExternCall.PSIndikationenRecall:
+                case ExternCall.IndikationenRecall:
                     PSautoUpdate psr = new PSautoUpdate();
                     psr.IndikationenRecall();
                     break;
@@ -100,7 +101,7 @@ namespace BraroRel
 
             // Reading from the terminal is started on every tick while auto documentation is on
             // and a visible device of this type exists; the returned task is not awaited.
-            if (DModell.ProgrammConfig.AutoDoku && DModell.Grunddaten.Terminal.TerminalListe.Values.Where(t=> t.Anzeigen && t.GeraeteTyp== GeraeteTypen.tLeafAgriCon).Count()>0)
+            if (DModell.ProgrammConfig.AutoDoku && DModell.Grunddaten.Terminal.TerminalListe.Values.Where(t=> t.Anzeigen && t.GeraeteTyp== GeraeteTypen.MoPad).Count()>0)
             {
                 MoPadFuehrung mopad = new MoPadFuehrung();
                 mopad.DatenLesenAsync();
@@ -256,7 +257,7 @@ namespace BraroRel
         {
             // Opens the wait dialog when dynamic calculations start; from then on, events only
             // update this dialog until DinamischeBerechnungenOK closes it.
-            if (arg.EventTyp == DatenEventTyp.DinamischeBerechnungenAendern)
+            if (arg.EventTyp == DatenEventTyp.StartBackup)
             {
                 IsBackup = true;
                 fBackup = new fwpWaitBackup();
@@ -268,14 +269,14 @@ namespace BraroRel
             if (IsBackup)
             {
                 // Änderung Events nicht schießen, aber Wartedialog schließen
-                if (arg.EventTyp == DatenEventTyp.DinamischeBerechnungenOK)
+                if (arg.EventTyp == DatenEventTyp.LadenKomplett)
                 {
                     fBackup.Close();
                     fBackup = null;
                     LadeSchritt = "";
                     IsBackup = false;
                 }
-                else if (arg.EventTyp== DatenEventTyp.ProgressStatus)
+                else if (arg.EventTyp== DatenEventTyp.TrackingPunkte)
                 {
                     // A total of -1 clears the tracking point text, for example Aktuell 120 and
                     // Gesamt 500 shows "Trackingpunkte: 120 von 500".
@@ -301,7 +302,7 @@ namespace BraroRel
                         fMandantLaden.Show();
                     }
 
-                    if (arg.EventTyp == DatenEventTyp.DinamischeBerechnungenOK)
+                    if (arg.EventTyp == DatenEventTyp.LadenKomplett)
                     {
                         fMandantLaden.Close();
                         fMandantLaden = null;
@@ -717,7 +718,7 @@ namespace BraroRel
 
         internal void ShowMainWindow() 
         {
-            if(DModell.LogErweitert) DModell.OnPrint("ProFlura -> vmMainwindow -> ShowMainWindow start");
+            if(DModell.LogErweitert) DModell.OnPrint("ProFlura -> vmMainwindow -> ShowMainWindow start", Daten.MsgTyps.LogLokal);
 
             // Reading Setting here may ask for a profile before the theme and font size are read
             // from the current settings.
@@ -743,7 +744,7 @@ namespace BraroRel
             }
 
             MainWindow.Show();
-            if (DModell.LogErweitert) DModell.OnPrint("ProFlura -> vmMainwindow -> ShowMainWindow end");
+            if (DModell.LogErweitert) DModell.OnPrint("ProFlura -> vmMainwindow -> ShowMainWindow end", Daten.MsgTyps.LogLokal);
         }
 
 
@@ -773,18 +774,18 @@ namespace BraroRel
 
         internal void OnErsteAktivierung()
         {
-            if(DModell.LogErweitert) DModell.OnPrint("ProFlura -> vmMainwindow -> OnErsteAktivierung start");
+            if(DModell.LogErweitert) DModell.OnPrint("ProFlura -> vmMainwindow -> OnErsteAktivierung start", Daten.MsgTyps.LogLokal);
             if (HauptfensterBereit != null)
             {
                 HauptfensterBereit(this, new EventArgs());
             }
-            if(DModell.LogErweitert) DModell.OnPrint("ProFlura -> vmMainwindow -> OnErsteAktivierung Event gefeuert Haupfensterbereit");
+            if(DModell.LogErweitert) DModell.OnPrint("ProFlura -> vmMainwindow -> OnErsteAktivierung Event gefeuert Haupfensterbereit", Daten.MsgTyps.LogLokal);
 
             // In the client version the data timer is not started here, so imports only run once a
             // client has been chosen.
             if (!DModell.IstMandantenVersion)
             {
-                if (DModell.LogErweitert) DModell.OnPrint("ProFlura -> vmMainwindow -> Timer starten");
+                if (DModell.LogErweitert) DModell.OnPrint("ProFlura -> vmMainwindow -> Timer starten", Daten.MsgTyps.LogLokal);
                 DModell.OnTimerStart();
             }
 

@@ -20,7 +20,7 @@ namespace BraroRel.Formulare
         /// </summary>
         private void Window_ContentRendered(object sender, EventArgs e)
         {
-            Daten d = Daten.Instance;
+            Daten d = Daten.get_Instance();
            
             while (true)
             {
@@ -30,7 +30,7 @@ namespace BraroRel.Formulare
                     d.OnRestart();
                     return;
                 }
-                if (Settings.readDatenbanksperre() == Settings.DatenbankSperreValues.Resume)
+                if (Settings.readDatenbanksperre() == Settings.DatenbankSperreValues.nichtGesperrt)
                     break;
             }
            

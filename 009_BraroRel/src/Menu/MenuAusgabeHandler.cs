@@ -27,6 +27,7 @@ using BraroRel.Modelle;
 using ProFluraPrint;
 using static BraroRel.Menu.MenuHandler;
 using DatenErfassen;
+using Tierbestand = Datenmodel.GrundDaten.Tierbestandsdaten.Tierbestand;
 
 namespace BraroRel.Menu
 {

@@ -23,8 +23,8 @@ namespace BraroRel.Modelle
         VmMainwindow Parent;
         private SettingModus modus = SettingModus.Verhalten;
 
-        public Dictionary<int, string> ModusMAP { get; set; } = new Dictionary<int, string>();
-        public Dictionary<int, string> AutoDokZeitMAP { get; set; } = new Dictionary<int, string>();
+        public System.Collections.Generic.Dictionary<int, string> ModusMAP { get; set; } = new System.Collections.Generic.Dictionary<int, string>();
+        public System.Collections.Generic.Dictionary<int, string> AutoDokZeitMAP { get; set; } = new System.Collections.Generic.Dictionary<int, string>();
 
         public List<string> ISOXMLVersionen { get; set; } = new List<string>() { "3.3", "4.2" };
 

@@ -10,7 +10,7 @@ namespace BraroRel.Modelle
 {
     public class VmStatusbarMain : ViewModelMaster
     {
-        KommunikationsLogs KommLog;
+        Datenmodel.GrundDaten.KommunikationsLogs KommLog;
         public ObservableCollection<string> Ausgaben { get; set; } = new ObservableCollection<string>();
 
         public ObservableCollection<VmStatusValue> StatusListe { get; set; } = new ObservableCollection<VmStatusValue>();

@@ -90,8 +90,8 @@ namespace BraroRel.Start
                 if (progmStart != null)
                 {
                     progmStart.Info.Progress = arg.Text;
-                    if (arg.EventTyp == DatenEventTyp.ErrMsg) progmStart.Info.BackColor = new SolidColorBrush(Colors.Red);
-                    if (arg.EventTyp == DatenEventTyp.Information) 
+                    if (arg.EventTyp == DatenEventTyp.Fehler) progmStart.Info.BackColor = new SolidColorBrush(Colors.Red);
+                    if (arg.EventTyp == DatenEventTyp.Ladefortschritt) 
                     {
                         progmStart.Info.BackColor = new SolidColorBrush(Colors.Yellow);
                         progmStart.ShowProgress = true;
@@ -217,7 +217,7 @@ namespace BraroRel.Start
                 vmMainwindow = new VmMainwindow();
                 this.vmMainwindow.HauptfensterBereit += HauptfensterBereit;
             }
-            if (DModel.LogErweitert) DModel.OnPrint("ProFlura -> DatenLaden - Dispatcher zuweisen", Daten.MsgTyps.Normal);
+            if (DModel.LogErweitert) DModel.OnPrint("ProFlura -> DatenLaden - Dispatcher zuweisen", Daten.MsgTyps.LogLokal);
 
             // Checked on both paths. On a load error the main window is not shown.
             if (DModel.Mysql.LadeFehler)

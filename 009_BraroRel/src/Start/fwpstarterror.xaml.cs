@@ -28,8 +28,8 @@ namespace BraroRel.Start
 
             if (value != null)
             {
-                if (value.status == HttpStatus.Keine_Verbindung) txKeinNetz.Visibility = System.Windows.Visibility.Visible;
-                else if (value.status == HttpStatus.Fehler)
+                if (value.status == HttpStatus.keinInternet) txKeinNetz.Visibility = System.Windows.Visibility.Visible;
+                else if (value.status == HttpStatus.fehler)
                 {
                     switch (value.fehlerId)
                     {

@@ -153,7 +153,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
                 switch (_erg.LizenzStatus)
                 {
                     case LizenzStati.logindaten_ungueltig:
-                        DModel.ProgrammStatus = ProgrammStatusValues.Demomodus_ungueltig;
+                        DModel.ProgrammStatus = ProgrammStatusValues.DemoModus;
                         break;
                     default:
                         // Every status except invalid login data ends here. A past expiry date
@@ -161,11 +161,11 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
                         // version.
                         if(_erg.Ablaufdatum.HasValue && _erg.Ablaufdatum.Value< DateTime.Now)
                         {
-                            DModel.ProgrammStatus = ProgrammStatusValues.DemoModus_Abgelaufen;
+                            DModel.ProgrammStatus = ProgrammStatusValues.TrialOverTime;
                         }
                         else
                         {
-                            DModel.ProgrammStatus = ProgrammStatusValues.VorläufigeVertsion;
+                            DModel.ProgrammStatus = ProgrammStatusValues.TrialModus;
                         }
                         break;
                 }
@@ -206,7 +206,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
                 fWait.Owner = fStart;
                 fWait.Show();
                 var res = await Task.Run(() => Umziehen());
-                if (res.status == Datenmodel.Stuff.HttpStatus.error)
+                if (res.status == Datenmodel.Stuff.HttpStatus.fehler)
                 {
                     fWait.txError.Text = res.message;
                     Microsoft.VisualBasic.Interaction.MsgBox(res.message, Microsoft.VisualBasic.MsgBoxStyle.Critical, null);
@@ -214,7 +214,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
                     Environment.Exit(0);
                     return;
                 }
-                else if (res.status == Datenmodel.Stuff.HttpStatus.noconnection)
+                else if (res.status == Datenmodel.Stuff.HttpStatus.keinInternet)
                 {
                     Microsoft.VisualBasic.Interaction.MsgBox("Kein Serverzugriff, bitte Internetverbindung prüfen!", Microsoft.VisualBasic.MsgBoxStyle.Critical, null);
                     Environment.Exit(0);
@@ -250,7 +250,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
             fStart.panZusatz.Children.Clear();
             switch (DModel.ProgrammStatus)
             {
-                case ProgrammStatusValues.Loginmodus:
+                case ProgrammStatusValues.DemoModus:
                     ucKeyEingabe ucKey = new ucKeyEingabe();
                     if (LastUser != null)
                         ucKey.txUserName.Text = LastUser.UserName;
@@ -261,7 +261,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
                     NurDemo = true;
                     Info.Progress = "Warte auf Eingabe";
                     break;
-                case ProgrammStatusValues.VorläufigeVertsion:
+                case ProgrammStatusValues.TrialModus:
 
                     ucFrei = new ucFreischalten();
                     ucFrei.xParent = this;
@@ -271,7 +271,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
                     Info.Progress = "Warte auf Eingabe";
                     NurDemo = false;
                     break;
-                case ProgrammStatusValues.DemoModus_Abgelaufen:
+                case ProgrammStatusValues.TrialOverTime:
                     ucFrei = new ucFreischalten();
                     ucFrei.xParent = this;
                     fStart.panZusatz.Children.Add(ucFrei);

@@ -112,11 +112,13 @@ namespace BraroRel.Test
             return b;
         }
 
+        private static readonly Random zufall = new Random();
+
         private int? wert()
         {
             // Next(15) yields 0 to 14; values 11 to 14 become null, so about 4 in 15 counts are
             // empty and the rest lie in 0 to 10.
-            int x = System.Random.Shared.Next(15);
+            int x = zufall.Next(15);
             if (x > 10)
                 return null;
             else return x;

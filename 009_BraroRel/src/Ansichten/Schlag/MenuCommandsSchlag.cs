@@ -48,7 +48,7 @@ namespace BraroRel.Ansichten.Schlag
             
             }
 
-        public void test(ViewModellMaster master)
+        public void test(Datenmodel.ViewModellMaster master)
             {
             
             }
