@@ -7,39 +7,25 @@ using System.Windows;
 using System.Windows.Interop;
 using DatenErfassen;
 using Datenmodel;
-using Datenmodel.Anbauplan;
-using Datenmodel.Betriebsdaten;
-using Datenmodel.Boden;
 using Datenmodel.Buchen;
-using Datenmodel.Enums;
-using Datenmodel.Flurstuecke;
-using Datenmodel.GrundDaten.Saetze;
-using Datenmodel.GrundDaten.Schlaege;
-using Datenmodel.MaschinenUndWerkzeuge;
-using Datenmodel.Planung;
-using Datenmodel.StoffStromDaten;
-using Datenmodel.Wirkstoffe;
+using static Datenmodel.GrundDaten.Saetze;
+using static Datenmodel.GrundDaten.Schlaege;
 using DatenVerwaltung;
 using DatenVerwaltung.AutoDoku;
-using DatenVerwaltung.AutoDoku.FT;
 using DatenVerwaltung.Betriebsmittel;
 using DatenVerwaltung.Boden;
 using DatenVerwaltung.Duengebedarf;
-using DatenVerwaltung.InOutPut;
 using DatenVerwaltung.MaschinenVerwaltung;
 using DatenVerwaltung.Skizzen;
-using ExcelIn;
 using FluentFTP;
 using ImExport;
 using ImExport.ExportExcel;
 using ImExport.ISOXML.Lesen;
-using ImExport.ISOXML.Write;
 using MapControl;
 using Microsoft.Win32;
 using BraroRel.Formulare;
 using BraroRel.Modelle;
 using ProFluraPrint;
-using ProFluraRes.Properties;
 
 namespace BraroRel.Ansichten.Schlag
     {
@@ -62,7 +48,7 @@ namespace BraroRel.Ansichten.Schlag
             
             }
 
-        public void test(ViewModellMaster master)
+        public void test(Datenmodel.ViewModellMaster master)
             {
             
             }
