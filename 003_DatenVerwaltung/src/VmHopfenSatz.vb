@@ -87,14 +87,19 @@ Public Class VmHopfenSatz
 
 #End Region
 
+	''' <summary>Number of the hop crop group in the crop-group keys.</summary>
+	Private Enum KulturGruppe
+		hopfen = 70
+	End Enum
+
 	Private Class HopfenKulturFilter
 		Private KGHopfen As Guid
 		Public Sub New()
 			' The hop group key is looked up once per filter instance, not once per item.
-			KGHopfen = GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppen, KulturGruppe.hopfen, Nothing).Value
+			KGHopfen = GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppe, KulturGruppe.hopfen, Nothing).Value
 		End Sub
 		Public Function Filter(item As Object) As Boolean
-			Dim K As Kultur = TryCast(item, Kultur)
+			Dim K As GrundDaten.Kulturen.Kultur = TryCast(item, GrundDaten.Kulturen.Kultur)
 			' Crops without a crop group are always hidden.
 			Return If(K Is Nothing OrElse K.Kulturgruppe Is Nothing, False, K.Kulturgruppe.Id = KGHopfen)
 		End Function
@@ -103,10 +108,10 @@ Public Class VmHopfenSatz
 	Private Class HopfenSortenFilter
 		Private KGHopfen As Guid
 		Public Sub New()
-			KGHopfen = GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppen, KulturGruppe.hopfen, Nothing).Value
+			KGHopfen = GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppe, KulturGruppe.hopfen, Nothing).Value
 		End Sub
 		Public Function Filter(item As Object) As Boolean
-			Dim Sorte As Betriebsmittel.Sorten.Sorte = TryCast(item, Betriebsmittel.Sorten.Sorte)
+			Dim Sorte As Datenmodel.Betriebsmittel.Sorten.Sorte = TryCast(item, Datenmodel.Betriebsmittel.Sorten.Sorte)
 			Return If(Sorte Is Nothing OrElse Sorte.KulturGruppe Is Nothing, False, Sorte.KulturGruppe?.Id = KGHopfen)
 		End Function
 	End Class

@@ -1,10 +1,10 @@
 Imports System.Collections.ObjectModel
 Imports System.ComponentModel
 Imports System.Runtime.CompilerServices
-Imports Datenmodel.BodenuntersuchungsZuordnungen
+Imports Datenmodel.GrundDaten.BodenuntersuchungsZuordnungen
 Imports Datenmodel.Buchungen
 Imports Datenmodel.Datenbank
-Imports Datenmodel.SchlagFlurstueckeZuOrdnungen
+Imports Datenmodel.GrundDaten.SchlagFlurstueckeZuOrdnungen
 Imports Datenmodel.Stammdaten
 Imports Datenmodel.Stammdaten.Bodenarten
 Imports Datenmodel.Stammdaten.Hangneigungen
@@ -24,6 +24,9 @@ Namespace GrundDaten
 Partial Public Class Schlaege
     Inherits DatenMaster
     Public Property SchlagListe As ObservableDictionary(Of Guid, Schlag) = New ObservableDictionary(Of Guid, Schlag)
+    Public Function GetSchlag(id As Guid) As Schlag
+        Return GetElement(id)
+    End Function
     Private _FlurStueckeVerwenden As Object = False
     Public Property FlurStueckeVerwenden As Boolean
         Get

@@ -198,7 +198,7 @@ Public Class vmSkizzenZuordnen
                 _AktuellerSchlag.SetSatz1Aktiv()
             End If
             If _AktuellerSchlag IsNot Nothing Then
-                If Not _AktuellerSchlag.Schlag.GeoDaten Is Nothing Then MapView.OnAktuellerSchlag(_AktuellerSchlag.Schlag)
+                If Not _AktuellerSchlag.Schlag.GeoDaten Is Nothing Then MapView.OnAktuellerSchlag(_AktuellerSchlag.Schlag, False)
             End If
         End Set
     End Property
@@ -300,7 +300,7 @@ Public Class vmSkizzenZuordnen
                 End If
             Next
 
-            Dim NeuSchlag As New Schlagkartei.SchlagVW With {.DirektEdit = True, .AktuellesJahr = DModell.AktuellesJahr}
+            Dim NeuSchlag As New SchlagVW With {.DirektEdit = True, .AktuellesJahr = DModell.AktuellesJahr}
             If NeuSchlag.OnSchlagEdit(Nothing, xwerte) = True Then
                 xSkizze.Speichern(True)
 
