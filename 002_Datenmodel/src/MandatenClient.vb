@@ -15,6 +15,8 @@ Public Class MandatenClient
         ConString = ConnectionString
         ' Both views share MandantenListe. This one shows accepted clients, and AnfrageView shows
         ' open requests. Both show only confirmed, undeleted entries.
+        MandantenView = New ListCollectionView(MandantenListe)
+        AnfrageView = New ListCollectionView(MandantenListe)
         MandantenView.Filter = New Predicate(Of Object)(AddressOf MandantFilter.Filter)
         MandantenView.SortDescriptions.Add(New SortDescription("Name", ListSortDirection.Ascending))
         AnfrageView.Filter = New Predicate(Of Object)(AddressOf AnfrageFilter.Filter)
@@ -95,8 +97,25 @@ Public Class MandatenClient
 
     Public Property MandantenListe As New Global.System.Collections.ObjectModel.ObservableCollection(Of MandantenClient)
 
-    Public Property MandantenView As New ListCollectionView(MandantenListe)
-    Public Property AnfrageView As New ListCollectionView(MandantenListe)
+    ' The views are held as Object, so the class loads where the WPF assemblies are missing.
+    Private _MandantenView As Object
+    Private _AnfrageView As Object
+    Public Property MandantenView As ListCollectionView
+        Get
+            Return _MandantenView
+        End Get
+        Set(value As ListCollectionView)
+            _MandantenView = value
+        End Set
+    End Property
+    Public Property AnfrageView As ListCollectionView
+        Get
+            Return _AnfrageView
+        End Get
+        Set(value As ListCollectionView)
+            _AnfrageView = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' New entries are appended, and existing ones are kept.
@@ -163,7 +182,7 @@ Public Class MandatenClient
             DModell.OnClientUmzug(UmZugliste.Count > 0, UmZugliste.Count)
         Else
             ' Wir sind nicht im UI-Thread, also stellen wir den Aufruf an den UI-Thread aus
-            dispatcher.Invoke(New Action(AddressOf UmzugZahl))
+            dispatcher.Invoke(System.Windows.Threading.DispatcherPriority.Send, New Action(AddressOf UmzugZahl))
         End If
     End Sub
 

@@ -53,8 +53,9 @@ Public Class ObservableDictionary(Of TKey, TValue)
         If shell Is Nothing OrElse shell.CheckAccess() Then
             _AddItem(ii)
         Else
-            ' Invoke blocks until the UI thread has applied the change.
-            shell.Invoke(Sub() _AddItem(ii))
+            ' Invoke blocks until the UI thread has applied the change. The priority overload (Send,
+            ' as Invoke(Action) uses) is the one Mono's WindowsBase also has.
+            shell.Invoke(System.Windows.Threading.DispatcherPriority.Send, New Action(Sub() _AddItem(ii)))
         End If
     End Sub
     Private Sub _AddItem(i As List(Of Object))
@@ -90,7 +91,7 @@ Public Class ObservableDictionary(Of TKey, TValue)
         If shell Is Nothing OrElse shell.CheckAccess() Then
             _removeItem(Key)
         Else
-            shell.Invoke(Sub() _Remove(Key))
+            shell.Invoke(System.Windows.Threading.DispatcherPriority.Send, New Action(Sub() _Remove(Key)))
         End If
 
     End Sub
@@ -126,7 +127,7 @@ Public Class ObservableDictionary(Of TKey, TValue)
 
             End If
         Else
-            shell.Invoke(Sub() _Update(Key))
+            shell.Invoke(System.Windows.Threading.DispatcherPriority.Send, New Action(Sub() _Update(Key)))
         End If
 
     End Sub

@@ -71,7 +71,7 @@ Namespace Betriebsmittel
             ' Off the dispatcher thread, the call is re-run on it so the product's list and the
             ' map change on one thread. With no dispatcher, CheckAccess yields Nothing, the If
             ' defaults to True, and the code runs directly.
-            If Not If(Datenmodel.Dispatcher?.CheckAccess(), True) Then Return Datenmodel.Dispatcher.Invoke(Function() addToMap(indikation))
+            If Not If(Datenmodel.Dispatcher?.CheckAccess(), True) Then Return Datenmodel.Dispatcher.Invoke(System.Windows.Threading.DispatcherPriority.Send, New Func(Of Object)(Function() addToMap(indikation)))
 
             'Liste korrigieren
             If Not IsNothing(indikation.PSmittel) AndAlso Not indikation.PSmittel.Indikationen.Contains(indikation) Then
