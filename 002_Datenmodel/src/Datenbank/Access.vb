@@ -299,7 +299,7 @@ Namespace Datenbank
             End Set
         End Property
 
-        Public Sub New(Query As String, DatenbankArt As DatenbankArt, Optional parent As DatenMaster = Nothing, Optional join As Boolean = False)
+        Public Sub New(Query As String, Optional DatenbankArt As DatenbankArt = DatenbankArt.Mysql, Optional parent As DatenMaster = Nothing, Optional join As Boolean = False)
             Me.eb = Query
             Me.DatenbankArt = DatenbankArt
             Me.parent = parent

@@ -8,6 +8,6 @@ Public Enum DatenbankArt
     MysqlPrivat
     AccessAlt
     MysqlGlobal
-    Server = MysqlGlobal
+    Server = Mysql
 End Enum
 End Namespace

@@ -14,5 +14,6 @@ Public Enum GeraeteTypen
     USB = USBstick
     Cloud = AgriRouter
     AndroidPhone = AppTracking
+    LiviningLogic = MoPad
 End Enum
 End Namespace

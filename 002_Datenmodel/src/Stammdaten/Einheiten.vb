@@ -65,6 +65,11 @@ Namespace Stammdaten
                 EH = 5
                 Kontrolle = 6
                 Anzahl = 7
+                Liter = Volumen
+                Gramm = Gewicht
+                Kilogramm = Gewicht
+                Stueck = Anzahl
+                St = Anzahl
             End Enum
             ''' <summary>
             ''' Only Volumen counts as liquid in istFluessig.

@@ -7,6 +7,11 @@ Public Module KeyFunktionen
 
 	Private _EMPTYUUIDs As New Dictionary(Of UUIDArt, Guid)
 
+	''' <summary>
+	''' Der Arbeitsgang "unbekannt", den die Standardtätigkeit einer Maschinenkombination nicht überschreibt
+	''' </summary>
+	Public Const PS_Sonstige_ID As String = "AAAAAAAA-AAAA-AAAA-0025-000000000000"
+
 #Region "Shared ENUM's"
 
 	Public Enum UUIDArt
