@@ -70,6 +70,7 @@ Namespace Stammdaten
                 Kilogramm = Gewicht
                 Stueck = Anzahl
                 St = Anzahl
+                Prozent = Kontrolle
             End Enum
             ''' <summary>
             ''' Only Volumen counts as liquid in istFluessig.
