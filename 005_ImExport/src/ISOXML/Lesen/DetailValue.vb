@@ -26,6 +26,21 @@ Namespace ISOXML.Lesen
 
         Public Property DVCinfo As DVCinfo
 
+        ''' <summary>The quantity a process value measures, from its DDI (DetailArt).</summary>
+        Public Enum DetailTyp
+            Unbekannt
+            Fläche
+            Liter
+            Gewicht
+            Feuchte
+            Ertrag
+            Diesel
+            DieselIneffektiv
+            Anzahl
+            Strecke
+            Dauer
+        End Enum
+
         Public ReadOnly Property DetailArt As DetailTyp
             Get
                 ' DDIs not listed fall through and return the enum's default value.
