@@ -44,7 +44,9 @@ Public Class MassnahmenBuchen
         RaiseEvent SendToAgriRouter(Endpoint, FilePath)
     End Sub
     Public Sub ShowTracking()
-        Dim xVM As New VmAutoDoku
+        Dim xVM As New VmAutoDoku With {.Parent = Me}
+        ' A sequence booked in the auto-documentation opens the booking dialog.
+        AddHandler xVM.BuchungEdit, Sub(SB) OnBuchungEdit(SB)
         xVM.ShowTracking()
 
     End Sub

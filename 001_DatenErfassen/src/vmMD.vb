@@ -202,6 +202,7 @@ Public Class vmMD
             Pgesamt = AktuellerDünger.PGehalt * AktuelleBuchung.GrundMenge / 100 * d
             Kgesamt = AktuellerDünger.KGehalt * AktuelleBuchung.GrundMenge / 100 * d
             Mggesamt = AktuellerDünger.MgGehalt * AktuelleBuchung.GrundMenge / 100 * d
+        Else
             ShowOrganisch = New GridLength(0)
             Ngesamt = Nothing
             Nwirksam = Nothing
