@@ -13,6 +13,7 @@ namespace BraroRel.Menu
         , BiogasAnlage, LagerVerwaltung
         , BiogasSimulator
         , Settings
+        , Data, CropGuide
     }
 
 
