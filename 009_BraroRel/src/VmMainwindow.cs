@@ -116,7 +116,7 @@ namespace BraroRel
                 // task is not awaited.
                 lastPsmRun = DateTime.Now;
                 PSautoUpdate autoUpdate = new PSautoUpdate();
-                autoUpdate.UpdateStartenAsync();
+                autoUpdate.UpdateStartenAsync(false);
             }
         }
 

@@ -39,14 +39,14 @@ namespace BraroRel.Ansichten
                 if (bz.Sammelbuchung.Status == Datenmodel.Buchen.BuchungsStatus.Planung)
                     if (this.statusPlanung)
                         erfolg = true;
-                if (bz.Sammelbuchung.Status == Datenmodel.Buchen.BuchungsStatus.vorlaeufig)
+                if (bz.Sammelbuchung.Status == Datenmodel.Buchen.BuchungsStatus.MitarbeiterVorlaeufig)
                     if (this.statusVorlaeufig)
                         erfolg = true;
                 // This range check depends on the declared order of BuchungsStatus: every value
                 // from AutoDok to AutoDokMailError counts as an automatic-document status, so
                 // reordering the enum changes what is shown.
-                if (bz.Sammelbuchung.Status >= Datenmodel.Buchen.BuchungsStatus.AutoDok &&
-                    bz.Sammelbuchung.Status <= Datenmodel.Buchen.BuchungsStatus.AutoDokMailError)
+                if (bz.Sammelbuchung.Status >= Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku &&
+                    bz.Sammelbuchung.Status <= Datenmodel.Buchen.BuchungsStatus.VorschlagAutodokuAuftragLaeuft)
                     if (this.stautsAutodok)
                         erfolg = true;
                 // The record restriction only hides entries; when either side has no record, the

@@ -39,7 +39,7 @@ namespace BraroRel.Controls
 
         /// <summary>
         /// The change callback runs only when the value differs from the current one, so setting
-        /// Aussaat, the default, on a fresh button never fires it.
+        /// Einlagerung, the default, on a fresh button never fires it.
         /// </summary>
         public LagerAktionsTyp LagerBereich
         {
@@ -49,7 +49,7 @@ namespace BraroRel.Controls
 
         // Using a DependencyProperty as the backing store for LagerBereich.  This enables animation, styling, binding, etc...
         public static readonly DependencyProperty LagerBereichProperty =
-            DependencyProperty.Register("LagerBereich", typeof(LagerAktionsTyp), typeof(BereichErfassenButton), new PropertyMetadata(LagerAktionsTyp.Aussaat, OnBereichLager));
+            DependencyProperty.Register("LagerBereich", typeof(LagerAktionsTyp), typeof(BereichErfassenButton), new PropertyMetadata(LagerAktionsTyp.Einlagerung, OnBereichLager));
 
 
         /// <summary>
@@ -133,41 +133,41 @@ namespace BraroRel.Controls
         }
 
         /// <summary>
-        /// Presstopf shares "Brush_LV_Ein" with Aussaat, so the two look alike.
+        /// Einlagern shares "Brush_LV_Ein" with Einlagerung, so the two look alike.
         /// </summary>
         private static string GetLagerFarbe(LagerAktionsTyp bereich)
         {
             string res = "";
             switch (bereich)
             {
-                case LagerAktionsTyp.EK_Aussortiert:
+                case LagerAktionsTyp.Auslagerung:
                     res = "Brush_LV_Aus";
                     break;
-                case LagerAktionsTyp.Erweitert_Umtopfen:
+                case LagerAktionsTyp.Behandlung:
                     res = "Brush_LV_Behand";
                     break;
-                case LagerAktionsTyp.Aussaat:
+                case LagerAktionsTyp.Einlagerung:
                     res = "Brush_LV_Ein";
                     break;
-                case LagerAktionsTyp.Erweitert_KulturEnde:
+                case LagerAktionsTyp.Kontrolle:
                     res = "Brush_LV_KO";
                     break;
-                case LagerAktionsTyp.Erweitert_Lueften:
+                case LagerAktionsTyp.Luft:
                     res = "Brush_LV_Luft";
                     break;
-                case LagerAktionsTyp.EK_Reinigung:
+                case LagerAktionsTyp.Reinigung:
                     res = "Brush_LV_Rein";
                     break;
-                case LagerAktionsTyp.Erweitert_Schaedlinge:
+                case LagerAktionsTyp.Schädling:
                     res = "Brush_LV_Schad";
                     break;
-                case LagerAktionsTyp.Erweitert_Umsetzen:
+                case LagerAktionsTyp.Umlagerung:
                     res = "Brush_LV_Um";
                     break;
-                case LagerAktionsTyp.Erweitert_Voraussaat:
+                case LagerAktionsTyp.Vorfall:
                     res = "Brush_LV_Vor";
                     break;
-                case LagerAktionsTyp.Erweitert_Presstopf:
+                case LagerAktionsTyp.Einlagern:
                     res = "Brush_LV_Ein";
                     break;
                 default:
@@ -185,34 +185,34 @@ namespace BraroRel.Controls
             string res = "";
             switch (bereich)
             {
-                case LagerAktionsTyp.EK_Aussortiert:
+                case LagerAktionsTyp.Auslagerung:
                     res = "AU";
                     break;
-                case LagerAktionsTyp.Erweitert_Umtopfen:
+                case LagerAktionsTyp.Behandlung:
                     res = "PS";
                     break;
-                case LagerAktionsTyp.Aussaat:
+                case LagerAktionsTyp.Einlagerung:
                     res = "EI";
                     break;
-                case LagerAktionsTyp.Erweitert_KulturEnde:
+                case LagerAktionsTyp.Kontrolle:
                     res = "KO";
                     break;
-                case LagerAktionsTyp.Erweitert_Lueften:
+                case LagerAktionsTyp.Luft:
                     res = "LU";
                     break;
-                case LagerAktionsTyp.EK_Reinigung:
+                case LagerAktionsTyp.Reinigung:
                     res = "RE";
                     break;
-                case LagerAktionsTyp.Erweitert_Schaedlinge:
+                case LagerAktionsTyp.Schädling:
                     res = "SK";
                     break;
-                case LagerAktionsTyp.Erweitert_Umsetzen:
+                case LagerAktionsTyp.Umlagerung:
                     res = "UM";
                     break;
-                case LagerAktionsTyp.Erweitert_Voraussaat:
+                case LagerAktionsTyp.Vorfall:
                     res = "VO";
                     break;
-                case LagerAktionsTyp.Erweitert_Presstopf:
+                case LagerAktionsTyp.Einlagern:
                     res = "EI";
                     break;
                 default:

@@ -27,15 +27,15 @@ namespace BraroRel.Helper
                     // Areas without a template of their own use "DefaultTemplate".
                     if (buchung.Sammelbuchung.Bereich == BuchungsBereich.Mechanisch)
                         TemplateKeyName = "MMTemplate";
-                    else if (buchung.Sammelbuchung.Bereich == BuchungsBereich.Kosten)
+                    else if (buchung.Sammelbuchung.Bereich == BuchungsBereich.SonstigeKosten)
                         TemplateKeyName = "KOTemplate";
-                    else if (buchung.Sammelbuchung.Bereich == BuchungsBereich.Nmin)
+                    else if (buchung.Sammelbuchung.Bereich == BuchungsBereich.NminWert)
                         TemplateKeyName = "NminTemplate";
-                    else if (buchung.Sammelbuchung.Bereich == BuchungsBereich.Bildung)
+                    else if (buchung.Sammelbuchung.Bereich == BuchungsBereich.Beratung)
                         TemplateKeyName = "BildTemplate";
                     else if (buchung.Sammelbuchung.Bereich == BuchungsBereich.Weide)
                         TemplateKeyName = "WeideTemplate";
-                    else if (buchung.Sammelbuchung.Bereich == BuchungsBereich.Bodenprobe)
+                    else if (buchung.Sammelbuchung.Bereich == BuchungsBereich.NminWert)
                         TemplateKeyName = "SOTemplate";
                     else
                         TemplateKeyName = "DefaultTemplate";
@@ -58,15 +58,15 @@ namespace BraroRel.Helper
                     // added to the other.
                     if (sammelbuchung.Bereich == BuchungsBereich.Mechanisch)
                         TemplateKeyName = "MMTemplate";
-                    else if (sammelbuchung.Bereich == BuchungsBereich.Kosten)
+                    else if (sammelbuchung.Bereich == BuchungsBereich.SonstigeKosten)
                         TemplateKeyName = "KOTemplate";
-                    else if (sammelbuchung.Bereich == BuchungsBereich.Nmin)
+                    else if (sammelbuchung.Bereich == BuchungsBereich.NminWert)
                         TemplateKeyName = "NminTemplate"; 
-                    else if (sammelbuchung.Bereich == BuchungsBereich.Bildung)
+                    else if (sammelbuchung.Bereich == BuchungsBereich.Beratung)
                         TemplateKeyName = "BildTemplate";
                     else if (sammelbuchung.Bereich == BuchungsBereich.Weide)
                         TemplateKeyName = "WeideTemplate";
-                    else if (sammelbuchung.Bereich == BuchungsBereich.Bodenprobe)
+                    else if (sammelbuchung.Bereich == BuchungsBereich.NminWert)
                         TemplateKeyName = "SOTemplate";
                     else
                         TemplateKeyName = "DefaultTemplate";

@@ -25,8 +25,8 @@ namespace BraroRel.Helper
 
                     if (buchung.Sammelbuchung.Bereich == BuchungsBereich.Beratung)
                         TemplateKeyName = "BeratungTemplate";
-                    else if (buchung.Sammelbuchung.Bereich == BuchungsBereich.Nmin
-                     || buchung.Sammelbuchung.Bereich == BuchungsBereich.Sonstiges
+                    else if (buchung.Sammelbuchung.Bereich == BuchungsBereich.NminWert
+                     || buchung.Sammelbuchung.Bereich == BuchungsBereich.SonstigeKosten
                      || buchung.Sammelbuchung.Bereich == BuchungsBereich.Weide)
                         TemplateKeyName = "LeerTemplate";
                     else

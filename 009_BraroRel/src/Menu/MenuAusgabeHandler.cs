@@ -264,13 +264,13 @@ namespace BraroRel.Menu
                     {
                         // Both stock reports use the current year from DModell and differ only in
                         // the item type.
-                        MonatsBestandsParameter param = new MonatsBestandsParameter() { Jahr = DModell.AktuellesJahr, MittelTyp = MonatsBestandsParameter.MittelTypen.Pflanzenschutzmittel };
+                        MonatsBestandsParameter param = new MonatsBestandsParameter() { Jahr = DModell.AktuellesJahr, MittelTyp = MonatsBestandsParameter.MittelTypen.PSMittel };
                         Excel.Exportieren(ExportModus.MonatsBestand, ExportUmfang.keiner, param);
                     }
                     break;
                 case AusgabeEvents.MonatsBestandMD:
                     {
-                        MonatsBestandsParameter param = new MonatsBestandsParameter() { Jahr = DModell.AktuellesJahr, MittelTyp = MonatsBestandsParameter.MittelTypen.Masterdünger };
+                        MonatsBestandsParameter param = new MonatsBestandsParameter() { Jahr = DModell.AktuellesJahr, MittelTyp = MonatsBestandsParameter.MittelTypen.Mineraldünger };
                         Excel.Exportieren(ExportModus.MonatsBestand, ExportUmfang.keiner, param);
                     }
                     break;

@@ -54,7 +54,7 @@ namespace BraroRel.Menu
                 if ((DataContext as VmMainwindow).AnzeigeModus == AnzeigeModi.Lagerverwaltung && (DataContext as VmMainwindow).VmLager.AktiveNutzung is not null)
                     ((DataContext as VmMainwindow).VmLager).OnAktionNeu(sender);
                 else if ((DataContext as VmMainwindow).AnzeigeModus == AnzeigeModi.BiogasAnlage)
-                    ((DataContext as VmMainwindow).VmBiogas as VmBiogasMain).OnBuchungEdit(sender);
+                    ((DataContext as VmMainwindow).VmBiogas as VmBiogasMain).OnBuchungEdit(sender, Guid.Empty);
             }
         }
 

@@ -145,9 +145,9 @@ namespace BraroRel.Modelle
                         }
                         List<Query> QL = new List<Query>();
                         if (SB.Length > 0)
-                            QL.Add(new Datenmodel.Datenbank.Query("DELETE FROM SchlagFlurstueckZuordnung WHERE " + SB.ToString(), DModell.ProgrammConfig.DatenRestBestand));
+                            QL.Add(new Datenmodel.Datenbank.Query("DELETE FROM SchlagFlurstueckZuordnung WHERE " + SB.ToString(), (Datenmodel.Datenbank.DatenbankArt)(DModell.ProgrammConfig.DatenRestBestand + 1)));
                         // This delete filters only on Erntejahr, not on the current farm.
-                        QL.Add(new Datenmodel.Datenbank.Query("DELETE FROM Schlag WHERE Erntejahr=" + DModell.AktuellesJahr.ToString(), DModell.ProgrammConfig.DatenAppBestand));
+                        QL.Add(new Datenmodel.Datenbank.Query("DELETE FROM Schlag WHERE Erntejahr=" + DModell.AktuellesJahr.ToString(), (Datenmodel.Datenbank.DatenbankArt)(DModell.ProgrammConfig.DatenAppBestand + 1)));
                         // Both queries go in one call, assignments first, then the fields.
                         DModell.Query(QL, false);
                         // The in-memory lists are not refreshed here, so the user is asked to

@@ -59,7 +59,7 @@ public partial class ucKeyEingabe : UserControl
         // text stays as it is.
         if (txC1.Text.Length > 20)
         {
-            var frag = txC1.Text.Split("-");
+            var frag = txC1.Text.Split('-');
             if (frag.Length == 5)
             {
                 txC1.Text = frag[0];

@@ -18,15 +18,15 @@ namespace BraroRel.Ansichten.Lager {
                 if (Aktion != null) {
                     string templateKey        = string.Empty;
 
-                    if (Aktion.AktionsTyp == LagerAktionsTyp.Eingang) templateKey             = "EinTemplate";
+                    if (Aktion.AktionsTyp == LagerAktionsTyp.Einlagerung) templateKey             = "EinTemplate";
                     else if (Aktion.AktionsTyp == LagerAktionsTyp.Umlagerung) templateKey     = "UmTemplate";
-                    else if (Aktion.AktionsTyp == LagerAktionsTyp.Ausgang) templateKey        = "AusTemplate";
+                    else if (Aktion.AktionsTyp == LagerAktionsTyp.Auslagerung) templateKey        = "AusTemplate";
                     else if (Aktion.AktionsTyp == LagerAktionsTyp.Behandlung) templateKey     = "BeHaTemplate";
-                    else if (Aktion.AktionsTyp == LagerAktionsTyp.Kommissionierung) templateKey =  "KoTemplate";
-                    else if (Aktion.AktionsTyp == LagerAktionsTyp.Luftung) templateKey        =  "LuftTemplate";
+                    else if (Aktion.AktionsTyp == LagerAktionsTyp.Kontrolle) templateKey =  "KoTemplate";
+                    else if (Aktion.AktionsTyp == LagerAktionsTyp.Luft) templateKey        =  "LuftTemplate";
                     else if (Aktion.AktionsTyp == LagerAktionsTyp.Reinigung) templateKey      =  "ReinTemplate";
-                    else if (Aktion.AktionsTyp == LagerAktionsTyp.Vorsatz) templateKey        =  "VorTemplate";
-                    else if (Aktion.AktionsTyp == LagerAktionsTyp.Schaedlingskontrolle) templateKey = "Schaedlinge";
+                    else if (Aktion.AktionsTyp == LagerAktionsTyp.Vorfall) templateKey        =  "VorTemplate";
+                    else if (Aktion.AktionsTyp == LagerAktionsTyp.Schädling) templateKey = "Schaedlinge";
 
                     // TryFindResource walks up the resource tree from the container, so each key
                     // must be defined in a reachable resource dictionary. An unmapped type leaves

@@ -221,7 +221,7 @@ namespace BraroRel.Ansichten.Lager
 
             LagerView = (ListCollectionView)System.Windows.Data.CollectionViewSource .GetDefaultView(LagerNutzListe);
             // The Sortierung setter sorts LagerView, so this must come after LagerView is created.
-            Sortierung = LagerSortierungen.Lager;
+            Sortierung = LagerSortierungen.Name;
             // This is a separate view over all uses. The AktiveNutzung setter later filters it
             // down to the earlier uses of the selected cell.
             VornutzungsView = new ListCollectionView(DModell.Lagerung.Lagernutzungen.NutzungsListe.DataCollection);
@@ -373,9 +373,6 @@ namespace BraroRel.Ansichten.Lager
             else
             {
                 LagerAktionsTyp Bereich = Button.LagerBereich;
-                // The documentation button starts a Umlagerung action rather than an action of its
-                // own type.
-                if(Bereich== LagerAktionsTyp.Lagerdokumentation) Bereich = LagerAktionsTyp.Umlagerung;
                 LV.OnLagerAktion(Bereich, null);
             }
         }
@@ -418,7 +415,7 @@ namespace BraroRel.Ansichten.Lager
             LagerView.SortDescriptions.Clear();
             ListSortDirection dir = ListSortDirection.Ascending;
             if (lagerAufAb) dir = ListSortDirection.Descending;
-            if (Sortierung == LagerSortierungen.Lager)
+            if (Sortierung == LagerSortierungen.Name)
             {
                 // Sorted by store name, then by cell name within a store.
                 LagerView.SortDescriptions.Add(new SortDescription("Lagerzelle.Lager.Name", dir));

@@ -130,7 +130,8 @@ namespace BraroRel.Ansichten.Schlag
                 case MenuSchlagCommand.DatenSchlagZusammen:
                     {
                     DatenVerwaltung.Anbauplan.SchlagZusammenlegen view = new DatenVerwaltung.Anbauplan.SchlagZusammenlegen();
-                    view.OnSchlagZusammenlegen(parent.parent.AktuellerBetrieb, parent.AktuellesJahr);
+                    parent.AuswahlUebertragen();
+                    view.OnSchlagZusammenlegen(parent.parent.AktuellerBetrieb, parent.AktuellesJahr, parent.MWahl);
                     break;
                     }
                 case MenuSchlagCommand.DatenSchlagFreiSatz:
@@ -270,22 +271,22 @@ namespace BraroRel.Ansichten.Schlag
                     {
                     // Show takes the mode, so the same instance switches between the kinds of
                     // operating supplies.
-                    BetriebsmittelVW.Show(BetriebsmittelModus.Betriebsmittel);
+                    BetriebsmittelVW.Show(BetriebsmittelModus.Mineraldünger);
                     break;
                     }
                 case MenuSchlagCommand.DatenPS:
                     {
-                    BetriebsmittelVW.Show(BetriebsmittelModus.Psmittel);
+                    BetriebsmittelVW.Show(BetriebsmittelModus.Pflanzenschutz);
                     break;
                     }
                 case MenuSchlagCommand.DatenWD:
                     {
-                    BetriebsmittelVW.Show(BetriebsmittelModus.Weitere);
+                    BetriebsmittelVW.Show(BetriebsmittelModus.Wirtschaftsdünger);
                     break;
                     }
                 case MenuSchlagCommand.DatenZF:
                     {
-                    BetriebsmittelVW.Show(BetriebsmittelModus.Zwischenfrucht);
+                    BetriebsmittelVW.Show(BetriebsmittelModus.Zwischenfrüchte);
                     break;
                     }
                     
@@ -296,7 +297,7 @@ namespace BraroRel.Ansichten.Schlag
                     }
                     case MenuSchlagCommand.DatenSorten:
                     {
-                    BetriebsmittelVW.Show(BetriebsmittelModus.Sorten);
+                    BetriebsmittelVW.Show(BetriebsmittelModus.Saatgut);
                     break;
                     }
                 case MenuSchlagCommand.DatenStoffstrom:
@@ -375,7 +376,7 @@ namespace BraroRel.Ansichten.Schlag
                     monatsBestandsParameter.Jahr = parent.DModell.AktuellesJahr;
                     // Only MittelTyp differs from the plant-protection stock export below. Both
                     // use the same export mode and scope.
-                    monatsBestandsParameter.MittelTyp = MonatsBestandsParameter.MittelTypen.MineralDueng;
+                    monatsBestandsParameter.MittelTyp = MonatsBestandsParameter.MittelTypen.Mineraldünger;
 
                     ExcelAusgabe.Exportieren(ExportModus.BestandsLagerBlock, ExportUmfang.BetriebAlle, monatsBestandsParameter);
                     break;
@@ -385,7 +386,7 @@ namespace BraroRel.Ansichten.Schlag
                     parent.parent.Statusbar.ExcelAusgabeStatus(ExportModus.BestandsLagerBlock);
                     MonatsBestandsParameter monatsBestandsParameter = new MonatsBestandsParameter();
                     monatsBestandsParameter.Jahr = parent.DModell.AktuellesJahr;
-                    monatsBestandsParameter.MittelTyp = MonatsBestandsParameter.MittelTypen.PflanzSchutz;
+                    monatsBestandsParameter.MittelTyp = MonatsBestandsParameter.MittelTypen.PSMittel;
 
                     ExcelAusgabe.Exportieren(ExportModus.BestandsLagerBlock, ExportUmfang.BetriebAlle, monatsBestandsParameter);
                     break;

@@ -67,22 +67,10 @@ namespace BraroRel.Ansichten.Schlag
             // entry is booked for it.
             if (maUniversal!=null && !MitarbeiterListe.Contains(maUniversal)) MitarbeiterListe.Add(maUniversal);
 
-            // Every area starts active; areas not registered here cannot be looked up by the
-            // filter.
-            AddBereich(BuchungsBereich.Acker);
-            AddBereich(BuchungsBereich.Grünland);
-            AddBereich(BuchungsBereich.Umbruch);
-            AddBereich(BuchungsBereich.Gemüse);
-            AddBereich(BuchungsBereich.Dauerkultur);
-            AddBereich(BuchungsBereich.Rebe);
-            AddBereich(BuchungsBereich.Wertstoffspur);
-            AddBereich(BuchungsBereich.Hacken);
-            AddBereich(BuchungsBereich.Material);
-            AddBereich(BuchungsBereich.Wetter);
-            AddBereich(BuchungsBereich.Anbau);
-            AddBereich(BuchungsBereich.Sonstige);
-            AddBereich(BuchungsBereich.ExterneMaschine);
-            AddBereich(BuchungsBereich.OhneZuordnung);
+            // Every area starts active; the filter looks up the area of each booking, so every
+            // booking area is registered.
+            foreach (BuchungsBereich bereich in Enum.GetValues(typeof(BuchungsBereich)))
+                AddBereich(bereich);
 
             Wahlbereiche = buchungsViewFilter.Bereiche.Values.ToList();
 
@@ -146,7 +134,7 @@ namespace BraroRel.Ansichten.Schlag
                 var TrackListe = AktuelleBuchung.TrackingSequenz.PunktListe.OrderBy(P =>P.Zeitpunkt);
                 // Red is used when the recording device has no own colour.
                 var Farbe = Colors.Red;
-                if (AktuelleBuchung.TrackingSequenz?.Device?.Farbe != null) Farbe = aktuelleBuchung.TrackingSequenz.Device.Farbe;
+                if (AktuelleBuchung.TrackingSequenz?.Device?.Farbe != null) Farbe = (Color)aktuelleBuchung.TrackingSequenz.Device.Farbe;
                 foreach (var TP in TrackListe)
                 {
                     routPunktliste.Add(new Punkt(TP.Xpos(), TP.YPos()));
@@ -206,10 +194,10 @@ namespace BraroRel.Ansichten.Schlag
                     // the view stays open.
                     if (itemAsSB.FirstDate < ab) return false;
                     bool bExist = false;                    
-                    if (itemAsSB.Status==BuchungsStatus.gebucht && statusGebucht) bExist = true;
-                    if (itemAsSB.Status == BuchungsStatus.Planung && statusAuftrag) bExist = true;
-                    if (itemAsSB.Status == BuchungsStatus.Auftrag && statusPlanung) bExist = true;
-                    if (itemAsSB.Status == BuchungsStatus.vorlaeufig && statusVorlaeufig) bExist = true;
+                    if (itemAsSB.Status==BuchungsStatus.Gebucht && statusGebucht) bExist = true;
+                    if (itemAsSB.Status == BuchungsStatus.Planung && statusPlanung) bExist = true;
+                    if (itemAsSB.Status == BuchungsStatus.Auftrag && statusAuftrag) bExist = true;
+                    if (itemAsSB.Status == BuchungsStatus.MitarbeiterVorlaeufig && statusVorlaeufig) bExist = true;
                     // Every status whose numeric value lies from 3 to 9 counts as automatic
                     // documentation and is shown only when stautsAutodok is set, independent of
                     // the checks above.
