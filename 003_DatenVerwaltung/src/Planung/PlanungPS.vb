@@ -34,7 +34,7 @@ Namespace Planung
                         VmS.SatzListe.Add(VmSatz)
                     Next
                 Else
-                    Dim SA As New Satz With {.Schlag = S}
+                    Dim SA As New Satz(DModell.Grunddaten.SatzDaten) With {.Schlag = S}
                     Dim VmSatz As New VmSatzPS With {.Satz = SA}
                     VmS.SatzListe.Add(VmSatz)
                 End If
@@ -106,7 +106,7 @@ Namespace Planung
                       Order By S.Schlag.Hauptkultur.Name
                       Group By S.Schlag.Hauptkultur Into Group
             ' "[ALLE]" goes first in the crop list and is selected at the start.
-            AktuelleKultur = New Kultur With {.Name = "[ALLE]"}
+            AktuelleKultur = New GrundDaten.Kulturen.Kultur With {.Name = "[ALLE]"}
             KulturListe.Add(Me.AktuelleKultur)
             For Each S In GLS
                 Me.KulturListe.Add(S.Hauptkultur)
