@@ -21,6 +21,7 @@ using DatenVerwaltung.Duengebedarf.ENNI;
 using DatenVerwaltung.Duengebedarf.EndoSH;
 using DatenVerwaltung.Planung;
 using ImExport.Export;
+using ImExport;
 using ImExport.ExportExcel;
 using BraroRel.Formulare;
 using BraroRel.Modelle;

@@ -1,3 +1,4 @@
+using ImExport;
 using ImExport.ExportExcel;
 using BraroRel.Formulare;
 using System;

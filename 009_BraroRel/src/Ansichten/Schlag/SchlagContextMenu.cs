@@ -37,7 +37,7 @@ namespace BraroRel.Ansichten.Schlag
                     parent.OnFilterChanged();
                     break;
                 case ContexSchlagCommands.SchlagBearbeiten:
-                    sb.OnContexMenu(SchlagEventTyp.Anbau);
+                    sb.OnContexMenu(SchlagEventTyp.Edit);
                     break;
                 case ContexSchlagCommands.SchlagTeilen:
                     sb.OnContexMenu(SchlagEventTyp.Teilen);

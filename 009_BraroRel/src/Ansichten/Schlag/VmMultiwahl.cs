@@ -10,7 +10,7 @@ using Datenmodel;
 using Datenmodel.Buchen;
 using static Datenmodel.GrundDaten.Kulturen;
 using static Datenmodel.GrundDaten.Schlaege;
-using MapControl;
+using MapViewer;
 
 namespace BraroRel.Ansichten.Schlag;
 

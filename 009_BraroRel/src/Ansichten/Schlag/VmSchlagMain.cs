@@ -29,7 +29,7 @@ namespace BraroRel.Ansichten.Schlag
         private VmMultiwahl multiwahl;
         private VmTagebuch tagebuch;
         private VmTimeline timeline;
-        private MapControl.ucMapForm mapSchlagwahl;
+        private MapViewer.ucMapForm mapSchlagwahl;
         private AnzeigeModi schlagAnzeigemodus = AnzeigeModi.Schlagkarte;
         private bool? showFilter;
 
@@ -218,7 +218,7 @@ namespace BraroRel.Ansichten.Schlag
         #region Karten
 
         /// <summary>The overview map of the fields, on which several fields can be chosen.</summary>
-        internal MapControl.ucMapForm MapViewSchlagwahl => mapSchlagwahl ??= new MapControl.ucMapForm();
+        internal MapViewer.ucMapForm MapViewSchlagwahl => mapSchlagwahl ??= new MapViewer.ucMapForm();
 
         internal void AddMAPSchlag(Panel panel)
         {

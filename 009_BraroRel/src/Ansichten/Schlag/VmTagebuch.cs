@@ -1,6 +1,6 @@
 using Datenmodel;
 using Datenmodel.Buchen;
-using MapControl;
+using MapViewer;
 using ProFluraRes;
 using System;
 using System.Collections.Generic;
@@ -157,7 +157,7 @@ namespace BraroRel.Ansichten.Schlag
             // not add it to another panel.
             if (this.ucMapControl == null)
             {
-                ucMapControl = new MapControl.ucMapForm();
+                ucMapControl = new MapViewer.ucMapForm();
                 
                 ucMapControl.SetZoom(14);
                 panel.Children.Add(ucMapControl);
