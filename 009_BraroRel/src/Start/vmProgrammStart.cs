@@ -130,55 +130,15 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
             Data["MonitorSolution"] = System.Windows.SystemParameters.PrimaryScreenHeight.ToString()+" x " + System.Windows.SystemParameters.PrimaryScreenWidth.ToString() ;
             Data["MonitorAnzahl"] = System.Windows.Forms.Screen.AllScreens.Count().ToString();
 
-            var result = Datenmodel.Stuff.Http.getAuthentication(Data);
-            //oberes Result wird immer gebraucht, wenn es null ist, dann liefert unteres HTTPResturnwert mit Error Code. 
-            //Unter Results sind keine Returnwerte von http
-            var _erg = result.Item1;
-            if (_erg != null)
+            var _result = Anmeldung.Anmelden(DModel, Data, autologin);
+            if (_result == null)
             {
-                // Only the three credential entries are copied into LoginDaten, so Umziehen can
-                // repeat the same login after the move.
-                foreach (var item in Data)
-                {
-                    if (item.Key == "FKey") DModel.LoginDaten.FKey = item.Value;
-                    if (item.Key == "Password") DModel.LoginDaten.Password = item.Value;
-                    if (item.Key == "UserName") DModel.LoginDaten.UserName = item.Value;
-                }
-                // This can only set AutoLogin to true; it never clears it.
-                if (autologin)
-                    DModel.AutoLogin = autologin;
-                DModel.ProgrammConfig = _erg;
-                DModel.BetriebsId = _erg.Betrieb;
-
-                switch (_erg.LizenzStatus)
-                {
-                    case LizenzStati.logindaten_ungueltig:
-                        DModel.ProgrammStatus = ProgrammStatusValues.DemoModus;
-                        break;
-                    default:
-                        // Every status except invalid login data ends here. A past expiry date
-                        // gives expired demo; a future or missing date gives the provisional
-                        // version.
-                        if(_erg.Ablaufdatum.HasValue && _erg.Ablaufdatum.Value< DateTime.Now)
-                        {
-                            DModel.ProgrammStatus = ProgrammStatusValues.TrialOverTime;
-                        }
-                        else
-                        {
-                            DModel.ProgrammStatus = ProgrammStatusValues.TrialModus;
-                        }
-                        break;
-                }
-                DModel.IstMandantenVersion = DModel.ProgrammConfig.Mandant;
-
                 Info.Status = DModel.ProgrammStatus.ToString();
                 Info.User = DModel.ProgrammConfig.Lizenznehmer;
                 return true;
             }
             else
             {
-
-                var _result = result.Item2;
                 fwpStartError fError = new fwpStartError();
                 fError.Owner = fStart;
                 fError.OnStatus(_result);
