@@ -20,39 +20,39 @@ Namespace Betriebsmittel
 
 
             Tabelle = New Datenbank.Tabelle(Me, "PSIndikation", "tblPsIndi",
-                                            New Dictionary(Of String, Datenbank.Spalte) From
+                                            New Dictionary(Of String, Spalte) From
                                             {
-                                            {NameOf(PsIndikation.Id), New Datenbank.Spalte("IndNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.PSIndikation)},
-                                            {NameOf(PsIndikation.geloescht), New Datenbank.Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
-                                            {NameOf(PsIndikation.Name), New Datenbank.Spalte("IndiOnline", Datenbank.DatenArt.VARCHAR(150))},
-                                            {NameOf(PsIndikation.ZulassungNr), New Datenbank.Spalte("IndNr", Datenbank.DatenArt.VARCHAR(20))},
-                                            {NameOf(PsIndikation.Regelmenge), New Datenbank.Spalte(NameOf(PsIndikation.Regelmenge), Datenbank.DatenArt.VARCHAR(255))},
-                                            {NameOf(PsIndikation.Aufwand), New Datenbank.Spalte("", Datenbank.DatenArt.LONGTEXT)},
-                                            {NameOf(PsIndikation.Wartezeit), New Datenbank.Spalte(NameOf(PsIndikation.Wartezeit), Datenbank.DatenArt.VARCHAR(3))},
-                                            {NameOf(PsIndikation.AbstandEH), New Datenbank.Spalte(NameOf(PsIndikation.AbstandEH), Datenbank.DatenArt.VARCHAR(1))},
-                                            {NameOf(PsIndikation.Datenstand), New Datenbank.Spalte(NameOf(PsIndikation.Datenstand), Datenbank.DatenArt.DATETIME)},
-                                            {NameOf(PsIndikation.ZulassungsEnde), New Datenbank.Spalte(NameOf(PsIndikation.ZulassungsEnde), Datenbank.DatenArt.DATETIME)},
-                                            {NameOf(PsIndikation.Zeitpunkt), New Datenbank.Spalte(NameOf(PsIndikation.Zeitpunkt), Datenbank.DatenArt.LONGTEXT)},
-                                            {NameOf(PsIndikation.ZeitpunktCODE), New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(30))},
-                                            {NameOf(PsIndikation.NutzCODE), New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(30))},
-                                            {NameOf(PsIndikation.EPPOcode), New Datenbank.Spalte("", Datenbank.DatenArt.VARCHAR(6))},
-                                            {NameOf(PsIndikation.Zulassungsart), New Datenbank.Spalte("Zulasungsart", Datenbank.DatenArt.INT)},
-                                            {NameOf(PsIndikation.Von), New Datenbank.Spalte("Zulasungsart", Datenbank.DatenArt.INT)},
-                                            {NameOf(PsIndikation.Bis), New Datenbank.Spalte("Zulasungsart", Datenbank.DatenArt.INT)},
-                                            {NameOf(PsIndikation.MaxAnwendung), New Datenbank.Spalte(NameOf(PsIndikation.MaxAnwendung), Datenbank.DatenArt.INT)},
-                                            {NameOf(PsIndikation.MaxKultur), New Datenbank.Spalte(NameOf(PsIndikation.MaxKultur), Datenbank.DatenArt.INT)},
-                                            {NameOf(PsIndikation.AbstandVON), New Datenbank.Spalte(NameOf(PsIndikation.AbstandVON), Datenbank.DatenArt.INT)},
-                                            {NameOf(PsIndikation.AbstandBIS), New Datenbank.Spalte(NameOf(PsIndikation.AbstandBIS), Datenbank.DatenArt.INT)},
-                                            {NameOf(PsIndikation.PSmittel), New Datenbank.Spalte("PSNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Pflanzenschutzmittel, "Id")},
-                                            {NameOf(PsIndikation.IndiHinweis), New Datenbank.Spalte(NameOf(PsIndikation.IndiHinweis), Datenbank.DatenArt.VARCHAR(6), Stuff.KeyFunktionen.UUIDArt.Stammdaten)},
-                                            {NameOf(PsIndikation.UnterGlas), New Datenbank.Spalte(NameOf(PsIndikation.UnterGlas), Datenbank.DatenArt.BOOL)},
-                                            {NameOf(PsIndikation.Beize), New Datenbank.Spalte(NameOf(PsIndikation.Beize), Datenbank.DatenArt.BOOL)},
-                                            {NameOf(PsIndikation.Jungpflanzen), New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                            {NameOf(PsIndikation.Splittbar), New Datenbank.Spalte(NameOf(PsIndikation.Splittbar), Datenbank.DatenArt.BOOL)},
-                                            {NameOf(PsIndikation.Hoehenbezug), New Datenbank.Spalte("Höhenbezug", Datenbank.DatenArt.BOOL)},
-                                            {NameOf(PsIndikation.Laubwand), New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                            {NameOf(PsIndikation.Abgelaufen), New Datenbank.Spalte("", Datenbank.DatenArt.BOOL)},
-                                            {NameOf(PsIndikation.AusPSMliste), New Datenbank.Spalte("AusPSMListe", Datenbank.DatenArt.BOOL)}
+                                            {NameOf(PsIndikation.Id), New Spalte("IndNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.PSIndikation)},
+                                            {NameOf(PsIndikation.geloescht), New Spalte("Ausblenden", Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Name), New Spalte("IndiOnline", Datenbank.DatenArt.VARCHAR(150))},
+                                            {NameOf(PsIndikation.ZulassungNr), New Spalte("IndNr", Datenbank.DatenArt.VARCHAR(20))},
+                                            {NameOf(PsIndikation.Regelmenge), New Spalte(NameOf(PsIndikation.Regelmenge), Datenbank.DatenArt.VARCHAR(255))},
+                                            {NameOf(PsIndikation.Aufwand), New Spalte("", Datenbank.DatenArt.LONGTEXT)},
+                                            {NameOf(PsIndikation.Wartezeit), New Spalte(NameOf(PsIndikation.Wartezeit), Datenbank.DatenArt.VARCHAR(3))},
+                                            {NameOf(PsIndikation.AbstandEH), New Spalte(NameOf(PsIndikation.AbstandEH), Datenbank.DatenArt.VARCHAR(1))},
+                                            {NameOf(PsIndikation.Datenstand), New Spalte(NameOf(PsIndikation.Datenstand), Datenbank.DatenArt.DATETIME)},
+                                            {NameOf(PsIndikation.ZulassungsEnde), New Spalte(NameOf(PsIndikation.ZulassungsEnde), Datenbank.DatenArt.DATETIME)},
+                                            {NameOf(PsIndikation.Zeitpunkt), New Spalte(NameOf(PsIndikation.Zeitpunkt), Datenbank.DatenArt.LONGTEXT)},
+                                            {NameOf(PsIndikation.ZeitpunktCODE), New Spalte("", Datenbank.DatenArt.VARCHAR(30))},
+                                            {NameOf(PsIndikation.NutzCODE), New Spalte("", Datenbank.DatenArt.VARCHAR(30))},
+                                            {NameOf(PsIndikation.EPPOcode), New Spalte("", Datenbank.DatenArt.VARCHAR(6))},
+                                            {NameOf(PsIndikation.Zulassungsart), New Spalte("Zulasungsart", Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.Von), New Spalte("Zulasungsart", Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.Bis), New Spalte("Zulasungsart", Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.MaxAnwendung), New Spalte(NameOf(PsIndikation.MaxAnwendung), Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.MaxKultur), New Spalte(NameOf(PsIndikation.MaxKultur), Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.AbstandVON), New Spalte(NameOf(PsIndikation.AbstandVON), Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.AbstandBIS), New Spalte(NameOf(PsIndikation.AbstandBIS), Datenbank.DatenArt.INT)},
+                                            {NameOf(PsIndikation.PSmittel), New Spalte("PSNr", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Pflanzenschutzmittel, "Id")},
+                                            {NameOf(PsIndikation.IndiHinweis), New Spalte(NameOf(PsIndikation.IndiHinweis), Datenbank.DatenArt.VARCHAR(6), Stuff.KeyFunktionen.UUIDArt.Stammdaten)},
+                                            {NameOf(PsIndikation.UnterGlas), New Spalte(NameOf(PsIndikation.UnterGlas), Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Beize), New Spalte(NameOf(PsIndikation.Beize), Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Jungpflanzen), New Spalte("", Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Splittbar), New Spalte(NameOf(PsIndikation.Splittbar), Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Hoehenbezug), New Spalte("Höhenbezug", Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Laubwand), New Spalte("", Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.Abgelaufen), New Spalte("", Datenbank.DatenArt.BOOL)},
+                                            {NameOf(PsIndikation.AusPSMliste), New Spalte("AusPSMListe", Datenbank.DatenArt.BOOL)}
                                          }, False)
 
         End Sub
@@ -71,7 +71,7 @@ Namespace Betriebsmittel
             ' Off the dispatcher thread, the call is re-run on it so the product's list and the
             ' map change on one thread. With no dispatcher, CheckAccess yields Nothing, the If
             ' defaults to True, and the code runs directly.
-            If Not If(Datenmodel.Dispatcher?.CheckAccess(), True) Then Return Datenmodel.Dispatcher.Invoke(Function() addToMap(indikation))
+            If Not If(Datenmodel.Dispatcher?.CheckAccess(), True) Then Return Datenmodel.Dispatcher.Invoke(System.Windows.Threading.DispatcherPriority.Send, New Func(Of Object)(Function() addToMap(indikation)))
 
             'Liste korrigieren
             If Not IsNothing(indikation.PSmittel) AndAlso Not indikation.PSmittel.Indikationen.Contains(indikation) Then

@@ -8,5 +8,6 @@ Public Enum DatenbankArt
     MysqlPrivat
     AccessAlt
     MysqlGlobal
+    Server = Mysql
 End Enum
 End Namespace

@@ -9,5 +9,11 @@ Public Enum GeraeteTypen
     Trackingbox
     AppTracking
     TeltonikaBox
+    MoPad
+    Nichts = Keine
+    USB = USBstick
+    Cloud = AgriRouter
+    AndroidPhone = AppTracking
+    LiviningLogic = MoPad
 End Enum
 End Namespace

@@ -11,27 +11,24 @@ using DatenVerwaltung.Anbauplan;
 using DatenVerwaltung.Betriebsmittel;
 using Datenmodel;
 using Datenmodel.Buchen;
-using Datenmodel.Flurstuecke;
-using Datenmodel.GrundDaten.Betriebe;
-using Datenmodel.GrundDaten.Kulturen;
-using Datenmodel.GrundDaten.Mitarbeitende;
-using Datenmodel.GrundDaten.Saetze;
-using Datenmodel.GrundDaten.Schlaege;
-using Datenmodel.GrundDaten.Schlaege.BYBS;
-using Datenmodel.GrundDaten.Tierbestandsdaten;
-using DatenErfassen.AddOns;
+using static Datenmodel.GrundDaten.Betriebe;
+using static Datenmodel.GrundDaten.Kulturen;
+using static Datenmodel.GrundDaten.Mitarbeitende;
+using static Datenmodel.GrundDaten.Saetze;
+using static Datenmodel.GrundDaten.Schlaege;
+using static Datenmodel.GrundDaten.Tierbestandsdaten;
 using DatenVerwaltung.Duengebedarf.ENNI;
 using DatenVerwaltung.Duengebedarf.EndoSH;
 using DatenVerwaltung.Planung;
 using ImExport.Export;
+using ImExport;
 using ImExport.ExportExcel;
-using BraroRel.Datenbanken;
 using BraroRel.Formulare;
 using BraroRel.Modelle;
-using BraroRel.Reports;
 using ProFluraPrint;
 using static BraroRel.Menu.MenuHandler;
 using DatenErfassen;
+using Tierbestand = Datenmodel.GrundDaten.Tierbestandsdaten.Tierbestand;
 
 namespace BraroRel.Menu
 {
@@ -268,13 +265,13 @@ namespace BraroRel.Menu
                     {
                         // Both stock reports use the current year from DModell and differ only in
                         // the item type.
-                        MonatsBestandsParameter param = new MonatsBestandsParameter() { Jahr = DModell.AktuellesJahr, MittelTyp = MonatsBestandsParameter.MittelTypen.Pflanzenschutzmittel };
+                        MonatsBestandsParameter param = new MonatsBestandsParameter() { Jahr = DModell.AktuellesJahr, MittelTyp = MonatsBestandsParameter.MittelTypen.PSMittel };
                         Excel.Exportieren(ExportModus.MonatsBestand, ExportUmfang.keiner, param);
                     }
                     break;
                 case AusgabeEvents.MonatsBestandMD:
                     {
-                        MonatsBestandsParameter param = new MonatsBestandsParameter() { Jahr = DModell.AktuellesJahr, MittelTyp = MonatsBestandsParameter.MittelTypen.Masterdünger };
+                        MonatsBestandsParameter param = new MonatsBestandsParameter() { Jahr = DModell.AktuellesJahr, MittelTyp = MonatsBestandsParameter.MittelTypen.Mineraldünger };
                         Excel.Exportieren(ExportModus.MonatsBestand, ExportUmfang.keiner, param);
                     }
                     break;

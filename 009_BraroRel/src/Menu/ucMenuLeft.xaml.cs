@@ -1,7 +1,6 @@
 using BraroRel.Ansichten.Biogas;
 using BraroRel.Ansichten.Lager;
 using BraroRel.Ansichten.Schlag;
-using BraroRel.Ansichten.Smart;
 using BraroRel.Controls;
 using BraroRel.Modelle;
 using System.Windows;
@@ -55,7 +54,7 @@ namespace BraroRel.Menu
                 if ((DataContext as VmMainwindow).AnzeigeModus == AnzeigeModi.Lagerverwaltung && (DataContext as VmMainwindow).VmLager.AktiveNutzung is not null)
                     ((DataContext as VmMainwindow).VmLager).OnAktionNeu(sender);
                 else if ((DataContext as VmMainwindow).AnzeigeModus == AnzeigeModi.BiogasAnlage)
-                    ((DataContext as VmMainwindow).VmBiogas as VmBiogasMain).OnBuchungEdit(sender);
+                    ((DataContext as VmMainwindow).VmBiogas as VmBiogasMain).OnBuchungEdit(sender, Guid.Empty);
             }
         }
 

@@ -130,55 +130,15 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
             Data["MonitorSolution"] = System.Windows.SystemParameters.PrimaryScreenHeight.ToString()+" x " + System.Windows.SystemParameters.PrimaryScreenWidth.ToString() ;
             Data["MonitorAnzahl"] = System.Windows.Forms.Screen.AllScreens.Count().ToString();
 
-            var result = Datenmodel.Stuff.Http.getAuthentication(Data);
-            //oberes Result wird immer gebraucht, wenn es null ist, dann liefert unteres HTTPResturnwert mit Error Code. 
-            //Unter Results sind keine Returnwerte von http
-            var _erg = result.Item1;
-            if (_erg != null)
+            var _result = Anmeldung.Anmelden(DModel, Data, autologin);
+            if (_result == null)
             {
-                // Only the three credential entries are copied into LoginDaten, so Umziehen can
-                // repeat the same login after the move.
-                foreach (var item in Data)
-                {
-                    if (item.Key == "FKey") DModel.LoginDaten.FKey = item.Value;
-                    if (item.Key == "Password") DModel.LoginDaten.Password = item.Value;
-                    if (item.Key == "UserName") DModel.LoginDaten.UserName = item.Value;
-                }
-                // This can only set AutoLogin to true; it never clears it.
-                if (autologin)
-                    DModel.AutoLogin = autologin;
-                DModel.ProgrammConfig = _erg;
-                DModel.BetriebsId = _erg.Betrieb;
-
-                switch (_erg.LizenzStatus)
-                {
-                    case LizenzStati.logindaten_ungueltig:
-                        DModel.ProgrammStatus = ProgrammStatusValues.Demomodus_ungueltig;
-                        break;
-                    default:
-                        // Every status except invalid login data ends here. A past expiry date
-                        // gives expired demo; a future or missing date gives the provisional
-                        // version.
-                        if(_erg.Ablaufdatum.HasValue && _erg.Ablaufdatum.Value< DateTime.Now)
-                        {
-                            DModel.ProgrammStatus = ProgrammStatusValues.DemoModus_Abgelaufen;
-                        }
-                        else
-                        {
-                            DModel.ProgrammStatus = ProgrammStatusValues.VorläufigeVertsion;
-                        }
-                        break;
-                }
-                DModel.IstMandantenVersion = DModel.ProgrammConfig.Mandant;
-
                 Info.Status = DModel.ProgrammStatus.ToString();
                 Info.User = DModel.ProgrammConfig.Lizenznehmer;
                 return true;
             }
             else
             {
-
-                var _result = result.Item2;
                 fwpStartError fError = new fwpStartError();
                 fError.Owner = fStart;
                 fError.OnStatus(_result);
@@ -206,7 +166,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
                 fWait.Owner = fStart;
                 fWait.Show();
                 var res = await Task.Run(() => Umziehen());
-                if (res.status == Datenmodel.Stuff.HttpStatus.error)
+                if (res.status == Datenmodel.Stuff.HttpStatus.fehler)
                 {
                     fWait.txError.Text = res.message;
                     Microsoft.VisualBasic.Interaction.MsgBox(res.message, Microsoft.VisualBasic.MsgBoxStyle.Critical, null);
@@ -214,7 +174,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
                     Environment.Exit(0);
                     return;
                 }
-                else if (res.status == Datenmodel.Stuff.HttpStatus.noconnection)
+                else if (res.status == Datenmodel.Stuff.HttpStatus.keinInternet)
                 {
                     Microsoft.VisualBasic.Interaction.MsgBox("Kein Serverzugriff, bitte Internetverbindung prüfen!", Microsoft.VisualBasic.MsgBoxStyle.Critical, null);
                     Environment.Exit(0);
@@ -250,7 +210,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
             fStart.panZusatz.Children.Clear();
             switch (DModel.ProgrammStatus)
             {
-                case ProgrammStatusValues.Loginmodus:
+                case ProgrammStatusValues.DemoModus:
                     ucKeyEingabe ucKey = new ucKeyEingabe();
                     if (LastUser != null)
                         ucKey.txUserName.Text = LastUser.UserName;
@@ -261,7 +221,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
                     NurDemo = true;
                     Info.Progress = "Warte auf Eingabe";
                     break;
-                case ProgrammStatusValues.VorläufigeVertsion:
+                case ProgrammStatusValues.TrialModus:
 
                     ucFrei = new ucFreischalten();
                     ucFrei.xParent = this;
@@ -271,7 +231,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
                     Info.Progress = "Warte auf Eingabe";
                     NurDemo = false;
                     break;
-                case ProgrammStatusValues.DemoModus_Abgelaufen:
+                case ProgrammStatusValues.TrialOverTime:
                     ucFrei = new ucFreischalten();
                     ucFrei.xParent = this;
                     fStart.panZusatz.Children.Add(ucFrei);

@@ -1,23 +1,16 @@
 using Datenmodel;
-using Datenmodel.Exp;
-using Datenmodel.GrundDaten.Betriebe;
-using Datenmodel.GrundDaten.KulturGruppen;
+using static Datenmodel.GrundDaten.Betriebe;
+using static Datenmodel.GrundDaten.KulturGruppen;
 using Datenmodel.Lagerung;
-using Datenmodel.Lagerung.LagerNutzungen;
-using Datenmodel.Lagerung.LagerZellen;
+using static Datenmodel.Lagerung.LagerNutzungen;
+using static Datenmodel.Lagerung.LagerZellen;
 using DatenVerwaltung.LagerVerwaltung;
-using ExportDaten;
 using MapControl;
-using MapControl.Outline;
 using BraroRel;
 using BraroRel.Ansichten;
 using BraroRel.Controls;
-using BraroRel.DokumentationDruck_Export;
 using BraroRel.Menu;
-using BraroRel.Sonstige;
 using ProFluraRes;
-using ProFluraRes.Globalisierung;
-using ProFluraRes.Icons;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -27,7 +20,6 @@ using System.Runtime.CompilerServices;
 using System.Windows;
 using System.Windows.Data;
 using System.Windows.Forms;
-using static Datenmodel.Exp.ExportDatenAuswahl;
 using static Datenmodel.Lagerung.LagerNutzungen.LagerNutzung;
 using static DatenVerwaltung.LagerVerwaltung.LagerVerwaltung;
 using static BraroRel.Ansichten.Lager.VmLagerMain;
@@ -229,7 +221,7 @@ namespace BraroRel.Ansichten.Lager
 
             LagerView = (ListCollectionView)System.Windows.Data.CollectionViewSource .GetDefaultView(LagerNutzListe);
             // The Sortierung setter sorts LagerView, so this must come after LagerView is created.
-            Sortierung = LagerSortierungen.Lager;
+            Sortierung = LagerSortierungen.Name;
             // This is a separate view over all uses. The AktiveNutzung setter later filters it
             // down to the earlier uses of the selected cell.
             VornutzungsView = new ListCollectionView(DModell.Lagerung.Lagernutzungen.NutzungsListe.DataCollection);
@@ -381,9 +373,6 @@ namespace BraroRel.Ansichten.Lager
             else
             {
                 LagerAktionsTyp Bereich = Button.LagerBereich;
-                // The documentation button starts a Umlagerung action rather than an action of its
-                // own type.
-                if(Bereich== LagerAktionsTyp.Lagerdokumentation) Bereich = LagerAktionsTyp.Umlagerung;
                 LV.OnLagerAktion(Bereich, null);
             }
         }
@@ -426,7 +415,7 @@ namespace BraroRel.Ansichten.Lager
             LagerView.SortDescriptions.Clear();
             ListSortDirection dir = ListSortDirection.Ascending;
             if (lagerAufAb) dir = ListSortDirection.Descending;
-            if (Sortierung == LagerSortierungen.Lager)
+            if (Sortierung == LagerSortierungen.Name)
             {
                 // Sorted by store name, then by cell name within a store.
                 LagerView.SortDescriptions.Add(new SortDescription("Lagerzelle.Lager.Name", dir));

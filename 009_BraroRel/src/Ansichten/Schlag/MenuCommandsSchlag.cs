@@ -7,39 +7,25 @@ using System.Windows;
 using System.Windows.Interop;
 using DatenErfassen;
 using Datenmodel;
-using Datenmodel.Anbauplan;
-using Datenmodel.Betriebsdaten;
-using Datenmodel.Boden;
 using Datenmodel.Buchen;
-using Datenmodel.Enums;
-using Datenmodel.Flurstuecke;
-using Datenmodel.GrundDaten.Saetze;
-using Datenmodel.GrundDaten.Schlaege;
-using Datenmodel.MaschinenUndWerkzeuge;
-using Datenmodel.Planung;
-using Datenmodel.StoffStromDaten;
-using Datenmodel.Wirkstoffe;
+using static Datenmodel.GrundDaten.Saetze;
+using static Datenmodel.GrundDaten.Schlaege;
 using DatenVerwaltung;
 using DatenVerwaltung.AutoDoku;
-using DatenVerwaltung.AutoDoku.FT;
 using DatenVerwaltung.Betriebsmittel;
 using DatenVerwaltung.Boden;
 using DatenVerwaltung.Duengebedarf;
-using DatenVerwaltung.InOutPut;
 using DatenVerwaltung.MaschinenVerwaltung;
 using DatenVerwaltung.Skizzen;
-using ExcelIn;
 using FluentFTP;
 using ImExport;
 using ImExport.ExportExcel;
 using ImExport.ISOXML.Lesen;
-using ImExport.ISOXML.Write;
 using MapControl;
 using Microsoft.Win32;
 using BraroRel.Formulare;
 using BraroRel.Modelle;
 using ProFluraPrint;
-using ProFluraRes.Properties;
 
 namespace BraroRel.Ansichten.Schlag
     {
@@ -62,7 +48,7 @@ namespace BraroRel.Ansichten.Schlag
             
             }
 
-        public void test(ViewModellMaster master)
+        public void test(Datenmodel.ViewModellMaster master)
             {
             
             }
@@ -144,7 +130,8 @@ namespace BraroRel.Ansichten.Schlag
                 case MenuSchlagCommand.DatenSchlagZusammen:
                     {
                     DatenVerwaltung.Anbauplan.SchlagZusammenlegen view = new DatenVerwaltung.Anbauplan.SchlagZusammenlegen();
-                    view.OnSchlagZusammenlegen(parent.parent.AktuellerBetrieb, parent.AktuellesJahr);
+                    parent.AuswahlUebertragen();
+                    view.OnSchlagZusammenlegen(parent.parent.AktuellerBetrieb, parent.AktuellesJahr, parent.MWahl);
                     break;
                     }
                 case MenuSchlagCommand.DatenSchlagFreiSatz:
@@ -284,22 +271,22 @@ namespace BraroRel.Ansichten.Schlag
                     {
                     // Show takes the mode, so the same instance switches between the kinds of
                     // operating supplies.
-                    BetriebsmittelVW.Show(BetriebsmittelModus.Betriebsmittel);
+                    BetriebsmittelVW.Show(BetriebsmittelModus.Mineraldünger);
                     break;
                     }
                 case MenuSchlagCommand.DatenPS:
                     {
-                    BetriebsmittelVW.Show(BetriebsmittelModus.Psmittel);
+                    BetriebsmittelVW.Show(BetriebsmittelModus.Pflanzenschutz);
                     break;
                     }
                 case MenuSchlagCommand.DatenWD:
                     {
-                    BetriebsmittelVW.Show(BetriebsmittelModus.Weitere);
+                    BetriebsmittelVW.Show(BetriebsmittelModus.Wirtschaftsdünger);
                     break;
                     }
                 case MenuSchlagCommand.DatenZF:
                     {
-                    BetriebsmittelVW.Show(BetriebsmittelModus.Zwischenfrucht);
+                    BetriebsmittelVW.Show(BetriebsmittelModus.Zwischenfrüchte);
                     break;
                     }
                     
@@ -310,7 +297,7 @@ namespace BraroRel.Ansichten.Schlag
                     }
                     case MenuSchlagCommand.DatenSorten:
                     {
-                    BetriebsmittelVW.Show(BetriebsmittelModus.Sorten);
+                    BetriebsmittelVW.Show(BetriebsmittelModus.Saatgut);
                     break;
                     }
                 case MenuSchlagCommand.DatenStoffstrom:
@@ -389,7 +376,7 @@ namespace BraroRel.Ansichten.Schlag
                     monatsBestandsParameter.Jahr = parent.DModell.AktuellesJahr;
                     // Only MittelTyp differs from the plant-protection stock export below. Both
                     // use the same export mode and scope.
-                    monatsBestandsParameter.MittelTyp = MonatsBestandsParameter.MittelTypen.MineralDueng;
+                    monatsBestandsParameter.MittelTyp = MonatsBestandsParameter.MittelTypen.Mineraldünger;
 
                     ExcelAusgabe.Exportieren(ExportModus.BestandsLagerBlock, ExportUmfang.BetriebAlle, monatsBestandsParameter);
                     break;
@@ -399,7 +386,7 @@ namespace BraroRel.Ansichten.Schlag
                     parent.parent.Statusbar.ExcelAusgabeStatus(ExportModus.BestandsLagerBlock);
                     MonatsBestandsParameter monatsBestandsParameter = new MonatsBestandsParameter();
                     monatsBestandsParameter.Jahr = parent.DModell.AktuellesJahr;
-                    monatsBestandsParameter.MittelTyp = MonatsBestandsParameter.MittelTypen.PflanzSchutz;
+                    monatsBestandsParameter.MittelTyp = MonatsBestandsParameter.MittelTypen.PSMittel;
 
                     ExcelAusgabe.Exportieren(ExportModus.BestandsLagerBlock, ExportUmfang.BetriebAlle, monatsBestandsParameter);
                     break;

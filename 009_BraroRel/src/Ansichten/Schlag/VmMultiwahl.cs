@@ -8,11 +8,9 @@ using System.Windows.Data;
 using System.Windows.Documents;
 using Datenmodel;
 using Datenmodel.Buchen;
-using Datenmodel.GrundDaten.Kulturen;
-using Datenmodel.GrundDaten.Schlaege;
-using BraroRel.Ansichten.Buchen;
-using BraroRel.Kern;
-using MapControl;
+using static Datenmodel.GrundDaten.Kulturen;
+using static Datenmodel.GrundDaten.Schlaege;
+using MapViewer;
 
 namespace BraroRel.Ansichten.Schlag;
 
