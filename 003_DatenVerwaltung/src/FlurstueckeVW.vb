@@ -208,10 +208,10 @@ Public Class FlurstueckeVW
 
         End Set
     End Property
-    Public Sub OnEigentümerEdit(ID As Guid?)
+    Public Sub OnEigentümerEdit(Optional ID As Guid? = Nothing)
         Dim vm As New VMEigner
         If ID.HasValue Then
-            Dim x = DModell.Grunddaten.Eigentuemer.GetElement(ID.Value)
+            Dim x = CType(DModell.Grunddaten.Eigentuemer.GetElement(ID.Value), Eigentuemer.Eigner)
             ' Edits go to a copy, including a separate copy of the contact, and reach the stored
             ' data only through Speichern when the dialog returns True.
             vm.Daten = x.Clone()
@@ -233,7 +233,7 @@ Public Class FlurstueckeVW
 
 
     End Sub
-    Public Sub OnGemarkungEdit(ID As Guid?)
+    Public Sub OnGemarkungEdit(Optional ID As Guid? = Nothing)
         Dim Gm As Gemarkungen.Gemarkung
         If ID.HasValue Then
             Gm = DModell.Grunddaten.Gemarkungen.GetElement(ID.Value).Clone
@@ -251,7 +251,7 @@ Public Class FlurstueckeVW
     End Sub
     Public Sub OnGemarkungDelete(ID As Guid)
     End Sub
-    Public Sub OnFlurstückEdit(ID As Guid?)
+    Public Sub OnFlurstückEdit(Optional ID As Guid? = Nothing)
         Dim VM As New VMFlurstueck With {.EGView = EigentümerView, .GMView = GemarkungView, .Parent = Me}
         If ID.HasValue Then
             VM.Daten = DModell.Grunddaten.Flurstuecke.GetElement(ID.Value).Clone

@@ -65,17 +65,17 @@ Public Class ucSkizzenZuordnen
                 Exit Sub
             End If
             ' A VmSatz target attaches to its parent and to that record.
-            Dim Item = TryCast(listBoxItem.Content, VmSatz)
+            Dim Item = TryCast(listBoxItem.Content, Skizzen.VmSatz)
             If Item IsNot Nothing Then
                 Dim vm As Skizzen.vmSkizzenZuordnen = TryCast(Me.DataContext, Skizzen.vmSkizzenZuordnen)
                 vm.OnAttachDragDrop(Item.Parent, CType(e.Data.GetData(GetType(GeoData)), GeoData), Item)
             Else
-                Dim filaSchlagItem = TryCast(listBox.ItemContainerGenerator.ItemFromContainer(listBoxItem), vmSchlag)
+                Dim filaSchlagItem = TryCast(listBox.ItemContainerGenerator.ItemFromContainer(listBoxItem), Skizzen.vmSchlag)
                 If filaSchlagItem Is Nothing Then
                     ' The item belongs to a nested list, so retry with the enclosing ListBoxItem
                     ' of lstSchlag.
                     listBoxItem = vmSkizzenZuordnen.FindAnchestor(Of ListBoxItem)(VisualTreeHelper.GetParent(listBoxItem))
-                    filaSchlagItem = TryCast(listBox.ItemContainerGenerator.ItemFromContainer(listBoxItem), vmSchlag)
+                    filaSchlagItem = TryCast(listBox.ItemContainerGenerator.ItemFromContainer(listBoxItem), Skizzen.vmSchlag)
                 End If
                 If filaSchlagItem IsNot Nothing Then
                     Dim vm As Skizzen.vmSkizzenZuordnen = TryCast(Me.DataContext, Skizzen.vmSkizzenZuordnen)

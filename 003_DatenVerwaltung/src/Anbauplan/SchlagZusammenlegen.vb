@@ -133,7 +133,7 @@ Namespace Anbauplan
                     Geo.CreateNewId()
                     Geo.Datum = Now
                     Geo.Name = AktuellNeuer.Name
-                    Geo.LinienTyp = GeoDetailTyp.Kontur
+                    Geo.LinienTyp = GeoDetailTyp.PolygonExterior
                     Geo.Polygon = RefKontur
                     Geo.Speichern(True, True, Nothing)
                     AktuellNeuer.GeoDaten = Geo

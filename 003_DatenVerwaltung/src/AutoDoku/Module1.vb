@@ -20,7 +20,7 @@ Namespace AutoDoku
         Private Sub Einrichten()
             ' The query returns one row per beacon, holding its latest time.
             Dim SqlC = "SELECT Max(zeitpunkt)As Zeitpunkt, Beacon FROM beaconzuordnung group by Beacon;"
-            Dim DT = DModell.Query(New Datenmodel.Datenbank.Query(SqlC, Datenmodel.Datenbank.DatenbankArt.AutoDok, Nothing, False), False, False)
+            Dim DT = DModell.Query(New Datenmodel.Datenbank.Query(SqlC, Datenmodel.Datenbank.DatenbankArt.Mysql, Nothing, False), False, False)
 
             If DT IsNot Nothing Then
                 For Each R In DT.Rows
@@ -190,7 +190,7 @@ Namespace AutoDoku
             Dim by1 As Double = 180
             Dim by2 As Double = -180
             For Each p As Datenmodel.GrundDaten.GeoDaten.GeoData In PunktView
-                If p.Anzeigen AndAlso p.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Kreis Then
+                If p.Anzeigen AndAlso p.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.TrackingZiel Then
                     ' The clone is what the list and the editor hold, so edits change the clone
                     ' while the original in the geometry list stays as it was.
                     Dim pk = p.Clone(Nothing)
@@ -235,7 +235,7 @@ Namespace AutoDoku
                 ' Commas become dots, so the coordinates keep a dot decimal separator whatever the
                 ' culture, e.g. 8,5 becomes "8.5".
                 PT.GData = $"{X.ToString.Replace(",", ".")},{Y.ToString.Replace(",", ".")}"
-                PT.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Kreis
+                PT.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.TrackingZiel
                 PT.Radius = 30
                 ' The Id must exist before drawing, so OnDelete and PunktAngeclick can find the
                 ' point later.

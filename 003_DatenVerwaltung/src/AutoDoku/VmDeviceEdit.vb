@@ -44,7 +44,7 @@ Namespace AutoDoku
 
         Public ReadOnly Property DatenOK As Boolean
             Get
-                If Daten.GeraeteTyp = GrundDaten.GeraeteTypen.LBox Then
+                If Daten.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.Trackingbox Then
                     ' For this device type, the time must be valid only when KeineZuordnung is
                     ' set.
                     Return bKennung And bName And ((If(Daten.KeineZuordnung, bZeit, True)))

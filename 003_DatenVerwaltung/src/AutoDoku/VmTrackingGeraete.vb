@@ -75,7 +75,7 @@ Public Class VmTrackingGeraete
             Dim mitem As Terminals.Terminal = TryCast(item, Terminals.Terminal)
             ' Only MoPady, TRACKINGBOX and AndroidPhone terminals pass; every other type is hidden
             ' in all modes.
-            If Not ((mitem Is Nothing OrElse mitem.GeraeteTyp <> GeraeteTypen.MoPady) AndAlso mitem.GeraeteTyp <> GeraeteTypen.TRACKINGBOX) OrElse mitem.GeraeteTyp = GeraeteTypen.AndroidPhone Then
+            If Not ((mitem Is Nothing OrElse mitem.GeraeteTyp <> GeraeteTypen.MoPad) AndAlso mitem.GeraeteTyp <> GeraeteTypen.TRACKINGBOX) OrElse mitem.GeraeteTyp = GeraeteTypen.AndroidPhone Then
 
                 ' Alle shows all of them, Aktiv those with Anzeigen set, and any other mode those
                 ' without.

@@ -21,7 +21,7 @@ Public Class PSMittelVW
             ' The entry is removed and re-added, so the list keeps one entry per Id. A product not
             ' yet listed is simply added.
             If xx IsNot Nothing Then PSMliste.Remove(xx)
-            Dim PSmittel = DModell.Betriebsmittel.Pflanzenschutzmittel.GetElement(ID)
+            Dim PSmittel = CType(DModell.Betriebsmittel.Pflanzenschutzmittel.GetElement(ID), Datenmodel.Betriebsmittel.PsMittel)
             ' A product whose ReferenzMittelId differs from its own Id gets its referenced product
             ' resolved. A product that is its own reference keeps ReferenzMittel unset.
             If Not PSmittel.Id = PSmittel.ReferenzMittelId Then PSmittel.ReferenzMittel = DModell.Betriebsmittel.Pflanzenschutzmittel.GetElement(PSmittel.ReferenzMittelId)

@@ -50,13 +50,13 @@ Namespace Betriebsmittel
 
         Public ReadOnly Property DosierEHListe As List(Of Einheiten.Einheit)
             Get
-                Return DModell.Stammdaten.DosierEH.EinheitenListe(Einheiten.EinheitBereich.MasseVolumen)
+                Return DModell.Stammdaten.DosierEH.EinheitenListe(Einheiten.EinheitBereich.WDuenger, False)
             End Get
         End Property
 
         Public ReadOnly Property PreisEHListe As List(Of Einheiten.Einheit)
             Get
-                Return DModell.Stammdaten.PreisEH.EinheitenListe(Einheiten.EinheitBereich.MasseVolumen)
+                Return DModell.Stammdaten.PreisEH.EinheitenListe(Einheiten.EinheitBereich.WDuenger, False)
             End Get
         End Property
 

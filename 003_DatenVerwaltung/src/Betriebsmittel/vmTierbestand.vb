@@ -195,13 +195,13 @@ Public Class vmTierbestand
                 Dim Bez As String
                 Dim WDArt As Integer
                 Dim neWD As WirtschaftsDuenger
-                If WD.Typ = WDünger.DungTyp.Fest Then
+                If WD.Typ = WDünger.DungTyp.Festmist Then
                     ' The DirectCast cannot fail here because the filter admits only
                     ' WirtschaftsDuenger items.
                     Menge = AlleMengen.FirstOrDefault(Function(w) DirectCast(w.Mittel, WirtschaftsDuenger).WirtschaftsduengerTyp.Id = 2)
                     WDArt = 2
                     Bez = "Eigener Mist (" & AktuellesJahr & ")"
-                ElseIf WD.Typ = WDünger.DungTyp.Weide Then
+                ElseIf WD.Typ = WDünger.DungTyp.Weideanfall Then
                     Menge = AlleMengen.FirstOrDefault(Function(w) DirectCast(w.Mittel, WirtschaftsDuenger).WirtschaftsduengerTyp.Id = 4)
                     WDArt = 4
                     ' Pasture droppings get TS -100 in the calculation, and the TS of the pasture
@@ -309,7 +309,7 @@ Public Class vmTierbestand
                 neWD.NTier = NTier
                 neWD.NwirkAcker = NwirkAcker
                 neWD.NwirkGruenland = NwirkGrün
-                If Not WD.Typ = WDünger.DungTyp.Weide Then neWD.TS = Math.Round(WD.TS / WD.Menge, 2)
+                If Not WD.Typ = WDünger.DungTyp.Weideanfall Then neWD.TS = Math.Round(WD.TS / WD.Menge, 2)
                 neWD.Jahr = AktuellesJahr
                 neWD.Speichern(True)
             Next

@@ -38,13 +38,13 @@ Namespace Betriebsmittel
 
         Public ReadOnly Property DosierEHListe As List(Of Einheit)
             Get
-                Return DModell.Stammdaten.DosierEH.EinheitenListe(Einheiten.EinheitBereich.Dünger)
+                Return DModell.Stammdaten.DosierEH.EinheitenListe(Einheiten.EinheitBereich.WDuenger, False)
             End Get
         End Property
 
         Public ReadOnly Property PreisEHListe As List(Of Einheit)
             Get
-                Return DModell.Stammdaten.PreisEH.EinheitenListe(Einheiten.EinheitBereich.Dünger)
+                Return DModell.Stammdaten.PreisEH.EinheitenListe(Einheiten.EinheitBereich.WDuenger, False)
             End Get
         End Property
 
@@ -431,13 +431,13 @@ Namespace Betriebsmittel
 
         Public ReadOnly Property DosierEHListe As List(Of Einheit)
             Get
-                Return DModell.Stammdaten.DosierEH.EinheitenListe(Einheiten.EinheitBereich.Verbraucher)
+                Return DModell.Stammdaten.DosierEH.EinheitenListe(Einheiten.EinheitBereich.Saatgut, False)
             End Get
         End Property
 
         Public ReadOnly Property PreisEHListe As List(Of Einheit)
             Get
-                Return DModell.Stammdaten.PreisEH.EinheitenListe(Einheiten.EinheitBereich.Verbraucher)
+                Return DModell.Stammdaten.PreisEH.EinheitenListe(Einheiten.EinheitBereich.Saatgut, False)
             End Get
         End Property
 

@@ -153,23 +153,23 @@ Namespace Duengebedarf
             End If
             'Zwischenfrucht
             Select Case Schlag.ZwischenfruchtAnbau
-                ' The portal codes differ from the enum names for lm, na and nm. Every other
-                ' value, including none, becomes "kei", which counts as no catch crop.
-                Case ZwischenfruchtAnbau.lab
+                ' Each stored catch-crop kind maps to its portal code. Every other value,
+                ' including none, becomes "kei", which counts as no catch crop.
+                Case ZwischenfruchtAnbau.Leguminose_abgefroren
                     NRequest.ZwischenfruchtCode = "lab"
-                Case ZwischenfruchtAnbau.lnf
+                Case ZwischenfruchtAnbau.Leguminose_eingearbeitet_Frühjahr
                     NRequest.ZwischenfruchtCode = "lnf"
-                Case ZwischenfruchtAnbau.lm
+                Case ZwischenfruchtAnbau.Leguminose_mit_Nutzung
                     NRequest.ZwischenfruchtCode = "lmn"
-                Case ZwischenfruchtAnbau.lnh
+                Case ZwischenfruchtAnbau.Legumionse_eingearbeitet_Herbst
                     NRequest.ZwischenfruchtCode = "lnh"
-                Case ZwischenfruchtAnbau.na
+                Case ZwischenfruchtAnbau.NichtLegu_abgefroren
                     NRequest.ZwischenfruchtCode = "nab"
-                Case ZwischenfruchtAnbau.nnf
+                Case ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Frühjahr
                     NRequest.ZwischenfruchtCode = "nnf"
-                Case ZwischenfruchtAnbau.nnh
+                Case ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Herbst
                     NRequest.ZwischenfruchtCode = "nnh"
-                Case ZwischenfruchtAnbau.nm
+                Case ZwischenfruchtAnbau.NichtLegu_mit_Nutzung
                     NRequest.ZwischenfruchtCode = "nmn"
                 Case Else
                     NRequest.ZwischenfruchtCode = "kei"
@@ -220,7 +220,7 @@ Namespace Duengebedarf
                     Duenger.NTags = New Collection(Of String)
                     Dim Wirtschatsduenger = TryCast(detail.Detail.Mittel, WirtschaftsDuenger)
                     Select Case detail.Typ
-                        Case Schlag.Organische3JahresDuengerWerte.DetailDaten.BMTyp.Wirtschaftsduenger
+                        Case Schlag.Organische3JahresDuengerWerte.DetailDaten.BMTyp.GülleMist
                             Duenger.Code = DirectCast(DirectCast(detail.Detail.Mittel, Datenmodel.Betriebsmittel.WirtschaftsDuenger).ReferenzTyp, StammdatenElementString).Id
                             Duenger.Eigenanalyse = Wirtschatsduenger.NGehalt
                             NRequest.VorjahrDuengung = True
@@ -235,10 +235,7 @@ Namespace Duengebedarf
                             ' current year gives "JAHR_1".
                             Duenger.NTags.Add("JAHR_" & DModell.AktuellesJahr - detail.Detail.Sammelbuchung.FirstDate.Year)
                             Duenger.Eigenanalyse = Wirtschatsduenger.NGehalt
-                        Case Schlag.Organische3JahresDuengerWerte.DetailDaten.BMTyp.BioKohle
-                            'Biokohle
-
-                        Case Schlag.Organische3JahresDuengerWerte.DetailDaten.BMTyp.Mineraldünger
+                        Case Schlag.Organische3JahresDuengerWerte.DetailDaten.BMTyp.OrganischerHD
                             'Bioprogramm
                             NRequest.VorjahrDuengung = True
                             Dim Mineraldünger = TryCast(detail.Detail.Mittel, Datenmodel.Betriebsmittel.MineralDuenger)

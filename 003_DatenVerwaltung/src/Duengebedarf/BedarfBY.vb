@@ -182,7 +182,7 @@ Namespace Duengebedarf
                 Me.WDüKat.Add("hopfen", "Rebenhäcksel (Hopfen) (27 % TM)")
 
                 Dim WDüngern = From WD As Sammelbuchung In DModell.Buchungen.Sammelbuchungen.SammelbuchungsListe.Values Where
-                            WD.Anzeigen AndAlso WD.Bereich = BuchungsBereich.Wirtschaftsduenger AndAlso
+                            WD.Anzeigen AndAlso WD.Bereich = BuchungsBereich.Wirtschaftsdünger AndAlso
                             (WD.FirstDate.Year = DModell.AktuellesJahr Or WD.FirstDate.Year = DModell.AktuellesJahr - 1)
 
 
@@ -416,7 +416,7 @@ Namespace Duengebedarf
             Dim ZF As ZwischenfruchtAnbau
             ZF = Schlag.ZwischenfruchtAnbau()
 
-            If ZF <> ZwischenfruchtAnbau.gibtKeine Then
+            If ZF <> ZwischenfruchtAnbau.keine Then
                 ' Only the first matching catch-crop booking and only its first detail are used.
                 Dim sbZw = (From Z In Schlag.BuchungsZuordnungen.Values Where Z.Anzeigen AndAlso Z.Sammelbuchung.Bereich = BuchungsBereich.Zwischenfrucht AndAlso
                             Z.Sammelbuchung.Details.Count > 0 AndAlso TypeOf Z.Sammelbuchung.Details(0).Mittel Is Zwischenfrucht).FirstOrDefault
@@ -432,7 +432,7 @@ Namespace Duengebedarf
                             Me.wsAcker.Range("L" & Me.iZeile).Value = "Zwischenfr. 25-75 % Leg."
                         End If
 
-                        If ZF = ZwischenfruchtAnbau.Bracheuer Or ZF = ZwischenfruchtAnbau.Untersaat Then
+                        If ZF = ZwischenfruchtAnbau.Leguminose_mit_Nutzung Or ZF = ZwischenfruchtAnbau.NichtLegu_mit_Nutzung Then
                             If Me.IstTierhalter Then
                                 Me.wsAcker.Range("M" & Me.iZeile).Value = "Ernte (Tierfutter)"
                             Else
@@ -444,7 +444,7 @@ Namespace Duengebedarf
                             Me.wsAcker.Range("M" & Me.iZeile).Value = "keine, abfrierend"
                         End If
 
-                        If ZF = ZwischenfruchtAnbau.Mulchschnitt Or ZF = ZwischenfruchtAnbau.Gruenduengung Then
+                        If ZF = ZwischenfruchtAnbau.Legumionse_eingearbeitet_Herbst Or ZF = ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Herbst Then
                             Me.wsAcker.Range("N" & Me.iZeile).Value = "Herbst"
                         Else
                             Me.wsAcker.Range("N" & Me.iZeile).Value = "Frühjahr"
@@ -459,7 +459,7 @@ Namespace Duengebedarf
             ' Compost counts 40 % if booked in the previous year, otherwise 30 %. Example: 20 × 5
             ' = 100, which becomes 40 for compost. Mineral fertilizer uses GrundMenge × N % / 100,
             ' so 300 × 27 gives 81.
-            Dim wd = Schlag.OrganischeVorjahresduengung(ZF <> ZwischenfruchtAnbau.gibtKeine)
+            Dim wd = Schlag.OrganischeVorjahresduengung(ZF <> ZwischenfruchtAnbau.keine)
 
             Dim Dng As Double
 
@@ -698,7 +698,7 @@ Namespace Duengebedarf
                             WWS.Range(strC & "10").Value = "HF im Herbst"
                         End If
 
-                        If SB.Sammelbuchung.Status = BuchungsStatus.Offen Then WWS.Range(strC & "11").Value = "Dokumentation"
+                        If SB.Sammelbuchung.Status = BuchungsStatus.Gebucht Then WWS.Range(strC & "11").Value = "Dokumentation"
 
                         strC = CalcSpalte(strC, 4)
                     End If
@@ -716,7 +716,7 @@ Namespace Duengebedarf
             Dim Schlaege = Me.SchlagZeilen.Keys.ToList
 
             Dim PZ = From B In DModell.Buchungen.BuchungsZuordnungen.BuchungsZuordnungsListe.Values Where
-                                                B.Sammelbuchung.Anzeigen AndAlso B.Sammelbuchung.Status = BuchungsStatus.Offen AndAlso Schlaege.Contains(B.Schlag)
+                                                B.Sammelbuchung.Anzeigen AndAlso B.Sammelbuchung.Status = BuchungsStatus.Gebucht AndAlso Schlaege.Contains(B.Schlag)
                     Order By B.Sammelbuchung.FirstDate Group B By B.Sammelbuchung Into Group
 
             Dim WWS As Object

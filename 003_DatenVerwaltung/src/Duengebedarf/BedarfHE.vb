@@ -154,21 +154,21 @@ Namespace Duengebedarf
                             ' Column P is then left empty.
                             Dim ZFANbau As Boolean = True
                             Select Case Schlag.ZwischenfruchtAnbau
-                                Case ZwischenfruchtAnbau.LegumEingearb_Ernte
+                                Case ZwischenfruchtAnbau.Leguminose_abgefroren
                                     xSheet.Range("P" & Zeile) = "Leguminose - abgefroren"
-                                Case ZwischenfruchtAnbau.LegumFrüh_Eingearb
+                                Case ZwischenfruchtAnbau.Leguminose_eingearbeitet_Frühjahr
                                     xSheet.Range("P" & Zeile) = "Leguminose Frühjahr-eingearb. "
-                                Case ZwischenfruchtAnbau.NichtLegumEingearb_Ernte
+                                Case ZwischenfruchtAnbau.Leguminose_mit_Nutzung
                                     xSheet.Range("P" & Zeile) = "Futterleguminose"
-                                Case ZwischenfruchtAnbau.NichtLegumFrüh_Eingearbeitung
+                                Case ZwischenfruchtAnbau.Legumionse_eingearbeitet_Herbst
                                     xSheet.Range("P" & Zeile) = "Leguminose Herbst-eingearb. "
-                                Case ZwischenfruchtAnbau.NichtLeg_frost
+                                Case ZwischenfruchtAnbau.NichtLegu_abgefroren
                                     xSheet.Range("P" & Zeile) = "Nichtleguminose abgefroren"
-                                Case ZwischenfruchtAnbau.NilLeg_Frueh_Eingearb
+                                Case ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Frühjahr
                                     xSheet.Range("P" & Zeile) = "Nichtlegumin. Frühjahr-eingearb. "
-                                Case ZwischenfruchtAnbau.NilLeg_Herbst_Eingearb
+                                Case ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Herbst
                                     xSheet.Range("P" & Zeile) = "Nichtlegumin. Herbst-eingearb. "
-                                Case ZwischenfruchtAnbau.Nilleg_Futter
+                                Case ZwischenfruchtAnbau.NichtLegu_mit_Nutzung
                                     xSheet.Range("P" & Zeile) = "Futter-Nichtleguminose"
                                 Case Else
                                     ZFANbau = False
@@ -404,21 +404,21 @@ Namespace Duengebedarf
                             Else
                                 'ZwischenfruchtAnbau ermitteln
                                 Select Case Schlag.ZwischenfruchtAnbau
-                                    Case ZwischenfruchtAnbau.LegumEingearb_Ernte
+                                    Case ZwischenfruchtAnbau.Leguminose_abgefroren
                                         xSheet.Range("T" & Zeile) = "Leguminose - abgefroren"
-                                    Case ZwischenfruchtAnbau.LegumFrüh_Eingearb
+                                    Case ZwischenfruchtAnbau.Leguminose_eingearbeitet_Frühjahr
                                         xSheet.Range("T" & Zeile) = "Leguminose Frühjahr-eingearb. "
-                                    Case ZwischenfruchtAnbau.NichtLegumEingearb_Ernte
+                                    Case ZwischenfruchtAnbau.Leguminose_mit_Nutzung
                                         xSheet.Range("T" & Zeile) = "Futterleguminose"
-                                    Case ZwischenfruchtAnbau.NichtLegumFrüh_Eingearbeitung
+                                    Case ZwischenfruchtAnbau.Legumionse_eingearbeitet_Herbst
                                         xSheet.Range("T" & Zeile) = "Leguminose Herbst-eingearb. "
-                                    Case ZwischenfruchtAnbau.NichtLeg_frost
+                                    Case ZwischenfruchtAnbau.NichtLegu_abgefroren
                                         xSheet.Range("T" & Zeile) = "Nichtleguminose abgefroren"
-                                    Case ZwischenfruchtAnbau.NilLeg_Frueh_Eingearb
+                                    Case ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Frühjahr
                                         xSheet.Range("T" & Zeile) = "Nichtlegumin. Frühjahr-eingearb. "
-                                    Case ZwischenfruchtAnbau.NilLeg_Herbst_Eingearb
+                                    Case ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Herbst
                                         xSheet.Range("T" & Zeile) = "Nichtlegumin. Herbst-eingearb. "
-                                    Case ZwischenfruchtAnbau.Nilleg_Futter
+                                    Case ZwischenfruchtAnbau.NichtLegu_mit_Nutzung
                                         xSheet.Range("T" & Zeile) = "Futter-Nichtleguminose"
                                 End Select
 

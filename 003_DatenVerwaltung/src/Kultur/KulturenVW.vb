@@ -58,7 +58,7 @@ Public Class KulturenVW
         Dim EditKultur As New VMKultur With {.DirektEdit = False, .Parent = Me}
         If ID IsNot Nothing Then
             EditKultur.Daten = DModell.Grunddaten.Kulturen.GetElement(ID).Clone()
-            EditKultur.Kategorie = DModell.Grunddaten.Kulturen.GetElement(ID).Kulturgruppe.KulturKategorie
+            EditKultur.Kategorie = CType(DModell.Grunddaten.Kulturen.GetElement(ID), Datenmodel.GrundDaten.Kulturen.Kultur).Kulturgruppe.KulturKategorie
         Else
             EditKultur.Daten = New Datenmodel.GrundDaten.Kulturen.Kultur(DModell.Grunddaten.Kulturen)
             EditKultur.Kategorie = DModell.Stammdaten.KulturKategorie.GetElement("A")
@@ -347,7 +347,7 @@ Public Class KulturenVW
         Public Sub New()
             ' The group built from value 219 and the empty Id are always excluded, even when
             ' NurEigene is False.
-            Ausschluss = New List(Of Guid) From {KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.p2_KulturGruppe, 219).Value, Guid.Empty}
+            Ausschluss = New List(Of Guid) From {KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppe, 219).Value, Guid.Empty}
 
         End Sub
         Property NurEigene As Boolean

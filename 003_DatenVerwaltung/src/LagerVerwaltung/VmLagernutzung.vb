@@ -7,7 +7,7 @@ Imports Datenmodel.Lagerung.LagerNutzungen
 Namespace LagerVerwaltung
 Public Class VmLagernutzung
   Inherits ViewModellMaster
-  Public Property Zelle As Lagerung.LagerZellen.LagerZelle
+  Public Property Zelle As Datenmodel.Lagerung.LagerZellen.LagerZelle
   Public Property Nutzung As LagerNutzung
   Public Sub New()
     Me.ProduktView = New System.Windows.Data.ListCollectionView(DModell.Grunddaten.KulturGruppen.KulturGruppenListe.DataCollection)

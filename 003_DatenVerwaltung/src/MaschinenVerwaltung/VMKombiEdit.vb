@@ -206,7 +206,7 @@ Namespace MaschinenVerwaltung
             Dim Einsatz = GewählteMaschinen.FirstOrDefault(Function(MW) MW.Maschine Is MaschWahl.Maschine)
             If MaschWahl.Gewählt Then
                 If Einsatz Is Nothing Then
-                    GewählteMaschinen.Add(New MaschinenEinsatz(Daten.MaschinenEinsatz) With {.Anzeigen = True, .Maschine = MaschWahl.Maschine})
+                    GewählteMaschinen.Add(New MaschinenEinsatz(DModell.Grunddaten.MaschinenEinsatz) With {.Anzeigen = True, .Maschine = MaschWahl.Maschine})
                 Else
                     Einsatz.Anzeigen = True
                 End If

@@ -276,7 +276,7 @@ Public Class vmMitarbeiter : Inherits ViewModellMaster : Implements System.Compo
             OnPropertyChanged("PasswortText")
         Else
             ' Daten.Id must have a value here.
-            Dim TransferData As New UserLoginData With {.Password = UserPWD, .UserId = CLng(Stuff.KeyFunktionen.GetValueFromUUID(Daten.Id.Value)), .UserName = UserName, .Modus = EditModi.Update}
+            Dim TransferData As New UserLoginData With {.Password = UserPWD, .UserId = CLng(KeyFunktionen.GetValueFromUUID(Daten.Id.Value)), .UserName = UserName, .Modus = EditModi.Update}
 
             Http.postHttp("User/PostLogin", TransferData.toJson, True, Nothing)
             ÄnderePasswort = False

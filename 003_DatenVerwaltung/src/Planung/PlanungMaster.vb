@@ -191,7 +191,7 @@ Namespace Planung
 
                         ' Only effective bookings are added back; the others stay removed from the
                         ' view.
-                        If Z.Sammelbuchung.Status = BuchungsStatus.Wirksam Then
+                        If Z.Sammelbuchung.Status = BuchungsStatus.Gebucht Then
 
                             If PSGeladen AndAlso Det.geloescht = False AndAlso TypeOf Det.Mittel Is Datenmodel.Betriebsmittel.PsMittel Then
                                 Dim VSchlag As VmSchlag = SchlagListe.Where(Function(Slg) Slg.Schlag.Id = Z.Schlag.Id).FirstOrDefault

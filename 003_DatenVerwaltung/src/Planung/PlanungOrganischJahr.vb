@@ -300,7 +300,7 @@ Public Class PlanungOrganischJahr
                     For Each d As BuchungsDetailElementMaster In Sammel.Details
                         If TypeOf d.Mittel Is WirtschaftsDuenger Or _
                             (TypeOf d.Mittel Is MineralDuenger AndAlso (DirectCast(d.Mittel, MineralDuenger)).Organisch) Or
-                            Sammel.Bereich = BuchungsBereich.Organisch Then
+                            Sammel.Bereich = BuchungsBereich.Wirtschaftsdünger Then
                             Dim NewItem As VmDungDetailJahr = New VmDungDetailJahr _
                                    With {.Mittel = d.Mittel, .Zuordnung = Z, .Menge = d.Menge, .Schlag = Z.Schlag}
                             v.DungDetails.Add(NewItem)
@@ -321,7 +321,7 @@ Public Class PlanungOrganischJahr
                 Dim TVB As Datenmodel.SharedTypes.DungJahr.VmZuAbgang = DungListe(d.Mittel)
                 ' The amount is rate times area used, e.g. 20 m³/ha on 3 ha gives 60. It is split
                 ' into planned or applied by the booking status.
-                If d.Zuordnung.Sammelbuchung.Status = BuchungsStatus.Geplant Then
+                If d.Zuordnung.Sammelbuchung.Status = BuchungsStatus.Planung Then
                     TVB.Geplant += d.Menge * d.Zuordnung.Einsatzflaeche
                 Else
                     TVB.Ausgebracht += d.Menge * d.Zuordnung.Einsatzflaeche

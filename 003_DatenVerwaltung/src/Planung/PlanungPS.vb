@@ -47,7 +47,7 @@ Namespace Planung
                             If D.geloescht = False AndAlso D.Mittel IsNot Nothing AndAlso TypeOf D.Mittel Is PsMittel Then
                                 ' Requested bookings go into the planning list; all other statuses
                                 ' count as already booked products.
-                                If ZO.Sammelbuchung.Status = BuchungsStatus.beantragt Then
+                                If ZO.Sammelbuchung.Status = BuchungsStatus.Planung Then
                                     If S.Satzanbau AndAlso S.SatzListe IsNot Nothing AndAlso S.SatzListe.Count > 0 Then
                                         If ZO.Satz Is Nothing Then
                                             ' A booking with no sowing on a field with sowings
@@ -253,7 +253,7 @@ Namespace Planung
 
             Return Anzahl
         End Function
-        Public Property Status = BuchungsStatus.beantragt
+        Public Property Status = BuchungsStatus.Planung
         Public Property Bewertung As Integer
         Public Property Anzahl As Double
         Public Property MaxAnzahl As Integer

@@ -116,7 +116,7 @@ Public Class VmJahresSchlag
 			If TypeOf dd.Mittel Is Datenmodel.Betriebsmittel.WirtschaftsDuenger Then
 				Dim wd As Datenmodel.Betriebsmittel.WirtschaftsDuenger = CType(dd.Mittel, Datenmodel.Betriebsmittel.WirtschaftsDuenger)
 				' Any status other than Geplant counts as actual.
-				If dd.Zuordnung.Sammelbuchung.Status = BuchungsStatus.Geplant Then
+				If dd.Zuordnung.Sammelbuchung.Status = BuchungsStatus.Planung Then
 					' Manure content is per unit amount, scaled by the treated share of the field:
 					' 20 x 4 x 2 ha / 4 ha = 40.
 					DInfo.PlanN += dd.Menge * wd.NGehalt * dd.Zuordnung.Einsatzflaeche / dd.Zuordnung.Schlag.Flaeche
@@ -129,7 +129,7 @@ Public Class VmJahresSchlag
 				End If
 			ElseIf TypeOf dd.Mittel Is Datenmodel.Betriebsmittel.MineralDuenger Then
 				Dim md As Datenmodel.Betriebsmittel.MineralDuenger = CType(dd.Mittel, Datenmodel.Betriebsmittel.MineralDuenger)
-				If dd.Zuordnung.Sammelbuchung.Status = BuchungsStatus.Geplant Then
+				If dd.Zuordnung.Sammelbuchung.Status = BuchungsStatus.Planung Then
 					' Mineral content is a percentage: 300 x 27 / 100 = 81, before the area share.
 					DInfo.PlanN += dd.Menge * md.NGehalt / 100 * dd.Zuordnung.Einsatzflaeche / dd.Zuordnung.Schlag.Flaeche
 					DInfo.PlanP += dd.Menge * md.PGehalt / 100 * dd.Zuordnung.Einsatzflaeche / dd.Zuordnung.Schlag.Flaeche

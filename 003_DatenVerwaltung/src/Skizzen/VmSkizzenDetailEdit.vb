@@ -48,7 +48,7 @@ Namespace Skizzen
         Public ReadOnly Property BrauchtName As Boolean
             Get
                 ' Fence, drainage and entry need no name. Every other type does.
-                If AktuellerTyp.Typ = GeoDetailTyp.Drainage Or AktuellerTyp.Typ = GeoDetailTyp.Zaun Or AktuellerTyp.Typ = GeoDetailTyp.Einfahrt Then
+                If AktuellerTyp.Typ = GeoDetailTyp.Drainage Or AktuellerTyp.Typ = GeoDetailTyp.Fence Or AktuellerTyp.Typ = GeoDetailTyp.PointFieldEntryPoint Then
                     Return False
                 Else
                     Return True

@@ -49,8 +49,8 @@ Namespace Skizzen
                 If Not e.geloescht Then
                     Select Case e.LinienTyp
                         Case GeoDetailTyp.Drainage,
-                        GeoDetailTyp.Zaun, GeoDetailTyp.Hinweis_linienförmig, GeoDetailTyp.Einfahrt, GeoDetailTyp.Umweltfaktor,
-                            GeoDetailTyp.Sonstige, GeoDetailTyp.Gefahrenpunkt, GeoDetailTyp.Gefahrenfläche, GeoDetailTyp.Hinweis_flächig
+                        GeoDetailTyp.Fence, GeoDetailTyp.FlagLine, GeoDetailTyp.PointFieldEntryPoint, GeoDetailTyp.PointFlag,
+                            GeoDetailTyp.ObstacleLine, GeoDetailTyp.PointObstacle, GeoDetailTyp.ObstacleArea, GeoDetailTyp.FlagArea
                             DetailDaten.Add(e)
                             MapView.DrawDetailInfo(e, False)
                     End Select
@@ -73,12 +73,12 @@ Namespace Skizzen
 
             SkizzenDetailED = New VmSkizzenDetailEdit(Me)
             If neu Then
-                ' A new detail gets its own Id, the sketch as parent and type Sonstige. Only new
+                ' A new detail gets its own Id, the sketch as parent and type ObstacleLine. Only new
                 ' details may change type.
                 SkizzenDetailED.GeoDaten = New GeoData(DModell.Grunddaten.GeoDaten)
                 SkizzenDetailED.GeoDaten.CreateNewId()
-                SkizzenDetailED.GeoDaten.LinienTyp = GeoDetailTyp.Sonstige
-                SkizzenDetailED.GeoDaten.GeoData = Skizze
+                SkizzenDetailED.GeoDaten.LinienTyp = GeoDetailTyp.ObstacleLine
+                SkizzenDetailED.GeoDaten.ParentGeoDataID = Skizze.Id
                 SkizzenDetailED.TypAenderbar = True
             Else
                 ' An existing detail is taken off the map and edited as a clone, so cancelling
@@ -157,17 +157,17 @@ Namespace Skizzen
         Public Property SkizzenTypenListe As New List(Of SkizzenTypen)
         Private ChangeList As New List(Of GeoData)
         Private Sub ListeErzeugen()
-            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Einfahrpunkt", .Typ = GeoDetailTyp.Einfahrt})
-            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Gefahrenpunkt", .Typ = GeoDetailTyp.Gefahrenpunkt})
-            ' New details default to Sonstige, so they start as this entry.
-            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Gefahr linienförmig", .Typ = GeoDetailTyp.Sonstige})
-            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Gefahr flächig", .Typ = GeoDetailTyp.Gefahrenfläche})
-            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Zaun", .Typ = GeoDetailTyp.Zaun})
+            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Einfahrpunkt", .Typ = GeoDetailTyp.PointFieldEntryPoint})
+            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Gefahrenpunkt", .Typ = GeoDetailTyp.PointObstacle})
+            ' New details default to ObstacleLine, so they start as this entry.
+            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Gefahr linienförmig", .Typ = GeoDetailTyp.ObstacleLine})
+            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Gefahr flächig", .Typ = GeoDetailTyp.ObstacleArea})
+            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Zaun", .Typ = GeoDetailTyp.Fence})
 
             SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Drainage", .Typ = GeoDetailTyp.Drainage})
-            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Hinweis Punkt", .Typ = GeoDetailTyp.Umweltfaktor})
-            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Hinweis linienförmig", .Typ = GeoDetailTyp.Hinweis_linienförmig})
-            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Hinweis flächig", .Typ = GeoDetailTyp.Hinweis_flächig})
+            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Hinweis Punkt", .Typ = GeoDetailTyp.PointFlag})
+            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Hinweis linienförmig", .Typ = GeoDetailTyp.FlagLine})
+            SkizzenTypenListe.Add(New SkizzenTypen With {.Name = "Hinweis flächig", .Typ = GeoDetailTyp.FlagArea})
 
         End Sub
 

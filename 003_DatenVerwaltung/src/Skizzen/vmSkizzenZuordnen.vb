@@ -347,11 +347,11 @@ Public Class vmSkizzenZuordnen
     Public Property FarmBlickSkizzen As New ObservableCollection(Of Datenmodel.GrundDaten.GeoDaten.GeoData)
     Private WithEvents _FarmBlick As ImExport.FarmBlick.Comunication
     Public Sub FarmBlickDatenLaden()
-        Dim Test As Datenmodel.GrundDaten.Settings.Setting = DModell.Grunddaten.Settings.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(Datenmodel.Stuff.KeyFunktionen.UUIDArt.Parameter, Datenmodel.Stuff.KeyFunktionen.Parameters.FarmBlickUser).Value)
-        If Test IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(Test.Wert) Then
+        Dim FarmBlickUser As String = DModell.AktuelleSettings.FarmBlickUser
+        If Not String.IsNullOrWhiteSpace(FarmBlickUser) Then
             _FarmBlick = New ImExport.FarmBlick.Comunication With {.AnbauJahr = DModell.AktuellesJahr}
             _FarmBlick.ServerPrüfen()
-            _FarmBlick.UserName = Test.Wert
+            _FarmBlick.UserName = FarmBlickUser
             _FarmBlick.ImportDataFromFarmblick(ImExport.FarmBlick.Comunication.ImportTyp.Skizzen)
             For Each Skizze As ImExport.FarmBlick.Skizze In _FarmBlick.ImportListe
                 FarmBlickSkizzen.Add(New Datenmodel.GrundDaten.GeoDaten.GeoData(DModell.Grunddaten.GeoDaten) With {.GData = Skizze.Geomertry, .Name = Skizze.Name, .GeoID = Skizze.SkizzenID, .Insert = True, .Id = Guid.NewGuid()})

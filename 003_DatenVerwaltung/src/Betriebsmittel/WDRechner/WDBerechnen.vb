@@ -77,9 +77,9 @@ Public Class WDBerechnen
                 'Das ergibt Stundendurchschnitt 
                 Weideanteil = (Bestand.Weidetage * Bestand.Weidestunden) / (JahrTage * 24)
                 ' All herds share one pasture entry, created the first time any herd grazes.
-                Dim _WDünger As WDünger = WDListe.FirstOrDefault(Function(G) G.Typ = DungTyp.Weidetier)
+                Dim _WDünger As WDünger = WDListe.FirstOrDefault(Function(G) G.Typ = DungTyp.Weideanfall)
                 If _WDünger Is Nothing Then
-                    _WDünger = New WDünger With {.Typ = DungTyp.Weidetier}
+                    _WDünger = New WDünger With {.Typ = DungTyp.Weideanfall}
                     WDListe.Add(_WDünger)
                 End If
                 ' Dungmenge is the first nonzero amount in the order Gülle, Fest_wenig,
@@ -116,11 +116,11 @@ Public Class WDBerechnen
                 ' Stallanteil is 1 − Weideanteil, so a herd's pasture and housed shares add up to
                 ' one. A Haltungsform Id outside 1 to 5 adds nothing for the housed share.
                 Case 1  'Frischgülle "GÜ"
-                    Dim _WDünger As WDünger = WDListe.FirstOrDefault(Function(G) G.Typ = DungTyp.Gülle)
+                    Dim _WDünger As WDünger = WDListe.FirstOrDefault(Function(G) G.Typ = DungTyp.Flüssig)
                     If _WDünger Is Nothing Then
                         ' FremdWasser is added to Menge only when the Gülle entry is first
                         ' created, so it counts once however many herds feed into it.
-                        _WDünger = New WDünger With {.Typ = DungTyp.Gülle, .Menge = FremdWasser, .FremdWasser = FremdWasser}
+                        _WDünger = New WDünger With {.Typ = DungTyp.Flüssig, .Menge = FremdWasser, .FremdWasser = FremdWasser}
                         WDListe.Add(_WDünger)
                     End If
                     ' Marks the entry as holding slurry, apart from any Jauche added to it by
@@ -140,9 +140,9 @@ Public Class WDBerechnen
                 ' Solid dung uses the Menge_Fest_wenig amount and gets no Jauche entry, so all N,
                 ' P, K and Mg go to Mist.
                 Case 2  'feste Mist  "FE"
-                    Dim _WDünger As WDünger = WDListe.FirstOrDefault(Function(F) F.Typ = DungTyp.Mist)
+                    Dim _WDünger As WDünger = WDListe.FirstOrDefault(Function(F) F.Typ = DungTyp.Festmist)
                     If _WDünger Is Nothing Then
-                        _WDünger = New WDünger With {.Typ = DungTyp.Mist}
+                        _WDünger = New WDünger With {.Typ = DungTyp.Festmist}
                         WDListe.Add(_WDünger)
                     End If
                     _WDünger.Menge += Dung.Menge_Fest_wenig * Bestand.Anzahl * Stallanteil
@@ -159,9 +159,9 @@ Public Class WDBerechnen
                 Case 3 To 5
 
                     ' Cases 3 to 5 add to the same Mist entry as case 2.
-                    Dim _WDünger As WDünger = WDListe.FirstOrDefault(Function(F) F.Typ = DungTyp.Mist)
+                    Dim _WDünger As WDünger = WDListe.FirstOrDefault(Function(F) F.Typ = DungTyp.Festmist)
                     If _WDünger Is Nothing Then
-                        _WDünger = New WDünger With {.Typ = DungTyp.Mist}
+                        _WDünger = New WDünger With {.Typ = DungTyp.Festmist}
                         WDListe.Add(_WDünger)
                     End If
                     Select Case Bestand.Haltungsform.Id
@@ -194,9 +194,9 @@ Public Class WDBerechnen
                             ' Jauche from cases 3 and 4 goes into the same Gülle entry as slurry
                             ' from case 1. EnthältJauche and EnthältGülle record which kinds it
                             ' holds.
-                            Dim _JauchWDünger As WDünger = WDListe.FirstOrDefault(Function(G) G.Typ = DungTyp.Gülle)
+                            Dim _JauchWDünger As WDünger = WDListe.FirstOrDefault(Function(G) G.Typ = DungTyp.Flüssig)
                             If _JauchWDünger Is Nothing Then
-                                _JauchWDünger = New WDünger With {.Typ = DungTyp.Gülle, .Menge = FremdWasser, .FremdWasser = FremdWasser}
+                                _JauchWDünger = New WDünger With {.Typ = DungTyp.Flüssig, .Menge = FremdWasser, .FremdWasser = FremdWasser}
                                 WDListe.Add(_JauchWDünger)
                             End If
                             _JauchWDünger.EnthältJauche = True
@@ -234,9 +234,9 @@ Public Class WDBerechnen
                             _WDünger.NwirkAcker += Dung.NwirkGülleAcker * Bestand.Anzahl * Dung.Menge_Fest_mittel * Stallanteil
 
 
-                            Dim _JauchWDünger As WDünger = WDListe.FirstOrDefault(Function(G) G.Typ = DungTyp.Gülle)
+                            Dim _JauchWDünger As WDünger = WDListe.FirstOrDefault(Function(G) G.Typ = DungTyp.Flüssig)
                             If _JauchWDünger Is Nothing Then
-                                _JauchWDünger = New WDünger With {.Typ = DungTyp.Gülle, .Menge = FremdWasser, .FremdWasser = FremdWasser}
+                                _JauchWDünger = New WDünger With {.Typ = DungTyp.Flüssig, .Menge = FremdWasser, .FremdWasser = FremdWasser}
                                 WDListe.Add(_JauchWDünger)
                             End If
                             _JauchWDünger.EnthältJauche = True

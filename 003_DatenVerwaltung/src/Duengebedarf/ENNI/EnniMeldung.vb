@@ -1086,7 +1086,7 @@ Namespace Duengebedarf.ENNI
         Private Function HerbstAnsaatErmitteln(Schlag As Schlaege.Schlag, HKult As KulturNDS, Jahr As Integer) As EnniDBE2023.anbau
             Dim Buch = Schlag.BuchungsZuordnungen.Values.Where(
            Function(BE)
-               Return BE.Anzeigen = True AndAlso BE.Sammelbuchung.Bereich = BuchungsBereich.Hacken
+               Return BE.Anzeigen = True AndAlso BE.Sammelbuchung.Bereich = BuchungsBereich.Mechanisch
            End Function)
             Dim Anbau As New EnniDBE2023.anbau
             Anbau.fruchtklasse = EnniDBE2023.fruchtklasse.HERBSTANSAAT
@@ -1364,7 +1364,7 @@ Namespace Duengebedarf.ENNI
             End If
             Dim Datum As Integer? = Nothing
 
-            Dim Buch = Schlag.BuchungsZuordnungen.Values.Where(Function(B) B.Sammelbuchung.Bereich = BuchungsBereich.Hacken AndAlso B.Anzeigen AndAlso B.Sammelbuchung.Anzeigen)
+            Dim Buch = Schlag.BuchungsZuordnungen.Values.Where(Function(B) B.Sammelbuchung.Bereich = BuchungsBereich.Mechanisch AndAlso B.Anzeigen AndAlso B.Sammelbuchung.Anzeigen)
 
             For Each B In Buch
                 For Each D In B.Sammelbuchung.Details
@@ -1437,11 +1437,11 @@ Namespace Duengebedarf.ENNI
                 Anbau.fruchtklasseSpecified = True
                 Anbau.bezugszeitraum = Jahr - 1
                 Select Case ZFA
-                    Case ZwischenfruchtAnbau.AbfrostÜberwinterung, ZwischenfruchtAnbau.ÜberwinterungAbtötung
+                    Case ZwischenfruchtAnbau.Leguminose_eingearbeitet_Frühjahr, ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Frühjahr
                         Anbau.ernterueckstand = EnniDBE2023.ernterueckstand.NICHT_ABGEFROREN_EINARBEITUNG_FRUEHJAHR
-                    Case ZwischenfruchtAnbau.AbfrostOhneWinterung, ZwischenfruchtAnbau.OhneWinterungAbtötung
+                    Case ZwischenfruchtAnbau.Legumionse_eingearbeitet_Herbst, ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Herbst
                         Anbau.ernterueckstand = EnniDBE2023.ernterueckstand.NICHT_ABGEFROREN_EINARBEITUNG_HERBST
-                    Case ZwischenfruchtAnbau.ÜberwinterungAbfahren, ZwischenfruchtAnbau.OhneWinterungAbfahren
+                    Case ZwischenfruchtAnbau.Leguminose_mit_Nutzung, ZwischenfruchtAnbau.NichtLegu_mit_Nutzung
                         Anbau.ernterueckstand = EnniDBE2023.ernterueckstand.ABGEFAHREN
                     Case Else
                         Anbau.ernterueckstand = EnniDBE2023.ernterueckstand.ABGEFROREN
@@ -1453,7 +1453,7 @@ Namespace Duengebedarf.ENNI
                 Anbau.ertragSpecified = True
                 Dim Buch = Schlag.BuchungsZuordnungen.Values.Where(
                                Function(BE)
-                                   Return BE.Anzeigen = True AndAlso BE.Sammelbuchung.Bereich = BuchungsBereich.Hacken
+                                   Return BE.Anzeigen = True AndAlso BE.Sammelbuchung.Bereich = BuchungsBereich.Mechanisch
                                End Function)
 
                 For Each BZ In Buch
@@ -1834,7 +1834,7 @@ Namespace Duengebedarf.ENNI
                 Follow = Follow.FolgeSchlag
             Next
 
-            Dim offset As Integer = If(DuengeJahrStart = StartMonatDuengeJahr.Jahresstart, 0, 1)
+            Dim offset As Integer = If(DuengeJahrStart = StartMonatDuengeJahr.JANUAR, 0, 1)
             Dim AktJahr = DModell.AktuellesJahr - offset
             ' The enum value plus one is used as the month, and the text is turned into a Date
             ' with the current culture, which must read the day first. Example with a value of 6

@@ -231,7 +231,7 @@ Namespace Duengebedarf.EndoSH
                 End If
 
                 Dim IstHB As Boolean
-                If Schlag.ZwischenfruchtAnbau <> ZwischenfruchtAnbau.NichtVorhanden Then
+                If Schlag.ZwischenfruchtAnbau <> ZwischenfruchtAnbau.keine Then
                     IstHB = True
                 End If
 
@@ -1082,7 +1082,7 @@ Namespace Duengebedarf.EndoSH
             Dim zadn As anbau = Nothing
             Dim HG = Schlag.ZwischenfruchtAnbau
 
-            If HG <> ZwischenfruchtAnbau.NichtVorhanden Then
+            If HG <> ZwischenfruchtAnbau.keine Then
 
                 zadn = New anbau
                 zadn.fruchtklasse = fruchtklasse.HERBSTANSAAT
@@ -1092,11 +1092,11 @@ Namespace Duengebedarf.EndoSH
                 zadn.bezugszeitraum = Jahr - 1 & "/" & Jahr
 
                 Select Case HG
-                    Case ZwischenfruchtAnbau.Verschmäler_EinarbeitungNichtGefroren_FS, ZwischenfruchtAnbau.Untersaat_EinarbeitungNichtGefroren_FS
+                    Case ZwischenfruchtAnbau.Leguminose_eingearbeitet_Frühjahr, ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Frühjahr
                         zadn.ernterueckstand = ernterueckstand.NICHT_ABGEFROREN_EINARBEITUNG_FRUEHJAHR
-                    Case ZwischenfruchtAnbau.NichtWinterhart_EinarbeitungNichtGefroren_HS, ZwischenfruchtAnbau.Untersaat_EinarbeitungNichtGefroren_HS
+                    Case ZwischenfruchtAnbau.Legumionse_eingearbeitet_Herbst, ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Herbst
                         zadn.ernterueckstand = ernterueckstand.NICHT_ABGEFROREN_EINARBEITUNG_HERBST
-                    Case ZwischenfruchtAnbau.Abgefahren, ZwischenfruchtAnbau.Untersaat_Abgefahren
+                    Case ZwischenfruchtAnbau.Leguminose_mit_Nutzung, ZwischenfruchtAnbau.NichtLegu_mit_Nutzung
                         zadn.ernterueckstand = ernterueckstand.ABGEFAHREN
                     Case Else
                         zadn.ernterueckstand = ernterueckstand.ABGEFROREN
