@@ -92,6 +92,57 @@ Public Class VmLagerEdit
     End Get
   End Property
   Private bDetails As Boolean
+
+  ''' <summary>
+  ''' The stores of the current farm with their cells, for editing (ucLagerEdit).
+  ''' </summary>
+  Public Sub Show()
+    Me.LagerView.Filter = Function(L) CType(L, LagerStandorte.LagerStandort).Betrieb Is Me.DModell.AktuellerBetrieb AndAlso Not CType(L, LagerStandorte.LagerStandort).geloescht
+    Dim W As New fwpContainerWindow With {.Title = "Lager", .Owner = Me.DModell.MainWindow}
+    W.ChildContainer.Children.Add(New ucLagerEdit With {.DataContext = Me})
+    W.ShowDialog()
+  End Sub
+
+  ''' <summary>
+  ''' Choosing a store edits a copy of it with its cells.
+  ''' </summary>
+  Public Property AktuellesLager As LagerStandorte.LagerStandort
+    Get
+      Return Me.Daten
+    End Get
+    Set(value As LagerStandorte.LagerStandort)
+      Me.Daten = value
+      Me.ZellenListe.Clear()
+      If value IsNot Nothing Then
+        value.ViewModell = Me
+        For Each LZ In value.Zellen
+          Dim VZ = New VmZelleEdit With {.Zelle = LZ, .Parent = Me}
+          LZ.ViewModell = VZ
+          Me.ZellenListe.Add(VZ)
+        Next
+      End If
+      Me.ZellenFiltern()
+      Me.OnPropertyChanged(NameOf(Me.Daten))
+      Me.OnPropertyChanged(NameOf(Me.AktuellesLager))
+      Me.DetailCheck()
+    End Set
+  End Property
+
+  Public Sub OnNeuesLager()
+    Dim L = New LagerStandorte.LagerStandort(DModell.Lagerung.LagerStandorte) With {.Betrieb = DModell.AktuellerBetrieb, .Name = "Neues Lager"}
+    L.CreateNewId()
+    Me.AktuellesLager = L
+  End Sub
+
+  ''' <summary>Saves the store together with its cells.</summary>
+  Public Sub OnSpeichern()
+    If Me.Daten Is Nothing OrElse Not Me.DatenOK Then Exit Sub
+    For Each LZ In Me.Daten.Zellen
+      If LZ.Id Is Nothing Then LZ.CreateNewId()
+    Next
+    Me.Daten.Speichern(True, True)
+    Me.LagerView.Refresh()
+  End Sub
 End Class
 
 End Namespace
