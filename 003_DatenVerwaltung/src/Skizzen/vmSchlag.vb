@@ -56,6 +56,14 @@ Public Class vmSchlag
             OnPropertyChanged("Hintergrund")
         End If
     End Sub
+    ''' <summary>
+    ''' A sketch dropped on one of the field's sets is attached to that set.
+    ''' </summary>
+    Sub OnSatzSkizzeDrop(Satz As VmSatz, Skizze As Datenmodel.GrundDaten.GeoDaten.GeoData)
+        AktuellerSatz = Satz
+        Parent.OnAttachDragDrop(Me, Skizze, Satz)
+        OnPropertyChanged("AktuellerSatz")
+    End Sub
     Sub SetSatz1Aktiv()
         If Not SatzView Is Nothing AndAlso SatzView.Count > 0 Then
             AktuellerSatz = SatzView(0)
