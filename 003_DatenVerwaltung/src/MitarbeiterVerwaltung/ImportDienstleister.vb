@@ -39,6 +39,38 @@ Public Class Dienstleister
       End If
     End Set
   End Property
+  ''' <summary>
+  ''' Distance in km between two "latitude,longitude" positions on a plane around their mean
+  ''' latitude; Nothing when a position is missing or unreadable.
+  ''' </summary>
+  Public Shared Function Entfernung(Von As String, Nach As String) As Double?
+    Try
+
+      If Not String.IsNullOrWhiteSpace(Von) AndAlso Not String.IsNullOrWhiteSpace(Nach) Then
+        Dim BP = Von.Split(",")
+        ' The text is converted with the current culture, so dots become commas to parse under a
+        ' comma-decimal culture.
+        Dim BL As Double = BP(0).Replace(".", ",")
+        Dim LK As Double
+        Dim BB As Double = BP(1).Replace(".", ",")
+        Dim BK As Double
+        Dim P = Nach.Split(",")
+        LK = P(0).Replace(".", ",")
+        BK = P(1).Replace(".", ",")
+        ' Mean latitude of both points, converted from degrees to radians (pi/180).
+        Dim Breite As Double = (BL + LK) / 2 * 0.017453292519943295
+        ' A degree is about 111.3 km; east-west distance shrinks with cos(latitude). Example: 1°
+        ' longitude at 48° is about 111.3 × 0.669 = 74.5 km.
+        Dim DX As Double = 111.3 * Math.Cos(Breite) * (BB - BK)
+        Dim DY As Double = 111.3 * (BL - LK)
+        Return Math.Sqrt(DX * DX + DY * DY)
+      Else
+        Return Nothing
+      End If
+    Catch ex As Exception
+      Return Nothing
+    End Try
+  End Function
 End Class
 Public Class ImportDienstleister
   Private Parent As MitarbeiterVW
@@ -97,32 +129,7 @@ Public Class ImportDienstleister
 
 
   Private Function DistanzRechner(Pos As String) As Double?
-    Try
-
-      If Not String.IsNullOrWhiteSpace(BetriebPosition) AndAlso Not String.IsNullOrWhiteSpace(Pos) Then
-        Dim BP = BetriebPosition.Split(",")
-        ' The text is converted with the current culture, so dots become commas to parse under a
-        ' comma-decimal culture.
-        Dim BL As Double = BP(0).Replace(".", ",")
-        Dim LK As Double
-        Dim BB As Double = BP(1).Replace(".", ",")
-        Dim BK As Double
-        Dim P = Pos.Split(",")
-        LK = P(0).Replace(".", ",")
-        BK = P(1).Replace(".", ",")
-        ' Mean latitude of both points, converted from degrees to radians (pi/180).
-        Dim Breite As Double = (BL + LK) / 2 * 0.017453292519943295
-        ' A degree is about 111.3 km; east-west distance shrinks with cos(latitude). Example: 1°
-        ' longitude at 48° is about 111.3 × 0.669 = 74.5 km.
-        Dim DX As Double = 111.3 * Math.Cos(Breite) * (BB - BK)
-        Dim DY As Double = 111.3 * (BL - LK)
-        Return Math.Sqrt(DX * DX + DY * DY)
-      Else
-        Return Nothing
-      End If
-    Catch ex As Exception
-      Return Nothing
-    End Try
+    Return Dienstleister.Entfernung(BetriebPosition, Pos)
   End Function
 
   Public Property DienstleisterListe As New ObservableCollection(Of Dienstleister)

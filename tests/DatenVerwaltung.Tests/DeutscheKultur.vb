@@ -1,0 +1,12 @@
+Imports System.Globalization
+Imports System.Threading
+
+''' <summary>
+''' The program runs under a German culture; several rules read and write numbers as text in the
+''' current culture.
+''' </summary>
+Public MustInherit Class DeutscheKultur
+    Protected Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+    End Sub
+End Class
