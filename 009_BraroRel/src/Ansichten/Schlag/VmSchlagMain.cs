@@ -120,6 +120,30 @@ namespace BraroRel.Ansichten.Schlag
 
         public ListCollectionView BuchungsView => sb.SchlagKopf.BuchungsView;
 
+        public ListCollectionView BedarfsView => sb.SchlagKopf.BedarfsView;
+
+        public ListCollectionView SatzView => sb.SatzView;
+
+        public ListCollectionView VerschiebeBetriebeView => sb.VerschiebeBetriebeView;
+
+        public string Jahreskommentar
+        {
+            get => sb.Jahreskommentar;
+            set => sb.Jahreskommentar = value;
+        }
+
+        public string DauerKommentar
+        {
+            get => sb.DauerKommentar;
+            set => sb.DauerKommentar = value;
+        }
+
+        public bool FilterAktiv
+        {
+            get => sb.FilterAktiv;
+            set => sb.FilterAktiv = value;
+        }
+
         public string FilterText
         {
             get => sb.FilterText;
