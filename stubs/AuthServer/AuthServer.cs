@@ -1,6 +1,6 @@
 // Stand-in for the program's own server (licence check, login and the calls made with its token),
 // which cannot be had. It listens on this machine and refuses every request with the server's reply
-// envelope {success, data, message, fehlerId}: fehlerId 70000001 is "login data invalid", so the
+// envelope {success, message, fehlerId}: fehlerId 70000001 is "login data invalid", so the
 // program's start shows its login error and goes on in demo mode. Run:
 //   AuthServer.exe [prefix]      (default http://localhost:5089/api/)
 // and point the program's server address (setting ProFluraServerUrl in ProFlura.exe.config) at it.
@@ -35,7 +35,7 @@ namespace AuthServer
                 HttpListenerContext ctx;
                 try { ctx = listener.GetContext(); }
                 catch (Exception) { return; }
-                byte[] body = Encoding.UTF8.GetBytes("{\"success\":false,\"data\":null,\"message\":\"Anmeldung abgelehnt\",\"fehlerId\":" + LoginUngueltig + "}");
+                byte[] body = Encoding.UTF8.GetBytes("{\"success\":false,\"message\":\"Anmeldung abgelehnt\",\"fehlerId\":" + LoginUngueltig + "}");
                 ctx.Response.StatusCode = 200;
                 ctx.Response.ContentType = "application/json";
                 ctx.Response.ContentLength64 = body.Length;
