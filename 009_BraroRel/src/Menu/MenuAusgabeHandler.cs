@@ -228,6 +228,10 @@ namespace BraroRel.Menu
                 case AusgabeEvents.EigentuemerFlurstueck:
                     Excel.Exportieren(ExportModus.FlurstueckIndex, ExportUmfang.keiner);
                     break;
+                case AusgabeEvents.BilanzenDung:
+                    // The nutrient balance is made through the state portal in the balance view.
+                    Parent.MenuHandler.OnSubMenuEvent(SubMenuEvents.DungBilanzErstellen);
+                    break;
                 case AusgabeEvents.SymedexPflanzmelgung:
                     {
                         SymeDexMelden Melden = new SymeDexMelden();

@@ -377,7 +377,7 @@ namespace BraroRel.Menu
                     Anzeigen(new ucAusgabeWeitere { DataContext = parent.MenuAusgabeHandler });
                     break;
                 case SubMenuEvents.SettingsAllgemein:
-                    new VmSettings().ShowWindow();
+                    new VmSettings(parent).ShowWindow();
                     break;
                 case SubMenuEvents.SettingsErfassen:
                     Zeigen(new DatenErfassen.vmErfassungsOptionen(), "Erfassung", e);
