@@ -3,6 +3,7 @@ using System.Windows;
 using System.Windows.Controls;
 using BraroRel.Menu;
 using BraroRel.Modelle;
+using ASSWControls;
 using Microsoft.Web.WebView2.Wpf;
 using BraroRel.Formulare.Mandanten;
 

@@ -3,6 +3,7 @@ using BraroRel.Modelle;
 using System.CodeDom.Compiler;
 using System.Windows;
 using System.Windows.Controls;
+using ASSWControls;
 using Microsoft.Web.WebView2.Wpf;
 using BraroRel.Formulare.Mandanten;
 using Datenmodel;

@@ -5,6 +5,7 @@ using System.Windows.Controls;
 using System.Windows.Input;
 using BraroRel.Menu;
 using BraroRel.Modelle;
+using ASSWControls;
 using Microsoft.Web.WebView2.Wpf;
 using BraroRel.Formulare.Mandanten;
 

@@ -1,3 +1,5 @@
+using GMap.NET;
+using ASSWControls;
 using Datenmodel;
 using Microsoft.Win32;
 using Microsoft.Web.WebView2.Wpf;

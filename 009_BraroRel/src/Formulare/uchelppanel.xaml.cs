@@ -6,6 +6,7 @@ using System.Windows.Input;
 using System.Windows.Navigation;
 using BraroRel.Menu;
 using BraroRel.Modelle;
+using ASSWControls;
 using Microsoft.Web.WebView2.Wpf;
 using BraroRel.Formulare.Mandanten;
 
