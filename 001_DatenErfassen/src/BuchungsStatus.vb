@@ -1,13 +1,14 @@
 Public Enum BuchungsStatus
 
     ''' <summary>
-    ''' -99 lies outside the real statuses 0 to 5, so "all" never clashes with a stored status.
+    ''' -99 lies outside the real statuses, so "all" never clashes with a stored status. The
+    ''' values are those of Datenmodel.Buchen.BuchungsStatus, which Sammelbuchung.Status holds.
     ''' </summary>
     Alles = -99
     Gebucht = 0
     Auftrag = 1
     Planung = 2
     VorschlagAutodoku = 3
-    VorschlagTaskdata = 4
-    VorschlagAgriRouter = 5
+    VorschlagTaskdata = 5
+    VorschlagAgriRouter = 6
 End Enum
