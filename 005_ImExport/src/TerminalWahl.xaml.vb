@@ -6,7 +6,7 @@ Imports System.Windows
 Public Class TerminalWahl
     ''' <summary>The chosen terminal, or Nothing when the dialog is cancelled.</summary>
     Public Function GeräteWahl() As Datenmodel.GrundDaten.Terminals.Terminal
-        lstTerminals.ItemsSource = Datenmodel.Daten.Instance.Grunddaten.Terminals.TerminalListe.Values.Where(Function(T) Not T.geloescht).OrderBy(Function(T) T.Name).ToList
+        lstTerminals.ItemsSource = Datenmodel.Daten.Instance.Grunddaten.Terminal.TerminalListe.Values.Where(Function(T) Not T.geloescht).OrderBy(Function(T) T.Name).ToList
         If ShowDialog() = True Then Return TryCast(lstTerminals.SelectedItem, Datenmodel.GrundDaten.Terminals.Terminal)
         Return Nothing
     End Function

@@ -36,7 +36,7 @@ Public Class VmKontrollZusammenfassung
         For Each Schlag In From S In DModell.Grunddaten.Schlaege.SchlagListe.Values Where S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Erntejahr = DModell.AktuellesJahr AndAlso S.Anzeigen AndAlso S.SatzListe IsNot Nothing Order By S.SchlagNr
             Dim Saetze = From Satz In Schlag.SatzListe Where Satz.Anzeigen AndAlso KListe.Contains(Satz.Kultur) Order By Satz.Name
             ' Materialized once per field, so the query is not re-run for each planting.
-            Dim SBuchungen = (From K In Schlag.BuchungsZuordnungen.Values Where K.Sammelbuchung.Bereich = BuchungsBereich.KontrolleObstOlive AndAlso K.Anzeigen AndAlso K.Sammelbuchung.Anzeigen Order By K.Datum).ToList
+            Dim SBuchungen = (From K In Schlag.BuchungsZuordnungen.Values Where K.Sammelbuchung.Bereich = BuchungsBereich.Kontrolle AndAlso K.Anzeigen AndAlso K.Sammelbuchung.Anzeigen Order By K.Datum).ToList
             For Each Satz In Saetze
                 Dim V = New VmSatzKoWerte(Me) With {.Satz = Satz, .Schlag = Schlag}
                 KontrollWerte.Add(V)

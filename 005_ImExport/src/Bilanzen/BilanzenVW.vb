@@ -216,7 +216,7 @@ Public Class BilanzenVW
             If WiederkäuerHalter AndAlso GrobFutterKeyList.Contains(kult.Hauptkultur.BWCode) Then kultEintrag.IstKeinRaufutter = False
 
             For Each Schlag In Schläge
-                Dim Buchungen = From Z In Schlag.BuchungsZuordnungen.Values Where Z.Anzeigen AndAlso Z.Sammelbuchung.Anzeigen AndAlso Z.Sammelbuchung.Bereich = Buchen.BuchungsBereich.Haupternte AndAlso Z.Sammelbuchung.Details.Count > 0
+                Dim Buchungen = From Z In Schlag.BuchungsZuordnungen.Values Where Z.Anzeigen AndAlso Z.Sammelbuchung.Anzeigen AndAlso Z.Sammelbuchung.Bereich = Buchen.BuchungsBereich.Ernte AndAlso Z.Sammelbuchung.Details.Count > 0
 
                 For Each BuCht In Buchungen
                     ' Only the first detail of a main-harvest booking is read. Non-harvest details

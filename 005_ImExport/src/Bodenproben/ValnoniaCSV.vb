@@ -111,7 +111,7 @@ Namespace Bodenproben
                     BU.Datum = Values(SpalteDatum)
                     If BuWert Is Nothing Then
                         ProbenListe.Add(BU)
-                        Dim Z As New GrundDaten.BodenuntersuchungsZuordnungen.BUZuodnung(DModell.Grunddaten.ProbenZuodrnung)
+                        Dim Z As New Datenmodel.GrundDaten.BodenuntersuchungsZuordnungen.BUZuodnung(DModell.Grunddaten.ProbenZuodrnung)
                         Z.Probe = BU
                         Z.CreateNewId()
                         Z.Gewichtung = 1
@@ -150,7 +150,7 @@ Namespace Bodenproben
                 ' Nmin bookings are created only for rows from the current calendar year; older
                 ' rows are skipped.
                 If tbn = Now.Year Then
-                    Dim SmB As New Buchen.Sammelbuchung(DModell.Buchungen.Sammelbuchungen) With {.Bereich = Buchen.BuchungsBereich.Nmin, .Status = Buchen.BuchungsStatus.Ok}
+                    Dim SmB As New Buchen.Sammelbuchung(DModell.Buchungen.Sammelbuchungen) With {.Bereich = Buchen.BuchungsBereich.NminWert, .Status = Buchen.BuchungsStatus.Gebucht}
                     SmB.CreateNewId()
                     Dim ND As New Buchen.NminDetail(Buchen.NminDetails.Instance(Nothing)) With {.NminHerkunft = DModell.Stammdaten.NminHerkunft.GetElement(1)}
                     ND.Sammelbuchung = SmB
@@ -183,7 +183,7 @@ Namespace Bodenproben
                         ' An existing Nmin booking on the same date leaves this booking without a
                         ' field. The comment keeps the field number and name so the user can
                         ' reassign it.
-                        Dim bz = Schlag.BuchungsZuordnungen.Values.Where(Function(S) S.Datum = CDate(Values(SpalteDatum)) AndAlso S.Sammelbuchung.Bereich = Buchen.BuchungsBereich.Nmin).FirstOrDefault
+                        Dim bz = Schlag.BuchungsZuordnungen.Values.Where(Function(S) S.Datum = CDate(Values(SpalteDatum)) AndAlso S.Sammelbuchung.Bereich = Buchen.BuchungsBereich.NminWert).FirstOrDefault
                         If bz Is Nothing Then
                             Z.Schlag = Schlag
                             ' Once the field is assigned, the comment keeps only the field suffix.

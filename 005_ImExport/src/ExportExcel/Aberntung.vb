@@ -45,7 +45,7 @@ Namespace ExportExcel
       For Each Schlag As Schlag In ViewListe
 
         Dim BListe As List(Of BuchungsZuordnung) = Schlag.BuchungsZuordnungen.Values _
-            .Where(Function(B) B.Sammelbuchung.Bereich = BuchungsBereich.BodenBearbeitung AndAlso Not B.geloescht AndAlso Not B.Sammelbuchung.geloescht).ToList
+            .Where(Function(B) B.Sammelbuchung.Bereich = BuchungsBereich.Bestellung AndAlso Not B.geloescht AndAlso Not B.Sammelbuchung.geloescht).ToList
         Dim EListe As List(Of BuchungsZuordnung) = Schlag.BuchungsZuordnungen.Values _
               .Where(Function(B) B.Sammelbuchung.Bereich = BuchungsBereich.Ernte AndAlso Not B.geloescht AndAlso Not B.Sammelbuchung.geloescht).ToList
 
@@ -56,7 +56,7 @@ Namespace ExportExcel
           For Each S In Schlag.SatzListe
             ' Set bookings are matched by reference, so bookings without a set are not counted for
             ' set-planted fields.
-            Dim LBListe As List(Of BuchungsZuordnung) = Schlag.BuchungsZuordnungen.Values.Where(Function(B) B.Satz Is S AndAlso B.Sammelbuchung.Bereich = BuchungsBereich.BodenBearbeitung AndAlso Not B.geloescht AndAlso Not B.Sammelbuchung.geloescht).ToList
+            Dim LBListe As List(Of BuchungsZuordnung) = Schlag.BuchungsZuordnungen.Values.Where(Function(B) B.Satz Is S AndAlso B.Sammelbuchung.Bereich = BuchungsBereich.Bestellung AndAlso Not B.geloescht AndAlso Not B.Sammelbuchung.geloescht).ToList
             Dim LEListe As List(Of BuchungsZuordnung) = Schlag.BuchungsZuordnungen.Values.Where(Function(B) B.Satz Is S AndAlso B.Sammelbuchung.Bereich = BuchungsBereich.Ernte AndAlso Not B.geloescht AndAlso Not B.Sammelbuchung.geloescht).ToList
             Eintragen(LBListe, LEListe, S)
           Next
@@ -137,12 +137,12 @@ Namespace ExportExcel
       If Dict.Count = 1 AndAlso Dict2.Count = 1 AndAlso MBe > 0 AndAlso MEr > 0 Then
         Dim EH1 = Dict.First.Key
         Dim EH2 = Dict2.First.Key
-        If (EH1.EHTyp = Einheit.EinheitTyp.Liter OrElse EH1.EHTyp = Einheit.EinheitTyp.Stueck) Then
+        If (EH1.EHTyp = Einheit.EinheitTyp.Volumen OrElse EH1.EHTyp = Einheit.EinheitTyp.Anzahl) Then
           If EH2.EHTyp = Einheit.EinheitTyp.Prozent Then
             ' The yield goes on the last harvest row, i - 1.
             WS.range("J" & i - 1).Value = Math.Round(MEr / MBe * 100.0, 1)
             WS.range("K" & i - 1).Value = "%"
-          ElseIf EH2.EHTyp = Einheit.EinheitTyp.Kilogramm Then
+          ElseIf EH2.EHTyp = Einheit.EinheitTyp.Gewicht Then
             WS.range("J" & i - 1).Value = Math.Round(MEr / MBe, 3)
             WS.range("K" & i - 1).Value = "kg/Pfl."
           End If

@@ -20,7 +20,7 @@ Namespace ExportExcel
 			xWS.range("L7").Value = DModell.AktuellesJahr + 1
 
 			Dim Zeile = 7
-			For Each s As Grunddaten.Schlaege.Schlag In Schlagview
+			For Each s As Datenmodel.GrundDaten.Schlaege.Schlag In Schlagview
 				' Only main uses of non-permanent crops get a row, starting at row 8.
 				If s.NutzNummer = 0 AndAlso Not s.Hauptkultur.Dauerkultur Then
 					Zeile += 1
@@ -28,7 +28,7 @@ Namespace ExportExcel
 					xWS.range("F" & Zeile).Value = s.Hauptkultur.Kulturgruppe.Name
 					xWS.range("E" & Zeile).Value = s.Vorkultur.Kulturgruppe.Name
 					xWS.range("D" & Zeile).Value = s.VorVorkultur.Kulturgruppe.Name
-					Dim vorschlag As Grunddaten.Schlaege.Schlag = Nothing
+					Dim vorschlag As Datenmodel.GrundDaten.Schlaege.Schlag = Nothing
 					If s.Vorschlag IsNot Nothing Then
 						' If the predecessor field is a secondary use, the code steps back once
 						' more to reach a main use. That gives the fourth season.
@@ -85,21 +85,21 @@ Namespace ExportExcel
 	End Class
 	Class AnbauUmfang
 		Inherits ViewModelMaster
-		Public Sub New(ByVal xWS As Object, Betriebe As List(Of Grunddaten.Betriebe.Betrieb))
-			Dim schlagquelle As IEnumerable(Of Grunddaten.Schlaege.Schlag) = From S As Grunddaten.Schlaege.Schlag In DModell.Grunddaten.Schlaege.SchlagListe.Values
+		Public Sub New(ByVal xWS As Object, Betriebe As List(Of Datenmodel.GrundDaten.Betriebe.Betrieb))
+			Dim schlagquelle As IEnumerable(Of Datenmodel.GrundDaten.Schlaege.Schlag) = From S As Datenmodel.GrundDaten.Schlaege.Schlag In DModell.Grunddaten.Schlaege.SchlagListe.Values
 																			 Where S.Erntejahr = DModell.AktuellesJahr AndAlso S.Anzeigen AndAlso Betriebe.Contains(S.Betrieb)
 			Dim Schlagview As New ListCollectionView(schlagquelle.ToList)
 			Schlagview.SortDescriptions.Add(New SortDescription("Hauptkultur.Name", ListSortDirection.Ascending))
 			Schlagview.SortDescriptions.Add(New SortDescription("SchlagNr", ListSortDirection.Ascending))
 			Dim text As String = ""
-			For Each b As Grunddaten.Betriebe.Betrieb In Betriebe
+			For Each b As Datenmodel.GrundDaten.Betriebe.Betrieb In Betriebe
 				text &= b.Name & " "
 			Next
 			xWS.range("D2").Value = text
 			Dim zeile = 4
 			Dim kultur As Kultur = Nothing
 			Dim kulturFlaeche As Double
-			For Each S As Grunddaten.Schlaege.Schlag In Schlagview
+			For Each S As Datenmodel.GrundDaten.Schlaege.Schlag In Schlagview
 				' This grouping relies on the sort by crop name. The crop's total is written on
 				' the blank row that opens the next crop.
 				If kultur IsNot S.Hauptkultur Then
@@ -129,13 +129,13 @@ Namespace ExportExcel
 		Inherits ViewModelMaster
 		Public Sub New(ByVal xWS)
 
-			Dim schlagquelle As IEnumerable(Of Grunddaten.Schlaege.Schlag) = From S As Grunddaten.Schlaege.Schlag In DModell.Grunddaten.Schlaege.SchlagListe.Values
+			Dim schlagquelle As IEnumerable(Of Datenmodel.GrundDaten.Schlaege.Schlag) = From S As Datenmodel.GrundDaten.Schlaege.Schlag In DModell.Grunddaten.Schlaege.SchlagListe.Values
 																			 Where S.Erntejahr = DModell.AktuellesJahr AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Anzeigen
 
 			Dim Sammelbuchungen As New List(Of Sammelbuchung)
-			For Each S As Grunddaten.Schlaege.Schlag In schlagquelle
+			For Each S As Datenmodel.GrundDaten.Schlaege.Schlag In schlagquelle
 				For Each b As BuchungsZuordnung In S.BuchungsZuordnungen.Values
-					If b.Anzeigen AndAlso b.Sammelbuchung.Bereich = BuchungsBereich.Aussaat Then
+					If b.Anzeigen AndAlso b.Sammelbuchung.Bereich = BuchungsBereich.Bestellung Then
 						' One collective booking can be assigned to several fields, but it must be
 						' listed once.
 						If Not Sammelbuchungen.Contains(b.Sammelbuchung) Then Sammelbuchungen.Add(b.Sammelbuchung)

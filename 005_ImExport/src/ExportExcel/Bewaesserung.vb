@@ -8,11 +8,11 @@ Namespace ExportExcel
             xWS.range("A1").Value = "Bewässerung"
             xWS.range("A3").Value = "Kalenderjahr " & DModell.AktuellesJahr
 
-            Dim lList As IEnumerable(Of Buchen.Sammelbuchung) = From B As Buchen.Sammelbuchung In DModell.Buchungen.Sammelbuchungen.SammelbuchungsListe.Values Where B.Bereich = Buchen.BuchungsBereich.Bewaesserung AndAlso B.Anzeigen AndAlso B.FirstDate.Year = DModell.AktuellesJahr Order By B.FirstDate
-            Dim xList As New Dictionary(Of Betriebsmittel.Wasser, List(Of Buchen.Sammelbuchung))
+            Dim lList As IEnumerable(Of Buchen.Sammelbuchung) = From B As Buchen.Sammelbuchung In DModell.Buchungen.Sammelbuchungen.SammelbuchungsListe.Values Where B.Bereich = Buchen.BuchungsBereich.Wassergabe AndAlso B.Anzeigen AndAlso B.FirstDate.Year = DModell.AktuellesJahr Order By B.FirstDate
+            Dim xList As New Dictionary(Of Datenmodel.Betriebsmittel.Wasser, List(Of Buchen.Sammelbuchung))
             For Each SB In lList
                 For Each BE In SB.Details
-                    If TypeOf BE.Mittel Is Betriebsmittel.Wasser Then
+                    If TypeOf BE.Mittel Is Datenmodel.Betriebsmittel.Wasser Then
                         If Not xList.ContainsKey(BE.Mittel) Then xList(BE.Mittel) = New List(Of Buchen.Sammelbuchung)
                         ' A booking is added once per water detail, so it appears under each water
                         ' source it uses.
@@ -22,7 +22,7 @@ Namespace ExportExcel
             Next
             Dim i As Integer = 5
             Dim x As Integer
-            For Each xKvP As KeyValuePair(Of Betriebsmittel.Wasser, List(Of Buchen.Sammelbuchung)) In xList
+            For Each xKvP As KeyValuePair(Of Datenmodel.Betriebsmittel.Wasser, List(Of Buchen.Sammelbuchung)) In xList
                 Dim lMenge As Double = 0
                 i += 1
                 xWS.range("A" & i).Value = xKvP.Key.Name

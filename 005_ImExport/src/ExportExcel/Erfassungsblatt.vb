@@ -74,7 +74,7 @@ Friend Class Erfassungsblatt
         ' last row, so a block starting at z=5 writes the harvest date to B11.
         Dim r As Integer = BS.Bereich
         Select Case BS.Bereich
-          Case Datenmodel.Buchen.BuchungsBereich.Sonstiges, Is > Datenmodel.Buchen.BuchungsBereich.Ernte
+          Case Datenmodel.Buchen.BuchungsBereich.Unbekannt, Is > Datenmodel.Buchen.BuchungsBereich.Ernte
             Continue For
           Case Datenmodel.Buchen.BuchungsBereich.Ernte
             r = 6

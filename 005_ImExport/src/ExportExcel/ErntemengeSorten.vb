@@ -131,7 +131,7 @@ Friend Class ErntemengeSorten
                 End If
             Next
 
-            Dim Sammelbuchungen As List(Of BuchungsZuordnung) = (From b As BuchungsZuordnung In S.BuchungsZuordnungen.Values Where b.Sammelbuchung.Bereich = BuchungsBereich.Düngung AndAlso
+            Dim Sammelbuchungen As List(Of BuchungsZuordnung) = (From b As BuchungsZuordnung In S.BuchungsZuordnungen.Values Where b.Sammelbuchung.Bereich = BuchungsBereich.Ernte AndAlso
                                                                                 b.Anzeigen = True AndAlso b.Sammelbuchung.Anzeigen = True).ToList
 
             Dim Nutzung As Datenmodel.Stammdaten.NutzungsTypen.NutzungsTyp

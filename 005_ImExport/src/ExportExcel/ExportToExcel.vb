@@ -183,10 +183,10 @@ Public Class ExportToExcel
                     Dim aG As New GemueseFruchtfolge(OpenExcel("GemüseFruchtfolge.xls").Sheets("Tabelle1"))
 
                 Case ExportModus.Oekonomik
-                    Dim Sl As List(Of GrundDaten.Schlaege.Schlag)
+                    Dim Sl As List(Of Datenmodel.GrundDaten.Schlaege.Schlag)
                     ' A ready List(Of Schlag) is used unchanged. Nothing selects the visible
                     ' fields of the current year and farm.
-                    If TypeOf DataObjekt2 Is List(Of GrundDaten.Schlaege.Schlag) Then
+                    If TypeOf DataObjekt2 Is List(Of Datenmodel.GrundDaten.Schlaege.Schlag) Then
 
                     Else
                         If DataObjekt2 Is Nothing Then

@@ -17,7 +17,7 @@ Namespace ExportExcel
 
             xWS.range("B1").Value = DModell.AktuellerBetrieb.Name
             xWS.range("B2").Value = DModell.AktuellerBetrieb.Kontakt.Strasse
-            xWS.range("B4").Value = DModell.AktuellerBetrieb.Kontakt.PLZ & " " & AktuellerBetrieb.Kontakt.Ort
+            xWS.range("B4").Value = DModell.AktuellerBetrieb.Kontakt.PLZ & " " & DModell.AktuellerBetrieb.Kontakt.Ort
 
             ' Deferred query: it is re-evaluated for every parcel in the loop below.
             Dim xSchlagListeBetrieb = From S In DModell.Grunddaten.Schlaege.SchlagListe.Values Where S.Erntejahr = DModell.AktuellesJahr AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Anzeigen AndAlso S.NutzNummer = 0

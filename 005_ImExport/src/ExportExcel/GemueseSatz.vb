@@ -94,7 +94,7 @@ Friend Class GemueseSatz : Inherits ViewModelMaster
 	End Sub
 
 	Private Function ErnteBeginn(Schlag As Datenmodel.GrundDaten.Schlaege.Schlag, Satz As Datenmodel.GrundDaten.Saetze.Satz) As Date?
-		Dim xZuordnung = DModell.Buchungen.BuchungsZuordnungen.BuchungsZuordnungsListe.Values.Where(Function(E) E.Anzeigen AndAlso E.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Maschinenkosten AndAlso
+		Dim xZuordnung = DModell.Buchungen.BuchungsZuordnungen.BuchungsZuordnungsListe.Values.Where(Function(E) E.Anzeigen AndAlso E.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Ernte AndAlso
 																						  E.Schlag Is Schlag AndAlso E.Satz Is Satz).FirstOrDefault
 		If xZuordnung Is Nothing Then
 			Return Nothing
@@ -109,7 +109,7 @@ Friend Class GemueseSatz : Inherits ViewModelMaster
 	''' </summary>
 	Private Function SortenListe(Schlag As Datenmodel.GrundDaten.Schlaege.Schlag, Satz As Datenmodel.GrundDaten.Saetze.Satz) As List(Of SortenDaten)
 		Dim xListe = New List(Of SortenDaten)
-		Dim xZuordnungsListe = DModell.Buchungen.BuchungsZuordnungen.BuchungsZuordnungsListe.Values.Where(Function(E) E.Anzeigen AndAlso E.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Arbeitskosten AndAlso
+		Dim xZuordnungsListe = DModell.Buchungen.BuchungsZuordnungen.BuchungsZuordnungsListe.Values.Where(Function(E) E.Anzeigen AndAlso E.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Bestellung AndAlso
 																												E.Schlag Is Schlag AndAlso E.Satz Is Satz).OrderBy(Function(E) E.Datum).ToList
 
 		For Each xZuordnung In xZuordnungsListe

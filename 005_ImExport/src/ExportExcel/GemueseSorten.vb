@@ -29,7 +29,7 @@ Namespace ExportExcel
             AndAlso S.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "G")
 
 
-            Dim xDic As New Dictionary(Of KulturGruppen.KulturGruppe, Dictionary(Of Betriebsmittel.Sorten.Sorte, DetailInfo))
+            Dim xDic As New Dictionary(Of KulturGruppen.KulturGruppe, Dictionary(Of Datenmodel.Betriebsmittel.Sorten.Sorte, DetailInfo))
             For Each xSchlag In xSchläge
 
 
@@ -41,10 +41,10 @@ Namespace ExportExcel
                             ' Catch crops are left out of the sowing quantities.
                             If xDetail Is Nothing OrElse xDetail.Anzeigen = False OrElse xDetail.IstZwischenfrucht Then Continue For
 
-                            Dim xSorte = TryCast(xDetail.Mittel, Betriebsmittel.Sorten.Sorte)
+                            Dim xSorte = TryCast(xDetail.Mittel, Datenmodel.Betriebsmittel.Sorten.Sorte)
                             If xSorte IsNot Nothing Then
 
-                                If xDic.ContainsKey(xSorte.KulturGruppe) = False Then xDic(xSorte.KulturGruppe) = New Dictionary(Of Betriebsmittel.Sorten.Sorte, DetailInfo)
+                                If xDic.ContainsKey(xSorte.KulturGruppe) = False Then xDic(xSorte.KulturGruppe) = New Dictionary(Of Datenmodel.Betriebsmittel.Sorten.Sorte, DetailInfo)
 
                                 Dim xMenge As Double
                                 If xDetail.GesamtMenge.HasValue Then
@@ -87,7 +87,7 @@ Namespace ExportExcel
                     Dim xSEH As Datenmodel.Stammdaten.Einheiten.Einheit = kk.Key.DosierEH
                     xWS.range($"C{zeile}").Value = kk.Key.Name
 
-                    If xSEH.EHTyp = Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.Gramm Or xSEH.EHTyp = Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.Liter Then
+                    If xSEH.EHTyp = Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.Gewicht Or xSEH.EHTyp = Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.Volumen Then
                         ' Gram and liter amounts are divided by 1000 and paired with the unit of
                         ' the same type whose factor is 1000. For example, 2500 becomes 2.5. If no
                         ' unit matches, .First throws and the export stops.

@@ -130,7 +130,7 @@ Namespace ExportExcel
                         AListe.Add(New Ausbringung With {.Datum = xS.FirstDate, .Menge = abMenge})
                     End If
                 Next
-                Dim StartM As Betriebsmittel.BetriebsmittelJahresStartMengen.BetriebsmittelJahresStartMenge
+                Dim StartM As Datenmodel.Betriebsmittel.BetriebsmittelJahresStartMengen.BetriebsmittelJahresStartMenge
                 If Einzelbetrieb Then
                     StartM = DModell.Betriebsmittel.JahresStartMengen.StartMengen.Values.Where(Function(xMit) xMit.Mittel Is xM AndAlso xMit.Betrieb Is xBetrieb AndAlso xMit.Jahr = xJahr).FirstOrDefault
                 Else

@@ -189,7 +189,7 @@ Class NaehrstoffJahr
                             ' Foliar bookings are summed separately, whatever their organic flag.
                             ' Organic non-foliar products are summed but not written to the
                             ' clipboard.
-                            If B.Sammelbuchung.Bereich = Buchen.BuchungsBereich.Blatt Then
+                            If B.Sammelbuchung.Bereich = Buchen.BuchungsBereich.Pflanznahrung Then
                                 builder.AppendLine($"BlattD;{MineralDuenger.NGehalt};{B.Einsatzflaeche};{D.GrundMenge / 100}")
                                 ' Contents are treated as percent of the quantity. For example, 27
                                 ' N × 300 / 100 × 2 ha gives 162.

@@ -115,19 +115,19 @@ Namespace ExportExcel
 
 
                         Select Case SB.Bereich
-                            Case BuchungsBereich.Aussaat
+                            Case BuchungsBereich.Mechanisch
                                 E.MMtec += Kosten
-                            Case BuchungsBereich.Beizung
+                            Case BuchungsBereich.Bestellung
                                 E.BEtec += Kosten
                             Case BuchungsBereich.PflanzenSchutz
                                 E.PStec += Kosten
-                            Case BuchungsBereich.MineralDuengung
+                            Case BuchungsBereich.Mineraldüngung
                                 E.MDtec += Kosten
-                            Case BuchungsBereich.WirtschaftsDuengung
+                            Case BuchungsBereich.Wirtschaftsdünger
                                 E.WDtec += Kosten
-                            Case BuchungsBereich.Bewaesserung
+                            Case BuchungsBereich.Wassergabe
                                 E.WAtec += Kosten
-                            Case BuchungsBereich.Ernte_Betriebsmittel
+                            Case BuchungsBereich.Ernte
                                 E.HatErtrag = True
                                 E.ERtec += Kosten
                                 ' Only the first detail is taken as the harvest entry. Details(0)
@@ -148,7 +148,7 @@ Namespace ExportExcel
                                 E.ErtragFlaeche += BS.Einsatzflaeche
 
 
-                            Case BuchungsBereich.Sonstiges_Betriebsmittel
+                            Case BuchungsBereich.SonstigeKosten
                                 SonstDetail = TryCast(SB.Details(0), SonstigeDetail)
                                 If Not SonstDetail Is Nothing Then
                                     If SonstDetail.Einnahme = False Then
@@ -171,7 +171,7 @@ Namespace ExportExcel
                                     ElseIf TypeOf BE.Mittel Is PsMittel Then
                                         ' Crop-protection products used in a seed-treatment
                                         ' booking count as Beize rather than PS.
-                                        If SB.Bereich = BuchungsBereich.Beizung Then
+                                        If SB.Bereich = BuchungsBereich.Bestellung Then
                                             E.Beize += CDbl(BE.GrundMenge * BE.GrundPreis * BS.Einsatzflaeche * BS.Faktor)
                                         Else
                                             E.PS += CDbl(BE.GrundMenge * BE.GrundPreis * BS.Einsatzflaeche * BS.Faktor)

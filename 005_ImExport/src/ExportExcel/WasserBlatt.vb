@@ -30,13 +30,13 @@ Public Class WasserBlatt
                         Dim XZahl As Integer = T2 + Ernte + If(Z.Datum.Hour > 11, 1, 0)
                         Tageszaehlung = Spalte(XZahl)
                         Select Case Z.Sammelbuchung.Bereich
-                            Case Datenmodel.Buchen.BuchungsBereich.Feld
+                            Case Datenmodel.Buchen.BuchungsBereich.Mechanisch
                                 If Z.Sammelbuchung.Taetigkeit.Id = Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(25, 21, Nothing) Then
                                     xWS.Range(Tageszaehlung & StartZeile) = "Ha"
                                 End If
                             Case Datenmodel.Buchen.BuchungsBereich.Ernte
                                 xWS.Range(Tageszaehlung & StartZeile) = "PS"
-                            Case Datenmodel.Buchen.BuchungsBereich.Wasser
+                            Case Datenmodel.Buchen.BuchungsBereich.Wassergabe
                                 Dim Det = DirectCast(Z.Sammelbuchung.Details.FirstOrDefault(Function(W) TypeOf W Is Datenmodel.Buchen.WaDetail), Datenmodel.Buchen.WaDetail)
                                 If Det IsNot Nothing Then
                                     xWS.Range(Tageszaehlung & StartZeile) = Det.Menge

@@ -1,7 +1,7 @@
 Namespace ExportExcel
 Friend Class Weidetagebuch
     Inherits ViewModelMaster
-    Friend BWeid As IEnumerable(Of Datenmodel.Buchen.Sammelbuchung) = DModell.Buchungen.Sammelbuchungen.SammelbuchungsListe.Values.Where(Function(BW) BW.FirstDate.Year = DModell.AktuellesJahr AndAlso BW.Anzeigen AndAlso BW.Bereich = Datenmodel.Buchen.BuchungsBereich.Weidetagebuch AndAlso BW.Anzeigen)
+    Friend BWeid As IEnumerable(Of Datenmodel.Buchen.Sammelbuchung) = DModell.Buchungen.Sammelbuchungen.SammelbuchungsListe.Values.Where(Function(BW) BW.FirstDate.Year = DModell.AktuellesJahr AndAlso BW.Anzeigen AndAlso BW.Bereich = Datenmodel.Buchen.BuchungsBereich.Weide AndAlso BW.Anzeigen)
     Public Sub New()
     End Sub
 

@@ -294,7 +294,7 @@ Public Class BetriebsmittelContainer
     ''' <summary>
     ''' das Betriebsmittel
     ''' </summary>
-    Public Property BMittel As Betriebsmittel.BetriebsmittelElementMaster
+    Public Property BMittel As Datenmodel.Betriebsmittel.BetriebsmittelElementMaster
     ''' <summary>
     ''' Bestand am 1. Jan
     ''' </summary>

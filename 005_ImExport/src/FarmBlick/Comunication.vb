@@ -22,7 +22,7 @@ Namespace FarmBlick
             Skizzen
         End Enum
 
-        Public Shared Property BasisUrl As String = Configuration.ConfigurationManager.AppSettings("FarmBlickUrl")
+        Public Shared Property BasisUrl As String = System.Configuration.ConfigurationManager.AppSettings("FarmBlickUrl")
 
         Public Property AnbauJahr As Integer
         Public Property UserName As String

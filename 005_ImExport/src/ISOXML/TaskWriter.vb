@@ -42,7 +42,7 @@ Namespace ISOXML
 
 
             ' LivingLogic receivers bypass the XML entirely, so CreateNewTask is not run for them.
-            If Empfaenger IsNot Nothing AndAlso Empfaenger.GeraeteTyp = GrundDaten.GeraeteTypen.LiviningLogic Then
+            If Empfaenger IsNot Nothing AndAlso Empfaenger.GeraeteTyp = GrundDaten.GeraeteTypen.MoPad Then
 
                 Return SchreibeLivingLogicAuftrag(Empfaenger)
 
@@ -81,7 +81,7 @@ Namespace ISOXML
 
             Else
 
-                If Terminal.GeraeteTyp = GrundDaten.GeraeteTypen.LiviningLogic Then
+                If Terminal.GeraeteTyp = GrundDaten.GeraeteTypen.MoPad Then
                     SchreibeLivingLogicAuftrag(Terminal)
                 ElseIf Terminal.GeraeteTyp = GrundDaten.GeraeteTypen.USB Then
 
@@ -749,7 +749,7 @@ Namespace ISOXML
 
                         Select Case GeoI.LinienTyp
 
-                            Case GrundDaten.GeoDaten.GeoDetailTyp.Punkt_SUG, GrundDaten.GeoDaten.GeoDetailTyp.Linie_KID, GrundDaten.GeoDaten.GeoDetailTyp.Linie_Sonstige, GrundDaten.GeoDaten.GeoDetailTyp.Linie_BF
+                            Case GrundDaten.GeoDaten.GeoDetailTyp.SamplingRoute, GrundDaten.GeoDaten.GeoDetailTyp.FlagLine, GrundDaten.GeoDaten.GeoDetailTyp.Fence, GrundDaten.GeoDaten.GeoDetailTyp.ObstacleLine
 
                                 Dim LSG As Xml.XmlElement = XmlDoc.CreateElement("LSG")
                                 Dim Fx As GrundDaten.GeoDaten.GeoDetailTyp = GeoI.LinienTyp
@@ -779,7 +779,7 @@ Namespace ISOXML
                                 PFD.AppendChild(LSG)
 
 
-                            Case GrundDaten.GeoDaten.GeoDetailTyp.Punkt_Sonstige, GrundDaten.GeoDaten.GeoDetailTyp.Punkt_Had, GrundDaten.GeoDaten.GeoDetailTyp.Punkt_Grenzsteine
+                            Case GrundDaten.GeoDaten.GeoDetailTyp.PointOther, GrundDaten.GeoDaten.GeoDetailTyp.PointObstacle, GrundDaten.GeoDaten.GeoDetailTyp.PointFlag
 
                                 Dim PNT As Xml.XmlElement = XmlDoc.CreateElement("PNT")
 
@@ -803,7 +803,7 @@ Namespace ISOXML
                                 PFD.AppendChild(PNT)
 
 
-                            Case GrundDaten.GeoDaten.GeoDetailTyp.Schlag_Linie, GrundDaten.GeoDaten.GeoDetailTyp.Schlag_Bereich
+                            Case GrundDaten.GeoDaten.GeoDetailTyp.ObstacleArea, GrundDaten.GeoDaten.GeoDetailTyp.FlagArea
 
                                 TMP_PLin_Cntr += 1
 

@@ -114,7 +114,7 @@ Public Class POST_NRWxml
                                         ' Looked up first by import key from year, number and farm
                                         ' count, then by year, number and current farm. If neither
                                         ' finds a field, this number's data is dropped.
-                                        AktSchlag = DModell.Grunddaten.Schlaege.GetElement(Stuff.KeyFunktionen.ImportGuid(Jahr, "", Reader.Value, Betriebnr, KeyFunktionen.UUIDArt.Schlag))
+                                        AktSchlag = DModell.Grunddaten.Schlaege.GetElement(Datenmodel.Stuff.KeyFunktionen.ImportGuid(Jahr, "", Reader.Value, Betriebnr, KeyFunktionen.UUIDArt.Schlag))
                                         If AktSchlag Is Nothing Then
                                             AktSchlag = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Erntejahr = Me.Jahr AndAlso S.SchlagNr = Reader.Value AndAlso S.Betrieb Is DModell.AktuellerBetrieb).FirstOrDefault
                                         End If

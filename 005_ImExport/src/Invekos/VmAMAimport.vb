@@ -48,7 +48,7 @@ Public Class VmAMAimport
             Dim SI As Invekos.SchlagImport
             Dim KI As Invekos.KatasterDaten
 
-            Dim Betrieb As Grunddaten.Betriebe.Betrieb = Grunddaten.Betriebe.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Betriebe, 1))
+            Dim Betrieb As Grunddaten.Betriebe.Betrieb = DModell.Grunddaten.Betriebe.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Betriebe, 1))
 
             Dim Pfad As String = ""
             Dim E1 As String = ""
@@ -181,11 +181,11 @@ Public Class VmAMAimport
                 Dim fw As New fwpAntragsjahr
 
                 fw.ShowDialog()
-                Jahr = fw.txJahr.Text.Value
+                Jahr = fw.txJahr.Text
             End If
 
-            Dim Weide As Grunddaten.Kulturen.Kultur = Grunddaten.Kulturen.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Kulturen, 219))
-            Dim Eigner As Grunddaten.Eigentuemer.Eigner = Grunddaten.Eigentuemer.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Eigentuemer, 1))
+            Dim Weide As Grunddaten.Kulturen.Kultur = DModell.Grunddaten.Kulturen.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Kulturen, 219))
+            Dim Eigner As Grunddaten.Eigentuemer.Eigner = DModell.Grunddaten.Eigentuemer.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Eigentuemer, 1))
 
             For Each SI In SchlagListe
                 Dim Sc As Grunddaten.Schlaege.Schlag = SI.Schlag
@@ -230,7 +230,7 @@ Public Class VmAMAimport
 
                     ' An existing parcel is matched by number, sub-number and municipality.
                     ' GetGemeinde creates the municipality if it is not cached yet.
-                    Dim FS As GrundDaten.Flurstuecke.Flurstueck = GrundDaten.Flurstuecke.FlurstuecksListe.Values.Where(Function(F) F.FlurstuecksNr = KI.Nummer AndAlso F.UnterNr = KI.UnterNr AndAlso F.Gemarkung Is GetGemeinde(KI.Gemarkung)).FirstOrDefault
+                    Dim FS As GrundDaten.Flurstuecke.Flurstueck = DModell.Grunddaten.Flurstuecke.FlurstuecksListe.Values.Where(Function(F) F.FlurstuecksNr = KI.Nummer AndAlso F.UnterNr = KI.UnterNr AndAlso F.Gemarkung Is GetGemeinde(KI.Gemarkung)).FirstOrDefault
 
                     If FS Is Nothing Then
                         FS = New GrundDaten.Flurstuecke.Flurstueck(DModell.Grunddaten.Flurstuecke)

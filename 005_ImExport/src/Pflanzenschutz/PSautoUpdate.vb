@@ -40,7 +40,7 @@ Namespace Pflanzenschutz
         ''' </summary>
         Private Function ReadServerDatenstand() As Date?
             Dim sSQL = "SELECT Wert FROM PSMittel.settings where Id='aaaaaaaa-aaaa-aaaa-0041-000000001028'"
-            Dim dt = DModell.Query(New Datenbank.Query(sSQL), False, False)
+            Dim dt = DModell.Query(New Datenbank.Query(sSQL, Datenbank.DatenbankArt.Server), False, False)
             If dt IsNot Nothing Then
 
                 Return CDate(dt.Rows(0)(0))
@@ -62,7 +62,7 @@ Namespace Pflanzenschutz
                 ' Only products whose Version is later than the local data date count as changed.
                 ' The date is formatted to match the text compared in SQL.
                 Dim sSQL = "SELECT Id, PSNummer FROM PSMittel.psmittel where Version > '" & LokalerDatenstand.ToString("yyyy-MM-dd HH:mm:ss") & "'"
-                Dim dt = DModell.Query(New Datenbank.Query(sSQL), False, False)
+                Dim dt = DModell.Query(New Datenbank.Query(sSQL, Datenbank.DatenbankArt.Server), False, False)
                 If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                     For Each row In dt.Rows
                         ' A repeated Id overwrites its earlier PSNummer, so each product appears
@@ -179,7 +179,7 @@ Namespace Pflanzenschutz
 
             Dim sWhere = query.ToString()
 
-            Dim dtPS = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.psmittel WHERE ({ sWhere})"), False, False)
+            Dim dtPS = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.psmittel WHERE ({ sWhere})", Datenbank.DatenbankArt.Server), False, False)
             Debug.WriteLine($"Datenabruf für {i} -> {( Now - Start).TotalMilliseconds / 1000} s")
             ZwischenZeit = Now
             Dim Hersteller As New List(Of String)
@@ -225,7 +225,7 @@ Namespace Pflanzenschutz
             ' "Id", and this only leaves the GUID values intact because their text form never
             ' contains a capital I.
             Dim sInWhere = query.ToString().Replace("Id", "PSmittel")
-            dtPS = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.psindikation WHERE ({ sInWhere })"), False, False)
+            dtPS = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.psindikation WHERE ({ sInWhere })", Datenbank.DatenbankArt.Server), False, False)
             Debug.WriteLine($"Daten Abrufen für Mittel {i} Indikationnen: {dtPS.Rows.Count} -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
 
             ZwischenZeit = Now
@@ -259,7 +259,7 @@ Namespace Pflanzenschutz
             Dim Wirkstoffe As New List(Of String)
 
 
-            dtPS = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.pswirkstoffgehalte WHERE ({ sInWhere })"), False, False)
+            dtPS = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.pswirkstoffgehalte WHERE ({ sInWhere })", Datenbank.DatenbankArt.Server), False, False)
             Debug.WriteLine($"Daten Abrufen für Mittel {i} Wirkstoffgehalte: {dtPS.Rows.Count} -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
 
             ZwischenZeit = Now
@@ -341,7 +341,7 @@ Namespace Pflanzenschutz
             Dim wartezeit As New Dictionary(Of Guid, String)
             Dim Aufwände As New Dictionary(Of Guid, String)
             Dim Namen As New Dictionary(Of Guid, String)
-            Dim dt = DModell.Query(New Datenbank.Query("SELECT Id, Name, ZeitpunktCODE, Aufwand FROM PSMittel.psindikation"), False, False)
+            Dim dt = DModell.Query(New Datenbank.Query("SELECT Id, Name, ZeitpunktCODE, Aufwand FROM PSMittel.psindikation", Datenbank.DatenbankArt.Server), False, False)
             If dt IsNot Nothing Then
                 Debug.WriteLine($"Abrufen  { (Now - Start).TotalMilliseconds / 1000} s")
                 For Each row In dt.Rows
@@ -403,7 +403,7 @@ Namespace Pflanzenschutz
 
         Public Sub IndikationReCallEPPO()
 
-            Dim NichtId As New List(Of Betriebsmittel.PsIndikation)
+            Dim NichtId As New List(Of Datenmodel.Betriebsmittel.PsIndikation)
             For Each Indi In DModell.Betriebsmittel.PSIndikationen.IndikationsListe.Values
                 ' Only indications from the official list that have no EPPO code are refreshed.
                 If Indi.AusPSMliste AndAlso String.IsNullOrWhiteSpace(Indi.EPPOcode) Then
@@ -413,7 +413,7 @@ Namespace Pflanzenschutz
             Next
             Debug.WriteLine($"Indikationen ohne EPPO {NichtId.Count}")
             If NichtId.Count > 0 Then
-                Dim dt = DModell.Query(New Datenbank.Query("SELECT Id, EPPOcode FROM PSMittel.psindikation"), False, False)
+                Dim dt = DModell.Query(New Datenbank.Query("SELECT Id, EPPOcode FROM PSMittel.psindikation", Datenbank.DatenbankArt.Server), False, False)
                 If dt IsNot Nothing Then
                     Dim Dict As New Dictionary(Of Guid, String)
 
@@ -451,7 +451,7 @@ Namespace Pflanzenschutz
 
 
         Private Sub AuflagenEinpflegen(sWhere As String)
-            Dim dt = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.psauflagenzuordnung WHERE ({ sWhere })"), False, False)
+            Dim dt = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.psauflagenzuordnung WHERE ({ sWhere })", Datenbank.DatenbankArt.Server), False, False)
             Debug.WriteLine($"Daten Auflagen abrufen -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
             ZwischenZeit = Now
             If dt IsNot Nothing Then
@@ -488,7 +488,7 @@ Namespace Pflanzenschutz
 
         Private Sub KulturZOEinpfelgen(sWhere As String)
 
-            Dim dt = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.kulturzo WHERE ({ sWhere })"), False, False)
+            Dim dt = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.kulturzo WHERE ({ sWhere })", Datenbank.DatenbankArt.Server), False, False)
             Debug.WriteLine($"Daten KulturZO abrufen -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
 
             If dt IsNot Nothing Then
@@ -527,11 +527,11 @@ Namespace Pflanzenschutz
 
                 Next
 
-                Dim dtkontakt = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.kontakt WHERE ({ query })"), False, False)
+                Dim dtkontakt = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.kontakt WHERE ({ query })", Datenbank.DatenbankArt.Server), False, False)
                 If dtkontakt IsNot Nothing Then
                     For Each row In dtkontakt.Rows
 
-                        Dim kontakt = DModell.Grunddaten.Kontakte.createFromDataRow(New Grunddaten.Kontakte.Kontakt(DModell.Grunddaten.Kontakte), row)
+                        Dim kontakt = DModell.Grunddaten.Kontakte.createFromDataRow(New Datenmodel.GrundDaten.Kontakte.Kontakt(DModell.Grunddaten.Kontakte), row)
                         If DModell.Grunddaten.Kontakte.KontaktListe.ContainsKey(kontakt.Id) Then
                             kontakt.SetClone()
                         Else
@@ -566,11 +566,11 @@ Namespace Pflanzenschutz
 
                 Next
 
-                Dim dtPSwirkstoffe = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.pswirkstoffe WHERE ({ query })"), False, False)
+                Dim dtPSwirkstoffe = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.pswirkstoffe WHERE ({ query })", Datenbank.DatenbankArt.Server), False, False)
                 If dtPSwirkstoffe IsNot Nothing Then
                     For Each row In dtPSwirkstoffe.Rows
                         'PSWirkstoffe
-                        Dim pswirk = CType(DModell.Grunddaten.PSWirkstoffe.createFromDataRow(New Grunddaten.PSWirkstoffe.PSwirkstoff(DModell.Grunddaten.PSWirkstoffe), row), Grunddaten.PSWirkstoffe.PSwirkstoff)
+                        Dim pswirk = CType(DModell.Grunddaten.PSWirkstoffe.createFromDataRow(New Datenmodel.GrundDaten.PSWirkstoffe.PSwirkstoff(DModell.Grunddaten.PSWirkstoffe), row), Datenmodel.GrundDaten.PSWirkstoffe.PSwirkstoff)
                         If DModell.Grunddaten.PSWirkstoffe.WirkstoffListe.ContainsKey(pswirk.Id) Then
                             pswirk.SetClone()
                         Else
@@ -644,7 +644,7 @@ Namespace Pflanzenschutz
             Next
             ' Without any such product the WHERE clause would be empty, so nothing is queried.
             If Not irst Then Return
-            Dim dt = DModell.Query(New Datenbank.Query(sSQL.ToString), False, False)
+            Dim dt = DModell.Query(New Datenbank.Query(sSQL.ToString, Datenbank.DatenbankArt.Server), False, False)
             If dt IsNot Nothing Then
                 For Each row In dt.Rows
                     Dim psi = CType(DModell.Betriebsmittel.PSIndikationen.createFromDataRow(New PsIndikation(DModell.Betriebsmittel.PSIndikationen), row), PsIndikation)
@@ -706,7 +706,7 @@ Namespace Pflanzenschutz
                     query.Append($"Id ='{id}'")
                     irst = True
                 Next
-                Dim dt = DModell.Query(New Datenbank.Query(query.ToString), False, False)
+                Dim dt = DModell.Query(New Datenbank.Query(query.ToString, Datenbank.DatenbankArt.Server), False, False)
                 If dt IsNot Nothing Then
 
                     For Each row In dt.Rows
@@ -730,7 +730,7 @@ Namespace Pflanzenschutz
                     query.Append($"Id ='{id}'")
                     irst = True
                 Next
-                Dim dt = DModell.Query(New Datenbank.Query(query.ToString), False, False)
+                Dim dt = DModell.Query(New Datenbank.Query(query.ToString, Datenbank.DatenbankArt.Server), False, False)
                 If dt IsNot Nothing Then
 
                     For Each row In dt.Rows

@@ -310,7 +310,7 @@ Public Class BOLAPerstellen
             ' Nord takes the Y coordinate and Ost takes the X coordinate.
             Auftrag.Schlag.KoordinatenEinzelpunkt.Nord = punkt.Y
             Auftrag.Schlag.KoordinatenEinzelpunkt.Ost = punkt.X
-            If probeSatz.GeoDaten.LinienTyp = GrundDaten.GeoDaten.GeoDetailTyp.Flaeche Then
+            If probeSatz.GeoDaten.LinienTyp = GrundDaten.GeoDaten.GeoDetailTyp.Polygon Then
                 Dim Flächenkoordinaten As New Global.ImExport.Valnonia.Ergebnis.KoordinatenFlaeche()
                 Auftrag.Schlag.KoordinatenFlaeche = Flächenkoordinaten
                 For Each Gp In probeSatz.GeoDaten.Polygon
@@ -453,26 +453,26 @@ Public Class BOLAPerstellen
 
                             Dim Zfrucht As Boolean
                             Dim zfrosterDüngung = probeSchlag.ZwischenfruchtAnbau()
-                            If zfrosterDüngung <> ZwischenfruchtAnbau.Kein Then
+                            If zfrosterDüngung <> ZwischenfruchtAnbau.keine Then
                                 .Abschlaege.Zwischenfrucht = New Global.ImExport.Valnonia.Auftrag.Zwischenfrucht
                                 Zfrucht = True
                                 With .Abschlaege.Zwischenfrucht
                                     Select Case probeSchlag.ZwischenfruchtAnbau
-                                        Case ZwischenfruchtAnbau.LeguminosenAb
+                                        Case ZwischenfruchtAnbau.Leguminose_abgefroren
                                             .Leguminoseab = True
-                                        Case ZwischenfruchtAnbau.LeguminosenFrüjahr
+                                        Case ZwischenfruchtAnbau.Leguminose_eingearbeitet_Frühjahr
                                             .LeguminoseFruehjahr = True
-                                        Case ZwischenfruchtAnbau.Futterleguminosen
+                                        Case ZwischenfruchtAnbau.Leguminose_mit_Nutzung
                                             .Futterleguminosen = True
-                                        Case ZwischenfruchtAnbau.LeguminosenHerbst
+                                        Case ZwischenfruchtAnbau.Legumionse_eingearbeitet_Herbst
                                             .LeguminoseHerbst = True
-                                        Case ZwischenfruchtAnbau.NichtLeguminosenAb
+                                        Case ZwischenfruchtAnbau.NichtLegu_abgefroren
                                             .Nichtleguminoseab = True
-                                        Case ZwischenfruchtAnbau.NichtLeguminosenFrüjahr
+                                        Case ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Frühjahr
                                             .NichtleguminoseFruehjahr = True
-                                        Case ZwischenfruchtAnbau.NichtLeguminosenHerbst
+                                        Case ZwischenfruchtAnbau.NichtLegu_eingearbeitet_Herbst
                                             .NichtleguminoseHerbst = True
-                                        Case ZwischenfruchtAnbau.Zwischenfrucht
+                                        Case ZwischenfruchtAnbau.NichtLegu_mit_Nutzung
                                             .ZwischenfruechteNutzung = True
                                     End Select
                                 End With

@@ -106,7 +106,7 @@ Public Class PSErweitern
                         ' indications are skipped.
                         Dim nId As Guid = KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Pflanzenschutzmittel, elem.PSErgä.DBNummer).Value
                         Dim MittelEint As DatenElemetMaster = DModell.Betriebsmittel.Pflanzenschutzmittel.GetElement(nId)
-                        Dim dtMittel As Betriebsmittel.PsMittel = MittelEint
+                        Dim dtMittel As Datenmodel.Betriebsmittel.PsMittel = MittelEint
                         If dtMittel IsNot Nothing Then
                             For Each zInd In elem.PSErgä.Indikationen
                                 IndikationsdatenEintragen(zInd, dtMittel)
@@ -118,11 +118,11 @@ Public Class PSErweitern
                         ' product instead of adding one.
                         Dim pId As String = DModell.BetriebsId & "E" & elem.PSErgä.DBNummer
                         Dim nId As Guid = KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Pflanzenschutzmittel, pId).Value
-                        Dim MittelEint As Betriebsmittel.PsMittel
+                        Dim MittelEint As Datenmodel.Betriebsmittel.PsMittel
                         If DModell.Betriebsmittel.Pflanzenschutzmittel.PSListe.ContainsKey(nId) Then
                             MittelEint = DModell.Betriebsmittel.Pflanzenschutzmittel.GetElement(nId)
                         Else
-                            MittelEint = New Betriebsmittel.PsMittel(DModell.Betriebsmittel.Pflanzenschutzmittel)
+                            MittelEint = New Datenmodel.Betriebsmittel.PsMittel(DModell.Betriebsmittel.Pflanzenschutzmittel)
                             MittelEint.CreateNewId()
                             ' Set after CreateNewId so the repeatable key is the one kept.
                             MittelEint.Id = nId
@@ -174,7 +174,7 @@ Public Class PSErweitern
         End Try
     End Sub
 
-    Private Sub IndikationsdatenEintragen(ByVal Ind As ListenPSIndikation, ByVal PSMittel As Betriebsmittel.PsMittel)
+    Private Sub IndikationsdatenEintragen(ByVal Ind As ListenPSIndikation, ByVal PSMittel As Datenmodel.Betriebsmittel.PsMittel)
         ' "A-B" yields two culture codes; Split always returns at least one element, so the loop
         ' below runs at least once.
         Dim KulturListe() As String = Ind.Kulturen.Split("-"c)
@@ -182,12 +182,12 @@ Public Class PSErweitern
         ' Hyphens are removed, so ZulaNr "1-2" and "12" map to the same indication key.
         Dim SerienID As Guid = KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Indikation, DModell.BetriebsId & "E" & Ind.ZulaNr.Replace("-", "")).Value
 
-        Dim PSIndke As Betriebsmittel.PsIndikation = (From Indka In DModell.Betriebsmittel.PSIndikationen.IndikationsListe.Values Where Indka.Id = SerienID).FirstOrDefault
+        Dim PSIndke As Datenmodel.Betriebsmittel.PsIndikation = (From Indka In DModell.Betriebsmittel.PSIndikationen.IndikationsListe.Values Where Indka.Id = SerienID).FirstOrDefault
 
 
         ' An existing indication is left unchanged; newer list values for it are not applied.
         If PSIndke Is Nothing Then
-            PSIndke = New Betriebsmittel.PsIndikation(DModell.Betriebsmittel.PSIndikationen)
+            PSIndke = New Datenmodel.Betriebsmittel.PsIndikation(DModell.Betriebsmittel.PSIndikationen)
             PSIndke.CreateNewId()
             PSIndke.Id = SerienID
             PSIndke.PSmittel = PSMittel
@@ -218,10 +218,10 @@ Public Class PSErweitern
                         Dim AuflageElement As Stammdaten.StammdatenMasterString.StammdatenElementString = DModell.Stammdaten.PSAuflage.MapObject(Auflagen)
                         ' Matched by reference to the master-data element and by product id, so
                         ' each restriction is assigned once per product.
-                        Dim ZuOrdnung As Betriebsmittel.PSAuflagenZuordnungen.PSAuflagenZuordnung = (From A In DModell.Betriebsmittel.PSAuflagenZuordnungen.AuflagenListe.Values Where A.PSAuflage Is AuflageElement AndAlso A.PSMittel.Id = PSMittel.Id).FirstOrDefault
+                        Dim ZuOrdnung As Datenmodel.Betriebsmittel.PSAuflagenZuordnungen.PSAuflagenZuordnung = (From A In DModell.Betriebsmittel.PSAuflagenZuordnungen.AuflagenListe.Values Where A.PSAuflage Is AuflageElement AndAlso A.PSMittel.Id = PSMittel.Id).FirstOrDefault
 
                         If ZuOrdnung Is Nothing Then
-                            ZuOrdnung = New Betriebsmittel.PSAuflagenZuordnungen.PSAuflagenZuordnung(DModell.Betriebsmittel.PSAuflagenZuordnungen)
+                            ZuOrdnung = New Datenmodel.Betriebsmittel.PSAuflagenZuordnungen.PSAuflagenZuordnung(DModell.Betriebsmittel.PSAuflagenZuordnungen)
                             ZuOrdnung.PSAuflage = AuflageElement
                             ZuOrdnung.PSMittel = PSMittel
                             ZuOrdnung.CreateNewId()

@@ -147,7 +147,7 @@ Public Class WritePoseidonXML
                                     ' Head-data bookings keep only the Basis fields written above.
                                     Case Buchen.BuchungsBereich.Kopfdaten
 
-                                    Case Buchen.BuchungsBereich.Duengerstreuer
+                                    Case Buchen.BuchungsBereich.Mineraldüngung
                                         ' Details are not filtered by Anzeigen here. The CType
                                         ' throws if a Mittel is not a MineralDuenger.
                                         For Each Detail As BuchungsDetailElementMaster In Zuordnung.Sammelbuchung.Details
@@ -165,7 +165,7 @@ Public Class WritePoseidonXML
                                             xDg.Add(New XElement("OrgDünger", DuengerCast.Organisch))
                                             xBasis.Add(xDg)
                                         Next
-                                    Case Buchen.BuchungsBereich.Kontrollmaßnahme
+                                    Case Buchen.BuchungsBereich.Kontrolle
                                         For Each Detail As BuchungsDetailElementMaster In Zuordnung.Sammelbuchung.Details
                                             If Detail.Anzeigen Then
                                                 Dim KoDetail As KoDetail = TryCast(Detail, KoDetail)
@@ -180,7 +180,7 @@ Public Class WritePoseidonXML
                                             End If
 
                                         Next
-                                    Case Buchen.BuchungsBereich.Pflanzenschutzmittel
+                                    Case Buchen.BuchungsBereich.Pflanzenschutz
                                         ' There is one PSMasnahmen per booking, and it is added
                                         ' even when it stays empty. Tank water and CodeSonde go
                                         ' into it. Foliar fertiliser goes straight into Basis
@@ -191,7 +191,7 @@ Public Class WritePoseidonXML
                                                 ' The order of the checks matters. Any shown detail
                                                 ' that is neither a tank row nor fertiliser is
                                                 ' treated as a plant-protection product.
-                                                If Detail.Bereich = BuchungsBereich.PflanzenschutzTank Then
+                                                If Detail.Bereich = BuchungsBereich.PSRahmendetail Then
                                                     If Detail.Menge > 0 Then xPs.Add(New XElement("Wassermenge", Detail.Menge))
                                                     Dim CodeSondeC = TryCast(Detail, PSRahmenDetail)
                                                     If CodeSondeC IsNot Nothing Then
@@ -199,7 +199,7 @@ Public Class WritePoseidonXML
                                                             If CodeSondeC.ZusatzInfo.Id > 0 Then xPs.Add(New XElement("CodeSonde", CodeSondeC.ZusatzInfo.Id))
                                                         End If
                                                     End If
-                                                ElseIf Detail.Bereich = BuchungsBereich.Duengerstreuer Then
+                                                ElseIf Detail.Bereich = BuchungsBereich.Pflanznahrung Then
                                                     If Detail.Mittel IsNot Nothing Then
                                                         Dim xBlD As New XElement("BlattDünger")
                                                         xBlD.Add(New XElement("Düngemittel", Detail.Mittel.Name))
@@ -233,7 +233,7 @@ Public Class WritePoseidonXML
                                             End If
                                         Next
                                         xBasis.Add(xPs)
-                                    Case Buchen.BuchungsBereich.Wirtschaftsduenger
+                                    Case Buchen.BuchungsBereich.Wirtschaftsdünger
                                         For Each Detail As BuchungsDetailElementMaster In Zuordnung.Sammelbuchung.Details
                                             Dim xDg = New XElement("Wirtschaftsdünger")
                                             xDg.Add(New XElement("WDünger", Detail.Mittel.Name))

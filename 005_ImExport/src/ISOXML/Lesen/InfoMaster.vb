@@ -48,9 +48,9 @@ Namespace ISOXML.Lesen
                 If BuchungsWerte.Count = 1 Then
                     Return BuchungsWerte(0).Bereich
                 End If
-                Return BuchungsBereich.Bodenbearbeitung
+                Return BuchungsBereich.Bestellung
             End If
-            Return BuchungsBereich.Allgemein
+            Return BuchungsBereich.Unbekannt
         End Function
     End Class
 
@@ -229,20 +229,20 @@ Namespace ISOXML.Lesen
             Select Case workingSetMasterName.DeviceClass
 
                 Case 4
-                    Arbeitsbereich = BuchungsBereich.Bodenbearbeitung
+                    Arbeitsbereich = BuchungsBereich.Bestellung
                 Case 5
-                    Arbeitsbereich = BuchungsBereich.Düngung
+                    Arbeitsbereich = BuchungsBereich.Mineraldüngung
                 Case 6
                     Arbeitsbereich = BuchungsBereich.Pflanzenschutz
 
                 Case 7, 8
                     Arbeitsbereich = BuchungsBereich.Ernte
                 Case 25
-                    Arbeitsbereich = BuchungsBereich.Bewässerung
+                    Arbeitsbereich = BuchungsBereich.Wassergabe
                 Case 10
-                    Arbeitsbereich = BuchungsBereich.Sensor
+                    Arbeitsbereich = BuchungsBereich.Unbekannt
                 Case Else
-                    Arbeitsbereich = BuchungsBereich.Allgemein
+                    Arbeitsbereich = BuchungsBereich.Unbekannt
             End Select
 
             Return workingSetMasterName

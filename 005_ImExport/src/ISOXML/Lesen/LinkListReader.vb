@@ -94,7 +94,7 @@ Namespace ISOXML.Lesen
                                                 If TaskBuchung Is Nothing Then
                                                     TaskBuchung = (From z In Me.Parent.DModell.Buchungen.BuchungsZuordnungen.BuchungsZuordnungsListe.Values _
                                                                      Where z.Anzeigen = True AndAlso z.Sammelbuchung.Anzeigen _
-                                                                     AndAlso z.Schlag.Id = sb.ID AndAlso z.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.Bestaetigt).FirstOrDefault
+                                                                     AndAlso z.Schlag.Id = sb.ID AndAlso z.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.Gebucht).FirstOrDefault
                                                 End If
                                                 ' Tasks without a matching booking get no map entry.
                                                 If TaskBuchung IsNot Nothing Then

@@ -168,7 +168,7 @@ Namespace ISOXML.Lesen
                             ' Example with field values 2.0, 4.0 and 6.0: a Packshedrahmen booking
                             ' takes the largest, 6.0, and every other area takes the mean, 4.0.
                             ' The result is rounded to one decimal.
-                            If bw.Bereich = BuchungsBereich.Packshedrahmen Then
+                            If bw.Bereich = BuchungsBereich.PSRahmen Then
                                 'Bei Bufferflächen werden die Linienmeter gezählt nicht die Feldfläche
                                 DMenge = Rahmenmenge
                             Else
@@ -222,7 +222,7 @@ Namespace ISOXML.Lesen
                                     ' Factors are set only for a single area or for Mietdrusch.
                                     ' ZO2TSKmap is read with its indexer, so every assignment left
                                     ' in SB needs an entry there.
-                                    If Mengen.Count = 1 OrElse M.Key = BuchungsBereich.Mietdrusch Then
+                                    If Mengen.Count = 1 OrElse M.Key = BuchungsBereich.Mineraldüngung Then
                                         'Bei gemischtBuchung keine Faktoren für Flächen setzen
                                         For Each z In SB.Zuordnungen
                                             Dim tsk = TSKBuchen.ZO2TSKmap(z)
@@ -244,7 +244,7 @@ Namespace ISOXML.Lesen
                                 Next
                             End If
                             If Mengen.Count > 1 Then
-                                SB.Bereich = BuchungsBereich.Bederfsfläche
+                                SB.Bereich = BuchungsBereich.Bestellung
                             End If
                         End If
                     End If
@@ -263,17 +263,17 @@ Namespace ISOXML.Lesen
             Dim Detail As BuchungsDetailElementMaster = Nothing
             If SBuchung.Details.Count = 0 Then
                 Select Case Bereich
-                    Case BuchungsBereich.Bederfsfläche
+                    Case BuchungsBereich.Bestellung
                         Detail = New Datenmodel.Buchen.BeDetail(BEDetails.Instance)
-                    Case BuchungsBereich.Packshedrahmen
+                    Case BuchungsBereich.PSRahmen
                         Detail = New Datenmodel.Buchen.PSRahmenDetail(PSRahmenDetails.Instance)
-                    Case BuchungsBereich.Mietdrusch
+                    Case BuchungsBereich.Mineraldüngung
                         Detail = New MdDetail(MDDetails.Instance)
-                    Case BuchungsBereich.Waschfläche
+                    Case BuchungsBereich.Wirtschaftsdünger
                         Detail = New WdDetail(WDDetails.Instance)
-                    Case BuchungsBereich.Wartungsfläche
+                    Case BuchungsBereich.Wassergabe
                         Detail = New WaDetail(WADetails.Instance)
-                    Case BuchungsBereich.Erntefläche
+                    Case BuchungsBereich.Ernte
                         Detail = New ErDetail(ERDetails.Instance)
                 End Select
                 If Detail IsNot Nothing Then
@@ -283,17 +283,17 @@ Namespace ISOXML.Lesen
                 End If
             Else
                 Select Case Bereich
-                    Case BuchungsBereich.Bederfsfläche
+                    Case BuchungsBereich.Bestellung
                         Detail = SBuchung.Details.Where(Function(D) TypeOf D Is BeDetail).FirstOrDefault
-                    Case BuchungsBereich.Packshedrahmen
+                    Case BuchungsBereich.PSRahmen
                         Detail = SBuchung.Details.Where(Function(D) TypeOf D Is PSRahmenDetail).FirstOrDefault
-                    Case BuchungsBereich.Mietdrusch
+                    Case BuchungsBereich.Mineraldüngung
                         Detail = SBuchung.Details.Where(Function(D) TypeOf D Is MdDetail).FirstOrDefault
-                    Case BuchungsBereich.Waschfläche
+                    Case BuchungsBereich.Wirtschaftsdünger
                         Detail = SBuchung.Details.Where(Function(D) TypeOf D Is WdDetail).FirstOrDefault
-                    Case BuchungsBereich.Wartungsfläche
+                    Case BuchungsBereich.Wassergabe
                         Detail = SBuchung.Details.Where(Function(D) TypeOf D Is WaDetail).FirstOrDefault
-                    Case BuchungsBereich.Erntefläche
+                    Case BuchungsBereich.Ernte
                         Detail = SBuchung.Details.Where(Function(D) TypeOf D Is ErDetail).FirstOrDefault
                 End Select
             End If
@@ -988,7 +988,7 @@ Namespace ISOXML.Lesen
                 End If
             End If
             If Bedingung Then
-                UngBuchnung.Status = IsoXmlBuchungsStatus.Ungebucht
+                UngBuchnung.Status = IsoXmlBuchungsStatus.UngebuchtFehlerhaft
                 UngBuchnung.Speichern()
                 RaiseEvent IsoXmlUngebucht()
             Else
@@ -1018,13 +1018,13 @@ Namespace ISOXML.Lesen
             Dim dateiname As String
             Dim t = OrginalDateiPfad.Split("\")
             dateiname = t(t.Length - 1).Split(".")(0)
-            Return (From Ixml In DModell.Buchungen.IsoXmlBuchungsInfos.IsoXmlBuchungsListe.Values Where Ixml.Status <> Datenmodel.Buchen.IsoXmlBuchungsStatus.Ungebucht AndAlso Ixml.DateiPfad.Contains(dateiname)).Count
+            Return (From Ixml In DModell.Buchungen.IsoXmlBuchungsInfos.IsoXmlBuchungsListe.Values Where Ixml.Status <> Datenmodel.Buchen.IsoXmlBuchungsStatus.UngebuchtFehlerhaft AndAlso Ixml.DateiPfad.Contains(dateiname)).Count
         End Function
         ''' <summary>
         ''' True if any non-Ungebucht record carries this hash code.
         ''' </summary>
         Private Function DateiGebuchtHash(HashCode As Object) As Boolean
-            Return (From Ixml In DModell.Buchungen.IsoXmlBuchungsInfos.IsoXmlBuchungsListe.Values Where Ixml.Status <> Datenmodel.Buchen.IsoXmlBuchungsStatus.Ungebucht AndAlso Ixml.TSKHashcode = HashCode).Count > 0
+            Return (From Ixml In DModell.Buchungen.IsoXmlBuchungsInfos.IsoXmlBuchungsListe.Values Where Ixml.Status <> Datenmodel.Buchen.IsoXmlBuchungsStatus.UngebuchtFehlerhaft AndAlso Ixml.TSKHashcode = HashCode).Count > 0
         End Function
 
 #End Region

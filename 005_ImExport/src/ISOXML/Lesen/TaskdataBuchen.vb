@@ -65,7 +65,7 @@ Namespace ISOXML.Lesen
             End If
 
             ' Set to open even when an earlier info for the same path is reused.
-            IsoBuchung.Status = Buchen.IsoXmlBuchungsStatus.offen
+            IsoBuchung.Status = Buchen.IsoXmlBuchungsStatus.VorschlagGebucht
 
             Dim Buchungsliste As New List(Of TSKinfo)
 
@@ -133,7 +133,7 @@ Namespace ISOXML.Lesen
                         Else
                             If TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt.HasValue Then
                                 ZOrdnung.Datum = TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt.Value
-                                ZOrdnung.Dauer = Math.Round((DateDiff(DateInterval.Second, TSKinfo.SchlagMAP.Item(Schlag.Key).BeginnZeitpunkt, TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt) / 3600) / Schlag.Key.Flaeche, 4)
+                                ZOrdnung.Dauer = Math.Round((DateDiff(DateInterval.Second, TSKinfo.SchlagMAP.Item(Schlag.Key).BeginnZeitpunkt, TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt.Value) / 3600) / Schlag.Key.Flaeche, 4)
                             Else
                                 ' Without an end time, no duration is set and the date falls back
                                 ' to the begin, then to the task end.
@@ -249,11 +249,11 @@ Namespace ISOXML.Lesen
             SBuchung.IsoXmlBuchungsInfo = IsoBuchung
 
             If BuchungsModus = BuchungsModi.Agrirouter Then
-                SBuchung.Status = BuchungsStatus.CloudRÜBE
+                SBuchung.Status = BuchungsStatus.VorschlagAgriRouter
             ElseIf BuchungsModus = BuchungsModi.TaskdataEinlesen Then
-                SBuchung.Status = BuchungsStatus.offen_VON_ISOBUS
+                SBuchung.Status = BuchungsStatus.VorschlagTaskdata
             Else
-                SBuchung.Status = BuchungsStatus.offen
+                SBuchung.Status = BuchungsStatus.VorschlagTaskdata
             End If
 
             Return SBuchung

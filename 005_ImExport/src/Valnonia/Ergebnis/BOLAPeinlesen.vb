@@ -117,8 +117,8 @@ Namespace Valnonia.Ergebnis
                 End If
                 If Erg.Nmin IsNot Nothing Then
                     De = New Sammelbuchung(DModell.Buchungen.Sammelbuchungen)
-                    De.Bereich = BuchungsBereich.Probenahme
-                    De.Status = BuchungsStatus.Neu
+                    De.Bereich = BuchungsBereich.NminWert
+                    De.Status = BuchungsStatus.Gebucht
                     De.CreateNewId()
                     Nmin = New NminDetail(Buchen.NminDetails.Instance(Nothing))
                     Nmin.NminHerkunft = DModell.Stammdaten.NminHerkunft.GetElement(1)
@@ -203,7 +203,7 @@ Namespace Valnonia.Ergebnis
                                     ' A 0-60 cm value is split in half and overwrites any earlier
                                     ' N0030. Math.Round rounds halves to even, so 45 gives N0030 =
                                     ' 22 and N3060 = 23.
-                                    Nmin.N0030 = Math.Round(el.Val060cm / 2, 0)
+                                    Nmin.N0030 = Math.Round(el.Val060cm.Value / 2, 0)
                                     Nmin.N3060 = CInt(el.Val060cm - Nmin.N0030)
                                     Nmin.Tiefe = 60
                                 End If
@@ -283,7 +283,7 @@ Namespace Valnonia.Ergebnis
                                     ' An Nmin detail that already has this PDF name on a
                                     ' non-deleted sampling booking of the same field blocks
                                     ' saving, so re-importing a file stores nothing twice.
-                                    Dim zus = DModell.Buchungen.BuchungsZuordnungen.BuchungsZuordnungsListe.Values.Where(Function(zo) Not zo.geloescht AndAlso zo.Schlag Is slg AndAlso zo.Sammelbuchung.Bereich = BuchungsBereich.Probenahme AndAlso Not zo.Sammelbuchung.geloescht).ToList
+                                    Dim zus = DModell.Buchungen.BuchungsZuordnungen.BuchungsZuordnungsListe.Values.Where(Function(zo) Not zo.geloescht AndAlso zo.Schlag Is slg AndAlso zo.Sammelbuchung.Bereich = BuchungsBereich.NminWert AndAlso Not zo.Sammelbuchung.geloescht).ToList
                                     For Each Zuo In zus
                                         For Each det In Zuo.Sammelbuchung.Details
                                             Dim di = TryCast(det, NminDetail)
