@@ -65,6 +65,12 @@ Namespace Stammdaten
                 EH = 5
                 Kontrolle = 6
                 Anzahl = 7
+                Liter = Volumen
+                Gramm = Gewicht
+                Kilogramm = Gewicht
+                Stueck = Anzahl
+                St = Anzahl
+                Prozent = Kontrolle
             End Enum
             ''' <summary>
             ''' Only Volumen counts as liquid in istFluessig.
