@@ -13,4 +13,9 @@ Public Class ucAnlagenDaten
         schlaege.OnSchlagDeleteSmartSpray()
     End Sub
 
+    ''' <summary>Runs the command chosen in the list on the selected plot.</summary>
+    Private Sub btBefehl_Click(sender As Object, e As RoutedEventArgs) Handles btBefehl.Click
+        If cbBefehl.SelectedItem IsNot Nothing Then TryCast(Me.DataContext, TorveTra.VmAnlagendaten)?.OnBefehl(CStr(cbBefehl.SelectedItem))
+    End Sub
+
 End Class

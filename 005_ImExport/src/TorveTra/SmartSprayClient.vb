@@ -593,7 +593,7 @@ Public Class SprayModell
 
     Public Property Betrieb As Model.ModelClient
 
-    Public Property Programme As New ObjectModel.ObservableCollection(Of SpruehProgramm)
+    Public Property Programme As New ObjectModel.ObservableCollection(Of Datenmodel.GrundDaten.SpruehProgramme.SpruehProgramm)
 
     Public Property Hersteller As New ObjectModel.ObservableCollection(Of ListItem)
 

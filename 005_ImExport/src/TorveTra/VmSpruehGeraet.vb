@@ -24,7 +24,7 @@ Public Class VmSpruehGeraet
     Public Function Clone() As VmSpruehGeraet
         Return Me.MemberwiseClone
     End Function
-    Public Property HerstellerListe As ObservableCollection(Of ListItem)
+    Public Property HerstellerListe As ObservableCollection(Of ASSWControls.ListItem)
 
     Public Property Daten As Device
     Public Property GeraeteConfig As DeviceConfiguration
