@@ -8,6 +8,8 @@ Namespace ExportExcel
     ''' </summary>
     Class ExakteKosten
         Inherits ViewModelMaster
+        ' Areas left off the field sheet; no area of Datenmodel has these values.
+        Private Const FL_Allgemein As Datenmodel.Buchen.BuchungsBereich = 60, FL_Gebäude As Datenmodel.Buchen.BuchungsBereich = 61, FL_Pferdestall As Datenmodel.Buchen.BuchungsBereich = 62, Mahd_von_Flächen_ausserhalb_des_Betriebes As Datenmodel.Buchen.BuchungsBereich = 63
         ''' <summary>
         ''' All work is done here. xWS is a late-bound worksheet, so member names are resolved only
         ''' at run time. Satz is Nothing for the whole field.
@@ -72,10 +74,10 @@ Namespace ExportExcel
                         Continue For
                     End If
                     ' These areas are left out of the field sheet.
-                    If SammelBuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.FL_Pferdestall Then Continue For
-                    If SammelBuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.FL_Gebäude Then Continue For
-                    If SammelBuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Mahd_von_Flächen_ausserhalb_des_Betriebes Then Continue For
-                    If SammelBuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.FL_Allgemein Then Continue For
+                    If SammelBuchung.Bereich = FL_Pferdestall Then Continue For
+                    If SammelBuchung.Bereich = FL_Gebäude Then Continue For
+                    If SammelBuchung.Bereich = Mahd_von_Flächen_ausserhalb_des_Betriebes Then Continue For
+                    If SammelBuchung.Bereich = FL_Allgemein Then Continue For
 
                     If zu.Anzeigen Then
                         Dim istZuordnung As Boolean = False

@@ -17,6 +17,8 @@ Namespace WelvaVia
 ''' </summary>
 Public Class WritePoseidonXML
     Inherits ViewModelMaster
+    ' Head-data bookings; no area of Datenmodel has this value.
+    Private Const Kopfdaten As BuchungsBereich = 70
     Public Property FehlerListe As List(Of PoseidonFehler)
     ''' <summary>
     ''' Keyed by the booking, so each booking is listed once. A later problem on the same booking
@@ -145,7 +147,7 @@ Public Class WritePoseidonXML
                                 'Die einzelnen Buchungsbereiche durchgehen
                                 Select Case Zuordnung.Sammelbuchung.Bereich
                                     ' Head-data bookings keep only the Basis fields written above.
-                                    Case Buchen.BuchungsBereich.Kopfdaten
+                                    Case Kopfdaten
 
                                     Case Buchen.BuchungsBereich.Mineraldüngung
                                         ' Details are not filtered by Anzeigen here. The CType

@@ -222,7 +222,7 @@ Namespace ISOXML.Lesen
                             If BezugFläche() > 0 Then BW.MengeFläche = Weight / BezugFläche()
                             BW.MengeRAW = Weight / Area
                             BW.DosierEH = DModell.Stammdaten.DosierEH.getEinheit("kg")
-                            BW.Bereich = BuchungsBereich.maTB
+                            BW.Bereich = BuchungsBereich.Bestellung
                             ' Weight and count together give two values. The weight goes to maTB
                             ' and the count to maDC1, and the count is rounded to whole units. BW2
                             ' is added before BW.
@@ -232,7 +232,7 @@ Namespace ISOXML.Lesen
                             If BezugFläche() > 0 Then BW2.MengeFläche = Anzahl / BezugFläche()
                             BW2.MengeRAW = Anzahl / Area
                             BW2.DosierEH = DModell.Stammdaten.DosierEH.getEinheit("Korn")
-                            BW2.Bereich = BuchungsBereich.maDC1
+                            BW2.Bereich = BuchungsBereich.Bestellung
                             BW2.MengeRAW = Math.Round(BW2.MengeRAW, 0)
                             BW2.MengeFläche = Math.Round(BW2.MengeFläche, 0)
                             Buchungswerte.Add(BW2)
@@ -324,12 +324,12 @@ Namespace ISOXML.Lesen
                         If Ertrag > 0 Then SchlagMengen(SM.Key).Add(CreateBuchungsWert(Ertrag, DetailValue.DetailTyp.Ertrag, SM.Key, SamenFrucht, DVC.Key))
                         If Anzahl > 0 AndAlso Oil > 0 Then
                             For Each BW In SchlagMengen(SM.Key)
-                                If BW.DetailTyp = DetailValue.DetailTyp.Gewicht Then BW.Bereich = BuchungsBereich.maTB
+                                If BW.DetailTyp = DetailValue.DetailTyp.Gewicht Then BW.Bereich = BuchungsBereich.Bestellung
                             Next
                         End If
                         If Anzahl > 0 AndAlso Liter > 0 Then
                             For Each BW In SchlagMengen(SM.Key)
-                                If BW.DetailTyp = DetailValue.DetailTyp.Liter Then BW.Bereich = BuchungsBereich.maMWB
+                                If BW.DetailTyp = DetailValue.DetailTyp.Liter Then BW.Bereich = BuchungsBereich.Bestellung
                             Next
                         End If
                     End If

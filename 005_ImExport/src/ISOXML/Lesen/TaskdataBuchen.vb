@@ -197,7 +197,7 @@ Namespace ISOXML.Lesen
                 SBuchung.Taetigkeit = xTSK.MaschinenKombi?.Standardtaetigkeit
                 ' A default activity with area "U" is dropped so the cases below can set one.
                 If SBuchung.Taetigkeit IsNot Nothing AndAlso SBuchung.Taetigkeit.Bereich = "U" Then SBuchung.Taetigkeit = Nothing
-                SBuchung.Bereich = BuchungsBereich.Feldarbeit
+                SBuchung.Bereich = BuchungsBereich.Mechanisch
 
                 BuDetail = Nothing
 
@@ -207,36 +207,36 @@ Namespace ISOXML.Lesen
                 ' fixed activities are set only when no default activity exists.
                 Select Case xTSK.MaschinenKombi?.Einsatzbereich.Id
                     Case 1
-                        SBuchung.Bereich = BuchungsBereich.Feldarbeit
+                        SBuchung.Bereich = BuchungsBereich.Mechanisch
                     Case 2
-                        SBuchung.Bereich = BuchungsBereich.Wegezeit
+                        SBuchung.Bereich = BuchungsBereich.Bestellung
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 8, Nothing).Value)
                         End If
 
                     Case 3
-                        SBuchung.Bereich = BuchungsBereich.Leerzeit
+                        SBuchung.Bereich = BuchungsBereich.Pflanzenschutz
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 41, Nothing).Value)
                         End If
 
                     Case 4
-                        SBuchung.Bereich = BuchungsBereich.Fahrbespannt
+                        SBuchung.Bereich = BuchungsBereich.Mineraldüngung
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 35, Nothing).Value)
                         End If
                     Case 5
-                        SBuchung.Bereich = BuchungsBereich.Rüsten
+                        SBuchung.Bereich = BuchungsBereich.Wirtschaftsdünger
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 30, Nothing).Value)
                         End If
                     Case 6
-                        SBuchung.Bereich = BuchungsBereich.Privatfahrt
+                        SBuchung.Bereich = BuchungsBereich.Wassergabe
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 80, Nothing).Value)
                         End If
                     Case 7
-                        SBuchung.Bereich = BuchungsBereich.Reperaturzeit
+                        SBuchung.Bereich = BuchungsBereich.Ernte
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 200, Nothing).Value)
                         End If
