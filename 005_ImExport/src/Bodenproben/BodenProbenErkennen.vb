@@ -8,9 +8,10 @@ Public Class BodenProbenErkennen
 	Inherits ViewModelMaster
 	Implements System.ComponentModel.IDataErrorInfo
 
-	Private Datei As String
+	Friend Datei As String
 
-	Friend ParentWindow As System.Windows.Window
+	' Held as Object so the class loads where WPF is missing; it is a Window.
+	Friend ParentWindow As Object
 
 	Private Ergebnisse As IBodenProbenErgebnis = Nothing
 
@@ -48,7 +49,17 @@ Public Class BodenProbenErkennen
 
         If String.IsNullOrWhiteSpace(Datei) = False Then
 
-			If Ergebnisse Is Nothing Then
+			If Ergebnisse Is Nothing Then Einlesen(Reload)
+			If Ergebnisse IsNot Nothing Then ErgebnisseZeigen()
+
+		End If
+	End Sub
+
+	''' <summary>
+	''' Recognises the lab from the file's header row and reads the file with that lab's reader; an
+	''' unknown header (or a reload) goes to the universal import, where the user maps the columns.
+	''' </summary>
+	Friend Sub Einlesen(Reload As Boolean)
 
 				' Reads only the header row and then closes. The lab reader opens the file again
 				' itself.
@@ -85,8 +96,12 @@ Public Class BodenProbenErkennen
 					End With
 
 				End Using
-			End If
+	End Sub
 
+	''' <summary>
+	''' Shows the read results for checking and saves them once confirmed.
+	''' </summary>
+	Private Sub ErgebnisseZeigen()
             If Ergebnisse IsNot Nothing Then
                 If TypeOf Ergebnisse Is ValnoniaCSV Then
                     Dim br As New fwpBolpaImport
@@ -113,14 +128,19 @@ Public Class BodenProbenErkennen
                     If zz.Reload Then DateiLesen(True)
                 End If
             End If
-
-        End If
 	End Sub
+
+	''' <summary>The results read by Einlesen, Nothing before.</summary>
+	Friend ReadOnly Property Ergebnis As IBodenProbenErgebnis
+		Get
+			Return Ergebnisse
+		End Get
+	End Property
 
 	''' <summary>
 	''' Headers are compared by position, exactly and case-sensitively. The first matching lab wins.
 	''' </summary>
-	Private Function LaborErmitteln(Headers As String()) As BodenprobenMaster
+	Friend Function LaborErmitteln(Headers As String()) As BodenprobenMaster
 		Dim l As BodenprobenMaster = Nothing
 
 		' Lehle

@@ -32,10 +32,9 @@ Namespace Bodenproben
                 ' read before that would all see -1.
                 HeaderAnalyse(parser.ReadFields)
                 If SpalteDatum = -1 Then
-                    Dim DatumOK As New fwpDatumBodenprobe With {.DataContext = Me}
                     ' A cancelled dialog ends the import before any row is read, so nothing is
                     ' added to ProbenListe.
-                    If DatumOK.ShowDialog = False Then
+                    If DatumErfragen() = False Then
                         Return
                     End If
                     ProbenDatum = Me.Datum
@@ -47,6 +46,14 @@ Namespace Bodenproben
 
 
         End Sub
+
+        ''' <summary>
+        ''' Asks for the sampling date of a file without a date column; False when cancelled.
+        ''' </summary>
+        Protected Function DatumErfragen() As Boolean
+            Dim DatumOK As New fwpDatumBodenprobe With {.DataContext = Me}
+            Return DatumOK.ShowDialog <> False
+        End Function
 
         Private bDatum As Boolean
 
@@ -176,57 +183,7 @@ Namespace Bodenproben
                 ' Verarbeiten then guarantees it is set before any row is read.
                 PR.Datum = ProbenDatum.Value
             End If
-            If Me.SpalteP2O5Gehalt > -1 Then
-                PR.P2O5Gehalt = CDbl(Values(SpalteP2O5Gehalt))
-            ElseIf Me.SpaltePGehalt > -1 Then
-                ' Elemental P is converted to P2O5 by the mass ratio. For example, 10 becomes
-                ' 22.914.
-                PR.P2O5Gehalt = CDbl(Values(SpaltePGehalt)) * 2.2914
-            End If
-            If Me.SpaltePKlasse > -1 Then
-                PR.PKlasse = DModell.Stammdaten.PKlasse.GetElement(Values(SpaltePKlasse))
-            Else
-                PR.PKlasse = DModell.Stammdaten.KKlasse.GetElement(Gehaltsklassen(PR.P2O5Gehalt, NährstoffElement.P, PR.Bodenart.Bodenartgruppe))
-            End If
-            If Me.SpalteK2OGehalt > -1 Then
-                PR.K2OGehalt = CDbl(Values(SpalteK2OGehalt))
-            ElseIf Me.SpalteKGehalt > -1 Then
-                PR.K2OGehalt = CDbl(Values(SpalteKGehalt)) * 0.8302
-            End If
-            If Me.SpalteKKlasse > -1 Then
-                PR.KKlasse = DModell.Stammdaten.KKlasse.GetElement(Values(SpalteKKlasse))
-            Else
-                PR.KKlasse = DModell.Stammdaten.KKlasse.GetElement(Gehaltsklassen(PR.K2OGehalt, NährstoffElement.K, PR.Bodenart.Bodenartgruppe))
-            End If
-            If Me.SpalteMgGehalt > -1 Then
-                PR.MgGehalt = CDbl(Values(SpalteMgGehalt))
-            End If
-            If Me.SpalteMgKlasse > -1 Then
-                PR.MgKlasse = DModell.Stammdaten.MgKlasse.GetElement(Values(SpalteMgKlasse))
-            Else
-                PR.MgKlasse = DModell.Stammdaten.KKlasse.GetElement(Gehaltsklassen(PR.MgGehalt, NährstoffElement.Mg, PR.Bodenart.Bodenartgruppe))
-            End If
-            If Me.SpaltepHWert > -1 Then
-                PR.pHWert = CDbl(Values(SpaltepHWert))
-            End If
-
-            If Me.SpalteCaKlasse > -1 Then
-                PR.CaKlasse = DModell.Stammdaten.CaKlasse.GetElement(Values(SpalteCaKlasse))
-            End If
-            If Me.SpalteKalkbedarf > -1 Then
-                PR.KalkBedarf = CInt(Values(SpalteKalkbedarf))
-            End If
-            ' Land use defaults to arable, element 1. When a column exists, any value other than
-            ' "A" or "acker" gives element 2, and that includes an empty cell. Only "acker" is
-            ' compared case-insensitively.
-            PR.NutzTyp = DModell.Stammdaten.NutzTyp.GetElement(1)
-            If Me.SpalteNutztyp > -1 Then
-                If Not (Values(SpalteNutztyp) = "A" Or
-                Values(SpalteNutztyp).ToLower = "acker") Then
-                    PR.NutzTyp = DModell.Stammdaten.NutzTyp.GetElement(2)
-                End If
-            End If
-
+            ' The soil type comes first: the content classes below are derived for its soil group.
             If Me.SpalteBodenart > -1 Then
                 Select Case Values(SpalteBodenart)
                     Case "1", "S"
@@ -295,6 +252,57 @@ Namespace Bodenproben
                         PR.Bodenart = DModell.Stammdaten.Bodenart.GetElement("Mo")
                 End Select
             End If
+            If Me.SpalteP2O5Gehalt > -1 Then
+                PR.P2O5Gehalt = CDbl(Values(SpalteP2O5Gehalt))
+            ElseIf Me.SpaltePGehalt > -1 Then
+                ' Elemental P is converted to P2O5 by the mass ratio. For example, 10 becomes
+                ' 22.914.
+                PR.P2O5Gehalt = CDbl(Values(SpaltePGehalt)) * 2.2914
+            End If
+            If Me.SpaltePKlasse > -1 Then
+                PR.PKlasse = DModell.Stammdaten.PKlasse.GetElement(Values(SpaltePKlasse))
+            Else
+                PR.PKlasse = DModell.Stammdaten.KKlasse.GetElement(Gehaltsklassen(PR.P2O5Gehalt, NährstoffElement.P, PR.Bodenart.Bodenartgruppe))
+            End If
+            If Me.SpalteK2OGehalt > -1 Then
+                PR.K2OGehalt = CDbl(Values(SpalteK2OGehalt))
+            ElseIf Me.SpalteKGehalt > -1 Then
+                PR.K2OGehalt = CDbl(Values(SpalteKGehalt)) * 0.8302
+            End If
+            If Me.SpalteKKlasse > -1 Then
+                PR.KKlasse = DModell.Stammdaten.KKlasse.GetElement(Values(SpalteKKlasse))
+            Else
+                PR.KKlasse = DModell.Stammdaten.KKlasse.GetElement(Gehaltsklassen(PR.K2OGehalt, NährstoffElement.K, PR.Bodenart.Bodenartgruppe))
+            End If
+            If Me.SpalteMgGehalt > -1 Then
+                PR.MgGehalt = CDbl(Values(SpalteMgGehalt))
+            End If
+            If Me.SpalteMgKlasse > -1 Then
+                PR.MgKlasse = DModell.Stammdaten.MgKlasse.GetElement(Values(SpalteMgKlasse))
+            Else
+                PR.MgKlasse = DModell.Stammdaten.KKlasse.GetElement(Gehaltsklassen(PR.MgGehalt, NährstoffElement.Mg, PR.Bodenart.Bodenartgruppe))
+            End If
+            If Me.SpaltepHWert > -1 Then
+                PR.pHWert = CDbl(Values(SpaltepHWert))
+            End If
+
+            If Me.SpalteCaKlasse > -1 Then
+                PR.CaKlasse = DModell.Stammdaten.CaKlasse.GetElement(Values(SpalteCaKlasse))
+            End If
+            If Me.SpalteKalkbedarf > -1 Then
+                PR.KalkBedarf = CInt(Values(SpalteKalkbedarf))
+            End If
+            ' Land use defaults to arable, element 1. When a column exists, any value other than
+            ' "A" or "acker" gives element 2, and that includes an empty cell. Only "acker" is
+            ' compared case-insensitively.
+            PR.NutzTyp = DModell.Stammdaten.NutzTyp.GetElement(1)
+            If Me.SpalteNutztyp > -1 Then
+                If Not (Values(SpalteNutztyp) = "A" Or
+                Values(SpalteNutztyp).ToLower = "acker") Then
+                    PR.NutzTyp = DModell.Stammdaten.NutzTyp.GetElement(2)
+                End If
+            End If
+
             ProbenListe.Add(PR)
 
         End Sub

@@ -48,9 +48,7 @@ Namespace Bodenproben
                     ' Without a date column, the user supplies one date for all samples;
                     ' cancelling the dialog imports nothing.
                     If SpalteDatum = -1 Then
-                        Dim D As New fwpDatumBodenprobe
-                        D.DataContext = Me
-                        If D.ShowDialog = False Then
+                        If DatumErfragen() = False Then
                             Exit Sub
                         Else
                             ProbenDatum = Datum
@@ -218,7 +216,17 @@ Namespace Bodenproben
         Private Sub FiltereSchlaege()
             SchlagListe.Filter = AddressOf SchlagFilt.Fiter
         End Sub
-        Public Property SchlagListe As New System.Windows.Data.ListCollectionView(DModell.Grunddaten.Schlaege.SchlagListe.DataCollection)
+        ' Held as Object so the class loads where WPF is missing; made on first use.
+        Private _SchlagListe As Object
+        Public Property SchlagListe As System.Windows.Data.ListCollectionView
+            Get
+                If _SchlagListe Is Nothing Then _SchlagListe = New System.Windows.Data.ListCollectionView(DModell.Grunddaten.Schlaege.SchlagListe.DataCollection)
+                Return _SchlagListe
+            End Get
+            Set(value As System.Windows.Data.ListCollectionView)
+                _SchlagListe = value
+            End Set
+        End Property
         Public Property AktuellerSchlag As Schlaege.Schlag
 
         Friend Overrides Sub Speichern()

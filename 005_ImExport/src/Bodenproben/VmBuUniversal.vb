@@ -9,7 +9,8 @@ Public Class VmBuUniversal
     Implements IBodenProbenErgebnis
     Implements System.ComponentModel.IDataErrorInfo
 
-    Dim fBUuni As fwpBodenprobeUniversal
+    ' The mapping dialog (fwpBodenprobeUniversal), held as Object so the class loads where WPF is missing.
+    Dim fBUuni As Object
 
 
     Dim BUquery As New List(Of Datenmodel.Datenbank.Query)
@@ -25,8 +26,20 @@ Public Class VmBuUniversal
     ''' data row to ProbenListe.
     ''' </summary>
     Public Function Show() As Boolean Implements IBodenProbenErgebnis.Show
+        If fBUuni Is Nothing Then fBUuni = New fwpBodenprobeUniversal
         fBUuni.DataContext = Me
         If fBUuni.ShowDialog() Then
+            ProbenErstellen()
+            Return True
+        Else
+            Return False
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Builds one new sample per data row from the column mapping into ProbenListe.
+    ''' </summary>
+    Friend Sub ProbenErstellen()
             For i = 0 To Zeilen - 1
                 Dim NProbe As New Datenmodel.GrundDaten.BodenProben.BUWert(DModell.Grunddaten.BodenProben)
                 NProbe.CreateNewId()
@@ -142,11 +155,7 @@ Public Class VmBuUniversal
 
                 ProbenListe.Add(NProbe)
             Next
-            Return True
-        Else
-            Return False
-        End If
-    End Function
+    End Sub
 
     Public Sub Speichern() Implements IBodenProbenErgebnis.Speichern
         For Each probe In ProbenListe
@@ -242,8 +251,6 @@ Public Class VmBuUniversal
         DBListeErstellen()
 
         Anforderungen()
-
-        If fBUuni Is Nothing Then fBUuni = New fwpBodenprobeUniversal
 
 
         ' Reads semicolon-separated fields, honouring quotes, as UTF-7. DateiName must have been

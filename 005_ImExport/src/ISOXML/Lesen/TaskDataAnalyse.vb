@@ -651,7 +651,7 @@ Namespace ISOXML.Lesen
                     LinienGeoData.LinienTyp = lsg.LinienTyp
                     LinienGeoData.GData = sbGeoData.ToString.Trim
                     LinienGeoData.Name = lsg.Name
-                    LinienGeoData.GeoData = gd
+                    LinienGeoData.ParentGeoDataID = gd.Id
                     gd.GeoChilds.Add(LinienGeoData.Id, LinienGeoData)
                 Next
                 For Each pnt In pfdInfo.PNTS
@@ -661,7 +661,7 @@ Namespace ISOXML.Lesen
                     PntGeoData.LinienTyp = pnt.PunktTyp
                     PntGeoData.GData = pnt.Punkt.X.ToString.Replace(",", ".") & "," & pnt.Punkt.Y.ToString.Replace(",", ".")
                     PntGeoData.Name = pnt.Name
-                    PntGeoData.GeoData = gd
+                    PntGeoData.ParentGeoDataID = gd.Id
                     gd.GeoChilds.Add(PntGeoData.Id, PntGeoData)
 
                 Next
