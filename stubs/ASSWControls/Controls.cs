@@ -18,8 +18,18 @@ namespace ASSWControls
 
 namespace ASStudioWPF
 {
-    /// <summary>The data grid of the library.</summary>
-    public class ASSDataGrid : DataGrid { }
+    /// <summary>The data grid of the library; SortMemberPath sorts its rows by that member.</summary>
+    public class ASSDataGrid : DataGrid
+    {
+        public string SortMemberPath { get; set; }
+
+        protected override void OnItemsSourceChanged(System.Collections.IEnumerable oldValue, System.Collections.IEnumerable newValue)
+        {
+            base.OnItemsSourceChanged(oldValue, newValue);
+            if (!string.IsNullOrEmpty(SortMemberPath) && newValue != null)
+                Items.SortDescriptions.Add(new System.ComponentModel.SortDescription(SortMemberPath, System.ComponentModel.ListSortDirection.Ascending));
+        }
+    }
 
     /// <summary>A button bound to a command.</summary>
     public class ASSCommandButton : Button { }
