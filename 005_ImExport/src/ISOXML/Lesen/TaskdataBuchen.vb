@@ -65,7 +65,7 @@ Namespace ISOXML.Lesen
             End If
 
             ' Set to open even when an earlier info for the same path is reused.
-            IsoBuchung.Status = Buchen.IsoXmlBuchungsStatus.offen
+            IsoBuchung.Status = Buchen.IsoXmlBuchungsStatus.VorschlagGebucht
 
             Dim Buchungsliste As New List(Of TSKinfo)
 
@@ -133,7 +133,7 @@ Namespace ISOXML.Lesen
                         Else
                             If TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt.HasValue Then
                                 ZOrdnung.Datum = TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt.Value
-                                ZOrdnung.Dauer = Math.Round((DateDiff(DateInterval.Second, TSKinfo.SchlagMAP.Item(Schlag.Key).BeginnZeitpunkt, TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt) / 3600) / Schlag.Key.Flaeche, 4)
+                                ZOrdnung.Dauer = Math.Round((DateDiff(DateInterval.Second, TSKinfo.SchlagMAP.Item(Schlag.Key).BeginnZeitpunkt, TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt.Value) / 3600) / Schlag.Key.Flaeche, 4)
                             Else
                                 ' Without an end time, no duration is set and the date falls back
                                 ' to the begin, then to the task end.
@@ -197,7 +197,7 @@ Namespace ISOXML.Lesen
                 SBuchung.Taetigkeit = xTSK.MaschinenKombi?.Standardtaetigkeit
                 ' A default activity with area "U" is dropped so the cases below can set one.
                 If SBuchung.Taetigkeit IsNot Nothing AndAlso SBuchung.Taetigkeit.Bereich = "U" Then SBuchung.Taetigkeit = Nothing
-                SBuchung.Bereich = BuchungsBereich.Feldarbeit
+                SBuchung.Bereich = BuchungsBereich.Mechanisch
 
                 BuDetail = Nothing
 
@@ -207,36 +207,36 @@ Namespace ISOXML.Lesen
                 ' fixed activities are set only when no default activity exists.
                 Select Case xTSK.MaschinenKombi?.Einsatzbereich.Id
                     Case 1
-                        SBuchung.Bereich = BuchungsBereich.Feldarbeit
+                        SBuchung.Bereich = BuchungsBereich.Mechanisch
                     Case 2
-                        SBuchung.Bereich = BuchungsBereich.Wegezeit
+                        SBuchung.Bereich = BuchungsBereich.Bestellung
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 8, Nothing).Value)
                         End If
 
                     Case 3
-                        SBuchung.Bereich = BuchungsBereich.Leerzeit
+                        SBuchung.Bereich = BuchungsBereich.Pflanzenschutz
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 41, Nothing).Value)
                         End If
 
                     Case 4
-                        SBuchung.Bereich = BuchungsBereich.Fahrbespannt
+                        SBuchung.Bereich = BuchungsBereich.Mineraldüngung
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 35, Nothing).Value)
                         End If
                     Case 5
-                        SBuchung.Bereich = BuchungsBereich.Rüsten
+                        SBuchung.Bereich = BuchungsBereich.Wirtschaftsdünger
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 30, Nothing).Value)
                         End If
                     Case 6
-                        SBuchung.Bereich = BuchungsBereich.Privatfahrt
+                        SBuchung.Bereich = BuchungsBereich.Wassergabe
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 80, Nothing).Value)
                         End If
                     Case 7
-                        SBuchung.Bereich = BuchungsBereich.Reperaturzeit
+                        SBuchung.Bereich = BuchungsBereich.Ernte
                         If SBuchung.Taetigkeit Is Nothing Then
                             SBuchung.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 200, Nothing).Value)
                         End If
@@ -249,11 +249,11 @@ Namespace ISOXML.Lesen
             SBuchung.IsoXmlBuchungsInfo = IsoBuchung
 
             If BuchungsModus = BuchungsModi.Agrirouter Then
-                SBuchung.Status = BuchungsStatus.CloudRÜBE
+                SBuchung.Status = BuchungsStatus.VorschlagAgriRouter
             ElseIf BuchungsModus = BuchungsModi.TaskdataEinlesen Then
-                SBuchung.Status = BuchungsStatus.offen_VON_ISOBUS
+                SBuchung.Status = BuchungsStatus.VorschlagTaskdata
             Else
-                SBuchung.Status = BuchungsStatus.offen
+                SBuchung.Status = BuchungsStatus.VorschlagTaskdata
             End If
 
             Return SBuchung
