@@ -60,7 +60,7 @@ Public Class WirtschaftsduengerTests
         Dim Vorher = Kategorie.DungInfo
         Kategorie.DungInfo = Kuh("mvgo2").DungInfo
         Try
-            Dim Weide = New WDBerechnen().WeideDungRechnen(New Dictionary(Of String, Double) From {{"mvgo2", 2190}, {"unbekannt", 1000}})
+            Dim Weide = New WDBerechnen().WeideDungRechnen(New DatenVerwaltung.Dictionary(Of String, Double) From {{"mvgo2", 2190}, {"unbekannt", 1000}})
             Assert.Equal(25.0, Weide.Naus, 6)
             Assert.Equal(10.0, Weide.P, 6)
             Assert.Equal(25 * 0.7, Weide.NPflanzlich, 6)
