@@ -1,4 +1,6 @@
 Imports Datenmodel.Buchen
+Imports Datenmodel.GrundDaten.KulturGruppen
+Imports Datenmodel.GrundDaten.Kulturen
 Imports Datenmodel.GrundDaten.MaschinenKombinationen
 Imports Datenmodel.GrundDaten.Mitarbeitende
 Imports Datenmodel.Stammdaten
@@ -95,5 +97,24 @@ Public Class BuchungsdialogFilterTests
         Assert.False(Obst.Filter(New BBCHCodes.BBCHcode(150031, 31, 150, "Stadium 31")))
         Assert.True(Obst.Filter(New BBCHCodes.BBCHcode(150000, 0, 150, "Stadium 0")))
         Assert.True(Obst.Filter(New BBCHCodes.BBCHcode(150065, 65, 150, "Stadium 65")))
+    End Sub
+
+    Private Shared Function Kultur(Kategorie As String, Optional Container As Boolean = False) As Kultur
+        Dim Gruppe As New KulturGruppe(Nothing) With {.KulturKategorie = New KulturKategorien.KulturKategorie(1, Kategorie, Kategorie)}
+        Return New Kultur(Nothing) With {.Kulturgruppe = Gruppe, .IstContainer = Container}
+    End Function
+
+    ''' <summary>
+    ''' A new planting (set) offers the shown vegetable crops (category G) that are not containers.
+    ''' </summary>
+    <Fact>
+    Public Sub NeuerSatzBietetGemuesekulturenOhneContainer()
+        Dim Filter As New VmNeuerSatz.KulturFilter
+        Assert.True(Filter.Filter(Kultur("G")))
+        Assert.False(Filter.Filter(Kultur("A")))
+        Assert.False(Filter.Filter(Kultur("G", Container:=True)))
+        Dim Verborgen = Kultur("G")
+        Verborgen.geloescht = True
+        Assert.False(Filter.Filter(Verborgen))
     End Sub
 End Class
