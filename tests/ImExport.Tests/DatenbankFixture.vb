@@ -1,0 +1,87 @@
+Imports MySql.Data.MySqlClient
+
+' The jobs read and write the shared data model (Daten.Instance), so the tests run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Opens one farm database on the local MariaDB the way the program does after the login
+''' (Daten.createInstance, the login's configuration, Daten.Init on a new, empty database), with a
+''' farm and the current year chosen. Daten is one instance per process, so all tests share it.
+''' </summary>
+Public Class DatenbankFixture
+    Implements IDisposable
+
+    ' Test account of .ci/db.sql; the schema name follows from the farm number (DB<Betrieb>).
+    Public Const Server As String = "localhost"
+    Public Const Benutzer As String = "proflura_test"
+    Public Const Passwort As String = "proflura_test"
+    Public Const Betrieb As Integer = 2005001
+
+    Public ReadOnly Daten As Daten
+    Private ReadOnly ProgrammServer As ProgrammServer
+
+    Public Sub New()
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("de-DE")
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        ProgrammServer = New ProgrammServer("{""Name"":""Testhof"",""Ort"":""Musterdorf""}")
+        Stuff.Http.ServerUrl = ProgrammServer.Url
+
+        Ausfuehren($"DROP DATABASE IF EXISTS DB{Betrieb}; CREATE DATABASE DB{Betrieb};")
+
+        Daten = Daten.createInstance(False, 0)
+        Daten.BetriebsId = Betrieb
+        Daten.ProgrammConfig = New DorreTecConfiguration With {
+            .Betrieb = Betrieb, .DBServerPfad = Server, .DBServerUser = Benutzer, .DBServerPWD = Passwort,
+            .DatenAppBestand = DatenPfade.ProFluraServer, .DatenRestBestand = DatenPfade.ProFluraServer,
+            .DatenAppNeu = DatenPfade.ProFluraServer, .DatenRestNeu = DatenPfade.ProFluraServer,
+            .DatenBankStandort = DatenBankStandorte.NeuNichtAngelegt}
+        If Not Daten.Init(Function(x) True, Betrieb).Result Then Throw New InvalidOperationException("Daten.Init failed")
+        Daten.DiensteStoppen()
+        Daten.AktuellesJahr = Now.Year
+        Daten.AktuellerBetrieb = Daten.Grunddaten.Betriebe.BetriebsListe.Values.First
+    End Sub
+
+    ''' <summary>SQL on the test server, outside the program (test set-up and read-back).</summary>
+    Public Shared Sub Ausfuehren(sql As String, Optional db As String = Nothing)
+        Using c As New MySqlConnection($"server={Server};uid={Benutzer};pwd={Passwort};" & If(db Is Nothing, "", $"database={db};"))
+            c.Open()
+            Using cmd As New MySqlCommand(sql, c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>One value read through the program's own query path.</summary>
+    Public Function Wert(sql As String) As Object
+        Dim dt = Daten.Query(New Datenbank.Query(sql, Datenbank.DatenbankArt.Mysql))
+        If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
+        Return dt.Rows(0)(0)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ProgrammServer.Dispose()
+    End Sub
+End Class
+
+''' <summary>
+''' Base of the tests on the farm database: the program's German number and date format.
+''' </summary>
+<Collection("MariaDB")>
+Public MustInherit Class DatenbankTest
+    Protected ReadOnly f As DatenbankFixture
+
+    Protected Sub New(fixture As DatenbankFixture)
+        f = fixture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+    End Sub
+
+    Protected Shared Function Datei(name As String) As String
+        Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Daten", name)
+    End Function
+End Class
+
+<CollectionDefinition("MariaDB")>
+Public Class DatenbankSammlung
+    Implements ICollectionFixture(Of DatenbankFixture)
+End Class
