@@ -52,6 +52,20 @@ Public Class DatenbankFixture
         End Using
     End Sub
 
+    ''' <summary>A field of the current farm, saved as the program saves its records.</summary>
+    Public Function NeuerSchlag(name As String, nr As Integer, Optional jahr As Integer = 0, Optional kulturNr As Integer = 116) As GrundDaten.Schlaege.Schlag
+        Dim s As New GrundDaten.Schlaege.Schlag(Daten.Grunddaten.Schlaege)
+        s.CreateNewId()
+        s.Name = name
+        s.SchlagNr = nr
+        s.Flaeche = 2.5
+        s.Erntejahr = If(jahr = 0, Now.Year, jahr)
+        s.Hauptkultur = Daten.Grunddaten.Kulturen(Stuff.KeyFunktionen.GetUUIDfromValue(Stuff.KeyFunktionen.UUIDArt.Kultur, kulturNr).Value)
+        s.Betrieb = Daten.AktuellerBetrieb
+        Daten.Query(s.Speichern(False, True), True)
+        Return s
+    End Function
+
     ''' <summary>One value read through the program's own query path.</summary>
     Public Function Wert(sql As String) As Object
         Dim dt = Daten.Query(New Datenbank.Query(sql, Datenbank.DatenbankArt.Mysql))
