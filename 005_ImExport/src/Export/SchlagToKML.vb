@@ -9,6 +9,28 @@ Namespace Export
 Public Class SchlagToKML
     Public Sub KMLData(Liste As List(Of Datenmodel.Buchen.BuchungsZuordnung))
         Try
+            Dim kml = KMLText(Liste)
+            ' If no field was exported, the user gets a notice and no file is written.
+            If kml Is Nothing Then
+                MsgBox("Es wurden keine Schläge bzw. keine Schläge mit Geometriedaten gewählt!", MsgBoxStyle.Information, "DorreTec")
+            Else
+
+                Dim d As New SaveFileDialog()
+                d.Filter = "*.kml|*.kml"
+                If d.ShowDialog() = DialogResult.OK Then
+                    File.WriteAllText(d.FileName, kml)
+                End If
+            End If
+        Catch ex As Exception
+            ' Errors go to the error window instead of reaching the caller.
+            Datenmodel.Print.FehlerWindow(ex, "ImExport -> SchlagToKML -> KMLdata", 83, False, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The KML document of the fields that have a geometry; Nothing when none has one.
+    ''' </summary>
+    Friend Function KMLText(Liste As List(Of Datenmodel.Buchen.BuchungsZuordnung)) As String
             Dim builder = New StringBuilder()
             Dim lBuche As Boolean
             Dim akt As Integer
@@ -67,21 +89,8 @@ Public Class SchlagToKML
             Next
             builder.Append("</Folder></Document></kml>")
 
-            ' If no field was exported, the user gets a notice and no file is written.
-            If akt = 0 Then
-                MsgBox("Es wurden keine Schläge bzw. keine Schläge mit Geometriedaten gewählt!", MsgBoxStyle.Information, "DorreTec")
-            Else
-
-                Dim d As New SaveFileDialog()
-                d.Filter = "*.kml|*.kml"
-                If d.ShowDialog() = DialogResult.OK Then
-                    File.WriteAllText(d.FileName, builder.ToString())
-                End If
-            End If
-        Catch ex As Exception
-            ' Errors go to the error window instead of reaching the caller.
-            Datenmodel.Print.FehlerWindow(ex, "ImExport -> SchlagToKML -> KMLdata", 83, False, Nothing)
-        End Try
-    End Sub
+            If akt = 0 Then Return Nothing
+            Return builder.ToString()
+    End Function
 End Class
 End Namespace

@@ -667,7 +667,7 @@ Public Class InvekosReader
     ''' Datei is ByRef because a ".nn.shp" file is copied to the temp folder and the caller's path
     ''' is replaced with the copy.
     ''' </summary>
-    Private Function DateiErkennen(ByRef Datei As String) As ShapeTyps
+    Friend Function DateiErkennen(ByRef Datei As String) As ShapeTyps
         Dim Ext = IO.Path.GetExtension(Datei).ToLower
 
 
