@@ -22,10 +22,19 @@ Namespace Valnonia
         Public FilesToDelete As List(Of String)
         Private RootFolder As String
 
+        ''' <summary>
+        ''' The lab's SFTP server and login, from the app settings ValnoniaSftpHost, ValnoniaSftpPort,
+        ''' ValnoniaSftpUser and ValnoniaSftpPassword, else the values given here.
+        ''' </summary>
+        Public Shared Property Host As String = If(System.Configuration.ConfigurationManager.AppSettings("ValnoniaSftpHost"), "sftp.example")
+        Public Shared Property Port As Integer = CInt(If(System.Configuration.ConfigurationManager.AppSettings("ValnoniaSftpPort"), "22"))
+        Public Shared Property Benutzer As String = If(System.Configuration.ConfigurationManager.AppSettings("ValnoniaSftpUser"), "SFTP_USER")
+        Public Shared Property Passwort As String = If(System.Configuration.ConfigurationManager.AppSettings("ValnoniaSftpPassword"), "SFTP_PASSWORD")
+
         Public Function DateienLesen() As Dictionary(Of String, MemoryStream)
             Dim Liste = New Dictionary(Of String, MemoryStream)
             Try
-                Using Client = New SftpClient("sftp.example", "SFTP_USER", "SFTP_PASSWORD")
+                Using Client = New SftpClient(Host, Port, Benutzer, Passwort)
                     Client.Connect()
                     RootFolder = GetFolderName()
                     CheckFolder(Client, RootFolder)
@@ -61,7 +70,7 @@ Namespace Valnonia
 
         Public Sub DateienSenden(Daten As Dictionary(Of String, String))
             Try
-                Using Client = New SftpClient("sftp.example", "SFTP_USER", "SFTP_PASSWORD")
+                Using Client = New SftpClient(Host, Port, Benutzer, Passwort)
                     Client.Connect()
                     RootFolder = GetFolderName()
                     CheckFolder(Client, RootFolder)
@@ -97,7 +106,7 @@ Namespace Valnonia
                 Return
             End If
             Try
-                Using Client = New SftpClient("sftp.example", "SFTP_USER", "SFTP_PASSWORD")
+                Using Client = New SftpClient(Host, Port, Benutzer, Passwort)
                     Client.Connect()
                     RootFolder = GetFolderName()
                     CheckFolder(Client, RootFolder)
@@ -120,7 +129,7 @@ Namespace Valnonia
 
         Public Sub DeleteFiles()
             Try
-                Using Client = New SftpClient("sftp.example", "SFTP_USER", "SFTP_PASSWORD")
+                Using Client = New SftpClient(Host, Port, Benutzer, Passwort)
                     Client.Connect()
                     RootFolder = GetFolderName()
                     CheckFolder(Client, RootFolder)

@@ -146,10 +146,10 @@ Namespace Valnonia.Ergebnis
                         Pro.CreateNewId()
                     End If
                     Pro.Datum = PD
-                    ' Acute accents become apostrophes. The apostrophe is kept only for "l'S" and
-                    ' removed from every other soil type.
-                    Dim ba = Erg.PK.Bodenart030cm.Replace("´", "'")
-                    If ba <> "l'S" Then ba = ba.Replace("'", "")
+                    ' Acute accents become the master data's backtick. It is kept only for "l`S"
+                    ' and removed from every other soil type.
+                    Dim ba = Erg.PK.Bodenart030cm.Replace("´", "`")
+                    If ba <> "l`S" Then ba = ba.Replace("`", "")
                     Pro.Bodenart = DModell.Stammdaten.Bodenart.GetElement(ba)
                     Pro.ProbenNr = Erg.PK.AnalyseNrPK
                     If slg Is Nothing Then

@@ -1,0 +1,51 @@
+Imports ImExport.Valnonia.Ergebnis
+
+''' <summary>
+''' Lab results as JSON with their PDFs: the soil sample and the Nmin booking of the ordered field,
+''' with the documents logged.
+''' </summary>
+Public Class ValnoniaTests
+    Inherits DatenbankTest
+
+    Public Sub New(fixture As DatenbankFixture)
+        MyBase.New(fixture)
+    End Sub
+
+    Private Shared Function Ergebnis(auftrag As String, nr As String, datum As String) As String
+        Return "{""Version"":""1"",""Kopf"":{""AuftragsNr"":""" & auftrag & """}," &
+            """Nmin"":{""AnalyseNrNmin"":""N" & nr & """,""ProbeDatum"":""" & datum & """,""AnalyseDatumNmin"":""" & datum & """}," &
+            """PK"":{""AnalyseNrPK"":""PK" & nr & """,""ProbeDatum"":""" & datum & """,""Bodenart0-30cm"":""l´S""," &
+            """Boden"":[{""PH_Wert"":6.1,""PH_Klasse"":""C"",""P_Wert"":18,""P_Klasse"":""C"",""K_Wert"":11,""K_Klasse"":""B"",""MG_Wert"":6,""MG_Klasse"":""C""}]}," &
+            """Elemente"":[{""Element"":""Nmin"",""0-30cm"":30,""30-60cm"":20},{""Element"":""Humus"",""0-30cm"":2.4}]}"
+    End Function
+
+    <Fact>
+    Public Sub Ergebnis_mit_PDFs_als_Bodenprobe_und_Nmin_des_Auftragsschlags_gebucht()
+        Dim j = Now.Year
+        Dim schlag = f.NeuerSchlag("Kirchweg", 51)
+        Dim ordner = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "valnonia_" & Guid.NewGuid.ToString("N"))).FullName
+        Dim leser As New BOLAPeinlesen With {.FilePath = ordner}
+        For Each dname In {"A51.json", "A51_PK.pdf", "A51_Nmin.pdf", "A52.json"}
+            ' The lab writes ISO-8859-1.
+            IO.File.WriteAllText(IO.Path.Combine(ordner, dname), If(dname = "A52.json", Ergebnis($"{j}0314-77-0-0", "52", $"14.03.{j}"), If(dname.EndsWith(".json"), Ergebnis($"{j}0314-51-0-0", "51", $"14.03.{j}"), "%PDF")), Text.Encoding.GetEncoding("ISO-8859-1"))
+            leser.FileList.Add(dname)
+        Next
+
+        Dim erledigt = leser.ReadProbe(IO.Path.Combine(ordner, "A51.json"))
+        Assert.Contains("A51_PK.pdf", erledigt)
+        Assert.Contains("A51_Nmin.pdf", erledigt)
+        ' A result without its PDFs (and of an unknown field) stores nothing.
+        leser.ReadProbe(IO.Path.Combine(ordner, "A52.json"))
+        leser.Speichern()
+
+        Dim probeId = f.Wert("SELECT Id FROM bodenproben WHERE ProbenNr='PK51'")
+        Assert.Equal("BU Kirchweg", f.Wert($"SELECT Name FROM bodenproben WHERE Id='{probeId}'"))
+        Assert.Equal("l`S", f.Wert($"SELECT Bodenart FROM bodenproben WHERE Id='{probeId}'"))
+        Assert.Equal(2.4, CDbl(f.Wert($"SELECT Humus FROM bodenproben WHERE Id='{probeId}'")))
+        Assert.Equal(schlag.Id.ToString, f.Wert($"SELECT Schlag FROM buzuordnung WHERE Probe='{probeId}'").ToString)
+        Assert.Equal("A51_Nmin.pdf", f.Wert("SELECT FileName FROM nmindetail WHERE N0030=30 AND N3060=20 AND Tiefe=60"))
+        Assert.Equal(schlag.Id.ToString, f.Wert($"SELECT z.Schlag FROM buchungszuordnung z JOIN nmindetail n ON n.Sammelbuchung=z.Sammelbuchung WHERE n.FileName='A51_Nmin.pdf'").ToString)
+        Assert.Equal(2L, CLng(f.Wert("SELECT COUNT(*) FROM kommunikationslog WHERE Datei LIKE 'A51%'")))
+        Assert.Null(f.Wert("SELECT Id FROM bodenproben WHERE ProbenNr='PK52'"))
+    End Sub
+End Class
