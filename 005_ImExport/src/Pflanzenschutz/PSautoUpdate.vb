@@ -212,7 +212,7 @@ Namespace Pflanzenschutz
                         psmNEU.CuGehalt = DModell.KupferGehalte.KupferMittel(psmNEU.Id).Reinkupfer
                     End If
 
-                    querys.AddRange(psmNEU.Speichern(, True))
+                    querys.AddRange(psmNEU.Speichern(False, True))
                 Next
             End If
             Debug.WriteLine($"Daten aufberiten für {i} PSMittel -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
@@ -246,7 +246,7 @@ Namespace Pflanzenschutz
                     ' product's list. A new indication has nothing to remove.
                     Indi.PSmittel.Indikationen.Remove(Indi.PSmittel.Indikationen.FirstOrDefault(Function(X) X.Id = Indi.Id))
                     Indi.PSmittel.Indikationen.Add(Indi)
-                    querys.AddRange(Indi.Speichern(, True))
+                    querys.AddRange(Indi.Speichern(False, True))
                     IdListe.Add(Indi.Id.ToString)
                 Next
 
@@ -283,7 +283,7 @@ Namespace Pflanzenschutz
                     End If
                     Gehalt.PSMittel.WirkstoffListe.Remove(Gehalt.PSMittel.WirkstoffListe.FirstOrDefault(Function(w) w.Id = Gehalt.Id))
                     Gehalt.PSMittel.WirkstoffListe.Add(Gehalt)
-                    querys.AddRange(Gehalt.Speichern(, True))
+                    querys.AddRange(Gehalt.Speichern(False, True))
                 Next
             End If
             Debug.WriteLine($"Daten aufberiten für {dtPS.Rows.Count} Wirkstoffgehalte -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
@@ -475,7 +475,7 @@ Namespace Pflanzenschutz
                         Auflage.PSIndikation.Auflagen.Add(Auflage)
                     End If
 
-                    querys.AddRange(Auflage.Speichern(, True))
+                    querys.AddRange(Auflage.Speichern(False, True))
                 Next
                 GesamtAuflagen += dt.Rows.Count
 
@@ -503,7 +503,7 @@ Namespace Pflanzenschutz
                     KulturZO.Indikation.KulturListe.Remove(KulturZO.Indikation.KulturListe.FirstOrDefault(Function(x) x.Id = KulturZO.Id))
                     KulturZO.Indikation.KulturListe.Add(KulturZO)
 
-                    querys.AddRange(KulturZO.Speichern(, True))
+                    querys.AddRange(KulturZO.Speichern(False, True))
                 Next
 
                 GesamtKZO += dt.Rows.Count
@@ -576,7 +576,7 @@ Namespace Pflanzenschutz
                         Else
                             pswirk.Insert = True
                         End If
-                        querysw.AddRange(pswirk.Speichern(, True))
+                        querysw.AddRange(pswirk.Speichern(False, True))
                     Next
                 End If
 
@@ -615,7 +615,7 @@ Namespace Pflanzenschutz
 
                     Gehalt.Wirkstoff = DModell.Grunddaten.PSWirkstoffe.GetElement(KVP.Value)
 
-                    querys.AddRange(Gehalt.Speichern(, True))
+                    querys.AddRange(Gehalt.Speichern(False, True))
 
                 Next
 
