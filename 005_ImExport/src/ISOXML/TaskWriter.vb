@@ -16,7 +16,7 @@ Namespace ISOXML
         Dim ZielVerzeichnis As String
         Dim NurKonturen As Boolean
 
-        Private Function GetPath() As String
+        Protected Overridable Function GetPath() As String
 
             Dim FBrowse As Windows.Forms.FolderBrowserDialog = New Windows.Forms.FolderBrowserDialog
 
@@ -72,9 +72,7 @@ Namespace ISOXML
             ' method runs again with that choice.
             If Terminal Is Nothing Then
 
-                Dim TW As TerminalWahl = New TerminalWahl
-
-                Dim T = TW.GeräteWahl
+                Dim T = TerminalWaehlen()
                 If T Is Nothing Then Return False
 
                 Return AuftragSchreiben(T)
@@ -181,6 +179,14 @@ Namespace ISOXML
 
         End Function
 
+
+        ''' <summary>
+        ''' Lets the user pick the terminal; Nothing when cancelled.
+        ''' </summary>
+        Private Function TerminalWaehlen() As GrundDaten.Terminals.Terminal
+            Dim TW As TerminalWahl = New TerminalWahl
+            Return TW.GeräteWahl
+        End Function
 
         Public Sub WriteLinkList(WertListe As Dictionary(Of String, String))
 
