@@ -9,7 +9,7 @@ Imports Datenmodel.GrundDaten.Kulturen
 Namespace ExportExcel
 	Class Anbauplanung
 		Inherits ViewModelMaster
-		Public Sub New(ByVal xWS As Object, Schlagview As ListCollectionView)
+		Public Sub New(ByVal xWS As Object, Schlagview As Object) ' a ListCollectionView of the fields
 
 			xWS.range("Name").Value = DModell.AktuellerBetrieb.Name
 			xWS.range("UNummer").Value = DModell.AktuellerBetrieb.BetriebsNummer

@@ -107,7 +107,7 @@ Public Class ExportToExcel
                     If _WTagebuch.BWeid.Count = 0 Then
                         MsgBox("Keine Beweidung dokumnetiert", 0 + 64, "ProFlura")
                     Else
-                        _WTagebuch.SetWorkBook(OpenExcel("WeideTagebuch").Sheets("Beweidung"))
+                        _WTagebuch.SetWorkBook(OpenExcel("WeideTagebuch.xls").Sheets("Beweidung"))
                     End If
 
                 Case ExportModus.SchlagBilanz
@@ -153,16 +153,7 @@ Public Class ExportToExcel
                                                       Zeitraum,
                                                       Para1, Para2, Datenobjekt)
                 Case ExportModus.PachtVertrag
-                    ' Without a data object the lease dialog decides. If it is cancelled, no
-                    ' workbook is opened.
-                    If Datenobjekt Is Nothing Then
-                        Dim PV As New vmPachtvertrag
-                        If PV.ShowPachtvertrag Then
-                            Dim PA As New PachtVertrag(OpenExcel("Landpachtvertrag.xls").Sheets("Landpachtvertrag"), PV)
-                        End If
-                    Else
-                        Dim PA As New PachtVertrag(OpenExcel("Landpachtvertrag.xls").Sheets("Landpachtvertrag"), Datenobjekt)
-                    End If
+                    PachtvertragAusgeben(Datenobjekt)
 
                 Case ExportModus.ObstAnbau
                     Dim obst As New ObstAnbau(OpenExcel("Obstanbau.xls").Sheets("Obstanbau"))
@@ -270,6 +261,21 @@ Public Class ExportToExcel
         ' The return value is the mode number, not a row count.
         Return CInt(Modus)
     End Function
+
+    ''' <summary>
+    ''' The lease contract. Without a data object the lease dialog decides; if it is cancelled, no
+    ''' workbook is opened.
+    ''' </summary>
+    Private Sub PachtvertragAusgeben(Datenobjekt As Object)
+        If Datenobjekt Is Nothing Then
+            Dim PV As New vmPachtvertrag
+            If PV.ShowPachtvertrag Then
+                Dim PA As New PachtVertrag(OpenExcel("Landpachtvertrag.xls").Sheets("Landpachtvertrag"), PV)
+            End If
+        Else
+            Dim PA As New PachtVertrag(OpenExcel("Landpachtvertrag.xls").Sheets("Landpachtvertrag"), Datenobjekt)
+        End If
+    End Sub
 
     Private Function OpenExcel(Datei As String) As Object
         ' Every call starts a separate Excel instance.
