@@ -1,6 +1,6 @@
 namespace BraroRel.Ansichten
 {
-    class BuchnungsFilter
+    public class BuchnungsFilter
     {
         /// <summary>
         /// Only booked entries are shown by default.

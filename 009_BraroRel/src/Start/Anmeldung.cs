@@ -8,13 +8,13 @@ namespace BraroRel.Start;
 /// The licence decision of the start without its views: the login goes to the server, and an
 /// accepted configuration sets the program status of the data model.
 /// </summary>
-internal static class Anmeldung
+public static class Anmeldung
 {
     /// <summary>
     /// Returns null when the server sent a configuration; else the server's answer with its error
     /// id, and the data model is left as it was.
     /// </summary>
-    internal static HttpResult Anmelden(Daten DModel, Datenmodel.Dictionary<string, string> Data, bool autologin)
+    public static HttpResult Anmelden(Daten DModel, Datenmodel.Dictionary<string, string> Data, bool autologin)
     {
         var result = Datenmodel.Stuff.Http.getAuthentication(Data);
         //oberes Result wird immer gebraucht, wenn es null ist, dann liefert unteres HTTPResturnwert mit Error Code. 
@@ -25,7 +25,7 @@ internal static class Anmeldung
         return null;
     }
 
-    internal static void Uebernehmen(Daten DModel, DorreTecConfiguration _erg, Datenmodel.Dictionary<string, string> Data, bool autologin)
+    public static void Uebernehmen(Daten DModel, DorreTecConfiguration _erg, Datenmodel.Dictionary<string, string> Data, bool autologin)
     {
         // Only the three credential entries are copied into LoginDaten, so Umziehen can
         // repeat the same login after the move.

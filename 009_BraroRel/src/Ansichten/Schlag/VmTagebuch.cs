@@ -17,7 +17,7 @@ using static Datenmodel.GrundDaten.Maschinen;
 
 namespace BraroRel.Ansichten.Schlag
 {
-    class VmTagebuch: ViewModelMaster
+    public class VmTagebuch: ViewModelMaster
     {
         VmSchlagMain Parent;
 
@@ -163,7 +163,7 @@ namespace BraroRel.Ansichten.Schlag
                 panel.Children.Add(ucMapControl);
             }
         }
-        internal class TagebuchFilter
+        public class TagebuchFilter
         {
             private const int ErsterAutoDokStatus = 3;
             private const int LetzterAutoDokStatus = 9;
