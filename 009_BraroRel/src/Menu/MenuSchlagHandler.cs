@@ -356,6 +356,13 @@ namespace BraroRel.Menu
                 case SubMenuEvents.BiogasSimulator:
                     new DatenVerwaltung.Biogas.vmGaerrestsimulation { Jahr = jahr, Betrieb = parent.AktuellerBetrieb }.ShowSimulation();
                     break;
+                case SubMenuEvents.LagerVerwaltung:
+                    new DatenVerwaltung.LagerVerwaltung.VmLagerEdit().Show();
+                    break;
+                case SubMenuEvents.SmartFarmUnited:
+                    Anzeigen(new ImExport.TorveTra.SmartSpryVerwaltung().GetControl());
+                    HeaderText = "FarmUnited";
+                    break;
                 case SubMenuEvents.LagerKulturen:
                     Anzeigen(new DatenVerwaltung.ucKulturGruppeLagerung());
                     HeaderText = "Lagerkulturen";
