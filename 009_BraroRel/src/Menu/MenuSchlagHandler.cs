@@ -214,6 +214,7 @@ namespace BraroRel.Menu
                     flurstuecke.ShowPachtvertrag += () => OnSubMenuEvent(SubMenuEvents.FsPachtvertraege);
                     flurstuecke.PrintPachtVertrag += vertrag => parent.MenuAusgabeHandler.OnMenuEvent(AusgabeEvents.AusgabePachtvertrag, null, vertrag);
                     Zeigen(flurstuecke, "Flurstücke", e);
+                    flurstuecke.AnzeigeModus = e == SubMenuEvents.FsEigentuemer ? DatenVerwaltung.Anzeigemodi.Eigentümer : e == SubMenuEvents.FsGemarkungen ? DatenVerwaltung.Anzeigemodi.Gemarkungen : DatenVerwaltung.Anzeigemodi.Flurstücke;
                     break;
                 case SubMenuEvents.FsPachtvertraege:
                     var pacht = new ImExport.ExportExcel.vmPachtvertrag();
@@ -224,7 +225,10 @@ namespace BraroRel.Menu
                 case SubMenuEvents.TechnikKombis:
                 case SubMenuEvents.TechnikISOxml:
                 case SubMenuEvents.TechnikIsoSolo:
-                    Zeigen(new DatenVerwaltung.MaschinenVerwaltung.MaschinenVW(), "Maschinen", e);
+                    var maschinen = new DatenVerwaltung.MaschinenVerwaltung.MaschinenVW();
+                    Zeigen(maschinen, "Maschinen", e);
+                    maschinen.VerwaltungsModus = e == SubMenuEvents.TechnikKombis ? DatenVerwaltung.MaschinenModus.Kombinationen : e == SubMenuEvents.TechnikISOxml ? DatenVerwaltung.MaschinenModus.ISOxmlMaschinen
+                        : e == SubMenuEvents.TechnikIsoSolo ? DatenVerwaltung.MaschinenModus.SoloMaschinen : DatenVerwaltung.MaschinenModus.Maschinen;
                     break;
                 case SubMenuEvents.TechnikDevice:
                     Zeigen(new DatenVerwaltung.AutoDoku.VmTrackingGeraete(), "Geräte", e);
@@ -265,8 +269,12 @@ namespace BraroRel.Menu
                 case SubMenuEvents.StammdatenBodenuntersuchung:
                 case SubMenuEvents.BuProben:
                 case SubMenuEvents.BuZuordnen:
+                    var boden = new DatenVerwaltung.Boden.vmBodenuntersuchung { Jahr = jahr };
+                    Zeigen(boden, "Bodenuntersuchung", e);
+                    boden.VerwaltungsModus = e == SubMenuEvents.BuZuordnen ? DatenVerwaltung.BodenprobenModus.Zuordnen : DatenVerwaltung.BodenprobenModus.Erfassen;
+                    break;
                 case SubMenuEvents.BuGehaltsklassen:
-                    Zeigen(new DatenVerwaltung.Boden.vmBodenuntersuchung { Jahr = jahr }, "Bodenuntersuchung", e);
+                    new DatenVerwaltung.Boden.vmBuStufen().ShowBUStufen();
                     break;
                 case SubMenuEvents.BuMAP:
                     Zeigen(new DatenVerwaltung.Boden.VmProbenViewer(), "Probenkarte", e);
@@ -422,7 +430,8 @@ namespace BraroRel.Menu
         private bool ModulGeladen(AnzeigeModi modus)
         {
             bool geladen = parent.AnzeigeModus == modus && (modus != AnzeigeModi.Schlagkarte || parent.VmSchlag != null)
-                && (modus != AnzeigeModi.Lagerverwaltung || parent.VmLager != null) && (modus != AnzeigeModi.BiogasAnlage || parent.VmBiogas != null);
+                && (modus != AnzeigeModi.Lagerverwaltung || parent.VmLager != null) && (modus != AnzeigeModi.BiogasAnlage || parent.VmBiogas != null)
+                && parent.MainWindow?.panContent.Children.OfType<ucMandantenContainer>().Any() != true;
             if (geladen) return true;
             MenuEvents gewuenscht = AktuellesEvent;
             parent.AnzeigeModus = modus;
