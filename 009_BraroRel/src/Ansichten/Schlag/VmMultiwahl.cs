@@ -15,7 +15,7 @@ using MapViewer;
 namespace BraroRel.Ansichten.Schlag;
 
 
-internal class VmMultiwahl : ViewModelMaster {
+public class VmMultiwahl : ViewModelMaster {
     public VmSchlagMain Parent { get; set; }
     private int lastId = 0;
 

@@ -62,6 +62,9 @@ namespace BraroRel.Ansichten.Schlag
 
         internal VmSchlagFilterValues FilterWerte { get; }
 
+        /// <summary>The filter values the field list is filtered by (filter popup).</summary>
+        public SchlagFilterWerte ExtendedSchlagFilter => sb.ExtendedSchlagFilter;
+
         internal SchlagContextMenu SchlagContextMenu { get; }
 
         internal MenuCommandsSchlag MenuCommands { get; }
@@ -132,6 +135,9 @@ namespace BraroRel.Ansichten.Schlag
             set => sb.Jahreskommentar = value;
         }
 
+        /// <summary>Documents of the field (ucDokumente).</summary>
+        public VmDokumente Dokumente => sb.Dokumente;
+
         public string DauerKommentar
         {
             get => sb.DauerKommentar;
@@ -167,9 +173,10 @@ namespace BraroRel.Ansichten.Schlag
         {
             sb.OnFilterChanged();
             // With all farms (multi-farm licence) the list shows the year's fields of every
-            // farm chosen in the filter.
+            // farm chosen in the filter; in demo mode still only the demo fields.
+            bool demo = DModell.ProgrammStatus == Datenmodel.ProgrammStatusValues.DemoModus || DModell.ProgrammStatus == Datenmodel.ProgrammStatusValues.TrialOverTime;
             if (FilterWerte.ZeigeBetriebe)
-                SchlagView.Filter = o => o is Schlag s && s.Id != Guid.Empty && s.Anzeigen && s.Erntejahr == AktuellesJahr && FilterWerte.AktuelleBetriebe.Contains(s.Betrieb);
+                SchlagView.Filter = o => o is Schlag s && s.Id != Guid.Empty && s.Anzeigen && s.Erntejahr == AktuellesJahr && FilterWerte.AktuelleBetriebe.Contains(s.Betrieb) && (!demo || s.DemoSchlag);
             FlaechenAuswerten();
         }
 
@@ -209,7 +216,7 @@ namespace BraroRel.Ansichten.Schlag
         /// Created when fields are selected; the field list sets it to null when one or none is
         /// selected.
         /// </summary>
-        internal VmMultiwahl Multiwahl
+        public VmMultiwahl Multiwahl
         {
             get => multiwahl ??= new VmMultiwahl(this);
             set
@@ -369,9 +376,9 @@ namespace BraroRel.Ansichten.Schlag
 
         #region Tagebuch und Zeitstrahl
 
-        internal VmTagebuch TageBuch => tagebuch ??= new VmTagebuch(this);
+        public VmTagebuch TageBuch => tagebuch ??= new VmTagebuch(this);
 
-        internal VmTimeline Timeline
+        public VmTimeline Timeline
         {
             get
             {

@@ -44,10 +44,13 @@ namespace BraroRel.Ansichten.Schlag
             VmSchlagMain model = DataContext as VmSchlagMain;
             if (model != null) model.OnBuchungDelete((Guid)e.Parameter);
         }
+        /// <summary>
+        /// The track is drawn on the diary's own map.
+        /// </summary>
         private void OnShowTrack(object sender, ExecutedRoutedEventArgs e)
         {
             VmSchlagMain model = DataContext as VmSchlagMain;
-            if (model != null) model.OnBuchungSpur((Guid)e.Parameter);
+            if (model != null) model.TageBuch.OnBuchungSpur((Guid)e.Parameter);
         }
     }
 }

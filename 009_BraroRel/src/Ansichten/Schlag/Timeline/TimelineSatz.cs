@@ -15,7 +15,7 @@ namespace BraroRel.Ansichten.Schlag.Timeline
     /// View model for one lane of the timeline: one Satz of a Schlag together with that field's
     /// bookings.
     /// </summary>
-    internal class TimelineSatz : ViewModelMaster
+    public class TimelineSatz : ViewModelMaster
     {
         internal TimelineSchlag parent;
 

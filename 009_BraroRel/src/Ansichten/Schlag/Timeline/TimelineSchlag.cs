@@ -7,7 +7,7 @@ using System.Windows.Data;
 
 namespace BraroRel.Ansichten.Schlag.Timeline
 {
-    internal class TimelineSchlag : ViewModelMaster
+    public class TimelineSchlag : ViewModelMaster
     {
         internal VmTimeline parent;
 

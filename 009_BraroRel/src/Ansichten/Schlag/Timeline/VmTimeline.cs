@@ -20,7 +20,7 @@ namespace BraroRel.Ansichten.Schlag.Timeline
     /// View model for the whole timeline: fields, crop list, month header, zoom, scroll position
     /// and today marker.
     /// </summary>
-    internal class VmTimeline : ViewModelMaster
+    public class VmTimeline : ViewModelMaster
     {
         internal VmSchlagMain parent;
 
