@@ -180,6 +180,9 @@ namespace BraroRel.Ansichten.Schlag
             FlaechenAuswerten();
         }
 
+        /// <summary>Count and area of the listed fields, first and further uses (ucAuswahlInfo).</summary>
+        public AuswahlInfoS AuswahlInfo => sb.AuswahlInfo;
+
         /// <summary>[0] first uses, [1] further uses of the listed fields, [2] the multi-selection.</summary>
         internal FlaechenWert[] FlaechenInfo { get; } = { new FlaechenWert(), new FlaechenWert(), new FlaechenWert() };
 
