@@ -48,6 +48,20 @@ namespace BraroRel.Ansichten.Schlag
             FilterWerte = new VmSchlagFilterValues(this);
             SchlagContextMenu = new SchlagContextMenu(this);
             MenuCommands = new MenuCommandsSchlag(this);
+            // The booking dialog asks for the supplies or manual work operations of an area.
+            sb.DatenVerwalten += bereich =>
+            {
+                switch (bereich)
+                {
+                    case BuchungsBereich.Pflanzenschutz: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenPS); break;
+                    case BuchungsBereich.Mineraldüngung: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenMD); break;
+                    case BuchungsBereich.Wirtschaftsdünger: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenWD); break;
+                    case BuchungsBereich.Bestellung: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenSorten); break;
+                    case BuchungsBereich.Zwischenfrucht: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenZF); break;
+                    case BuchungsBereich.Wassergabe: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenWasser); break;
+                }
+            };
+            sb.Buchen.ShowArbeitsgang += () => MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenHandarbeit);
         }
 
         public VmMainwindow parent { get; set; }
