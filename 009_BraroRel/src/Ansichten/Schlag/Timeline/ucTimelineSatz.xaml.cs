@@ -27,8 +27,8 @@ namespace BraroRel.Ansichten.Schlag.Timeline
 
         private void scvSatz_DataContextChanged(object sender, DependencyPropertyChangedEventArgs e)
         {
-            // Hard cast: DataContext must be a TimelineSatz here.
-            TimelineSatz vmSatz= (TimelineSatz)this.DataContext;
+            // A lane that is taken off the rebuilt timeline gets a disconnected DataContext.
+            if (this.DataContext is not TimelineSatz vmSatz) return;
             vmSatz.scvSatz=(ScrollViewer)sender;
             System.Diagnostics.Debug.WriteLine("SatzDC :" + vmSatz.ToString());
         }
