@@ -88,7 +88,8 @@ namespace BraroRel.Ansichten.Lager
 
         public void AktuellerBetrieb(Betrieb betrieb)
         {
-            
+            // Cells of stores of another farm are hidden.
+            LagerView.Filter = o => betrieb == null || (o as VmLagerMitNutzung)?.Lagerzelle?.Lager?.Betrieb is not Betrieb b || b == betrieb;
         }
         public MainWindow MainWindow { get; set; }
 
@@ -303,6 +304,8 @@ namespace BraroRel.Ansichten.Lager
             // LV must point at the edited entry before OnNeueNutzung starts.
             LV.AktiveNutzung = e;
             LV.OnNeueNutzung();
+            // A new use has its own (empty) action list.
+            AktiveNutzung = e;
         }
 
         internal void OnAktionEdit(object sender, LagerAktionMaster e)
@@ -323,7 +326,7 @@ namespace BraroRel.Ansichten.Lager
                 // Created on first access. The same instance is reused afterwards and shares
                 // AktiveNutzung and AktuelleLagerAktion across calls.
                 if (_lv == null)
-                    _lv = new LagerVerwaltung();
+                    _lv = new LagerVerwaltung { LagerNutzListe = LagerNutzListe };
                 return _lv;
 
 
@@ -368,7 +371,10 @@ namespace BraroRel.Ansichten.Lager
             if (AktiveNutzung?.Nutzung == null)
             {
                 if(System.Windows.Forms.MessageBox.Show("Für dieses Lager wurde noch keine Nutzung festgeleget. Soll jetzt eine Lagernutzung angelegt werden?", "ProFlura", MessageBoxButtons.YesNo) == DialogResult.Yes)
+                {
                     LV.OnNeueNutzung();
+                    if (AktiveNutzung != null) AktiveNutzung = AktiveNutzung;
+                }
             }
             else
             {
