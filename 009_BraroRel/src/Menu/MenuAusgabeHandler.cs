@@ -461,7 +461,7 @@ namespace BraroRel.Menu
             }
         }
         [System.Diagnostics.CodeAnalysis.SuppressMessage("Style", "IDE1006:Benennungsstile", Justification = "Event wurde so im Programm verwendet.")]
-        private void _excel_AusgabeFortschritt(object sender, int Akutell, int Gesamt, string Name)
+        internal void _excel_AusgabeFortschritt(object sender, int Akutell, int Gesamt, string Name)
         {
             Dispatcher dispatcher = DModell.Dispatcher;
             // Progress may be raised from a worker thread; the status list is bound to the UI, so

@@ -44,6 +44,11 @@ namespace BraroRel.Ansichten.Schlag
             sb.SchlagListeToExcel += liste => parent.MenuAusgabeHandler.OnMenuEvent(AusgabeEvents.ExcelSchlagListe);
             sb.ExakteKosten += () => parent.MenuAusgabeHandler.OnMenuEvent(AusgabeEvents.ExcelExakteKosten);
             sb.AuftragPDF += buchung => parent.MenuAusgabeHandler.OnMenuEvent(AusgabeEvents.PrintAuftragPDF, null, buchung);
+            // Fertiliser need: the Nmin value is entered as a booking, uncategorised manures in
+            // their supplies view, the calculation's progress goes to the status bar.
+            sb.NminErfassen += schlag => OnNewBuchung(BuchungsBereich.NminWert, new ObservableCollection<Schlag> { schlag });
+            sb.DuengerdatenUnvollstaendig += liste => parent.MenuHandler.OnSubMenuEvent(SubMenuEvents.BetreiebsmittelWD);
+            sb.Fortschritt += (meldung, aktuell, gesamt) => parent.MenuAusgabeHandler._excel_AusgabeFortschritt(sb, aktuell, gesamt, meldung);
             Layout = new LayoutMainwindow(this);
             FilterWerte = new VmSchlagFilterValues(this);
             SchlagContextMenu = new SchlagContextMenu(this);
