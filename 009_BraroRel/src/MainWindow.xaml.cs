@@ -55,6 +55,8 @@ namespace BraroRel
         private void OnMenuEvent(object sender, ExecutedRoutedEventArgs e)
         {
             if (VM != null && e.Parameter is AusgabeEvents ausgabe) VM.MenuAusgabeHandler.OnMenuEvent(ausgabe);
+            // Sub-menu entries that are menu events themselves (planning, crops, tracking).
+            else if (VM != null && e.Parameter is MenuEvents menu) VM.MenuHandler.OnMenuEvent(menu);
         }
 
         /// <summary>
