@@ -335,7 +335,7 @@ namespace BraroRel.Menu
                     break;
                 case SubMenuEvents.SmartVorschlag:
                 case SubMenuEvents.SonsigesWelvavia:
-                    Anzeigen(new ImExport.ucWelvavia());
+                    Anzeigen(new ImExport.WelvaVia.WelvaViaFunktionen().GetControl());
                     HeaderText = "Welvavia";
                     break;
                 case SubMenuEvents.SonstigesKontrollen:
