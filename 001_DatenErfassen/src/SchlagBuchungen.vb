@@ -1065,8 +1065,8 @@ Public Class SchlagBuchungen
 		If Not Prüfen.Rückfrage(Nothing) Then Exit Sub
 
 		Dim Bedarf As Datenmodel.GrundDaten.DungBedarfswerte.DuengeBedarf = DModell.Grunddaten.DuengeBedarfsWerte.GetElement(Id)
-		' Server copies are removed only with central storage. Local copies in the Düngebedarf
-		' folder under the user's Personal folder are removed either way.
+		' Server copies are removed only with central storage. Local copies in the fertiliser-need
+		' folder (Stuff.DungePfad, where they are written and opened) are removed either way.
 		If DModell.ProgrammConfig.ZentraleDatenablage Then
 			If Not String.IsNullOrWhiteSpace(Bedarf.PdfN) Then FTP_Delete(Bedarf.PdfN)
 			If Not String.IsNullOrWhiteSpace(Bedarf.PdfPK) Then FTP_Delete(Bedarf.PdfPK)
@@ -1075,14 +1075,14 @@ Public Class SchlagBuchungen
 		' is marked deleted and saved regardless.
 		Try
 			If Not String.IsNullOrWhiteSpace(Bedarf.PdfN) Then
-				Dim fleP As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "ProFlura", "Düngebedarf", Bedarf.PdfN)
+				Dim fleP As String = IO.Path.Combine(Stuff.Stuff.DungePfad(DModell.IstMandantenVersion, DModell.BetriebsId), Bedarf.PdfN)
 				If IO.File.Exists(fleP) Then IO.File.Delete(fleP)
 			End If
 		Catch
 		End Try
 		Try
 			If Not String.IsNullOrWhiteSpace(Bedarf.PdfPK) Then
-				Dim fleP As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "ProFlura", "Düngebedarf", Bedarf.PdfPK)
+				Dim fleP As String = IO.Path.Combine(Stuff.Stuff.DungePfad(DModell.IstMandantenVersion, DModell.BetriebsId), Bedarf.PdfPK)
 				If IO.File.Exists(fleP) Then IO.File.Delete(fleP)
 			End If
 		Catch
