@@ -39,7 +39,9 @@ namespace BraroRel.Menu
     {
         private ExportToExcel _excel = null;
         public VmMainwindow Parent { get; set; }
-        public bool HelpChecked { get; set; } = false;
+        // The help button and the help panel both bind to it, so a change is announced.
+        public bool HelpChecked { get => helpChecked; set { helpChecked = value; OnPropertyChanged("HelpChecked"); } }
+        private bool helpChecked = false;
         public MenuAusgabeHandler(VmMainwindow P)
         {
             Parent = P;
