@@ -296,7 +296,10 @@ namespace BraroRel.Menu
                 case SubMenuEvents.DungZuAbgang:
                 case SubMenuEvents.DungStoffFumi:
                 case SubMenuEvents.DungStoffStrom:
-                    Zeigen(new DatenVerwaltung.StoffStrom.StoffStromVW(), "Stoffstrom", e);
+                    var stoffstrom = new DatenVerwaltung.StoffStrom.StoffStromVW();
+                    // Mineral fertiliser and manure receipts are entered in their supplies view.
+                    stoffstrom.ZeigeErfassung += modul => OnSubMenuEvent(modul == (int)DatenVerwaltung.StoffStrom.ModulModus.Mineraldünger ? SubMenuEvents.BetriebsmittelMD : SubMenuEvents.BetreiebsmittelWD);
+                    Zeigen(stoffstrom, "Stoffstrom", e);
                     break;
                 case SubMenuEvents.DungErtrag:
                     Zeigen(new DatenVerwaltung.ErtragsModell(), "Ertragsmodell", e);
