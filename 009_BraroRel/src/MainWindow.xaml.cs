@@ -50,13 +50,14 @@ namespace BraroRel
         }
 
         /// <summary>
-        /// Print and output buttons of the sub-menu send an AusgabeEvents value.
+        /// Print and output buttons of the sub-menu send an AusgabeEvents value, its left-menu
+        /// entries (planning, tracking, crops) a MenuEvents value.
         /// </summary>
         private void OnMenuEvent(object sender, ExecutedRoutedEventArgs e)
         {
-            if (VM != null && e.Parameter is AusgabeEvents ausgabe) VM.MenuAusgabeHandler.OnMenuEvent(ausgabe);
-            // Sub-menu entries that are menu events themselves (planning, crops, tracking).
-            else if (VM != null && e.Parameter is MenuEvents menu) VM.MenuHandler.OnMenuEvent(menu);
+            if (VM == null) return;
+            if (e.Parameter is AusgabeEvents ausgabe) VM.MenuAusgabeHandler.OnMenuEvent(ausgabe);
+            else if (e.Parameter is MenuEvents menu) VM.MenuHandler.OnMenuEvent(menu);
         }
 
         /// <summary>
