@@ -202,6 +202,7 @@ namespace BraroRel
             DModell.SettingsAbfragen += new Daten.SettingsAbfragenEventHandler(DModell_SettingsAbfragen);
             DModell.OberflaecheSperren += new Daten.OberflaecheSperrenEventHandler(DModell_OberflaecheSperren);
             DModell.TimerEvent += new Daten.TimerEventEventHandler(DModell_TimerEvent);
+            DModell.Restart += new Daten.RestartEventHandler(DModell_Restart);
 
             DModell.CallExtern += new Daten.CallExternEventHandler(DModell_CallExtern);
 
@@ -403,6 +404,20 @@ namespace BraroRel
         {
             DModell.BetriebGeladen = false;
             BetriebGeladen = false;
+        }
+
+        /// <summary>
+        /// Raised on the loading thread during Init, while only the start window is up, when a
+        /// newer program version wrote the data, and by the maintenance lock window when a restart
+        /// is requested: the user is told to restart and the program ends.
+        /// </summary>
+        private void DModell_Restart()
+        {
+            DModell.Dispatcher.Invoke(() =>
+            {
+                MessageBox.Show("Bitte das Programm jetzt neu starten.", "ProFlura");
+                Environment.Exit(0);
+            });
         }
 
         #endregion
