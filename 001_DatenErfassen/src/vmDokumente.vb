@@ -165,13 +165,9 @@ Public Class VmDokumente
     End Sub
 
     Private Function DungePfad() As String
-        ' With IstMandantenVersion the files sit one level deeper, e.g.
-        ' MyDocuments\ProFlura\<BetriebsId>\Düngebedarf.
-        If DModell.IstMandantenVersion Then
-            Return System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "ProFlura", DModell.BetriebsId, "Düngebedarf")
-        Else
-            Return System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "ProFlura", "Düngebedarf")
-        End If
+        ' The folder the fertiliser-need calculation writes its PDFs to; with IstMandantenVersion
+        ' one level deeper, per company.
+        Return Stuff.Stuff.DungePfad(DModell.IstMandantenVersion, DModell.BetriebsId)
     End Function
 
     ''' <summary>
