@@ -4,7 +4,7 @@ Imports System.Windows.Input
 
 Public Class ucWirtschaftsduenger
     ''' <summary>
-    ''' Runs on ApplicationCommands.Edit. The command parameter is the item, and False marks it as
+    ''' Runs on ApplicationCommands.Open. The command parameter is the item's Id, and False marks it as
     ''' an existing entry.
     ''' </summary>
     Private Sub OnItemEdit(sender As Object, e As Input.ExecutedRoutedEventArgs)
