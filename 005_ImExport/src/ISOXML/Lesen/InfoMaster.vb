@@ -107,7 +107,23 @@ Namespace ISOXML.Lesen
         ''' Each instance has its own view over the shared machine list, so the filter and sort here
         ''' do not affect other views.
         ''' </summary>
-        Property MaschineView As New ListCollectionView(DModell.Grunddaten.Maschinen.MaschinenListe.DataCollection)
+        Property MaschineView As ListCollectionView
+            Get
+                ' Held as Object so the class loads where WPF is missing; made on first use.
+                If _MaschineView Is Nothing Then
+                    Dim View As New ListCollectionView(DModell.Grunddaten.Maschinen.MaschinenListe.DataCollection)
+                    Dim FILTER As New MaschinenFilter
+                    View.Filter = AddressOf FILTER.Filter
+                    View.SortDescriptions.Add(New System.ComponentModel.SortDescription("Name", System.ComponentModel.ListSortDirection.Ascending))
+                    _MaschineView = View
+                End If
+                Return _MaschineView
+            End Get
+            Set(value As ListCollectionView)
+                _MaschineView = value
+            End Set
+        End Property
+        Private _MaschineView As Object
         Property LocalizationLabel As String
 
 
@@ -118,9 +134,6 @@ Namespace ISOXML.Lesen
 
         Sub New(p As TaskDataAnalyse)
             Me.Parent = p
-            Dim FILTER As New MaschinenFilter
-            Me.MaschineView.Filter = AddressOf FILTER.Filter
-            MaschineView.SortDescriptions.Add(New System.ComponentModel.SortDescription("Name", System.ComponentModel.ListSortDirection.Ascending))
         End Sub
 
         Private Class MaschinenFilter

@@ -15,9 +15,9 @@ Public Class PFDinfo
     Public Property GGPs As New List(Of GGP)
     Public Overrides Sub OnErkennen()
         ' The tracked field list is read on the DModell dispatcher thread; Invoke blocks the
-        ' caller until matching there has finished.
-        If Not DModell.Dispatcher.CheckAccess Then
-            DModell.Dispatcher.Invoke(AddressOf OnErkennen)
+        ' caller until matching there has finished. Without a dispatcher it matches right here.
+        If DModell.Dispatcher?.CheckAccess = False Then
+            DModell.Dispatcher.Invoke(System.Windows.Threading.DispatcherPriority.Send, New Action(AddressOf OnErkennen))
         Else
             ' At least three points are needed because the first pass compares the first three
             ' corners.
@@ -100,7 +100,17 @@ Public Class PFDinfo
 
     Public Class LSG
         Public Property Name As String
-        Public Property Points As New System.Windows.Media.PointCollection
+        ' Held as Object so the class loads where WPF is missing; made on first use.
+        Private _Points As Object
+        Public Property Points As System.Windows.Media.PointCollection
+            Get
+                If _Points Is Nothing Then _Points = New System.Windows.Media.PointCollection
+                Return _Points
+            End Get
+            Set(value As System.Windows.Media.PointCollection)
+                _Points = value
+            End Set
+        End Property
         Public Property LinienTyp As Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp
     End Class
     Public Class PNT

@@ -119,7 +119,7 @@ Namespace ISOXML.Lesen
                                 xPFDinfo.SchlagKontur.Add(New Punkt(x, y))
                             ElseIf Pfad = "-PFD-LSG" Then
                                 ' The point goes to the line read most recently at field level.
-                                xLSG.Points.Add(New Windows.Point(x, y))
+                                PunktZurLinie(x, y)
                             ElseIf Pfad = "-PFD" Then
                                 Dim xPF As New PFDinfo.PNT
                                 xPF.Name = pname
@@ -184,5 +184,10 @@ Namespace ISOXML.Lesen
             End If
             Return fid
         End Function
+
+        ' Kept out of Read, so Read runs where WPF (the line's PointCollection) is missing.
+        Private Sub PunktZurLinie(x As Double, y As Double)
+            xLSG.Points.Add(New Windows.Point(x, y))
+        End Sub
     End Class
 End Namespace

@@ -210,7 +210,7 @@ Namespace ISOXML.Lesen
 				' Each entry is 1 index byte plus a 4-byte value. An index past the known DLVs
 				' ends the whole file scan.
 				For i As Integer = 0 To SpaltenCount - 1
-					If t + 5 > FileDaten.Length - 1 Then
+					If t + 5 > FileDaten.Length Then
 						Exit Do
 					End If
 					Dim x4 As Integer

@@ -21,7 +21,26 @@ Namespace ISOXML.Lesen
         Public Property DVCcount As Integer
         Public Property PFDcount As Integer
         Public Property TaskListe As New Collections.ObjectModel.ObservableCollection(Of TSKinfo)
-        Public Property TaskViewer As New System.Windows.Data.ListCollectionView(TaskListe)
+        ' Held as Object so the class loads where WPF is missing; made on first use.
+        Private _TaskViewer As Object
+        Public Property TaskViewer As System.Windows.Data.ListCollectionView
+            Get
+                If _TaskViewer Is Nothing Then _TaskViewer = New System.Windows.Data.ListCollectionView(TaskListe)
+                Return _TaskViewer
+            End Get
+            Set(value As System.Windows.Data.ListCollectionView)
+                _TaskViewer = value
+            End Set
+        End Property
+        ''' <summary>
+        ''' The tasks in the order of the view; the list itself while no view was made (reading in
+        ''' the background).
+        ''' </summary>
+        Private ReadOnly Property Tasks As IEnumerable
+            Get
+                Return If(_TaskViewer, TaskListe)
+            End Get
+        End Property
         Private ReadOnly DVCs As New List(Of Xml.XmlNode)
         Private ReadOnly PFDs As New List(Of Xml.XmlNode)
         Private ReadOnly TSKs As New List(Of Xml.XmlNode)

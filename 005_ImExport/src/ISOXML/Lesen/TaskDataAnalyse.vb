@@ -55,9 +55,20 @@ Namespace ISOXML.Lesen
                 t.ShowGesamtspur = True
             Next
         End Sub
-        Private fTaus As fwpTaskAuswertung
+        ' The dialog (fwpTaskAuswertung), held as Object so the class loads where WPF is missing.
+        Private fTaus As Object
         Friend TaskHash As Integer
-        Public Property MaschinenKombiView As System.Windows.Data.ListCollectionView = New System.Windows.Data.ListCollectionView(DModell.Grunddaten.MaschinenKombinationen.MaschinenKombiListe.DataCollection)
+        ' Held as Object so the class loads where WPF is missing; made on first use, filtered by MaKoFilter.
+        Private _MaschinenKombiView As Object
+        Public Property MaschinenKombiView As System.Windows.Data.ListCollectionView
+            Get
+                If _MaschinenKombiView Is Nothing Then _MaschinenKombiView = New System.Windows.Data.ListCollectionView(DModell.Grunddaten.MaschinenKombinationen.MaschinenKombiListe.DataCollection) With {.Filter = AddressOf MaKoFilter.Filter}
+                Return _MaschinenKombiView
+            End Get
+            Set(value As System.Windows.Data.ListCollectionView)
+                _MaschinenKombiView = value
+            End Set
+        End Property
         Friend TSKBuchen As New TaskdataBuchen(Me)
         Friend DMenge As Double
         Friend TSKZuodrdnungMAP As New Dictionary(Of String, BuchungsZuordnung)
@@ -68,7 +79,7 @@ Namespace ISOXML.Lesen
         ''' do.
         ''' </summary>
         Private Sub SBErstellen()
-            TSKBuchen.BuchungErstellen(TaskViewer, BuchungsModi.Direkt, OrginalDateiPfad)
+            TSKBuchen.BuchungErstellen(Tasks, BuchungsModi.Direkt, OrginalDateiPfad)
             Dim ZuodrdnungSB As New List(Of BuchungsZuordnung)
             For Each SB In TSKBuchen.SBListe
                 ' Used as a set of the tasks behind this booking; the Double value is never read.
@@ -381,8 +392,33 @@ Namespace ISOXML.Lesen
         Public Sub ShowAuslesen()
             ' Created before the dialog, because MapViewer is added to the dialog's panel below.
             MapView = New MapViewer.ucMapForm
-            ' Without a path the user picks the file. Cancelling sets Canceld, and nothing is
-            ' read.
+            If Not DateiVorbereiten() Then Exit Sub
+
+            ' Accepts every TSKinfo. Tasks are listed by ArbeitsEnde, earliest first.
+            Dim Tsk As New TaskFilter
+            TaskViewer.Filter = AddressOf Tsk.Filter
+            TaskViewer.SortDescriptions.Add(New System.ComponentModel.SortDescription("ArbeitsEnde", System.ComponentModel.ListSortDirection.Ascending))
+
+            Dim Dialog As New fwpTaskAuswertung
+            fTaus = Dialog
+            Dialog.Owner = DModell.MainWindow
+            Dialog.panSpur.Children.Add(MapViewer)
+
+            Dialog.DataContext = Me
+            ' TSKAuswerten is Async Sub. It parses the file synchronously and returns at its first
+            ' Await, so the dialog opens while fields and devices are still being read. Results
+            ' arrive through fTaus.Dispatcher.
+            TSKAuswerten()
+            Dialog.ShowDialog()
+
+        End Sub
+
+        ''' <summary>
+        ''' Without a path the user picks the file; cancelling sets Canceld, and nothing is read. A
+        ''' zip is unpacked into the temp folder and read when it holds a TASKDATA.XML; otherwise it
+        ''' is not task data and nothing is read either.
+        ''' </summary>
+        Friend Function DateiVorbereiten() As Boolean
             If String.IsNullOrWhiteSpace(TaskDataPfad) Then
                 Dim fTaskData As New Windows.Forms.OpenFileDialog
                 fTaskData.Filter = "TASKDATA-Datei|TASKDATA.XML"
@@ -391,13 +427,23 @@ Namespace ISOXML.Lesen
                     OrginalDateiPfad = TaskDataPfad
                 Else
                     Canceld = True
-                    Exit Sub
+                    Return False
                 End If
             ElseIf TaskDataPfad.ToLower.EndsWith(".zip") Then
-                Dim DestinationPath As String = ""
                 OrginalDateiPfad = TaskDataPfad
+                ' Unpacked into a folder of the zip's name; what it holds decides its type.
+                Dim DestinationPath As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetFileNameWithoutExtension(TaskDataPfad))
+                If IO.Directory.Exists(DestinationPath) Then IO.Directory.Delete(DestinationPath, True)
+                IO.Compression.ZipFile.ExtractToDirectory(TaskDataPfad, DestinationPath)
+                Dim Dateien = IO.Directory.GetFiles(DestinationPath, "*", IO.SearchOption.AllDirectories)
                 Dim DI As New FADE.DetailInfo
-                Dim ZipTyp As FADE.ZipType
+                Dim ZipTyp As FADE.ZipType = FADE.ZipType.Unknown
+                If Dateien.Any(Function(d) IO.Path.GetFileName(d).ToUpper = "TASKDATA.XML") Then
+                    ZipTyp = FADE.ZipType.Taskdata
+                    DestinationPath = Dateien.First(Function(d) IO.Path.GetFileName(d).ToUpper = "TASKDATA.XML")
+                ElseIf Dateien.Any(Function(d) d.ToLower.EndsWith(".shp")) Then
+                    ZipTyp = FADE.ZipType.Shape
+                End If
                 Select Case ZipTyp
                     Case FADE.ZipType.Shape
                     Case FADE.ZipType.Taskdata
@@ -406,28 +452,23 @@ Namespace ISOXML.Lesen
                         DI.FilePath = TaskDataPfad
                         TaskDataPfad = DestinationPath
                     Case FADE.ZipType.Unknown
-                        MsgBox("Zip-Datei mit unbekanntem Inhalt")
+                        Melden("Zip-Datei mit unbekanntem Inhalt")
                 End Select
+                If ZipTyp <> FADE.ZipType.Taskdata Then
+                    Canceld = True
+                    Return False
+                End If
             End If
+            Return True
+        End Function
 
-            ' Accepts every TSKinfo. Tasks are listed by ArbeitsEnde, earliest first.
-            Dim Tsk As New TaskFilter
-            TaskViewer.Filter = AddressOf Tsk.Filter
-            TaskViewer.SortDescriptions.Add(New System.ComponentModel.SortDescription("ArbeitsEnde", System.ComponentModel.ListSortDirection.Ascending))
-
-            fTaus = New fwpTaskAuswertung
-            fTaus.Owner = DModell.MainWindow
-            fTaus.panSpur.Children.Add(MapViewer)
-
-            fTaus.DataContext = Me
-            ' TSKAuswerten is Async Sub. It parses the file synchronously and returns at its first
-            ' Await, so the dialog opens while fields and devices are still being read. Results
-            ' arrive through fTaus.Dispatcher.
-            TSKAuswerten()
-            fTaus.ShowDialog()
-
+        ''' <summary>Shows a message to the user.</summary>
+        Protected Overridable Sub Melden(Text As String)
+            MsgBox(Text)
         End Sub
-        Private WithEvents MapView As MapViewer.ucMapForm
+
+        ' The map (MapViewer.ucMapForm), held as Object so the class loads where WPF is missing.
+        Private MapView As Object
 
         Public ReadOnly Property MapViewer As MapViewer.ucMapForm
             Get
@@ -689,9 +730,11 @@ Namespace ISOXML.Lesen
                 OnPropertyChanged("TSKAktuell")
             End Set
         End Property
-        Private _DetailColumnWidth As New System.Windows.GridLength(0, Windows.GridUnitType.Pixel)
+        ' Held as Object so the class loads where WPF is missing; hidden (0 pixels) until set.
+        Private _DetailColumnWidth As Object
         Public Property DetailColumnWidth As System.Windows.GridLength
             Get
+                If _DetailColumnWidth Is Nothing Then _DetailColumnWidth = New System.Windows.GridLength(0, Windows.GridUnitType.Pixel)
                 Return _DetailColumnWidth
             End Get
             Set(value As System.Windows.GridLength)
@@ -794,7 +837,9 @@ Namespace ISOXML.Lesen
                 OnShowMaschinen()
             End If
             OnPropertyChanged("HatUnbekannteMaschinen")
-            MaschinenKombiView.Filter = AddressOf MaKoFilter.Filter
+            ' A view made before (shown) is filtered again with the complete list; reading in the
+            ' background makes none.
+            If _MaschinenKombiView IsNot Nothing Then _MaschinenKombiView.Filter = New Predicate(Of Object)(AddressOf MaKoFilter.Filter)
         End Sub
         Public ReadOnly Property HatUnbekannteMaschinen As Boolean
             Get
@@ -850,9 +895,9 @@ Namespace ISOXML.Lesen
         Public Sub AddDVC(value As DVCinfo)
             ' Readers report from worker threads. The call is marshalled to the dialog's
             ' dispatcher, or to DModell's when running without a dialog, and Invoke blocks the
-            ' worker until it has run.
-            Dim d = If(fTaus Is Nothing, DModell.Dispatcher, fTaus.Dispatcher)
-            If d.CheckAccess Then
+            ' worker until it has run. Without any dispatcher (no window) it runs right here.
+            Dim d As System.Windows.Threading.Dispatcher = If(fTaus Is Nothing, DModell.Dispatcher, fTaus.Dispatcher)
+            If d Is Nothing OrElse d.CheckAccess Then
                 DVCErgebnis(value.Key) = True
                 ' Counts distinct keys, so a device reported twice counts once. Completion needs
                 ' one distinct key per DVC node.
@@ -866,8 +911,8 @@ Namespace ISOXML.Lesen
         Public Sub AddPFD(value As PFDinfo)
             ' A PFD without a key is not counted towards PFDcomlpet.
             If value.Key Is Nothing Then Exit Sub
-            Dim d = If(fTaus Is Nothing, DModell.Dispatcher, fTaus.Dispatcher)
-            If d.CheckAccess Then
+            Dim d As System.Windows.Threading.Dispatcher = If(fTaus Is Nothing, DModell.Dispatcher, fTaus.Dispatcher)
+            If d Is Nothing OrElse d.CheckAccess Then
                 PFDErgebnis(value.Key) = True
                 PFDcomlpet = (From P In PFDErgebnis Where P.Value).Count
 
@@ -906,8 +951,8 @@ Namespace ISOXML.Lesen
         ''' Uses the same marshalling and distinct-key counting as AddDVC.
         ''' </summary>
         Private Sub AddTSK(value As TSKinfo)
-            Dim d = If(fTaus Is Nothing, DModell.Dispatcher, fTaus.Dispatcher)
-            If d.CheckAccess Then
+            Dim d As System.Windows.Threading.Dispatcher = If(fTaus Is Nothing, DModell.Dispatcher, fTaus.Dispatcher)
+            If d Is Nothing OrElse d.CheckAccess Then
                 TSKErgebnis(value.Key) = True
                 TaskListe.Add(value)
                 Try
@@ -974,7 +1019,7 @@ Namespace ISOXML.Lesen
             Next
             If TSKBuchen.UnbekannteMaschinen Then
                 Dim Tsks As String = ""
-                For Each T As TSKinfo In TaskViewer
+                For Each T As TSKinfo In Tasks
                     If T.MaschinenKombi Is Nothing _
                         AndAlso T.SchlagMAP.Count > 0 Then
                         Tsks &= T.Key & vbCrLf

@@ -1,4 +1,3 @@
-Imports System.Windows.Data
 Imports Datenmodel
 Imports Datenmodel.Buchen
 Imports Datenmodel.Buchen.IsoXmlBuchungsInfos
@@ -52,7 +51,7 @@ Namespace ISOXML.Lesen
             Parent = P
         End Sub
 
-        Public Sub BuchungErstellen(TSKDataListe As ListCollectionView, Modus As BuchungsModi, Pfad As String)
+        Public Sub BuchungErstellen(TSKDataListe As IEnumerable, Modus As BuchungsModi, Pfad As String)
             BuchungsModus = Modus
             IsoBuchung = Nothing
             IsoBuchung = DModell.Buchungen.IsoXmlBuchungsInfos.IsoXmlBuchungsListe.Values.Where(Function(IsB As IsoXmlBuchungsInfo) IsB.DateiPfad = Pfad).FirstOrDefault ' Nur manchmal

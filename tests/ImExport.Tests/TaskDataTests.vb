@@ -1,0 +1,119 @@
+Imports ImExport.ISOXML.Lesen
+
+''' <summary>
+''' Task data a terminal wrote back (TASKDATA.XML, binary log, link list) read into the booking of
+''' the order it worked; a zip that holds no TASKDATA.XML is not read.
+''' </summary>
+Public Class TaskDataTests
+    Inherits DatenbankTest
+
+    Public Sub New(fixture As DatenbankFixture)
+        MyBase.New(fixture)
+    End Sub
+
+    Private Class Analyse
+        Inherits TaskDataAnalyse
+        Public Meldungen As New List(Of String)
+        Protected Overrides Sub Melden(Text As String)
+            Meldungen.Add(Text)
+        End Sub
+    End Class
+
+    ' ISO 11783 ClientNAME of a fertiliser spreader (device class 5).
+    Private Const Streuer As String = "A00A000000000001"
+
+    ''' <summary>Binary log: per record the time, position, operating state, worked area (m²) and applied weight (kg).</summary>
+    Private Shared Sub Binaerlog(datei As String, beginn As Date, ParamArray werte()() As Integer)
+        Using w As New IO.BinaryWriter(IO.File.Create(datei))
+            For Each r In werte
+                Dim zeit = beginn.AddMinutes(r(0))
+                w.Write(CInt(zeit.TimeOfDay.TotalMilliseconds))
+                w.Write(CShort((zeit.Date - New Date(1980, 1, 1)).Days))
+                w.Write(491500000) ' latitude 49.15
+                w.Write(81500000)  ' longitude 8.15
+                w.Write(CByte(3))
+                For i = 0 To 2
+                    w.Write(CByte(i))
+                    w.Write(r(i + 1))
+                Next
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Terminalordner_wird_in_die_Buchung_des_Auftrags_gebucht()
+        Dim schlag = f.NeuerSchlag("Lindenacker", 81)
+        schlag.GeoDaten = New GrundDaten.GeoDaten.GeoData(f.Daten.Grunddaten.GeoDaten) With {.GData = "8.1,49.1,0 8.2,49.1,0 8.2,49.2,0 8.1,49.2,0"}
+        schlag.GeoDaten.CreateNewId()
+        f.Daten.Query(schlag.GeoDaten.Speichern(False, True), True)
+        f.Daten.Grunddaten.Schlaege.TrackingSchlaege = Nothing
+        ' The order sent to the terminal.
+        Dim auftrag As New Buchen.Sammelbuchung(f.Daten.Buchungen.Sammelbuchungen) With {.Bereich = Buchen.BuchungsBereich.Mineraldüngung, .Status = Buchen.BuchungsStatus.Auftrag}
+        auftrag.CreateNewId()
+        Dim zuordnung As New Buchen.BuchungsZuordnung(f.Daten.Buchungen.BuchungsZuordnungen) With {.Schlag = schlag, .Sammelbuchung = auftrag, .Datum = Now}
+        zuordnung.CreateNewId()
+        auftrag.Zuordnungen.Add(zuordnung)
+        f.Daten.Query(auftrag.Speichern(False, True), True)
+        ' The spreader is known as an ISOXML machine, used alone in a machine combination.
+        Dim iso As New GrundDaten.MaschinenISOxml.MaschineISOxml(f.Daten.Grunddaten.MaschinenISOxml) With {.ClientName = Streuer, .Name = "Streuer"}
+        iso.CreateNewId()
+        Dim kombi As New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = "Schlepper + Streuer"}
+        kombi.CreateNewId()
+        Dim solo As New GrundDaten.MaschinenISOsolo.MaschineISOsolo(f.Daten.Grunddaten.MaschinenISOsolo) With {.ISOMaschine = iso, .MaschinenKombiation = kombi}
+        solo.CreateNewId()
+        For Each r In New DatenElemetMaster() {iso, kombi, solo}
+            f.Daten.Query(r.Speichern(False, True), True)
+        Next
+
+        Dim ordner = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "terminal_" & Guid.NewGuid.ToString("N"))).FullName
+        Dim taskdata = IO.Path.Combine(ordner, "TASKDATA.XML")
+        IO.File.WriteAllText(taskdata,
+            "<ISO11783_TaskData VersionMajor=""4"" VersionMinor=""2"" DataTransferOrigin=""2""><AFE A=""LINKLIST"" B=""1""/>" &
+            "<PFD A=""PFD1"" C=""Lindenacker"" D=""25000""><PLN A=""1""><LSG A=""1"">" &
+            "<PNT A=""2"" C=""49.1"" D=""8.1""/><PNT A=""2"" C=""49.1"" D=""8.2""/><PNT A=""2"" C=""49.2"" D=""8.2""/><PNT A=""2"" C=""49.2"" D=""8.1""/></LSG></PLN></PFD>" &
+            $"<DVC A=""DVC1"" B=""Streuer"" D=""{Streuer}""><DET A=""DET1"" B=""1"" C=""1"" D=""Streuer"" E=""0"" F=""0""/>" &
+            "<DPD A=""1"" B=""008D"" D=""1"" E=""Status""/><DPD A=""2"" B=""0074"" D=""1"" E=""Fläche""/><DPD A=""3"" B=""0051"" D=""1"" E=""Menge""/></DVC>" &
+            $"<TSK A=""TSK1"" B=""Lindenacker"" E=""PFD1"" G=""4""><DAN A=""{Streuer}"" C=""DVC1""/><TLG A=""TLG00001""/></TSK></ISO11783_TaskData>")
+        IO.File.WriteAllText(IO.Path.Combine(ordner, "TLG00001.xml"),
+            "<TIM A="""" D=""4""><PTN A="""" B=""""/><DLV A=""008D"" C=""DET1""/><DLV A=""0074"" C=""DET1""/><DLV A=""0051"" C=""DET1""/></TIM>")
+        Dim beginn = New Date(Now.Year, 3, 10, 8, 0, 0)
+        ' Minute, operating state, area counter, weight counter: 2.5 ha and 600 kg in half an hour.
+        Binaerlog(IO.Path.Combine(ordner, "TLG00001.bin"), beginn, {0, 1, 0, 0}, {10, 1, 12500, 300}, {20, 1, 25000, 600}, {30, 0, 25000, 600})
+        IO.File.WriteAllText(IO.Path.Combine(ordner, "LINKLIST.XML"),
+            $"<ISO11783LinkList VersionMajor=""4"" VersionMinor=""2""><LGP A=""LGP1"" B=""1""><LNK A=""TSK1"" B=""{zuordnung.Id}""/></LGP></ISO11783LinkList>")
+
+        ' Without the program's window the readers report on their worker threads; the last one
+        ' saves the bookings.
+        Dim analyse As New Analyse With {.TaskDataPfad = taskdata}
+        analyse.StartBackGroundReader(taskdata)
+        Dim id = auftrag.Id.ToString
+        Dim bis = Now.AddSeconds(60)
+        While CLng(f.Wert($"SELECT COUNT(*) FROM sammelbuchung s JOIN mineralduengerdetail d ON d.Sammelbuchung=s.Id JOIN buchungszuordnung z ON z.Sammelbuchung=s.Id WHERE s.Id='{id}' AND s.Status=0 AND z.Dauer>0")) = 0 AndAlso Now < bis
+            Threading.Thread.Sleep(100)
+        End While
+
+        Assert.True(analyse.AllesAusgewertet)
+        Assert.Empty(analyse.Meldungen)
+        Assert.Equal(CInt(Buchen.BuchungsStatus.Gebucht), CInt(f.Wert($"SELECT Status FROM sammelbuchung WHERE Id='{id}'")))
+        Assert.Equal(CInt(Buchen.Buchungsherkuenfte.IsoXmlLesen), CInt(f.Wert($"SELECT BuchungsHerkunft FROM sammelbuchung WHERE Id='{id}'")))
+        ' 600 kg on 2.5 ha.
+        Assert.Equal(240.0, CDbl(f.Wert($"SELECT GrundMenge FROM mineralduengerdetail WHERE Sammelbuchung='{id}'")))
+        ' Half an hour on 2.5 ha, ending with the log.
+        Assert.Equal(0.2, CDbl(f.Wert($"SELECT Dauer FROM buchungszuordnung WHERE Id='{zuordnung.Id}'")))
+        Assert.Equal(beginn.AddMinutes(30), CDate(f.Wert($"SELECT Datum FROM buchungszuordnung WHERE Id='{zuordnung.Id}'")))
+    End Sub
+
+    <Fact>
+    Public Sub Zip_ohne_TASKDATA_wird_nicht_gelesen()
+        Dim ordner = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "zip_" & Guid.NewGuid.ToString("N"))).FullName
+        IO.File.WriteAllText(IO.Path.Combine(ordner, "Notiz.txt"), "keine Auftragsdaten")
+        Dim zip = ordner & "_TASKDATA.zip"
+        IO.Compression.ZipFile.CreateFromDirectory(ordner, zip)
+        Dim analyse As New Analyse With {.TaskDataPfad = zip}
+
+        Assert.False(analyse.DateiVorbereiten())
+
+        Assert.Equal({"Zip-Datei mit unbekanntem Inhalt"}, analyse.Meldungen)
+        Assert.Equal(zip, analyse.TaskDataPfad)
+    End Sub
+End Class
