@@ -1,8 +1,10 @@
+Imports ImExport.Valnonia
 Imports ImExport.Valnonia.Ergebnis
+Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' Lab results as JSON with their PDFs: the soil sample and the Nmin booking of the ordered field,
-''' with the documents logged.
+''' Samples ordered at the lab as JSON over SFTP; lab results as JSON with their PDFs: the soil
+''' sample and the Nmin booking of the ordered field, with the documents logged.
 ''' </summary>
 Public Class ValnoniaTests
     Inherits DatenbankTest
@@ -18,6 +20,54 @@ Public Class ValnoniaTests
             """Boden"":[{""PH_Wert"":6.1,""PH_Klasse"":""C"",""P_Wert"":18,""P_Klasse"":""C"",""K_Wert"":11,""K_Klasse"":""B"",""MG_Wert"":6,""MG_Klasse"":""C""}]}," &
             """Elemente"":[{""Element"":""Nmin"",""0-30cm"":30,""30-60cm"":20},{""Element"":""Humus"",""0-30cm"":2.4}]}"
     End Function
+
+    ''' <summary>The sample choice as the user confirms it: Nmin with a P, K, Mg analysis.</summary>
+    Private Class Bestellung
+        Inherits BOLAPerstellen
+        Protected Overrides Function ProbenwahlZeigen() As Boolean
+            Dim probe = ProbenListe.Single.ProbenListe.Single
+            probe.ProbenArt = ValnoniaProbenArt.Bodenprobe
+            probe.Bodenanalyse = True
+            probe.PKMG = True
+            Return True
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub Bodenprobe_als_JSON_an_den_Laborserver_der_Einstellung()
+        Dim kultur = f.Daten.Grunddaten.Kulturen.KulturListe.Values.First(Function(k) k.ValnoniaKultur IsNot Nothing AndAlso Not k.IstContainer)
+        Dim schlag = f.NeuerSchlag("Kirchacker", 53)
+        schlag.Vorkultur = schlag.Hauptkultur
+        schlag.Hauptkultur = kultur
+        f.Daten.Query(schlag.Speichern(False, True), True)
+        Dim fehler As Exception = Nothing
+        Dim h As Daten.RaisErrorEventHandler = Sub(ex, wo, r) fehler = ex
+        AddHandler f.Daten.RaisError, h
+        ' The lab's SFTP server, set to a port on this machine: it takes the connection and hangs up.
+        Dim server As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        server.Start()
+        Dim verbunden = server.AcceptTcpClientAsync().ContinueWith(Sub(t) t.Result.Close())
+        Try
+            ValnoniaFtpClient.Host = "localhost"
+            ValnoniaFtpClient.Port = CType(server.LocalEndpoint, Net.IPEndPoint).Port
+            Call New Bestellung().ProbeBestellen(schlag)
+        Finally
+            RemoveHandler f.Daten.RaisError, h
+            server.Stop()
+        End Try
+
+        Assert.True(verbunden.Wait(5000))
+        Assert.NotNull(fehler)
+        Dim nr = $"{Now:yyyyMMdd}-53-0-0"
+        Dim auftrag = JObject.Parse(CStr(f.Wert($"SELECT Data FROM kommunikationslog WHERE Datei='{nr}'")))
+        Assert.Equal(nr, auftrag("Betrieb")("AuftragsNr").ToString)
+        Assert.Equal("Kirchacker", auftrag("Schlag")("Schlagbezeichnung").ToString)
+        Assert.True(CInt(auftrag("Schlag")("QSNr")) > 0)
+        Dim boden = auftrag("Probenarten")("Boden")
+        Assert.True(CBool(boden("Stickstoff")("NO3-N")))
+        Assert.Equal(kultur.ValnoniaKultur.Kultur, boden("Stickstoff")("KulturNmin")(0)("Kultur").ToString)
+        Assert.True(CBool(boden("Bodenanalyse")("Grundnaehrstoffe")("phWertPKMg")))
+    End Sub
 
     <Fact>
     Public Sub Ergebnis_mit_PDFs_als_Bodenprobe_und_Nmin_des_Auftragsschlags_gebucht()

@@ -118,12 +118,9 @@ Public Class BOLAPerstellen
     End Sub
     Private Sub ShowProbenwahl()
 
-        Dim pfenster As New fwpValnoniaProbe
-        pfenster.DataContext = Me
-        pfenster.Owner = DModell.MainWindow
         ' Orders are built only when the dialog returns True, and only for details marked
         ' Beproben.
-        If pfenster.ShowDialog = True Then
+        If ProbenwahlZeigen() Then
             For Each Probe In ProbenListe
                 For Each Gewaehlt In Probe.ProbenListe
                     If Gewaehlt.Beproben Then
@@ -158,6 +155,13 @@ Public Class BOLAPerstellen
             End If
         End If
     End Sub
+    ''' <summary>The dialog where the user chooses the samples; True when confirmed.</summary>
+    Protected Overridable Function ProbenwahlZeigen() As Boolean
+        Dim pfenster As New fwpValnoniaProbe
+        pfenster.DataContext = Me
+        pfenster.Owner = DModell.MainWindow
+        Return pfenster.ShowDialog = True
+    End Function
     Public Property ProbeNahmeListe As New List(Of String) From {"Feldprobe", "Abholung", "Anlieferung"}
     Public Property ProbeNahme As String = "Feldprobe"
     Public Property ProbenTiefeListe As New List(Of String) From {"15", "30", "60", "90"}

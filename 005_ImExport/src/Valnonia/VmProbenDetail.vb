@@ -151,11 +151,9 @@ Public Class VmProbenDetail
         ' refreshed here.
         _ValnoniaKultur = If(Satz Is Nothing, Schlag.Hauptkultur, Satz.Kultur).ValnoniaKultur
         VMValnoniaKultur.Inital(_ValnoniaKultur)
-        VariantenView = New ListCollectionView(Parent.VariantenListe)
         ' The filter captures ValnoniaKultur once. Later changes to ValnoniaKultur do not re-filter
         ' VariantenView.
-        Dim Filter As New VariantenFilter With {.Kultur = ValnoniaKultur}
-        VariantenView.Filter = AddressOf Filter.Filter
+        VariantenAuswahl = New VariantenFilter With {.Kultur = ValnoniaKultur}
     End Sub
 
 #Region "Properties"
@@ -260,13 +258,17 @@ Public Class VmProbenDetail
     ''' </summary>
     Private Sub KulturRA()
         If ProbenArt = ValnoniaProbenArt.Rueckstandsprobe Then
-            VMValnoniaKultur.RA = True
-            If VMValnoniaKultur.KulturView.Count > 0 Then
-                If Not ValnoniaKultur.RA Then ValnoniaKultur = VMValnoniaKultur.KulturView(0)
-            End If
+            RueckstandsKulturen()
         ElseIf ProbenArt = ValnoniaProbenArt.Bodenprobe Then
             VMValnoniaKultur.RA = False
             ValnoniaKultur = If(Satz Is Nothing, Schlag.Hauptkultur, Satz.Kultur).ValnoniaKultur
+        End If
+    End Sub
+    ' Kept out of KulturRA, so a soil sample is chosen where WPF (the culture view) is missing.
+    Private Sub RueckstandsKulturen()
+        VMValnoniaKultur.RA = True
+        If VMValnoniaKultur.KulturView.Count > 0 Then
+            If Not ValnoniaKultur.RA Then ValnoniaKultur = VMValnoniaKultur.KulturView(0)
         End If
     End Sub
     Public Property VorKultur As Kultur
@@ -292,7 +294,19 @@ Public Class VmProbenDetail
     Public Property ShowErnteDatum As Boolean = False
     Public Property EinarbeitungsDatum As Date?
     Public Property Variante As BOLAPerstellen.ProbenInfo
+    ' Held as Object so the class loads where WPF is missing; made on first use with the filter of
+    ' DatenAufbereiten.
+    Private _VariantenView As Object
+    Private VariantenAuswahl As VariantenFilter
     Public Property VariantenView As ListCollectionView
+        Get
+            If _VariantenView Is Nothing Then _VariantenView = New ListCollectionView(Parent.VariantenListe) With {.Filter = AddressOf VariantenAuswahl.Filter}
+            Return _VariantenView
+        End Get
+        Set(value As ListCollectionView)
+            _VariantenView = value
+        End Set
+    End Property
     Public Property DüngeEmpfehlung As Integer
         Get
             Return _DüngeEmpfehlung
@@ -346,12 +360,25 @@ Public Class VmProbenDetail
             _ValnoniaKultur = value
             OnPropertyChanged(NameOf(ValnoniaKultur))
             ' KulturView is re-read from VMValnoniaKultur on every culture change.
-            KulturView = VMValnoniaKultur.KulturView
+            _KulturView = Nothing
+            KulturGesetzt = True
             OnPropertyChanged(NameOf(KulturView))
         End Set
     End Property
     Private _ValnoniaKultur As ValnoniaKultur
+    ' Held as Object so the class loads where WPF is missing; VMValnoniaKultur's list once a
+    ' culture was set, Nothing before.
+    Private _KulturView As Object
+    Private KulturGesetzt As Boolean
     Public Property KulturView As ListCollectionView
+        Get
+            If _KulturView Is Nothing AndAlso KulturGesetzt Then _KulturView = VMValnoniaKultur.KulturView
+            Return _KulturView
+        End Get
+        Set(value As ListCollectionView)
+            _KulturView = value
+        End Set
+    End Property
     Public Property IstHumos As Boolean
     Public Property ErnteResteAbgefahren As Boolean
         Get

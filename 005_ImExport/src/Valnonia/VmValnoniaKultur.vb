@@ -14,7 +14,23 @@ Public Class VmValnoniaKultur
     Public Property BereichListe As New List(Of String)
     Public Property GruppenListe As New ObservableCollection(Of String)
     Public Property KulturGruppenListe As New ObservableCollection(Of String)
-    Public Property KulturView As New ListCollectionView(DModell.Stammdaten.ValnoniaKultur.GetList)
+    ' Held as Object so the class loads where WPF is missing; made on first use, with the filter
+    ' applied so far.
+    Private _KulturView As Object
+    Private Gefiltert As Boolean
+    Public Property KulturView As ListCollectionView
+        Get
+            If _KulturView Is Nothing Then
+                Dim View As New ListCollectionView(DModell.Stammdaten.ValnoniaKultur.GetList)
+                If Gefiltert Then View.Filter = AddressOf BFilter.Filter
+                _KulturView = View
+            End If
+            Return _KulturView
+        End Get
+        Set(value As ListCollectionView)
+            _KulturView = value
+        End Set
+    End Property
 #End Region
 #Region "Filter"
     Public Property RA As Boolean
@@ -116,8 +132,9 @@ Public Class VmValnoniaKultur
             BFilter.Modus = Bereich
             BFilter.Wert = Wert
             ' Assigning Filter makes the view re-evaluate all items, so this is what applies the
-            ' changed Modus and Wert.
-            KulturView.Filter = AddressOf BFilter.Filter
+            ' changed Modus and Wert. A view not made yet takes the filter when it is made.
+            Gefiltert = True
+            If _KulturView IsNot Nothing Then _KulturView.Filter = New Predicate(Of Object)(AddressOf BFilter.Filter)
         End If
     End Sub
     Public Class ValnoniaKFilter
