@@ -42,8 +42,6 @@ Namespace ExportExcel
         GemuseSortenAnbau
         GemuseAberntung
         SymedexAnbau
-        ''' <summary>Parcels by owner: no report is written for it.</summary>
-        FlurstueckIndex
 
         SchlagDetail = SchlagListe
         ExaktKosten = ExakteSchlagkosten
@@ -60,6 +58,8 @@ Namespace ExportExcel
         BodenuntersuchungGueltig = OhneBodenuntersuchung
         SchlagFlurstueckJahr = SchlagFlurstueck
         Flurstuecke = FlurstueckSchlag
+        ''' <summary>Parcels by owner: the parcel list, which names each parcel's owner.</summary>
+        FlurstueckIndex = FlurstueckSchlag
         Mittel = BetriebsmittelSummen
         Einzelblatt = BetriebsmittelDetail
         MonatsBestand = BetriebsmittelMonatsbestand
