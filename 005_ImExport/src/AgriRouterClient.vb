@@ -30,6 +30,23 @@ Public Class AgriRouterClient
         OnPropertyChanged("Eingang")
     End Sub
 
+    ''' <summary>
+    ''' Sends a task-data zip that the task writer made for a cloud terminal to that terminal's
+    ''' endpoint (TaskWriter.SendToAgrirouter). Without a connection the onboarding comes first.
+    ''' </summary>
+    Public Sub Senden(Endpoint As String, Pfad As String)
+        If Verbindung Is Nothing Then
+            Dim Einrichten As New FADE.FADEeinrichten With {.Client = Me}
+            Einrichten.ShowEinrichten()
+            If Verbindung Is Nothing Then Exit Sub
+        End If
+        Dim Antwort = Stuff.Http.xWwwFormHttpAgriRouter("send", New Datenmodel.Dictionary(Of String, String) From {
+            {"endpoint", Uri.EscapeDataString(Endpoint)},
+            {"fileName", Uri.EscapeDataString(IO.Path.GetFileName(Pfad))},
+            {"content", Uri.EscapeDataString(Convert.ToBase64String(IO.File.ReadAllBytes(Pfad)))}}, Verbindung.Key)
+        If Antwort.status <> Stuff.HttpStatus.ok Then MsgBox("Die Auftragsdaten wurden nicht gesendet." & vbCrLf & Antwort.message, MsgBoxStyle.Exclamation, "ProFlura")
+    End Sub
+
     Public Sub OnLogOut()
         Verbindung = Nothing
         Eingang.DateiListe.Clear()

@@ -47,6 +47,7 @@ Public Class ValnoniaTests
         Dim server As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         server.Start()
         Dim verbunden = server.AcceptTcpClientAsync().ContinueWith(Sub(t) t.Result.Close())
+        Dim vorher = (ValnoniaFtpClient.Host, ValnoniaFtpClient.Port)
         Try
             ValnoniaFtpClient.Host = "localhost"
             ValnoniaFtpClient.Port = CType(server.LocalEndpoint, Net.IPEndPoint).Port
@@ -54,6 +55,8 @@ Public Class ValnoniaTests
         Finally
             RemoveHandler f.Daten.RaisError, h
             server.Stop()
+            ValnoniaFtpClient.Host = vorher.Host
+            ValnoniaFtpClient.Port = vorher.Port
         End Try
 
         Assert.True(verbunden.Wait(5000))
