@@ -39,7 +39,9 @@ namespace BraroRel.Menu
     {
         private ExportToExcel _excel = null;
         public VmMainwindow Parent { get; set; }
-        public bool HelpChecked { get; set; } = false;
+        // The help button and the help panel both bind to it, so a change is announced.
+        public bool HelpChecked { get => helpChecked; set { helpChecked = value; OnPropertyChanged("HelpChecked"); } }
+        private bool helpChecked = false;
         public MenuAusgabeHandler(VmMainwindow P)
         {
             Parent = P;
@@ -461,7 +463,7 @@ namespace BraroRel.Menu
             }
         }
         [System.Diagnostics.CodeAnalysis.SuppressMessage("Style", "IDE1006:Benennungsstile", Justification = "Event wurde so im Programm verwendet.")]
-        private void _excel_AusgabeFortschritt(object sender, int Akutell, int Gesamt, string Name)
+        internal void _excel_AusgabeFortschritt(object sender, int Akutell, int Gesamt, string Name)
         {
             Dispatcher dispatcher = DModell.Dispatcher;
             // Progress may be raised from a worker thread; the status list is bound to the UI, so

@@ -214,6 +214,7 @@ namespace BraroRel.Menu
                     flurstuecke.ShowPachtvertrag += () => OnSubMenuEvent(SubMenuEvents.FsPachtvertraege);
                     flurstuecke.PrintPachtVertrag += vertrag => parent.MenuAusgabeHandler.OnMenuEvent(AusgabeEvents.AusgabePachtvertrag, null, vertrag);
                     Zeigen(flurstuecke, "Flurstücke", e);
+                    flurstuecke.AnzeigeModus = e == SubMenuEvents.FsEigentuemer ? DatenVerwaltung.Anzeigemodi.Eigentümer : e == SubMenuEvents.FsGemarkungen ? DatenVerwaltung.Anzeigemodi.Gemarkungen : DatenVerwaltung.Anzeigemodi.Flurstücke;
                     break;
                 case SubMenuEvents.FsPachtvertraege:
                     var pacht = new ImExport.ExportExcel.vmPachtvertrag();
@@ -224,7 +225,10 @@ namespace BraroRel.Menu
                 case SubMenuEvents.TechnikKombis:
                 case SubMenuEvents.TechnikISOxml:
                 case SubMenuEvents.TechnikIsoSolo:
-                    Zeigen(new DatenVerwaltung.MaschinenVerwaltung.MaschinenVW(), "Maschinen", e);
+                    var maschinen = new DatenVerwaltung.MaschinenVerwaltung.MaschinenVW();
+                    Zeigen(maschinen, "Maschinen", e);
+                    maschinen.VerwaltungsModus = e == SubMenuEvents.TechnikKombis ? DatenVerwaltung.MaschinenModus.Kombinationen : e == SubMenuEvents.TechnikISOxml ? DatenVerwaltung.MaschinenModus.ISOxmlMaschinen
+                        : e == SubMenuEvents.TechnikIsoSolo ? DatenVerwaltung.MaschinenModus.SoloMaschinen : DatenVerwaltung.MaschinenModus.Maschinen;
                     break;
                 case SubMenuEvents.TechnikDevice:
                     Zeigen(new DatenVerwaltung.AutoDoku.VmTrackingGeraete(), "Geräte", e);
@@ -265,8 +269,12 @@ namespace BraroRel.Menu
                 case SubMenuEvents.StammdatenBodenuntersuchung:
                 case SubMenuEvents.BuProben:
                 case SubMenuEvents.BuZuordnen:
+                    var boden = new DatenVerwaltung.Boden.vmBodenuntersuchung { Jahr = jahr };
+                    Zeigen(boden, "Bodenuntersuchung", e);
+                    boden.VerwaltungsModus = e == SubMenuEvents.BuZuordnen ? DatenVerwaltung.BodenprobenModus.Zuordnen : DatenVerwaltung.BodenprobenModus.Erfassen;
+                    break;
                 case SubMenuEvents.BuGehaltsklassen:
-                    Zeigen(new DatenVerwaltung.Boden.vmBodenuntersuchung { Jahr = jahr }, "Bodenuntersuchung", e);
+                    new DatenVerwaltung.Boden.vmBuStufen().ShowBUStufen();
                     break;
                 case SubMenuEvents.BuMAP:
                     Zeigen(new DatenVerwaltung.Boden.VmProbenViewer(), "Probenkarte", e);
@@ -296,7 +304,10 @@ namespace BraroRel.Menu
                 case SubMenuEvents.DungZuAbgang:
                 case SubMenuEvents.DungStoffFumi:
                 case SubMenuEvents.DungStoffStrom:
-                    Zeigen(new DatenVerwaltung.StoffStrom.StoffStromVW(), "Stoffstrom", e);
+                    var stoffstrom = new DatenVerwaltung.StoffStrom.StoffStromVW();
+                    // Mineral fertiliser and manure receipts are entered in their supplies view.
+                    stoffstrom.ZeigeErfassung += modul => OnSubMenuEvent(modul == (int)DatenVerwaltung.StoffStrom.ModulModus.Mineraldünger ? SubMenuEvents.BetriebsmittelMD : SubMenuEvents.BetreiebsmittelWD);
+                    Zeigen(stoffstrom, "Stoffstrom", e);
                     break;
                 case SubMenuEvents.DungErtrag:
                     Zeigen(new DatenVerwaltung.ErtragsModell(), "Ertragsmodell", e);
@@ -335,7 +346,7 @@ namespace BraroRel.Menu
                     break;
                 case SubMenuEvents.SmartVorschlag:
                 case SubMenuEvents.SonsigesWelvavia:
-                    Anzeigen(new ImExport.ucWelvavia());
+                    Anzeigen(new ImExport.WelvaVia.WelvaViaFunktionen().GetControl());
                     HeaderText = "Welvavia";
                     break;
                 case SubMenuEvents.SonstigesKontrollen:
@@ -355,6 +366,13 @@ namespace BraroRel.Menu
                     break;
                 case SubMenuEvents.BiogasSimulator:
                     new DatenVerwaltung.Biogas.vmGaerrestsimulation { Jahr = jahr, Betrieb = parent.AktuellerBetrieb }.ShowSimulation();
+                    break;
+                case SubMenuEvents.LagerVerwaltung:
+                    new DatenVerwaltung.LagerVerwaltung.VmLagerEdit().Show();
+                    break;
+                case SubMenuEvents.SmartFarmUnited:
+                    Anzeigen(new ImExport.TorveTra.SmartSpryVerwaltung().GetControl());
+                    HeaderText = "FarmUnited";
                     break;
                 case SubMenuEvents.LagerKulturen:
                     Anzeigen(new DatenVerwaltung.ucKulturGruppeLagerung());
@@ -415,7 +433,8 @@ namespace BraroRel.Menu
         private bool ModulGeladen(AnzeigeModi modus)
         {
             bool geladen = parent.AnzeigeModus == modus && (modus != AnzeigeModi.Schlagkarte || parent.VmSchlag != null)
-                && (modus != AnzeigeModi.Lagerverwaltung || parent.VmLager != null) && (modus != AnzeigeModi.BiogasAnlage || parent.VmBiogas != null);
+                && (modus != AnzeigeModi.Lagerverwaltung || parent.VmLager != null) && (modus != AnzeigeModi.BiogasAnlage || parent.VmBiogas != null)
+                && parent.MainWindow?.panContent.Children.OfType<ucMandantenContainer>().Any() != true;
             if (geladen) return true;
             MenuEvents gewuenscht = AktuellesEvent;
             parent.AnzeigeModus = modus;

@@ -44,10 +44,29 @@ namespace BraroRel.Ansichten.Schlag
             sb.SchlagListeToExcel += liste => parent.MenuAusgabeHandler.OnMenuEvent(AusgabeEvents.ExcelSchlagListe);
             sb.ExakteKosten += () => parent.MenuAusgabeHandler.OnMenuEvent(AusgabeEvents.ExcelExakteKosten);
             sb.AuftragPDF += buchung => parent.MenuAusgabeHandler.OnMenuEvent(AusgabeEvents.PrintAuftragPDF, null, buchung);
+            // Fertiliser need: the Nmin value is entered as a booking, uncategorised manures in
+            // their supplies view, the calculation's progress goes to the status bar.
+            sb.NminErfassen += schlag => OnNewBuchung(BuchungsBereich.NminWert, new ObservableCollection<Schlag> { schlag });
+            sb.DuengerdatenUnvollstaendig += liste => parent.MenuHandler.OnSubMenuEvent(SubMenuEvents.BetreiebsmittelWD);
+            sb.Fortschritt += (meldung, aktuell, gesamt) => parent.MenuAusgabeHandler._excel_AusgabeFortschritt(sb, aktuell, gesamt, meldung);
             Layout = new LayoutMainwindow(this);
             FilterWerte = new VmSchlagFilterValues(this);
             SchlagContextMenu = new SchlagContextMenu(this);
             MenuCommands = new MenuCommandsSchlag(this);
+            // The booking dialog asks for the supplies or manual work operations of an area.
+            sb.DatenVerwalten += bereich =>
+            {
+                switch (bereich)
+                {
+                    case BuchungsBereich.Pflanzenschutz: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenPS); break;
+                    case BuchungsBereich.Mineraldüngung: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenMD); break;
+                    case BuchungsBereich.Wirtschaftsdünger: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenWD); break;
+                    case BuchungsBereich.Bestellung: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenSorten); break;
+                    case BuchungsBereich.Zwischenfrucht: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenZF); break;
+                    case BuchungsBereich.Wassergabe: MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenWasser); break;
+                }
+            };
+            sb.Buchen.ShowArbeitsgang += () => MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenHandarbeit);
         }
 
         public VmMainwindow parent { get; set; }
@@ -61,6 +80,9 @@ namespace BraroRel.Ansichten.Schlag
         internal LayoutMainwindow Layout { get; }
 
         internal VmSchlagFilterValues FilterWerte { get; }
+
+        /// <summary>The filter values the field list is filtered by (filter popup).</summary>
+        public SchlagFilterWerte ExtendedSchlagFilter => sb.ExtendedSchlagFilter;
 
         internal SchlagContextMenu SchlagContextMenu { get; }
 
@@ -132,6 +154,9 @@ namespace BraroRel.Ansichten.Schlag
             set => sb.Jahreskommentar = value;
         }
 
+        /// <summary>Documents of the field (ucDokumente).</summary>
+        public VmDokumente Dokumente => sb.Dokumente;
+
         public string DauerKommentar
         {
             get => sb.DauerKommentar;
@@ -167,11 +192,15 @@ namespace BraroRel.Ansichten.Schlag
         {
             sb.OnFilterChanged();
             // With all farms (multi-farm licence) the list shows the year's fields of every
-            // farm chosen in the filter.
+            // farm chosen in the filter; in demo mode still only the demo fields.
+            bool demo = DModell.ProgrammStatus == Datenmodel.ProgrammStatusValues.DemoModus || DModell.ProgrammStatus == Datenmodel.ProgrammStatusValues.TrialOverTime;
             if (FilterWerte.ZeigeBetriebe)
-                SchlagView.Filter = o => o is Schlag s && s.Id != Guid.Empty && s.Anzeigen && s.Erntejahr == AktuellesJahr && FilterWerte.AktuelleBetriebe.Contains(s.Betrieb);
+                SchlagView.Filter = o => o is Schlag s && s.Id != Guid.Empty && s.Anzeigen && s.Erntejahr == AktuellesJahr && FilterWerte.AktuelleBetriebe.Contains(s.Betrieb) && (!demo || s.DemoSchlag);
             FlaechenAuswerten();
         }
+
+        /// <summary>Count and area of the listed fields, first and further uses (ucAuswahlInfo).</summary>
+        public AuswahlInfoS AuswahlInfo => sb.AuswahlInfo;
 
         /// <summary>[0] first uses, [1] further uses of the listed fields, [2] the multi-selection.</summary>
         internal FlaechenWert[] FlaechenInfo { get; } = { new FlaechenWert(), new FlaechenWert(), new FlaechenWert() };
@@ -209,7 +238,7 @@ namespace BraroRel.Ansichten.Schlag
         /// Created when fields are selected; the field list sets it to null when one or none is
         /// selected.
         /// </summary>
-        internal VmMultiwahl Multiwahl
+        public VmMultiwahl Multiwahl
         {
             get => multiwahl ??= new VmMultiwahl(this);
             set
@@ -369,9 +398,9 @@ namespace BraroRel.Ansichten.Schlag
 
         #region Tagebuch und Zeitstrahl
 
-        internal VmTagebuch TageBuch => tagebuch ??= new VmTagebuch(this);
+        public VmTagebuch TageBuch => tagebuch ??= new VmTagebuch(this);
 
-        internal VmTimeline Timeline
+        public VmTimeline Timeline
         {
             get
             {
