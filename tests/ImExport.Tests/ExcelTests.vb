@@ -159,8 +159,6 @@ Public Class ExcelTests
     <Fact>
     Public Sub Schlagbilanz_in_die_benannten_Zellen_der_Bilanzmappe()
         Dim s = f.NeuerSchlag("Brunnenstück", 93)
-        ' The field's list of fertiliser-need calculations (empty); 002 is asked to create it with the field.
-        If s.Duegebedarfsrechnugen Is Nothing Then s.Duegebedarfsrechnugen = New ObjectModel.ObservableCollection(Of GrundDaten.DungBedarfswerte.DuengeBedarf)
 
         Call New ExportToExcel().ExportierenSync(ExportModus.DungFruchtEinzel, ExportUmfang.keiner, New List(Of GrundDaten.Schlaege.Schlag) From {s})
 

@@ -235,7 +235,7 @@ Namespace GrundDaten
 #End Region
 #Region "Düngebedarf zuordnung"
             <DebuggerBrowsable(DebuggerBrowsableState.Never)>
-            Private _Duegebedarfsrechnugen As ObservableCollection(Of DungBedarfswerte.DuengeBedarf)
+            Private _Duegebedarfsrechnugen As New ObservableCollection(Of DungBedarfswerte.DuengeBedarf)
             Public Property Duegebedarfsrechnugen As ObservableCollection(Of DungBedarfswerte.DuengeBedarf)
                 Get
                     Return _Duegebedarfsrechnugen
