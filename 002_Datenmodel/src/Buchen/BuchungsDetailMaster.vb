@@ -51,7 +51,7 @@ Public MustInherit Class BuchungsDetailMaster
 
         End If
         det.Add(o)
-        OnMapObjectChanged(o)
+        OnMapObjectChanged(CType(o, BuchungsDetailElementMaster))
 
         Return o
     End Function
