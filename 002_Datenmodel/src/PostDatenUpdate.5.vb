@@ -205,6 +205,7 @@ Partial Public Class PostDatenUpdate
     End Sub
 
     Public Sub SchlaegeOhneKultur()
+        If Data Is Nothing Then Data = Daten.Instance
         Dim Query As New List(Of Query)
         Dim VorNachKultur As Kultur = Nothing
 
