@@ -1611,10 +1611,10 @@ Public Class SchlagBuchungen
 			Else
 				AuswahlInfo.MultiSchläge(Nothing)
 				' If map multi-selection still holds the MultiWahl mode, it is kept. Otherwise
-				' the map checkboxes are turned off.
+				' the box of the overview map, where OnAddSchlagMAP made one, is turned off.
 				If AnzeigeModus = AnzeigeModi.MultiWahl AndAlso SkizzenMehrfachwahl Then
 				Else
-					SchlagMAP.CheckWählen(False)
+					If SchlagMAP IsNot Nothing Then SchlagMAP.CheckWählen(False)
 					If AktuellerSchlag Is Nothing Then
 						AnzeigeModus = AnzeigeModi.KeinSchlag
 					Else

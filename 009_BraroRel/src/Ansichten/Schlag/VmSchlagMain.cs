@@ -40,6 +40,8 @@ namespace BraroRel.Ansichten.Schlag
             // Names of SchlagBuchungen's properties are the same here, so their change notices
             // refresh the bindings on this view model too.
             sb.PropertyChanged += (s, e) => OnPropertyChanged(e.PropertyName);
+            // The booking and need lists are the field header's; its change notices name them too.
+            sb.SchlagKopf.PropertyChanged += (s, e) => OnPropertyChanged(e.PropertyName);
             sb.SchlagKarteDrucken += () => parent.MenuAusgabeHandler.OnMenuEvent(AusgabeEvents.Schlagkarte);
             sb.SchlagListeToExcel += liste => parent.MenuAusgabeHandler.OnMenuEvent(AusgabeEvents.ExcelSchlagListe);
             sb.ExakteKosten += () => parent.MenuAusgabeHandler.OnMenuEvent(AusgabeEvents.ExcelExakteKosten);
@@ -67,6 +69,15 @@ namespace BraroRel.Ansichten.Schlag
                 }
             };
             sb.Buchen.ShowArbeitsgang += () => MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenHandarbeit);
+            // Unbooked task data is listed when the field view opens; booking one reads its file
+            // as the Smart menu's ISOXML import does.
+            sb.ISOxmlVerarbeiten += datei =>
+            {
+                var analyse = new ImExport.ISOXML.Lesen.TaskDataAnalyse { TaskDataPfad = datei };
+                analyse.Buchen += (List<Sammelbuchung> liste, ref bool ausgefuehrt) => ausgefuehrt = Buchen.OnSammelBuchungsListe(liste);
+                analyse.ShowAuslesen();
+            };
+            sb.UngebuchteTSK.PrüfeAnzeigen();
         }
 
         public VmMainwindow parent { get; set; }
@@ -188,6 +199,18 @@ namespace BraroRel.Ansichten.Schlag
 
         internal void OnClearSuchbegriff() => FilterText = string.Empty;
 
+        public SchlagSortierung SortierModus
+        {
+            get => sb.SortierModus;
+            set => sb.SortierModus = value;
+        }
+
+        public bool SortiereAufAb
+        {
+            get => sb.SortiereAufAb;
+            set => sb.SortiereAufAb = value;
+        }
+
         internal void OnFilterChanged()
         {
             sb.OnFilterChanged();
@@ -273,13 +296,44 @@ namespace BraroRel.Ansichten.Schlag
         /// <summary>The overview map of the fields, on which several fields can be chosen.</summary>
         internal MapViewer.ucMapForm MapViewSchlagwahl => mapSchlagwahl ??= new MapViewer.ucMapForm();
 
+        /// <summary>With the map's "Wählen" box on, clicks choose several fields.</summary>
+        private bool kartenWahl;
+
+        /// <summary>
+        /// While the map is shown it follows the list, whose view is refreshed on every year,
+        /// farm and filter change.
+        /// </summary>
         internal void AddMAPSchlag(Panel panel)
         {
             if (MapViewSchlagwahl.Parent != null) return;
             MapViewSchlagwahl.SetZoom(14);
-            MapViewSchlagwahl.SchlagClick += s => AktuellerSchlag = s;
+            MapViewSchlagwahl.SchlagClick += SchlagMAP_SchlagClick;
+            MapViewSchlagwahl.MultiWahl += wahl =>
+            {
+                kartenWahl = wahl;
+                SchlagAnzeigemodus = wahl ? AnzeigeModi.Multiwaahl : AnzeigeModi.Schlagkarte;
+            };
+            ((System.Collections.Specialized.INotifyCollectionChanged)SchlagView).CollectionChanged += (s, e) => { if (Layout.SchlagAnsicht == SchlagAnsichten.SchlagMap) SchlagToMAP(); };
             panel.Children.Add(MapViewSchlagwahl);
             SchlagToMAP();
+        }
+
+        /// <summary>
+        /// In the map's multi-selection a click adds the field to the selection or takes it out
+        /// again; otherwise it makes the field the current one.
+        /// </summary>
+        private void SchlagMAP_SchlagClick(Schlag schlag)
+        {
+            if (!kartenWahl)
+            {
+                AktuellerSchlag = schlag;
+                return;
+            }
+            var liste = new ObservableCollection<Schlag>(Multiwahl.SchlagListe);
+            bool neu = !liste.Remove(schlag);
+            if (neu) liste.Add(schlag);
+            MapViewSchlagwahl.AddRemoveSchlag(schlag, neu, false);
+            Multiwahl.SetSchlagListe(liste);
         }
 
         /// <summary>The sketch of the current field in the field header.</summary>
@@ -328,10 +382,17 @@ namespace BraroRel.Ansichten.Schlag
             sb.OnEdit();
         }
 
+        /// <summary>
+        /// A booking on several fields opens the dialog that checks this field's entry out of it,
+        /// deletes the entry or the whole booking.
+        /// </summary>
         internal void OnBuchungDelete(Guid id)
         {
             sb.AktuelleBuchung = Zuordnung(id);
-            sb.OnDelete();
+            if (sb.AktuelleBuchung != null && sb.AktuelleBuchung.Sammelbuchung.Zuordnungen.Count(z => z.Anzeigen) != 1)
+                new fwpBuchungLoeschen { Owner = MainWindow, DataContext = this }.ShowDialog();
+            else
+                sb.OnDelete();
         }
 
         internal void OnBuchungSpur(Guid id)

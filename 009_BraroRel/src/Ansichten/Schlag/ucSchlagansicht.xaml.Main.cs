@@ -1,6 +1,7 @@
 using BraroRel.Menu;
 
 
+using System.Windows.Controls;
 using System.Windows.Input;
 
 namespace BraroRel.Ansichten.Schlag;
@@ -15,5 +16,17 @@ public partial class ucSchlagansicht
         var info = (MenuHandler.SubMenuItem) e.Parameter;
         var Model = DataContext as VmSchlagMain;
         Model?.parent.MenuHandler.OnSubMenuEvent(info.Befehl);
+    }
+
+    /// <summary>
+    /// The tabs Schlag, Karte, Tagebuch and Zeitstrahl are the layout's views in that order;
+    /// choosing the map tab puts the listed fields on the map. The lists inside the tabs raise
+    /// the same event, which is left to them.
+    /// </summary>
+    private void TabControl_SelectionChanged(object sender, SelectionChangedEventArgs e)
+    {
+        var tabs = (TabControl) sender;
+        if (e.Source == tabs && tabs.SelectedIndex < 4 && DataContext is VmSchlagMain model)
+            model.Layout.SchlagAnsicht = (SchlagAnsichten) tabs.SelectedIndex;
     }
 }
