@@ -11,6 +11,10 @@ Partial Public Class ucArbeitsgangverwaltung
 
     Public Sub OnItemDelete(sender As Object, args As System.Windows.Input.ExecutedRoutedEventArgs)
         Dim VM As DatenVerwaltung.ArbeitsgangVerwaltung = TryCast(Me.DataContext, DatenVerwaltung.ArbeitsgangVerwaltung)
+        Dim A = VM.DModell.Grunddaten.Arbeitsgaenge.GetElement(args.Parameter)
+        If A Is Nothing Then Return
+        A.geloescht = True
+        A.Speichern()
     End Sub
 
     Private Sub btNew_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles btNew.Click
