@@ -95,6 +95,7 @@ Public Class vmBuStufen
         ' that older copies cannot overwrite the defaults on confirm.
         DModell.Query(Queries, False, False)
         ChangeList.Clear()
+        AWerte = Nothing : BWerte = Nothing : CWerte = Nothing : DWerte = Nothing
         WerteEintragen()
     End Sub
 
@@ -137,7 +138,7 @@ Public Class vmBuStufen
         ' Queued copies are saved only when the dialog returns True. Cancelling discards nothing
         ' from ChangeList.
         If win.ShowDialog Then
-            For Each Bu In ChangeList
+            For Each Bu In ChangeList.Union({AWerte, BWerte, CWerte, DWerte})
                 Bu.Speichern(True, True, Nothing)
             Next
 
