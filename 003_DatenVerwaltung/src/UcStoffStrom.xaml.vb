@@ -31,4 +31,11 @@ Public Class ucStoffStrom
         vm.OnDruck()
     End Sub
 
+    Private Sub btEigenmaterial_Click(sender As Object, e As RoutedEventArgs) Handles btEigenmaterial.Click
+        Dim vm As StoffStrom.StoffStromVW = TryCast(DataContext, StoffStrom.StoffStromVW)
+        Dim W As New fwpContainerWindow With {.Owner = vm.Owner, .Title = "Eigenmaterial"}
+        W.ChildContainer.Children.Add(vm.GetMaterialVerwaltung())
+        W.ShowDialog()
+    End Sub
+
 End Class
