@@ -101,7 +101,7 @@ Public Class BiogasAnlagenVW
         ' movement filter at the model's current farm.
         AktuellesJahr = Now.Year
         BewegungsFilter.Referenzbetrieb = DModell.AktuellerBetrieb
-        Dim UC As System.Windows.Controls.UserControl = New ucZuAbgangWD
+        Dim UC As System.Windows.Controls.UserControl = New ucBiogasAnlage
         UC.DataContext = Me
         Return UC
     End Function
