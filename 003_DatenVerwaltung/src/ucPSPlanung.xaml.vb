@@ -1,2 +1,10 @@
 Public Class ucPSPlanung
+
+    ''' <summary>
+    ''' A planned application's button opens the planning dialog of its booking.
+    ''' </summary>
+    Private Sub OnItemEdit(sender As Object, args As System.Windows.Input.ExecutedRoutedEventArgs)
+        Dim VM = TryCast(DataContext, Planung.PlanungMaster)
+        VM.OnShowPlanungEdit(args.Parameter)
+    End Sub
 End Class

@@ -242,6 +242,7 @@ namespace BraroRel.Ansichten.Schlag
                 case MenuSchlagCommand.PlanungDung:
                     {
                     DatenVerwaltung.Planung.PlanungDung view = new DatenVerwaltung.Planung.PlanungDung();
+                    view.PlanungEdit += PlanungPS_PlanungEdit;
                     view.Show();
                     break;
                     }
