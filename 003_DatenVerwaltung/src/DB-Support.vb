@@ -114,4 +114,11 @@ Public Class vmDB2Support
 
     End Sub
 
+    ''' <summary>
+    ''' Aktuell bytes of Gesamt are sent; the bar shows the share in percent.
+    ''' </summary>
+    Private Sub ClientFTP_Progress(Aktuell As Integer, Gesamt As Integer) Handles ClientFTP.Progress
+        fSupport.Dispatcher.Invoke(Sub() fSupport.progUp.Value = Aktuell * 100.0 / Gesamt)
+    End Sub
+
 End Class
