@@ -40,5 +40,5 @@ Public Class vmBeize
         End Set
     End Property
 
-    Public Property Indikationsliste As New List(Of vmIndikation)
+    Public Property Indikationsliste As New ObjectModel.ObservableCollection(Of vmIndikation)
 End Class
