@@ -6,7 +6,7 @@ Imports Datenmodel.GrundDaten.KulturGruppen
 
 Public Class VorlagenFilter
     Public KulturGruppe As KulturGruppe
-    Public Bereich As BuchungsBereich = BuchungsBereich.Unbekannt
+    Public Bereich As BuchungsBereich = BuchungsBereich.VorlagePflanzenschutz
 
     Public Function Filter(item As Object) As Boolean
         Dim Buchung As Sammelbuchung = TryCast(item, Sammelbuchung)
