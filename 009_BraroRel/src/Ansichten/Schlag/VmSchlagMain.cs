@@ -300,6 +300,12 @@ namespace BraroRel.Ansichten.Schlag
         /// </summary>
         internal void OnNewBuchung(BuchungsBereich bereich, ObservableCollection<Schlag> schlaege = null)
         {
+            // Grazing and species count have their own dialogs, which the field's context menu opens.
+            if (bereich == BuchungsBereich.Weide || bereich == BuchungsBereich.ArtenReichtum)
+            {
+                sb.OnContexMenu(bereich == BuchungsBereich.Weide ? SchlagEventTyp.BuchenWeide : SchlagEventTyp.BuchenArtenreich);
+                return;
+            }
             if (schlaege == null && multiwahl != null && multiwahl.SchlagListe.Count > 1)
                 schlaege = new ObservableCollection<Schlag>(multiwahl.SchlagListe);
             if (schlaege == null && AktuellerSchlag != null)
