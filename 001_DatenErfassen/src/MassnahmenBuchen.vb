@@ -52,10 +52,10 @@ Public Class MassnahmenBuchen
     End Sub
     Public Function OnBuchungEdit(AltBuchung As Sammelbuchung, Optional Bereich As BuchungsBereich = Nothing, Optional SchlagListe As System.Collections.ObjectModel.ObservableCollection(Of Schlag) = Nothing, Optional StartKultur As Kultur = Nothing, Optional ZuordnungsListe As List(Of BuchungsZuordnung) = Nothing, Optional BDatum As Date? = Nothing, Optional NeuerSatz As VmNeuerSatz = Nothing) As Boolean
         If AltBuchung IsNot Nothing Then
-            ' Proposals from task data, auto-documentation or the data router and provisional
-            ' employee bookings are released (booked) first. If a tracking run is attached, the
-            ' booking can only be released once that run has finished.
-            If Not (AltBuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagTaskdata AndAlso AltBuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku AndAlso AltBuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAgriRouter) OrElse AltBuchung.Status = Datenmodel.Buchen.BuchungsStatus.MitarbeiterVorlaeufig Then
+            ' Proposals from task data, auto-documentation or the data router and planned
+            ' bookings are released (booked) first. If a tracking run is attached, the booking can
+            ' only be released once that run has finished.
+            If Not (AltBuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagTaskdata AndAlso AltBuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku AndAlso AltBuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAgriRouter) OrElse AltBuchung.Status = Datenmodel.Buchen.BuchungsStatus.Planung Then
                 If AltBuchung.TrackingSequenz IsNot Nothing Then
                     If AltBuchung.TrackingSequenz.abgeschlossen = False Then
                         MsgBox("Das Tracking für diese Buchung ist noch nicht abgeschlossen." & vbCrLf & vbCrLf & "Deshalb kann die Buchung noch nicht bearbeitet / finalisiert werden.", MsgBoxStyle.Critical, "DorreTec")
