@@ -131,6 +131,9 @@ Public Class Range
         Dim v As XLCellValue
         If value Is Nothing OrElse TypeOf value Is DBNull Then
             v = Blank.Value
+        ElseIf TypeOf value Is String AndAlso CStr(value).StartsWith("=") Then
+            R.FormulaA1 = CStr(value).Substring(1)
+            Return
         ElseIf TypeOf value Is String Then
             v = CStr(value)
         ElseIf TypeOf value Is Boolean Then
