@@ -693,7 +693,7 @@ Namespace Betriebsmittel
 
             If AktuellesMittel Is Nothing Then Exit Sub
 
-            Dim beContainer As New Datenmodel.BetriebsmittelContainer With {
+            Dim beContainer As New ImExport.ExportExcel.BetriebsmittelContainer With {
                 .BMittel = AktuellesMittel,
                 .Anfangsbestand = StartMenge,
                 .Endbestand = Bestand
@@ -703,21 +703,21 @@ Namespace Betriebsmittel
 
             For Each g As VmWDZuAbgang In BewegungsView
 
-                Dim BeETail As New Datenmodel.BetriebsmittelContainer.BewegungsDetail With {
+                Dim BeETail As New ImExport.ExportExcel.BetriebsmittelContainer.BewegungsDetail With {
                         .Datum = g.Datum,
                         .Menge = g.Menge
                     }
 
                 Select Case g.BuchungsTyp
                     Case BuchunsTypen.Abgabe
-                        BeETail.BewegungsTyp = Datenmodel.BetriebsmittelContainer.BewegnungsTypen.Abgabe
+                        BeETail.BewegungsTyp = ImExport.ExportExcel.BetriebsmittelContainer.BewegnungsTypen.Abgabe
 
                         ' For a delivery, the partner is the receiver. For a receipt, it is the
                         ' supplier.
                         BeETail.Partner = g.BewegungsDaten.Aufnehmer
                         beContainer.BewegungsListe.Add(BeETail)
                     Case BuchunsTypen.Zugang
-                        BeETail.BewegungsTyp = Datenmodel.BetriebsmittelContainer.BewegnungsTypen.Zugang
+                        BeETail.BewegungsTyp = ImExport.ExportExcel.BetriebsmittelContainer.BewegnungsTypen.Zugang
 
                         BeETail.Partner = g.BewegungsDaten.Lieferant
                         beContainer.BewegungsListe.Add(BeETail)
@@ -751,8 +751,8 @@ Namespace Betriebsmittel
 
                                         ' Quantity per field = area used × detail quantity ×
                                         ' factor. For example, 2.5 × 120 × 1 = 300.
-                                        Dim ausbring As New Datenmodel.BetriebsmittelContainer.BewegungsDetail With {
-                                            .BewegungsTyp = Datenmodel.BetriebsmittelContainer.BewegnungsTypen.Ausbringung,
+                                        Dim ausbring As New ImExport.ExportExcel.BetriebsmittelContainer.BewegungsDetail With {
+                                            .BewegungsTyp = ImExport.ExportExcel.BetriebsmittelContainer.BewegnungsTypen.Ausbringung,
                                             .Datum = zuO.Datum,
                                             .Schlag = zuO.Schlag,
                                             .Satz = zuO.Satz,
