@@ -82,12 +82,9 @@ Namespace ExportExcel
                 Next D
             Next S
 
-            Dim Q As New ListCollectionView(Mittel)
             ' The loop below writes a header whenever the farm or type changes, so it relies on
-            ' this sort order.
-            Q.SortDescriptions.Add(New SortDescription("Betrieb.Name", ComponentModel.ListSortDirection.Ascending))
-            Q.SortDescriptions.Add(New SortDescription("Mittel.MittelTyp", ComponentModel.ListSortDirection.Ascending))
-            Q.SortDescriptions.Add(New SortDescription("Mittel.Name", ComponentModel.ListSortDirection.Ascending))
+            ' this sort order (sorted without WPF's views, so the sheet is written without WPF too).
+            Dim Q = Mittel.OrderBy(Function(M) M.Betrieb.Name).ThenBy(Function(M) M.Mittel.MittelTyp).ThenBy(Function(M) M.Mittel.Name)
 
             ' The first increment makes the data start at row 6, below the heading in B4.
             Dim Z As Integer = 5

@@ -34,9 +34,9 @@ Public Class ExportToExcel
         Dim von As Object = Nothing
         Dim Bis As Object = Nothing
 
-        ' Von and Bis stay Nothing unless the scope is Festlegen, so the exporters must accept
-        ' open date bounds.
-        If Zeiten.Umfang = ExportUmfang.Festlegen Then
+        ' The dialog's dates go on for Festlegen and for the current year (its default scope),
+        ' which the exporters filter as a date range; otherwise Von and Bis stay Nothing.
+        If Zeiten.Umfang = ExportUmfang.Festlegen OrElse Zeiten.Umfang = ExportUmfang.AktuellesJahr Then
             von = Zeiten.Von
             Bis = Zeiten.Bis
         End If
@@ -64,6 +64,12 @@ Public Class ExportToExcel
             Else
                 Exit Sub
             End If
+        End If
+        ' The lease dialog without a given lease is a window too, so it is shown here as well.
+        If Modus = ExportModus.PachtVertrag AndAlso Datenobjekt Is Nothing Then
+            Dim PV As New vmPachtvertrag
+            If Not PV.ShowPachtvertrag Then Exit Sub
+            Datenobjekt = PV
         End If
 
         Dim taskA As Task(Of Integer) = Task.Run(Function() _Exportieren(Modus, Zeitraum, Datenobjekt, von, Bis, Datenobjekt2))
