@@ -34,7 +34,7 @@ Namespace ExportExcel
 
 
                 For Each Zuo In xSchlag.BuchungsZuordnungen.Values
-                    If Zuo.Sammelbuchung.Bereich = Buchen.BuchungsBereich.Ernte AndAlso Zuo.Anzeigen AndAlso xSchlag.Anzeigen Then
+                    If Zuo.Sammelbuchung.Bereich = Buchen.BuchungsBereich.Bestellung AndAlso Zuo.Anzeigen AndAlso xSchlag.Anzeigen Then
 
                         For Each xDe In Zuo.Sammelbuchung.Details
                             Dim xDetail = TryCast(xDe, Buchen.BeDetail)
