@@ -1,0 +1,128 @@
+Imports ClosedXML.Excel
+Imports Datenmodel.Buchen
+Imports ImExport.ExportExcel
+
+''' <summary>
+''' Reports with sum rows and reports of the current-year scope, written through
+''' CreateObject("Excel.Application") and read back from the workbook shown.
+''' </summary>
+Public Class ExcelBerichteTests
+    Inherits DatenbankTest
+
+    Private ReadOnly ausgabe As String = IO.Path.Combine(IO.Path.GetTempPath(), "excel_" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly jahr As New ZeitModell With {.Umfang = ExportUmfang.AktuellesJahr, .Von = New Date(Now.Year, 1, 1), .Bis = New Date(Now.Year, 12, 31)}
+
+    Public Sub New(fixture As DatenbankFixture)
+        MyBase.New(fixture)
+        Excel.Application.Ausgabeordner = ausgabe
+    End Sub
+
+    Private Function Ergebnis() As IXLWorksheet
+        Return New XLWorkbook(Assert.Single(IO.Directory.GetFiles(ausgabe))).Worksheet(1)
+    End Function
+
+    Private Shared Function Zeile(ws As IXLWorksheet, text As String) As Integer
+        Return ws.CellsUsed(Function(c) c.GetString() = text).Single.Address.RowNumber
+    End Function
+
+    ''' <summary>A booked collective booking of one field on 2 April of this year, saved as the program saves it.</summary>
+    Private Function Buchung(s As GrundDaten.Schlaege.Schlag, bereich As BuchungsBereich, ParamArray details As BuchungsDetailElementMaster()) As Sammelbuchung
+        Dim sb As New Sammelbuchung(f.Daten.Buchungen.Sammelbuchungen) With {.Bereich = bereich, .Status = BuchungsStatus.Gebucht}
+        sb.CreateNewId()
+        For Each d In details
+            d.CreateNewId()
+            sb.Details.Add(d)
+        Next
+        Dim z As New BuchungsZuordnung(f.Daten.Buchungen.BuchungsZuordnungen) With {.Schlag = s, .Sammelbuchung = sb, .Datum = New Date(Now.Year, 4, 2)}
+        z.CreateNewId()
+        sb.Zuordnungen.Add(z)
+        f.Daten.Query(sb.Speichern(False, True), True)
+        Return sb
+    End Function
+
+    ''' <summary>Runs the export in the background, as the output menu does, and waits for its end.</summary>
+    Private Function ImHintergrund(modus As ExportModus) As IXLWorksheet
+        Dim export As New ExportToExcel
+        Dim fertig As New Threading.ManualResetEventSlim
+        AddHandler export.AusgabeErfolgt, Sub(m) fertig.Set()
+        export.Exportieren(modus, jahr)
+        Assert.True(fertig.Wait(30000))
+        Return Ergebnis()
+    End Function
+
+    <Fact>
+    Public Sub Weidetagebuch_summiert_per_Formel()
+        Dim s = f.NeuerSchlag("Koppel am Bach", 94)
+        Dim rind As New Stammdaten.Tierarten.Tierart(999, "R", 0, 0, 1, "Weiderind", "wr", Nothing) With {
+            .DungInfo = New Stammdaten.Tierarten.Tierart.WDTier With {.N = 5, .P = 2, .K = 6, .Gruppe = "RINDER"}}
+        Buchung(s, BuchungsBereich.Weide, New WeideDetail(WeideDetails.Instance(Nothing)) With {.Tierart = rind, .Tierzahl = 10, .Tage = 30, .Stunden = 24})
+
+        Call New ExportToExcel().ExportierenSync(ExportModus.Weidetagebuch)
+
+        Dim ws = Ergebnis()
+        Dim z = Zeile(ws, "Koppel am Bach")
+        ' N 5 × 0.7 (cattle) × 30 of the year's days × 10 animals.
+        Dim n = 5 * 0.7 * 30 / If(Date.IsLeapYear(Now.Year), 366, 365) * 10
+        Assert.Equal(n, ws.Cell(z + 2, "K").GetDouble(), 9)
+        Assert.Equal($"SUM(K{z + 1}:K{z + 2})", ws.Cell(z + 3, "K").FormulaA1)
+        Assert.Equal(n, ws.Cell(z + 3, "K").GetDouble(), 9)
+    End Sub
+
+    <Fact>
+    Public Sub Betriebsmittel_des_aktuellen_Jahres_je_Mittel()
+        Dim s = f.NeuerSchlag("Lange Breite", 95)
+        Dim kg = f.Daten.Stammdaten.DosierEH.getEinheit("kg")
+        Dim details As New List(Of BuchungsDetailElementMaster)
+        For Each m In {("Kornkali", 100.0), ("KAS 27", 200.0)}
+            Dim md As New Datenmodel.Betriebsmittel.MineralDuenger(f.Daten.Betriebsmittel.Mineralduenger) With {.Name = m.Item1, .DosierEH = kg}
+            md.CreateNewId()
+            f.Daten.Query(md.Speichern(False, True), True)
+            details.Add(New MdDetail(MDDetails.Instance(Nothing)) With {.Mittel = md, .Menge = m.Item2})
+        Next
+        Buchung(s, BuchungsBereich.Mineraldüngung, details.ToArray)
+
+        Dim ws = ImHintergrund(ExportModus.Mittel)
+
+        Dim z = Zeile(ws, "KAS 27")
+        Assert.Equal({500.0, 250.0}, {ws.Cell(z, "F").GetDouble(), ws.Cell(z + 1, "F").GetDouble()})
+        Assert.Equal({"Kornkali", "kg"}, {ws.Cell(z + 1, "C").GetString(), ws.Cell(z + 1, "G").GetString()})
+        Assert.Equal("Mineralduenger", ws.Cell(z - 1, "B").GetString())
+    End Sub
+
+    <Fact>
+    Public Sub Maschineneinsatz_des_aktuellen_Jahres()
+        Dim m As New GrundDaten.Maschinen.Maschine(f.Daten.Grunddaten.Maschinen) With {
+            .Name = "Pflug PV 4", .MaschinenTyp = f.Daten.Stammdaten.MaschinenTyp.GetElement(10), .Abrechnungsmodus = f.Daten.Stammdaten.Abrechnungsmodus.GetElement(1)}
+        m.CreateNewId()
+        f.Daten.Query(m.Speichern(False, True), True)
+        Dim kombi As New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = "Pflügen"}
+        kombi.MaschinenEinsatzListe.Add(New GrundDaten.MaschinenEinsaetze.MaschinenEinsatz(f.Daten.Grunddaten.MaschinenEinsatz) With {.Maschine = m, .Kombination = kombi})
+        Buchung(f.NeuerSchlag("Sandacker", 96), BuchungsBereich.Mechanisch).MaschinenKombi = kombi
+
+        Dim ws = ImHintergrund(ExportModus.MaschinenEinsatz)
+
+        Dim z = Zeile(ws, "Pflug PV 4")
+        Assert.Equal(2.5, ws.Cell(z, "D").GetDouble())
+        Assert.Equal(m.Abrechnungsmodus.Name, ws.Cell(z, "E").GetString())
+    End Sub
+
+    <Fact>
+    Public Sub Gemuesesorten_einer_Pflanzung()
+        Dim s = f.NeuerSchlag("Gartenland", 97)
+        Dim sorte As New Datenmodel.Betriebsmittel.Sorten.Sorte(f.Daten.Betriebsmittel.Saatgut) With {
+            .Name = "Rucola Runway", .KulturGruppe = s.Hauptkultur.Kulturgruppe, .DosierEH = f.Daten.Stammdaten.DosierEH.getEinheit("Pfl.")}
+        sorte.CreateNewId()
+        f.Daten.Query(sorte.Speichern(False, True), True)
+        ' 20000 plants/ha on 2.5 ha.
+        Buchung(s, BuchungsBereich.Bestellung, New BeDetail(BEDetails.Instance(Nothing)) With {.Mittel = sorte, .Menge = 20000})
+
+        Call New ExportToExcel().ExportierenSync(ExportModus.GemueseSorten)
+
+        Dim ws = Ergebnis()
+        Dim z = Zeile(ws, "Rucola Runway")
+        Assert.Equal(s.Hauptkultur.Kulturgruppe.Name, ws.Cell(z - 1, "B").GetString())
+        Assert.Equal(2.5, ws.Cell(z - 1, "D").GetDouble())
+        Assert.Equal({50000.0, 50000.0}, {ws.Cell(z, "E").GetDouble(), ws.Cell(z + 2, "E").GetDouble()})
+        Assert.Equal("Pfl.", ws.Cell(z, "F").GetString())
+    End Sub
+End Class
