@@ -1,10 +1,27 @@
 // Stand-in for the updateSystem.NET library (namespace updateSystemDotNet), which is not served by
-// any package registry. It has the members the program calls. The update server it would ask is not
-// reachable here, so a check never finds an update: checkForUpdates returns false and updateFound
-// is never raised. A download or apply without a found update ends with an error.
+// any package registry. It has the members the program calls and works against a plain release
+// list at updateUrl + "/releases.xml":
+//   <releases>
+//     <release version="1.1.0.0" type="Final" date="2026-03-01" package="ProFlura-1.1.0.0.exe">changes</release>
+//   </releases>
+// (type Final, Beta or Alpha; package relative to updateUrl). The check offers the releases newer
+// than the host program's version that the release filter lets through; a list that cannot be
+// fetched means no update. The asynchronous check raises updateFound on the caller's context (the
+// UI thread). The download fetches the packages into the temp folder; apply starts the newest one
+// and, with autoCloseHostApplication, ends the program.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Reflection;
+using System.Runtime.CompilerServices;
+using System.Text;
+using System.Threading;
+using System.Threading.Tasks;
+using System.Xml.Linq;
 
 namespace updateSystemDotNet
 {
@@ -28,6 +45,8 @@ namespace updateSystemDotNet
         public string Version { get; set; }
         public string ReleaseDate { get; set; }
         public releaseInfo releaseInfo { get; set; } = new releaseInfo();
+        internal string Paket;
+        internal string Datei;
     }
 
     public class changelogDictionary
@@ -56,28 +75,88 @@ namespace updateSystemDotNet
         public event AsyncCompletedEventHandler downloadUpdatesCompleted;
 
         private readonly updateResult result = new updateResult();
+        private readonly Assembly programm;
 
-        /// <summary>No update server is reachable: no package is found.</summary>
+        /// <summary>The host program: the entry assembly, else (when hosted) the one creating the controller.</summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public updateController()
+        {
+            programm = Assembly.GetEntryAssembly() ?? Assembly.GetCallingAssembly();
+        }
+
+        /// <summary>Reads the release list and keeps the newer releases the filter lets through.</summary>
         public bool checkForUpdates()
         {
+            result.newUpdatePackages.Clear();
+            result.Changelogs.Clear();
+            Version host = programm.GetName().Version;
+            string basis = updateUrl.TrimEnd('/') + "/";
+            XDocument liste;
+            try
+            {
+                using (var web = new WebClient { Encoding = Encoding.UTF8 })
+                    liste = XDocument.Parse(web.DownloadString(basis + "releases.xml"));
+            }
+            catch (WebException)
+            {
+                return false;
+            }
+            foreach (XElement r in liste.Root.Elements("release").OrderBy(r => Version.Parse((string)r.Attribute("version"))))
+            {
+                var info = new releaseInfo { Version = (string)r.Attribute("version"), Type = (releaseTypes)Enum.Parse(typeof(releaseTypes), (string)r.Attribute("type") ?? "Final", true) };
+                bool erlaubt = info.Type == releaseTypes.Final ? releaseFilter.checkForFinal : info.Type == releaseTypes.Beta ? releaseFilter.checkForBeta : releaseFilter.checkForAlpha;
+                if (!erlaubt || Version.Parse(info.Version) <= host) continue;
+                var paket = new updatePackage { Version = info.Version, ReleaseDate = (string)r.Attribute("date"), releaseInfo = info, Paket = basis + (string)r.Attribute("package") };
+                result.newUpdatePackages.Add(paket);
+                result.Changelogs[paket] = new changelogDictionary { germanChanges = r.Value };
+            }
             return result.newUpdatePackages.Count > 0;
         }
 
-        /// <summary>Raises updateFound only when the check found packages, which it never does here.</summary>
+        /// <summary>
+        /// Checks again on a worker thread and, when it finds packages, raises updateFound through
+        /// the caller's context (the UI thread in the program).
+        /// </summary>
         public void checkForUpdatesAsync()
         {
-            if (checkForUpdates()) updateFound?.Invoke(this, new appEventArgs.updateFoundEventArgs(result));
+            SynchronizationContext aufrufer = SynchronizationContext.Current ?? new SynchronizationContext();
+            Task.Run(() =>
+            {
+                if (checkForUpdates()) aufrufer.Post(_ => updateFound?.Invoke(this, new appEventArgs.updateFoundEventArgs(result)), null);
+            });
         }
 
+        /// <summary>Fetches the found packages into "ProFlura Update" in the temp folder.</summary>
         public void downloadUpdates()
         {
-            downloadUpdatesProgressChanged?.Invoke(this, new appEventArgs.downloadUpdatesProgressChangedEventArgs(0));
-            downloadUpdatesCompleted?.Invoke(this, new AsyncCompletedEventArgs(new InvalidOperationException("Kein Update gefunden: " + updateUrl), false, null));
+            Exception fehler = null;
+            try
+            {
+                if (result.newUpdatePackages.Count == 0) throw new InvalidOperationException("Kein Update gefunden: " + updateUrl);
+                string ordner = Path.Combine(Path.GetTempPath(), "ProFlura Update");
+                Directory.CreateDirectory(ordner);
+                using (var web = new WebClient())
+                    for (int i = 0; i < result.newUpdatePackages.Count; i++)
+                    {
+                        updatePackage p = result.newUpdatePackages[i];
+                        p.Datei = Path.Combine(ordner, Path.GetFileName(new Uri(p.Paket).LocalPath));
+                        web.DownloadFile(p.Paket, p.Datei);
+                        downloadUpdatesProgressChanged?.Invoke(this, new appEventArgs.downloadUpdatesProgressChangedEventArgs((i + 1) * 100 / result.newUpdatePackages.Count));
+                    }
+            }
+            catch (Exception ex)
+            {
+                fehler = ex;
+            }
+            downloadUpdatesCompleted?.Invoke(this, new AsyncCompletedEventArgs(fehler, false, null));
         }
 
+        /// <summary>Starts the newest downloaded package (the installer) and ends the host program.</summary>
         public void applyUpdate()
         {
-            throw new InvalidOperationException("Kein Update geladen.");
+            updatePackage p = result.newUpdatePackages.LastOrDefault(x => x.Datei != null) ?? throw new InvalidOperationException("Kein Update geladen.");
+            Process.Start(new ProcessStartInfo(p.Datei) { UseShellExecute = true });
+            if (autoCloseHostApplication) Environment.Exit(0);
         }
     }
 

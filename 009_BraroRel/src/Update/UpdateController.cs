@@ -18,8 +18,13 @@ namespace BraroRel.Update
     /// Wraps the library's updateController: checks for releases, shows their change notes in a
     /// dialog, then downloads and applies on confirmation.
     /// </summary>
-    class UpdateController : ViewModelMaster
+    public class UpdateController : ViewModelMaster
     {
+        /// <summary>
+        /// Address of the update server: the appSettings key UpdateUrl of ProFlura.exe.config, else
+        /// the update server's own address.
+        /// </summary>
+        public static string UpdateUrl { get; set; } = System.Configuration.ConfigurationManager.AppSettings["UpdateUrl"] ?? "http://update.example/Update26";
         private updateController    updController;
         private VmMainwindow        Parent;
         public UpdateController(VmMainwindow p)
@@ -31,7 +36,7 @@ namespace BraroRel.Update
             updController.downloadUpdatesProgressChanged += UpdController_downloadUpdatesProgressChanged;
             updController.downloadUpdatesCompleted += UpdController_downloadUpdatesCompleted;
 
-            updController.updateUrl = "http://update.example/Update26";
+            updController.updateUrl = UpdateUrl;
             updController.projectId = "<project-id>";
             updController.publicKey = "<RSAKeyValue><Modulus>sWREwvWFJk7gtyyHqWCuIWODhqlPGr9v/RXuHJKdEoa8uF/1ttzMg9IzsMA1Lyb9eYYCsR6eI3wxVcXXhDsppRjYmzccFPdxdfbshwjZpegWehCEwwy+0Y1gQ5DpD3XJXp673chDcOWtJc1LjEBKeGq3/kAecRBHIABOR54CGSsBoJE+rFznjW73E3WXy3J6vjJCdFNpxMVwifV5FCAQZp5yEK1+n9GZeyG0mTA+0cVRVrfaRFauP9P4r49+/t1+aZ69b9U05cJqTL2bt+lP7NV8K4wttR8AX6JvNeY4tYSaPE6Y2ZUZJgvqB6TBPAJM+pmAgfQ90rCcxmCBna+NsR4NHPooavsyzG7PzKhRrxn6iFG0yWMtwRqXlpe29UrfQwJOGC72wtimurSGubT6gPa6QAc6zuXQPgWIUF0qQm5gYnyMHure5td5srvOGRy5/clpsldnwO2Je96Nwg0JOt28SszJvZq4kfoqPHxdAydAjgPDZFHyeVIaPprn64A2jZXXC7dVAhvOE15hVvoym32tgLoCIxzKL6SoAdHWDa5GPyVmN4DiiszB+zoQIblcknyg2C8gEjvWKwk5/Qa7mDO6ErEkD0KfEfvNo1gvT1XG0WnPJpsx1JbhyrY9sbWRrN6ROVlpJcaB6L/6rPg54DdC7u3D0sTqpuaQZY+bQU0=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>";
 
@@ -74,7 +79,7 @@ namespace BraroRel.Update
             Debug.WriteLine(e.ProgressPercentage);
         }
 
-        internal bool CheckForUpdate()
+        public bool CheckForUpdate()
         {
             // The synchronous check decides the return value; only when it reports an update does
             // the asynchronous check run, and that raises updateFound.
