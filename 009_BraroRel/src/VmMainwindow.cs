@@ -205,6 +205,7 @@ namespace BraroRel
             DModell.Restart += new Daten.RestartEventHandler(DModell_Restart);
 
             DModell.CallExtern += new Daten.CallExternEventHandler(DModell_CallExtern);
+            DModell.RaisError += new Daten.RaisErrorEventHandler(DModell_RaisError);
 
             // The client version starts in the client selection with no company loaded;
             // DModell_MandantGeladen later switches to the field records.
@@ -420,6 +421,12 @@ namespace BraroRel
             });
         }
 
+        /// <summary>The error window of Print.FehlerWindow: the error's message and its call path.</summary>
+        private void DModell_RaisError(Exception ex, string Aufrufhierachie, int Relefanz)
+        {
+            DModell.Dispatcher.Invoke(() => MessageBox.Show(ex.Message + Environment.NewLine + Aufrufhierachie, "ProFlura"));
+        }
+
         #endregion
 
         /// <summary>
@@ -539,6 +546,7 @@ namespace BraroRel
         /// Setting the mode always rebuilds the content module, even if the value has not changed.
         /// </summary>
         public AnzeigeModi AnzeigeModus { get => anzeigeModus; set { anzeigeModus = value; NotifyPropertyChanged("AnzeigeModus");
+                NotifyPropertyChanged("SchlagModus"); NotifyPropertyChanged("LagerModus"); NotifyPropertyChanged("BiogasModus");
                 if (anzeigeModus == AnzeigeModi.Schlagkarte) ModulLaden(AnzeigeModi.Schlagkarte);
                 else if (anzeigeModus == AnzeigeModi.Lagerverwaltung) ModulLaden(AnzeigeModi.Lagerverwaltung);
                 else if (anzeigeModus == AnzeigeModi.BiogasAnlage) ModulLaden(AnzeigeModi.BiogasAnlage);
