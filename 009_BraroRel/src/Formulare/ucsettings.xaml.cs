@@ -1,6 +1,7 @@
 using System.CodeDom.Compiler;
 using System.Windows;
 using System.Windows.Controls;
+using System.Windows.Input;
 using BraroRel.Menu;
 using BraroRel.Modelle;
 using ASSWControls;
@@ -31,6 +32,29 @@ namespace BraroRel.Formulare
         {
             VmSettings dc = this.DataContext as VmSettings;
             dc?.Close();
+        }
+
+        private void OnItemEdit(object sender, ExecutedRoutedEventArgs e)
+        {
+            if (this.DataContext is VmSettings dc)
+            {
+                dc.AktuellerBerater = (Datenmodel.MandantenClient)e.Parameter;
+                dc.OnBeraterVerknuepfung(true);
+            }
+        }
+
+        private void OnItemDelete(object sender, ExecutedRoutedEventArgs e)
+        {
+            if (this.DataContext is VmSettings dc)
+            {
+                dc.AktuellerBerater = (Datenmodel.MandantenClient)e.Parameter;
+                dc.OnBeraterVerknuepfung(false);
+            }
+        }
+
+        private void btAnfragen_Click(object sender, RoutedEventArgs e)
+        {
+            (this.DataContext as VmSettings)?.OnMandClientAnfragen();
         }
     }
 }

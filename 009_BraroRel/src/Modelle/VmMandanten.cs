@@ -25,6 +25,7 @@ namespace BraroRel.Modelle
         public VmMandanten(VmMainwindow P)
         {
             Parent = P;
+            if (DModell.Mandanten == null) DModell.Mandanten = new MandatenClient(true);
             MandantenView2 = new ListCollectionView(DModell.Mandanten.MandantenListe);
 
         }
@@ -129,6 +130,7 @@ namespace BraroRel.Modelle
                     Vorname = null;
                 }
                 Ort = M.Ort;
+                Konfig = DModell.Mandanten.ClientConfigLesen(Id);
                 fwpMandantenEdit W = new fwpMandantenEdit();
                 W.DataContext = this;
                 W.Owner = DModell.MainWindow;
