@@ -68,27 +68,7 @@ namespace BraroRel.Modelle
         {
             Kontenblatt KB = new Kontenblatt("Lieferschein.PDF");
             DateTime von, bis;
-            // Id -1 takes the user's own period. An unset Von or Bis throws on Value.
-            if (AktuellesJahr.Id == -1)
-            {
-                von = Von.Value;
-                bis = Bis.Value;
-            }
-            else if (AktuellesJahr.Id == 0)
-            {
-                // These strings are in day.month.year form and are parsed with the current
-                // culture. "All data" spans 2000 to 2100.
-                von = DateTime.Parse($@"01.01.2000");
-                bis = DateTime.Parse($@"01.01.2100");
-            }
-            else
-            {
-                // Bis is the first day of the following year. For example, Id 2023 gives
-                // 01.01.2023 to 01.01.2024.
-                von = DateTime.Parse($@"01.01.{AktuellesJahr.Id}");
-                bis = DateTime.Parse($@"01.01.{(AktuellesJahr.Id + 1)}");
-
-            }
+            Zeitraum.Bestimmen(AktuellesJahr, Von, Bis, out von, out bis);
 
 
             string filename = KB.create(DModell.AktuellerBetrieb, Partner, von, bis, abgabe);
@@ -98,6 +78,38 @@ namespace BraroRel.Modelle
 
             // Shell execute opens the created file with its default handler.
             Process.Start(startInfo);
+        }
+
+        /// <summary>
+        /// The period of the chosen entry of Jahre; Kontenblatt takes both ends as whole days.
+        /// Nested and free of WPF types, so it runs without WPF.
+        /// </summary>
+        public static class Zeitraum
+        {
+            public static void Bestimmen(VmBiogasMain.Item AktuellesJahr, DateTime? Von, DateTime? Bis, out DateTime von, out DateTime bis)
+            {
+                // Id -1 takes the user's own period. An unset Von or Bis throws on Value.
+                if (AktuellesJahr.Id == -1)
+                {
+                    von = Von.Value;
+                    bis = Bis.Value;
+                }
+                else if (AktuellesJahr.Id == 0)
+                {
+                    // These strings are in day.month.year form and are parsed with the current
+                    // culture. "All data" spans 2000 to 2100.
+                    von = DateTime.Parse($@"01.01.2000");
+                    bis = DateTime.Parse($@"01.01.2100");
+                }
+                else
+                {
+                    // The year ends on 31 December, so a movement on New Year's Day counts in
+                    // the following year only.
+                    von = DateTime.Parse($@"01.01.{AktuellesJahr.Id}");
+                    bis = new DateTime(AktuellesJahr.Id, 12, 31);
+
+                }
+            }
         }
 
         private void Init()
