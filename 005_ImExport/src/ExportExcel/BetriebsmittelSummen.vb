@@ -37,9 +37,10 @@ Namespace ExportExcel
                     Sammelbuchungen = (From S In DModell.Buchungen.Sammelbuchungen.SammelbuchungsListe.Values
                                        Where S.Anzeigen AndAlso S.FirstDate.Year = DModell.AktuellesJahr).ToList
                     xWS.range("B4").Value = "Kalenderjahr " & DModell.AktuellesJahr
+                ' With a field list any other scope takes this branch; without one, -1 matches no scope.
                 ' This branch writes no heading into B4. It adds each collective booking once per
                 ' field, even when several allocations of that field point to it.
-                Case If(SchlagListe Is Nothing, False, True)
+                Case If(SchlagListe Is Nothing, -1, Umfang)
                     Sammelbuchungen = New List(Of Buchen.Sammelbuchung)
                     For Each Schlag As Schlaege.Schlag In SchlagListe
                         For Each G In (From S In Schlag.BuchungsZuordnungen.Values
@@ -82,12 +83,9 @@ Namespace ExportExcel
                 Next D
             Next S
 
-            Dim Q As New ListCollectionView(Mittel)
             ' The loop below writes a header whenever the farm or type changes, so it relies on
-            ' this sort order.
-            Q.SortDescriptions.Add(New SortDescription("Betrieb.Name", ComponentModel.ListSortDirection.Ascending))
-            Q.SortDescriptions.Add(New SortDescription("Mittel.MittelTyp", ComponentModel.ListSortDirection.Ascending))
-            Q.SortDescriptions.Add(New SortDescription("Mittel.Name", ComponentModel.ListSortDirection.Ascending))
+            ' this sort order (sorted without WPF's ListCollectionView, so it runs everywhere).
+            Dim Q = Mittel.OrderBy(Function(M) M.Betrieb.Name).ThenBy(Function(M) M.Mittel.MittelTyp).ThenBy(Function(M) M.Mittel.Name)
 
             ' The first increment makes the data start at row 6, below the heading in B4.
             Dim Z As Integer = 5

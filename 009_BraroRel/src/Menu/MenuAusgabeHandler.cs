@@ -245,8 +245,8 @@ namespace BraroRel.Menu
                     break;
                 case AusgabeEvents.Betriebsmittel:
                     ZeitModell zeitModellMitel; 
-                    // Without a parameter the user picks a time range; with one, the export covers
-                    // only the supplied item and no dialog is shown.
+                    // Without a parameter the user picks a time range; with one (the fields chosen in
+                    // the field menu), the export covers only those and no dialog is shown.
                     if (parameter == null) zeitModellMitel = GetZeitraum();
                     else
                     {

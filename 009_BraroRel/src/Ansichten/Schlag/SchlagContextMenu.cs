@@ -1,6 +1,7 @@
 using BraroRel.Menu;
 using BraroRel.Modelle;
 using DatenErfassen;
+using System.Linq;
 using System.Windows;
 
 namespace BraroRel.Ansichten.Schlag
@@ -71,7 +72,7 @@ namespace BraroRel.Ansichten.Schlag
                     ausgabe.OnMenuEvent(AusgabeEvents.ExcelExakteKosten);
                     break;
                 case ContexSchlagCommands.ExportBetriebsmitteleinsatz:
-                    ausgabe.OnMenuEvent(AusgabeEvents.Betriebsmittel);
+                    ausgabe.OnMenuEvent(AusgabeEvents.Betriebsmittel, parameter: parent.Multiwahl.SchlagListe.ToList());
                     break;
                 case ContexSchlagCommands.ExportKml:
                     sb.OnKMLExport();

@@ -1,0 +1,54 @@
+Imports ClosedXML.Excel
+Imports ImExport.ExportExcel
+
+''' <summary>
+''' Supplies used on the fields chosen in the field menu (J112): the export the menu starts with the
+''' chosen fields, read back from the Excel stand-in's workbook.
+''' </summary>
+Public Class BetriebsmittelSummenTests
+    Inherits DatenbankTest
+
+    Private ReadOnly ausgabe As String = IO.Path.Combine(IO.Path.GetTempPath(), "excel_" & Guid.NewGuid.ToString("N"))
+
+    Public Sub New(fixture As DatenbankFixture)
+        MyBase.New(fixture)
+        Excel.Application.Ausgabeordner = ausgabe
+    End Sub
+
+    ''' <summary>A booked fertilising of the supply on the field, held in the field as loaded.</summary>
+    Private Sub Duengung(mittel As Datenmodel.Betriebsmittel.MineralDuenger, menge As Double, s As GrundDaten.Schlaege.Schlag)
+        Dim sb As New Buchen.Sammelbuchung(f.Daten.Buchungen.Sammelbuchungen, Buchen.BuchungsBereich.Mineraldüngung)
+        sb.CreateNewId()
+        sb.Details.Add(New Buchen.MdDetail(Nothing) With {.Mittel = mittel, .Menge = menge})
+        Dim z As New Buchen.BuchungsZuordnung(f.Daten.Buchungen.BuchungsZuordnungen) With {.Schlag = s, .Sammelbuchung = sb, .Datum = New Date(Now.Year, 3, 20)}
+        z.CreateNewId()
+        sb.Zuordnungen.Add(z)
+        s.BuchungsZuordnungen.Add(z.Id.Value, z)
+    End Sub
+
+    <Fact>
+    Public Sub Betriebsmitteleinsatz_nur_der_gewaehlten_Schlaege()
+        Dim kg = f.Daten.Stammdaten.DosierEH.getEinheit("kg")
+        Dim kas As New Datenmodel.Betriebsmittel.MineralDuenger(Nothing) With {.Name = "KAS gewählt", .DosierEH = kg}
+        Dim kalk As New Datenmodel.Betriebsmittel.MineralDuenger(Nothing) With {.Name = "Kalk ungewählt", .DosierEH = kg}
+        Dim a = f.NeuerSchlag("Kamp", 81)
+        Dim b = f.NeuerSchlag("Breite", 82)
+        Duengung(kas, 100, a)
+        Duengung(kas, 100, b)
+        Duengung(kalk, 40, f.NeuerSchlag("Anger", 83))
+        Dim export As New ExportToExcel
+        Dim fertig As New Threading.ManualResetEventSlim
+        AddHandler export.AusgabeErfolgt, Sub(m) fertig.Set()
+
+        ' As MenuAusgabeHandler hands on the field menu's chosen fields.
+        export.Exportieren(ExportModus.Mittel, New ZeitModell With {.Umfang = ExportUmfang.AktuellesMittel},
+                           New List(Of GrundDaten.Schlaege.Schlag) From {a, b})
+
+        Assert.True(fertig.Wait(30000))
+        Dim ws = New XLWorkbook(Assert.Single(IO.Directory.GetFiles(ausgabe))).Worksheet(1)
+        Dim zeile = ws.CellsUsed(Function(c) c.GetString() = "KAS gewählt").Single.Address.RowNumber
+        ' 100 kg/ha on each of the two fields of 2.5 ha.
+        Assert.Equal(500.0, ws.Cell(zeile, "F").GetDouble(), 6)
+        Assert.Empty(ws.CellsUsed(Function(c) c.GetString() = "Kalk ungewählt"))
+    End Sub
+End Class
