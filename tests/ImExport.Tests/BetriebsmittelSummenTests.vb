@@ -15,15 +15,17 @@ Public Class BetriebsmittelSummenTests
         Excel.Application.Ausgabeordner = ausgabe
     End Sub
 
-    ''' <summary>A booked fertilising of the supply on the field, held in the field as loaded.</summary>
-    Private Sub Duengung(mittel As Datenmodel.Betriebsmittel.MineralDuenger, menge As Double, s As GrundDaten.Schlaege.Schlag)
+    ''' <summary>A booked fertilising of the supply on the fields, held in the fields as loaded.</summary>
+    Private Sub Duengung(mittel As Datenmodel.Betriebsmittel.MineralDuenger, menge As Double, ParamArray schlaege As GrundDaten.Schlaege.Schlag())
         Dim sb As New Buchen.Sammelbuchung(f.Daten.Buchungen.Sammelbuchungen, Buchen.BuchungsBereich.Mineraldüngung)
         sb.CreateNewId()
         sb.Details.Add(New Buchen.MdDetail(Nothing) With {.Mittel = mittel, .Menge = menge})
-        Dim z As New Buchen.BuchungsZuordnung(f.Daten.Buchungen.BuchungsZuordnungen) With {.Schlag = s, .Sammelbuchung = sb, .Datum = New Date(Now.Year, 3, 20)}
-        z.CreateNewId()
-        sb.Zuordnungen.Add(z)
-        s.BuchungsZuordnungen.Add(z.Id.Value, z)
+        For Each s In schlaege
+            Dim z As New Buchen.BuchungsZuordnung(f.Daten.Buchungen.BuchungsZuordnungen) With {.Schlag = s, .Sammelbuchung = sb, .Datum = New Date(Now.Year, 3, 20)}
+            z.CreateNewId()
+            sb.Zuordnungen.Add(z)
+            s.BuchungsZuordnungen.Add(z.Id.Value, z)
+        Next
     End Sub
 
     <Fact>
@@ -33,8 +35,8 @@ Public Class BetriebsmittelSummenTests
         Dim kalk As New Datenmodel.Betriebsmittel.MineralDuenger(Nothing) With {.Name = "Kalk ungewählt", .DosierEH = kg}
         Dim a = f.NeuerSchlag("Kamp", 81)
         Dim b = f.NeuerSchlag("Breite", 82)
-        Duengung(kas, 100, a)
-        Duengung(kas, 100, b)
+        ' One booking on both chosen fields counts once.
+        Duengung(kas, 100, a, b)
         Duengung(kalk, 40, f.NeuerSchlag("Anger", 83))
         Dim export As New ExportToExcel
         Dim fertig As New Threading.ManualResetEventSlim
@@ -47,7 +49,7 @@ Public Class BetriebsmittelSummenTests
         Assert.True(fertig.Wait(30000))
         Dim ws = New XLWorkbook(Assert.Single(IO.Directory.GetFiles(ausgabe))).Worksheet(1)
         Dim zeile = ws.CellsUsed(Function(c) c.GetString() = "KAS gewählt").Single.Address.RowNumber
-        ' 100 kg/ha on each of the two fields of 2.5 ha.
+        ' 100 kg/ha on the two fields of 2.5 ha each.
         Assert.Equal(500.0, ws.Cell(zeile, "F").GetDouble(), 6)
         Assert.Empty(ws.CellsUsed(Function(c) c.GetString() = "Kalk ungewählt"))
     End Sub

@@ -38,14 +38,14 @@ Namespace ExportExcel
                                        Where S.Anzeigen AndAlso S.FirstDate.Year = DModell.AktuellesJahr).ToList
                     xWS.range("B4").Value = "Kalenderjahr " & DModell.AktuellesJahr
                 ' With a field list any other scope takes this branch; without one, -1 matches no scope.
-                ' This branch writes no heading into B4. It adds each collective booking once per
-                ' field, even when several allocations of that field point to it.
+                ' This branch writes no heading into B4. It adds each collective booking once, even
+                ' when several allocations of the chosen fields point to it.
                 Case If(SchlagListe Is Nothing, -1, Umfang)
                     Sammelbuchungen = New List(Of Buchen.Sammelbuchung)
                     For Each Schlag As Schlaege.Schlag In SchlagListe
                         For Each G In (From S In Schlag.BuchungsZuordnungen.Values
                                        Where S.Anzeigen).GroupBy(Function(S) S.Sammelbuchung, Function(Sammelbuchung, b) New With {Sammelbuchung, b.ToList}).ToList
-                            Sammelbuchungen.Add(G.Sammelbuchung)
+                            If Not Sammelbuchungen.Contains(G.Sammelbuchung) Then Sammelbuchungen.Add(G.Sammelbuchung)
                         Next
                     Next
                 Case Else
