@@ -6,10 +6,10 @@ Public Class ucDienstleister
     End Sub
 
     ''' <summary>
-    ''' Runs for ApplicationCommands.Delete; DataContext must be a MitarbeiterVW.
+    ''' Runs for ApplicationCommands.Delete with the provider's Id; DataContext must be a MitarbeiterVW.
     ''' </summary>
     Private Sub OnDienstleisterDelete(sender As Object, args As ExecutedRoutedEventArgs)
         Dim DC = TryCast(DataContext, MitarbeiterVerwaltung.MitarbeiterVW)
-        DC.OnDienstleisterDelete()
+        DC.OnDienstleisterDelete(args.Parameter)
     End Sub
 End Class

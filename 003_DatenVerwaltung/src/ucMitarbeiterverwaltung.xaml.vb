@@ -1,5 +1,6 @@
 ''' <summary>
-''' The markup holds only an empty DockPanel named panDetail, and this class adds no logic.
+''' The markup holds the mode choice (MitarbeiterVW.VerwaltungsModus) and the DockPanel panDetail
+''' that the mode fills; this class adds no logic.
 ''' </summary>
 Public Class ucMitarbeiterverwaltung
 End Class

@@ -305,8 +305,11 @@ Public Class MitarbeiterVW
         Fenster.DataContext = dla
         Fenster.ShowDialog()
     End Sub
-    Public Sub OnDienstleisterDelete()
-
+    Public Sub OnDienstleisterDelete(Id As Guid)
+        Dim DL = DModell.Grunddaten.Mitarbeiter.GetElement(Id)
+        If DL Is Nothing Then Exit Sub
+        DL.geloescht = True
+        DL.Speichern()
     End Sub
     Public Sub OnNeuBerater()
 
