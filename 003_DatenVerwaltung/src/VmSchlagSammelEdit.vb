@@ -72,7 +72,7 @@ Public Class VmSchlagSammelEdit
         Dim q As New List(Of Datenbank.Query)
         For Each Sammelschlag In SchlagListe
             If Sammelschlag.Geaendert Then
-                q.AddRange(Sammelschlag.Daten.Speichern())
+                q.AddRange(Sammelschlag.Daten.Speichern(False, True, Nothing))
             End If
         Next
         If q.Count > 0 Then
