@@ -30,4 +30,9 @@ Public Class fwpKultur
         VwKO.OnParentRemove()
     End Sub
 
+    Private Sub btVerpackungen_Click(sender As Object, e As RoutedEventArgs) Handles btVerpackungen.Click
+        Dim VwKO = TryCast(Me.DataContext, VMKultur)
+        VwKO.Parent.OnEditVerpackungen()
+    End Sub
+
 End Class
