@@ -13,4 +13,8 @@ Class fwpMaschine
     Private Sub btCancel_Click(sender As Object, e As RoutedEventArgs) Handles btCancel.Click
         DialogResult = False
     End Sub
+
+    Private Sub btKosten_Click(sender As Object, e As RoutedEventArgs) Handles btKosten.Click
+        CType(DataContext, MaschinenVerwaltung.VMMaschine).Kosteneintragen()
+    End Sub
 End Class
