@@ -334,9 +334,13 @@ Namespace ISOXML.Lesen
         ''' </summary>
         Public Event Buchen(SBListe As List(Of Sammelbuchung), ByRef Ausgefuehrt As Boolean)
         Public Sub OnBuchen()
-            ' Each check can stop booking, in this order: no recognised field at all, a task with
-            ' unassigned fields not marked to be ignored, then tasks without a machine
-            ' combination, where No is the default answer.
+            ' Each check can stop booking, in this order: task data already booked, no recognised
+            ' field at all, a task with unassigned fields not marked to be ignored, then tasks
+            ' without a machine combination, where No is the default answer.
+            If DateiGebuchtHash(TaskHash) Then
+                MsgBox("Diese Auftragsdaten wurden bereits gebucht.", MsgBoxStyle.Information)
+                Exit Sub
+            End If
             If TSKBuchen.ErkannteSchläge = 0 Then
                 MsgBox("Es wurden keine Flächen erkannt, die diesem Betrieb zugeordnet werden können." & vbCrLf & vbCrLf &
                        "Bitte prüfen Sie die Flächenzuordnung!", MsgBoxStyle.Critical)
@@ -419,6 +423,7 @@ Namespace ISOXML.Lesen
         ''' is not task data and nothing is read either.
         ''' </summary>
         Friend Function DateiVorbereiten() As Boolean
+            OrginalDateiPfad = TaskDataPfad
             If String.IsNullOrWhiteSpace(TaskDataPfad) Then
                 Dim fTaskData As New Windows.Forms.OpenFileDialog
                 fTaskData.Filter = "TASKDATA-Datei|TASKDATA.XML"
@@ -993,16 +998,18 @@ Namespace ISOXML.Lesen
         Public Sub StartBackGroundReader(FileName As String)
             IstBackgroundReading = True
             IsoFile = FileName
+            OrginalDateiPfad = FileName
             TSKAuswerten()
         End Sub
 
         Public Event IsoXmlUngebucht()
         ''' <summary>
-        ''' Repeats the checks of OnBuchen without asking. If any check blocks, only an Ungebucht
-        ''' record for the file is saved and IsoXmlUngebucht is raised; otherwise all bookings are
-        ''' saved as booked.
+        ''' Repeats the checks of OnBuchen without asking. Task data already booked is not booked
+        ''' again. If any other check blocks, only an Ungebucht record for the file is saved and
+        ''' IsoXmlUngebucht is raised; otherwise all bookings are saved as booked.
         ''' </summary>
         Private Sub BackGroundReadCompletet()
+            If DateiGebuchtHash(TaskHash) Then Exit Sub
             Dim UngBuchnung As New Datenmodel.Buchen.IsoXmlBuchungsInfos.IsoXmlBuchungsInfo(DModell.Buchungen.IsoXmlBuchungsInfos)
             UngBuchnung.Datum = Now
             UngBuchnung.DateiPfad = IsoFile
