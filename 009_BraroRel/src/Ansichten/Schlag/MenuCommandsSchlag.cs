@@ -311,6 +311,7 @@ namespace BraroRel.Ansichten.Schlag
                 case MenuSchlagCommand.AuftragsVerwaltung:
                     {
                     vmAuftrag view = new vmAuftrag(parent.GetSchlagBuchungen());
+                    view.SendToAgriRouter += (id, pfad) => parent.parent.AgriRouter().Senden(id, pfad);
                     view.ShowVerwaltung();
                     break;
                     }

@@ -67,6 +67,22 @@ namespace BraroRel.Ansichten.Schlag
                 }
             };
             sb.Buchen.ShowArbeitsgang += () => MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenHandarbeit);
+            // A task file whose booking was saved in the booking dialog is read in the ISOXML import.
+            sb.IsoXMLGebucht += datei =>
+            {
+                var analyse = new ImExport.ISOXML.Lesen.TaskDataAnalyse { TaskDataPfad = datei };
+                analyse.Buchen += (List<Sammelbuchung> liste, ref bool ausgefuehrt) => ausgefuehrt = Buchen.OnSammelBuchungsListe(liste);
+                analyse.ShowAuslesen();
+            };
+            // An order for a cloud terminal goes through the exchange portal; a plant-protection
+            // order with spray programmes to the sprayer cloud, with the login of the settings.
+            sb.Buchen.SendToAgriRouter += (id, pfad) => parent.AgriRouter().Senden(id, pfad);
+            sb.Buchen.SendToCeres += job =>
+            {
+                var client = new ImExport.TorveTra.SmartSprayClient { UserName = DModell.AktuelleSettings.CeresUser, PassWord = DModell.AktuelleSettings.CeresPWD };
+                try { client.WriteJob(new Inovel.SprayTools.Web.Model.Job { Id = job.ID, Name = job.Name }, false); }
+                catch (Exception ex) { Datenmodel.Print.FehlerWindow(ex, "BraroRel -> VmSchlagMain -> SendToCeres", 0); }
+            };
         }
 
         public VmMainwindow parent { get; set; }
