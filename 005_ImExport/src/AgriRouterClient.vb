@@ -47,6 +47,38 @@ Public Class AgriRouterClient
         If Antwort.status <> Stuff.HttpStatus.ok Then MsgBox("Die Auftragsdaten wurden nicht gesendet." & vbCrLf & Antwort.message, MsgBoxStyle.Exclamation, "ProFlura")
     End Sub
 
+    ''' <summary>
+    ''' Fetches the files the portal holds for the connection ("receive": a JSON list of fileName
+    ''' and base64 content) into the temp folder and lists them as new.
+    ''' </summary>
+    Public Sub OnAktualisieren()
+        If Verbindung Is Nothing Then Exit Sub
+        Dim Antwort = Stuff.Http.getHttpAgriRouter("receive", Nothing, Verbindung.Key)
+        If Antwort.status <> Stuff.HttpStatus.ok Then Exit Sub
+        Dim Ordner = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, "AgriRouter")).FullName
+        Dim Neu As New FADE.DateiInfo
+        Neu.DateiListe.AddRange(Eingang.DateiListe)
+        For Each D In Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of Collections.Generic.Dictionary(Of String, String)))(Antwort.data)
+            Dim Pfad = IO.Path.Combine(Ordner, IO.Path.GetFileName(D("fileName")))
+            IO.File.WriteAllBytes(Pfad, Convert.FromBase64String(D("content")))
+            Neu.DateiListe.Add(New FADE.DateiItem With {.Name = Pfad, .Status = FADE.DateiStatus.Neu})
+        Next
+        Eingang = Neu
+        OnPropertyChanged("Eingang")
+    End Sub
+
+    ''' <summary>The endpoints of the connection ("endpoints"); an upload goes to the chosen one.</summary>
+    Public Property Endpunkte As List(Of FADE.Endpoint)
+    Public Property AktuellerEndpunkt As FADE.Endpoint
+
+    Public Sub OnEndpunkte()
+        If Verbindung Is Nothing Then Exit Sub
+        Dim Antwort = Stuff.Http.getHttpAgriRouter("endpoints", Nothing, Verbindung.Key)
+        If Antwort.status <> Stuff.HttpStatus.ok Then Exit Sub
+        Endpunkte = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of FADE.Endpoint))(Antwort.data)
+        OnPropertyChanged("Endpunkte")
+    End Sub
+
     Public Sub OnLogOut()
         Verbindung = Nothing
         Eingang.DateiListe.Clear()

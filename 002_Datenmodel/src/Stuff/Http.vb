@@ -17,6 +17,11 @@ Public Module Http
     ''' </summary>
     Public Property ServerUrl As String = If(System.Configuration.ConfigurationManager.AppSettings("ProFluraServerUrl"), "https://server.example/api/")
 
+    ''' <summary>
+    ''' Adresse des Datenaustauschportals, aus der Einstellung AgriRouterUrl der Programmkonfiguration
+    ''' </summary>
+    Public Property AgriRouterUrl As String = If(System.Configuration.ConfigurationManager.AppSettings("AgriRouterUrl"), "https://portal.example/")
+
     Private Function getDorreTecServerUrl(url As String) As String
         Return ServerUrl & url
     End Function
@@ -58,11 +63,11 @@ Public Module Http
     End Function
 
     Public Function getHttpAgriRouter(url As String, Optional data As Dictionary(Of String, String) = Nothing, Optional token As String = Nothing) As HttpResult
-        Return _getHttp($"https://portal.example/{url}?{_getUrlString(data)}", Method.Get2, token, "", False)
+        Return _getHttp($"{AgriRouterUrl}{url}?{_getUrlString(data)}", Method.Get2, token, "", False)
     End Function
 
     Public Function xWwwFormHttpAgriRouter(url As String, data As Dictionary(Of String, String), Optional token As String = Nothing) As HttpResult
-        Return _getHttp($"https://portal.example/{url}", Method.xwwwform, token, _getXWWWstring(data), False)
+        Return _getHttp($"{AgriRouterUrl}{url}", Method.xwwwform, token, _getXWWWstring(data), False)
     End Function
 
     Private Function _parseServerData(data As String) As HttpResult

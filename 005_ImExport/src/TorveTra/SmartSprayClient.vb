@@ -428,6 +428,8 @@ Public Class SmartSprayClient
             Else
                 Stest = "https://sso.farmunited.com/auth/realms/smartspray/protocol/openid-connect/token"
             End If
+            ' The app setting SmartSprayTokenUrl points the token request elsewhere (this machine).
+            Stest = If(System.Configuration.ConfigurationManager.AppSettings("SmartSprayTokenUrl"), Stest)
 
 
             ' Autorisierung
