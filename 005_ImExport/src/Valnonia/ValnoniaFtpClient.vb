@@ -151,7 +151,8 @@ Namespace Valnonia
 
         ''' <summary>
         ''' Creates ausgang and eingang only when the farm folder itself is missing. An existing
-        ''' folder is left as it is.
+        ''' folder is left as it is. The client goes back to the directory it was in, where the
+        ''' callers' paths start.
         ''' </summary>
         Private Sub CheckFolder(client As SftpClient, FolderName As String)
             Dim DirrList = client.ListDirectory("")
@@ -162,6 +163,7 @@ Namespace Valnonia
                 client.ChangeDirectory(FolderName)
                 client.CreateDirectory("ausgang")
                 client.CreateDirectory("eingang")
+                client.ChangeDirectory("..")
             End If
         End Sub
 
