@@ -83,9 +83,10 @@ Namespace ExportExcel
                 xWS.range("K" & i).Value = E.Topf
                 xWS.range("L" & i).Value = If(E.Verfrüht, "X", "")
                 xWS.range("M" & i).Value = If(E.Gelöscht, "X", "")
-                ' The decimal comma becomes a point, e.g. "49,35" becomes "49.35".
-                xWS.range("N" & i).Value = (E.Längengrad.Replace(",", "."))
-                xWS.range("O" & i).Value = (E.Breitengrad.Replace(",", "."))
+                ' Latitude under "lat", longitude under "lng"; the decimal comma becomes a point,
+                ' e.g. "49,35" becomes "49.35".
+                xWS.range("N" & i).Value = (E.Breitengrad.Replace(",", "."))
+                xWS.range("O" & i).Value = (E.Längengrad.Replace(",", "."))
                 i += 1
             Next
             ' The added N7:O7 header cells take the fill colour of F7.
