@@ -69,15 +69,27 @@ namespace BraroRel.Ansichten.Schlag
                 }
             };
             sb.Buchen.ShowArbeitsgang += () => MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenHandarbeit);
-            // Unbooked task data is listed when the field view opens; booking one reads its file
-            // as the Smart menu's ISOXML import does.
-            sb.ISOxmlVerarbeiten += datei =>
+            // A task file is read in the ISOXML import as the Smart menu's entry does: unbooked task
+            // data listed when the field view opens, and a task file whose booking was saved in the
+            // booking dialog.
+            Action<string> taskDataLesen = datei =>
             {
                 var analyse = new ImExport.ISOXML.Lesen.TaskDataAnalyse { TaskDataPfad = datei };
                 analyse.Buchen += (List<Sammelbuchung> liste, ref bool ausgefuehrt) => ausgefuehrt = Buchen.OnSammelBuchungsListe(liste);
                 analyse.ShowAuslesen();
             };
+            sb.ISOxmlVerarbeiten += datei => taskDataLesen(datei);
+            sb.IsoXMLGebucht += datei => taskDataLesen(datei);
             sb.UngebuchteTSK.PrüfeAnzeigen();
+            // An order for a cloud terminal goes through the exchange portal; a plant-protection
+            // order with spray programmes to the sprayer cloud, with the login of the settings.
+            sb.Buchen.SendToAgriRouter += (id, pfad) => parent.AgriRouter().Senden(id, pfad);
+            sb.Buchen.SendToCeres += job =>
+            {
+                var client = new ImExport.TorveTra.SmartSprayClient { UserName = DModell.AktuelleSettings.CeresUser, PassWord = DModell.AktuelleSettings.CeresPWD };
+                try { client.WriteJob(new Inovel.SprayTools.Web.Model.Job { Id = job.ID, Name = job.Name }, false); }
+                catch (Exception ex) { Datenmodel.Print.FehlerWindow(ex, "BraroRel -> VmSchlagMain -> SendToCeres", 0); }
+            };
         }
 
         public VmMainwindow parent { get; set; }
