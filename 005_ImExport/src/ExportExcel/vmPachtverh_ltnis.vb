@@ -180,6 +180,8 @@ Public Class vmPachtvertrag
         FSView = New ListCollectionView(FSListe)
         FSFilter.Eigentümer = _AktuellerVerpächter
         FiltereFS()
+        ' Lessors and parcels are read, so a chosen parcel can enable OK.
+        Gelesen = True
     End Sub
     Private Sub Auswerten()
         Dim Anz As Integer = 0
