@@ -322,7 +322,16 @@ namespace BraroRel.Menu
                     parent.VmSchlag?.OnSammelBedarfRechnen();
                     break;
                 case SubMenuEvents.DungBilanzErstellen:
-                    Anzeigen(new ImExport.Bilanzen.BilanzenVW().GetControl());
+                    var bilanz = new ImExport.Bilanzen.BilanzenVW();
+                    // The balance's value buttons open the year's animal stock, the manure supplies and
+                    // the material-flow entry as dialogs; the balance rechecks the animals afterwards.
+                    bilanz.WertBearbeiten += (typ, bilanzJahr) =>
+                    {
+                        if (typ == ImExport.Bilanzen.BilanzenVW.EditTyp.Tierbestand) new DatenVerwaltung.Betriebsmittel.WirtschaftsdüngerVW().OnTierBestand(bilanzJahr);
+                        else if (typ == ImExport.Bilanzen.BilanzenVW.EditTyp.Stoffstrom) new DatenVerwaltung.StoffStrom.StoffStromVW { AktuellesJahr = bilanzJahr }.Show();
+                        else new DatenVerwaltung.Betriebsmittel.BetriebsmittelVW().Show(DatenVerwaltung.Betriebsmittel.BetriebsmittelModus.Wirtschaftsdünger);
+                    };
+                    Anzeigen(bilanz.GetControl());
                     HeaderText = "Bilanz erstellen";
                     break;
                 case SubMenuEvents.DungBilanzenAnzeigen:
