@@ -10,7 +10,6 @@ namespace BraroRel.Ansichten.Schlag.Details
     {
         public ucNminDetail()
         {
-            // Loads the markup, which holds only an empty Grid so far.
             InitializeComponent();
         }
     }
