@@ -363,7 +363,7 @@ Public Class VmDauerGruenland
     End Sub
 
 
-    Public Property SchlagListe As New List(Of VmGruenlandItem)
+    Public Property SchlagListe As New ObjectModel.ObservableCollection(Of VmGruenlandItem)
 
     Public Property GesamtFlaeche As String
 

@@ -68,11 +68,11 @@ Public Class VmWasser : Inherits BilanzDetailMaster : Implements IDataErrorInfo
                     If Parent.BioGas Then
                         bBGas = Prüfen.WertCheck(WasserBG, Result, 0, True, False)
                     Else
-                        Return True
+                        Return ""
                     End If
                 Case "WasserGülle"
                     If Parent.NurBioGas Then
-                        Return True
+                        Return ""
                     Else
                         bGülle = Prüfen.WertCheck(WasserGülle, Result, 0, False, False)
                     End If
