@@ -29,7 +29,7 @@ Public Class VmStoffBasis
         End Get
         Set(value As Datenmodel.GrundDaten.JahresWerte.Jahreswert)
             _JahresWert = value
-            OnPropertyChanged("JahresWerte")
+            OnPropertyChanged("") ' every value shown is the new year's
         End Set
     End Property
     Public Property GVBesatz As Double

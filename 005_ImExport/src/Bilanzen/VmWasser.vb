@@ -37,7 +37,7 @@ Public Class VmWasser : Inherits BilanzDetailMaster : Implements IDataErrorInfo
         End Get
         Set(value As Datenmodel.GrundDaten.JahresWerte.Jahreswert)
             _JahresWert = value
-            OnPropertyChanged("JahresWerte")
+            OnPropertyChanged("") ' every value shown is the new year's
         End Set
     End Property
 
