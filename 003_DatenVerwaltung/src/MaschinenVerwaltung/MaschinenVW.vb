@@ -414,10 +414,17 @@ Public Class MaschinenVW
     End Sub
 
     Public Sub OnMaschineDelete()
-
+        ' Acts on the list's selection (AktuelleMaschine), like the other deletes only after the
+        ' user confirms.
+        If AktuelleMaschine Is Nothing Then Return
+        If MsgBox("Löschen?", vbQuestion + vbYesNo) = vbYes Then
+            AktuelleMaschine.geloescht = True
+            AktuelleMaschine.Speichern()
+        End If
     End Sub
     Public Sub OnMaschineStill()
-
+        ' Left empty: Maschine has no retirement flag or date of its own; its only hiding flag is
+        ' geloescht, which OnMaschineDelete sets.
 
     End Sub
 
@@ -600,7 +607,12 @@ Public Class MaschinenVW
     End Function
 
     Public Sub OnKombiDelete()
-
+        If AktuelleMaschKombi Is Nothing Then Return
+        If MsgBox("Löschen?", vbQuestion + vbYesNo) = vbYes Then
+            AktuelleMaschKombi.geloescht = True
+            AktuelleMaschKombi.Speichern()
+            UneindeutigeMK.CheckKombis()
+        End If
     End Sub
     Private Sub KombinationenFilterAnwenden()
         KombinationenView.Filter = New Predicate(Of Object)(AddressOf KombiFilter.Filter)

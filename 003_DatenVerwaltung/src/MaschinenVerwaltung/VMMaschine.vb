@@ -197,7 +197,11 @@ Namespace MaschinenVerwaltung
         End Sub
         Property AktuelleDüse As Datenmodel.GrundDaten.SpritzDuesen.SpritzDuese
         Sub OnDüseDelete()
-
+            ' Like OnDüseEdit this changes only the machine copy's nozzle list; the machine's OK
+            ' saves it. Setting the filter again hides the nozzle.
+            If AktuelleDüse Is Nothing Then Return
+            AktuelleDüse.geloescht = True
+            FiltereDüsen()
         End Sub
         Sub OnDüseEdit(Neu As Boolean)
             Dim apm As Datenmodel.GrundDaten.SpritzDuesen.SpritzDuese
