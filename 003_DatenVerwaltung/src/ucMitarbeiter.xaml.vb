@@ -15,7 +15,7 @@ Public Class ucMitarbeiter
     End Sub
     Public Sub OnItemDelete(sender As Object, args As ExecutedRoutedEventArgs)
         Dim pVM As MitarbeiterVW = TryCast(DataContext, MitarbeiterVW)
-
+        pVM.OnMitarbeiterDelete()
     End Sub
 
     Public Sub OnItem2Delete(sender As Object, args As ExecutedRoutedEventArgs)

@@ -294,7 +294,10 @@ Public Class MitarbeiterVW
         AnzahlPrüfen()
     End Sub
     Public Sub OnMitarbeiterDelete()
-
+        ' Acts on the list's selection; the filter then moves the entry to the hidden ones.
+        If AktuellerMitarbeiter Is Nothing Then Exit Sub
+        AktuellerMitarbeiter.Daten.geloescht = True
+        AktuellerMitarbeiter.Daten.Speichern()
     End Sub
 
     Public Sub OnNeuDienstleister()
@@ -312,10 +315,16 @@ Public Class MitarbeiterVW
         DL.Speichern()
     End Sub
     Public Sub OnNeuBerater()
-
+        Dim dla = New ImportDienstleister(Me)
+        dla.AnlageModus = ImportDienstleister.AnlageModi.Berater
+        Dim Fenster = New fwpDiensstleisterImport
+        Fenster.Owner = Owner
+        Fenster.DataContext = dla
+        Fenster.ShowDialog()
     End Sub
-    Public Sub OnBeraterDelete()
-
+    Public Sub OnBeraterDelete(Id As Guid)
+        ' Advisers are taken over as Mitarbeiter like service providers.
+        OnDienstleisterDelete(Id)
     End Sub
 
     Private Sub GetUserOnlineDaten()
