@@ -230,8 +230,10 @@ Public Class FlurstueckeVW
         RaiseEvent ShowPachtvertrag()
     End Sub
     Public Sub OnEigentümerDelete(ID As Guid)
-
-
+        Dim x = DModell.Grunddaten.Eigentuemer.GetElement(ID)
+        If x Is Nothing Then Exit Sub
+        x.geloescht = True
+        x.Speichern()
     End Sub
     Public Sub OnGemarkungEdit(Optional ID As Guid? = Nothing)
         Dim Gm As Gemarkungen.Gemarkung
@@ -250,6 +252,10 @@ Public Class FlurstueckeVW
 
     End Sub
     Public Sub OnGemarkungDelete(ID As Guid)
+        Dim Gm = DModell.Grunddaten.Gemarkungen.GetElement(ID)
+        If Gm Is Nothing Then Exit Sub
+        Gm.geloescht = True
+        Gm.Speichern()
     End Sub
     Public Sub OnFlurstückEdit(Optional ID As Guid? = Nothing)
         Dim VM As New VMFlurstueck With {.EGView = EigentümerView, .GMView = GemarkungView, .Parent = Me}
@@ -267,6 +273,10 @@ Public Class FlurstueckeVW
     End Sub
 
     Public Sub OnFlurstückDelete(ID As Guid)
+        Dim FS = DModell.Grunddaten.Flurstuecke.GetElement(ID)
+        If FS Is Nothing Then Exit Sub
+        FS.geloescht = True
+        FS.Speichern()
     End Sub
     Public Property GemarkungsFilterValue As Integer
         Get
