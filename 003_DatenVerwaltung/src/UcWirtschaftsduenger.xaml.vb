@@ -12,6 +12,7 @@ Public Class ucWirtschaftsduenger
         Daten.OnItemEdit(e.Parameter, False)
     End Sub
     Private Sub OnItemDelete(sender As Object, e As Input.ExecutedRoutedEventArgs)
-
+        Dim Daten As Betriebsmittel.WirtschaftsdüngerVW = TryCast(DataContext, Betriebsmittel.WirtschaftsdüngerVW)
+        Daten.OnMittelDelete()
     End Sub
 End Class

@@ -16,5 +16,7 @@ Public Class ucMineraldünger
     End Sub
 
     Private Sub OnItemDelete(sender As Object, e As Input.ExecutedRoutedEventArgs)
+        Dim VM As Betriebsmittel.MineralDüngerVW = TryCast(DataContext, Betriebsmittel.MineralDüngerVW)
+        VM.OnMittelDelete()
     End Sub
 End Class

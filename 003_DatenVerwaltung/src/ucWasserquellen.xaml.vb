@@ -7,6 +7,7 @@ Public Class ucWasserquellen
         vmDV.OnItemEdit(e.Parameter, False)
     End Sub
     Private Sub OnItemDelete(sender As Object, e As ExecutedRoutedEventArgs)
-
+        Dim vmDV = TryCast(Me.DataContext, Betriebsmittel.WasserVW)
+        vmDV.OnMittelDelete()
     End Sub
 End Class

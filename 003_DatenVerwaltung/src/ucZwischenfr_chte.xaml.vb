@@ -12,6 +12,8 @@ Public Class ucZwischenfrüchte
     End Sub
 
     Private Sub OnItemDelete(sender As Object, e As Input.ExecutedRoutedEventArgs)
-
+        Dim VM = TryCast(Me.DataContext, Betriebsmittel.ZwischenfruchtVW)
+        VM.AktuelleZwischenfrucht = CType(e.Parameter, Betriebsmittel.VMZfListElement)
+        VM.OnMittelDelete()
     End Sub
 End Class

@@ -239,7 +239,9 @@ Public Class PSMittelVW
     Public Property AktuelleIndikation As Datenmodel.Betriebsmittel.PsIndikation
 
     Public Sub OnPSMDelete()
-
+        If AktuellesPSM Is Nothing OrElse Not Prüfen.Rückfrage(AktuellesPSM.Daten, "") Then Exit Sub
+        AktuellesPSM.Daten.geloescht = True
+        AktuellesPSM.Daten.Speichern(True, True, Nothing)
     End Sub
 
     Public Sub OnInidikaEdit(Neu As Boolean)
@@ -278,7 +280,11 @@ Public Class PSMittelVW
         If xfwpPSIndikation.ShowDialog Then xvmIndikation.Daten.Speichern()
     End Sub
     Public Sub OnIndikaDelete()
-
+        If AktuelleIndikation Is Nothing OrElse Not Prüfen.Rückfrage(AktuelleIndikation, "") Then Exit Sub
+        AktuelleIndikation.geloescht = True
+        AktuelleIndikation.Speichern(True, True, Nothing)
+        ' The product's indication list filters on Anzeigen; setting its filter again hides the entry.
+        PSMliste.FirstOrDefault(Function(P) P.Daten Is AktuelleIndikation.PSmittel)?.FiltereIndikationen()
     End Sub
     Dim WithEvents PSimport As ImExport.Pflanzenschutz.PSMimport
 

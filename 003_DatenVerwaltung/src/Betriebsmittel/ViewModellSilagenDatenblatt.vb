@@ -217,6 +217,11 @@ Namespace Betriebsmittel
 				MDListe.Add(New VMMDwahl With {.Daten = VM.Daten})
 			End If
 		End Sub
+		Public Sub OnMittelDelete()
+			If AktuellerMD Is Nothing OrElse Not Prüfen.Rückfrage(AktuellerMD.Daten, "") Then Exit Sub
+			AktuellerMD.Daten.geloescht = True
+			AktuellerMD.Daten.Speichern(True)
+		End Sub
 
 
 		Sub New()

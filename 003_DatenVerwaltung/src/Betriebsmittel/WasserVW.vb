@@ -88,7 +88,9 @@ Public Class WasserVW
     End Sub
 
     Public Sub OnMittelDelete()
-
+        If AktuellesWasser Is Nothing OrElse Not Prüfen.Rückfrage(AktuellesWasser, "") Then Exit Sub
+        AktuellesWasser.geloescht = True
+        AktuellesWasser.Speichern(True, True)
     End Sub
 
     Public Overrides Sub MittelBestand(Menge As Double, BM As BetriebsmittelElementMaster)

@@ -127,7 +127,9 @@ Namespace Betriebsmittel
             End If
         End Sub
         Public Sub OnMittelDelete()
-
+            If AktuelleZwischenfrucht Is Nothing OrElse Not Prüfen.Rückfrage(AktuelleZwischenfrucht.Daten, "") Then Exit Sub
+            AktuelleZwischenfrucht.Daten.geloescht = True
+            AktuelleZwischenfrucht.Daten.Speichern(True, True, Nothing)
         End Sub
 
         ''' <summary>

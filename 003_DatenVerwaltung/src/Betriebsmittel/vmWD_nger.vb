@@ -376,6 +376,11 @@ Namespace Betriebsmittel
                 ViewModell.Daten.Speichern(True)
             End If
         End Sub
+        Public Sub OnMittelDelete()
+            If AktuellerWD Is Nothing OrElse Not Prüfen.Rückfrage(AktuellerWD, "") Then Exit Sub
+            AktuellerWD.geloescht = True
+            AktuellerWD.Speichern(True)
+        End Sub
 
         Public Property WDTyp As WDTypen
             Get
