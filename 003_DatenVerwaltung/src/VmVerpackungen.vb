@@ -98,7 +98,11 @@ Public Class VmVerpackungen
     End Sub
 
     Public Sub OnDelete()
-
+        ' Acts on the list's selection; the filter then moves it to the hidden entries.
+        If AktuelleVerpackung Is Nothing Then Exit Sub
+        AktuelleVerpackung.geloescht = True
+        AktuelleVerpackung.Speichern(True)
+        FilterAnwenden()
     End Sub
 
     Private Class VerpackungsFilter

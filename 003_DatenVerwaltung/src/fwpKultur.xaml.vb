@@ -31,8 +31,9 @@ Public Class fwpKultur
     End Sub
 
     Private Sub btVerpackungen_Click(sender As Object, e As RoutedEventArgs) Handles btVerpackungen.Click
-        Dim VwKO = TryCast(Me.DataContext, VMKultur)
-        VwKO.Parent.OnEditVerpackungen()
+        ' The packaging choice; its Bearbeiten button opens the packaging list (OnEditVerpackungen).
+        Dim f As New fwpVerpackungWahl With {.DataContext = Me.DataContext, .Owner = Me}
+        f.ShowDialog()
     End Sub
 
 End Class

@@ -18,7 +18,11 @@ Public Class fwpKulturGRUPPEN
         VwKO.OnKulturGruppeEdit(CType(args.Parameter, Guid?))
     End Sub
     Public Sub OnItemDelete(sender As Object, args As ExecutedRoutedEventArgs)
-
+        Dim VwKO = TryCast(Me.DataContext, KulturenVW)
+        VwKO.OnKulturGruppeDelete(CType(args.Parameter, Guid?))
+    End Sub
+    Private Sub btOK_Click(sender As Object, e As RoutedEventArgs) Handles btOK.Click
+        Me.DialogResult = True
     End Sub
     Private Sub btCancel_Click(sender As Object, e As RoutedEventArgs) Handles btCancel.Click
         Me.DialogResult = False

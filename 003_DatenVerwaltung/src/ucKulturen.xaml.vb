@@ -19,7 +19,9 @@ Public Class ucKulturen
         VwKO.OnKulturEdit(CType(args.Parameter, Guid?))
     End Sub
     Private Sub OnKulturDelete(sender As Object, args As ExecutedRoutedEventArgs)
-
+        Dim VwKO = TryCast(Me.DataContext, KulturenVW)
+        ' Hiding a crop (its check box) sets geloescht and saves it.
+        If VwKO.AktuelleKultur IsNot Nothing Then VwKO.AktuelleKultur.Anzeigen = False
     End Sub
 
 

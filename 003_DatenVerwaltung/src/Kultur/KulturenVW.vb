@@ -117,6 +117,13 @@ Public Class KulturenVW
         End If
 
     End Sub
+    Public Sub OnKulturGruppeDelete(ID As Guid?)
+        If ID Is Nothing Then Exit Sub
+        Dim KG = DModell.Grunddaten.KulturGruppen.GetElement(ID)
+        If KG Is Nothing Then Exit Sub
+        KG.geloescht = True
+        KG.Speichern()
+    End Sub
     Private _BWCode As String
     Public Sub OnAlleAbwählen()
         ' Only crops visible through the current filter are cleared; hidden ones keep their
