@@ -51,9 +51,10 @@ Public Class MitarbeiterVW
                 Dim df = New DienstleisterFilter
                 DienstleisterView.Filter = New Predicate(Of Object)(AddressOf df.Filter)
             Case MitarbeiterModus.Berater
-
+                retControl = New ucBereater
+                Dim df = New DienstleisterFilter
+                DienstleisterView.Filter = New Predicate(Of Object)(AddressOf df.Filter)
         End Select
-        ' The Berater case leaves retControl unset.
         retControl.DataContext = Me
         Return retControl
     End Function
@@ -79,6 +80,11 @@ Public Class MitarbeiterVW
                     DienstleisterView.Filter = New Predicate(Of Object)(AddressOf df.Filter)
                     ucMitarbeiterVW.panDetail.Children.Add(Ansicht)
                 Case MitarbeiterModus.Berater
+                    Dim Ansicht = New ucBereater
+                    Ansicht.DataContext = Me
+                    Dim df = New DienstleisterFilter
+                    DienstleisterView.Filter = New Predicate(Of Object)(AddressOf df.Filter)
+                    ucMitarbeiterVW.panDetail.Children.Add(Ansicht)
             End Select
             OnPropertyChanged("VerwaltungsModus")
         End Set
@@ -303,6 +309,7 @@ Public Class MitarbeiterVW
     Public Sub OnNeuDienstleister()
         Dim dla = New ImportDienstleister(Me)
         dla.AnlageModus = ImportDienstleister.AnlageModi.Dienstleister
+        AddHandler dla.NeuDiestleisterVorschlagen, Sub() OnVorschlag(dla.AnlageModus)
         Dim Fenster = New fwpDiensstleisterImport
         Fenster.Owner = Owner
         Fenster.DataContext = dla
@@ -317,6 +324,7 @@ Public Class MitarbeiterVW
     Public Sub OnNeuBerater()
         Dim dla = New ImportDienstleister(Me)
         dla.AnlageModus = ImportDienstleister.AnlageModi.Berater
+        AddHandler dla.NeuDiestleisterVorschlagen, Sub() OnVorschlag(dla.AnlageModus)
         Dim Fenster = New fwpDiensstleisterImport
         Fenster.Owner = Owner
         Fenster.DataContext = dla
@@ -325,6 +333,26 @@ Public Class MitarbeiterVW
     Public Sub OnBeraterDelete(Id As Guid)
         ' Advisers are taken over as Mitarbeiter like service providers.
         OnDienstleisterDelete(Id)
+    End Sub
+    ''' <summary>
+    ''' "Neu" in the take-over list: the proposal form for a new adviser or provider, as the import's mode.
+    ''' </summary>
+    Private Sub OnVorschlag(Modus As ImportDienstleister.AnlageModi)
+        Dim VS = New Vorschlag With {.Base = New Datenmodel.DienstLeister With {
+            .VorschlagTyp = If(Modus = ImportDienstleister.AnlageModi.Berater, VorschlagsTypen.Berater, VorschlagsTypen.Dienstleister)}}
+        AddHandler VS.VorschlagSenden, Sub() VorschlagSenden(VS)
+        Dim Fenster = New fwpBeraterVorschlag
+        Fenster.Owner = Owner
+        Fenster.DataContext = VS
+        Fenster.ShowDialog()
+    End Sub
+    Private Sub VorschlagSenden(VS As Vorschlag)
+        Dim Ergebnis As HttpResult = Http.postHttp("Dienstleister/PostVorschlag", VS.Base.toJson(), True, Nothing)
+        If Ergebnis.status = HttpStatus.ok Then
+            VS.VorschlagText = "Der Vorschlag wurde übermittelt."
+        ElseIf Ergebnis.status = HttpStatus.Err Then
+            MsgBox(Ergebnis.message, MsgBoxStyle.Information, "ProFlura")
+        End If
     End Sub
 
     Private Sub GetUserOnlineDaten()

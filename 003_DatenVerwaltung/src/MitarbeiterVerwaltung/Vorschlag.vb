@@ -138,10 +138,10 @@ Namespace MitarbeiterVerwaltung
 
         Public Property Organisation As String
             Get
-                Return ""
+                Return Base.Nachname
             End Get
             Set(value As String)
-
+                Base.Nachname = value
             End Set
         End Property
         Public ReadOnly Property [Error] As String Implements IDataErrorInfo.[Error]
