@@ -208,8 +208,8 @@ Public Class BiogasAnlagenVW
         End Set
     End Property
     ''' <summary>
-    ''' This setter changes only the filter year, not AktuellerZeitraum, ZeigeZeitraum or the year's
-    ''' stock values.
+    ''' The chosen year becomes the period, whose setter filters the movements and looks up the
+    ''' year's digestate.
     ''' </summary>
     Public Property AktuellesJahr As Integer
         Get
@@ -217,8 +217,7 @@ Public Class BiogasAnlagenVW
         End Get
         Set(ByVal value As Integer)
             _AktuellesJahr = value
-            BewegungsFilter.ZeitraumModus = value
-            FiltereBewegungen()
+            AktuellerZeitraum = ZeitraumWertCollection.First(Function(Z) Z.Id = value)
         End Set
     End Property
     Private Sub FilterePartner()
