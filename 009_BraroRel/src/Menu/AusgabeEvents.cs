@@ -66,9 +66,10 @@ namespace BraroRel.Menu
         DatabaseRestore,
         PrintAuftragPDF,
         AusgabePachtvertrag,
+        EigentuemerFlurstueck,
         /// <summary>
         /// The last member; appending here keeps the numbers of all earlier events unchanged.
         /// </summary>
-        EigentuemerFlurstueck
+        AusgabePachtUebersicht
     }
 }

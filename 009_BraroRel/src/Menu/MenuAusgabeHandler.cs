@@ -385,6 +385,9 @@ namespace BraroRel.Menu
                 case AusgabeEvents.AusgabePachtvertrag:
                     Excel.Exportieren(ExportModus.PachtExcel, ExportUmfang.keiner, parameter);
                     break;
+                case AusgabeEvents.AusgabePachtUebersicht:
+                    Excel.Exportieren(ExportModus.Pacht, ExportUmfang.keiner);
+                    break;
                 case AusgabeEvents.BodenUntersuchungAlleWert:
                     Excel.Exportieren(ExportModus.BodenuntersuchungAlle, ExportUmfang.keiner);
                     break;
