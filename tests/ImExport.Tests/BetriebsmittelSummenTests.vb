@@ -32,12 +32,12 @@ Public Class BetriebsmittelSummenTests
     Public Sub Betriebsmitteleinsatz_nur_der_gewaehlten_Schlaege()
         Dim kg = f.Daten.Stammdaten.DosierEH.getEinheit("kg")
         Dim kas As New Datenmodel.Betriebsmittel.MineralDuenger(Nothing) With {.Name = "KAS gewählt", .DosierEH = kg}
-        Dim kalk As New Datenmodel.Betriebsmittel.MineralDuenger(Nothing) With {.Name = "Kalk ungewählt", .DosierEH = kg}
+        Dim kalk As New Datenmodel.Betriebsmittel.MineralDuenger(Nothing) With {.Name = "Kalk geteilt", .DosierEH = kg}
         Dim a = f.NeuerSchlag("Kamp", 81)
         Dim b = f.NeuerSchlag("Breite", 82)
-        ' One booking on both chosen fields counts once.
+        ' One booking on both chosen fields counts once; one shared with an unchosen field counts the chosen share.
         Duengung(kas, 100, a, b)
-        Duengung(kalk, 40, f.NeuerSchlag("Anger", 83))
+        Duengung(kalk, 40, a, f.NeuerSchlag("Anger", 83))
         Dim export As New ExportToExcel
         Dim fertig As New Threading.ManualResetEventSlim
         AddHandler export.AusgabeErfolgt, Sub(m) fertig.Set()
@@ -51,6 +51,7 @@ Public Class BetriebsmittelSummenTests
         Dim zeile = ws.CellsUsed(Function(c) c.GetString() = "KAS gewählt").Single.Address.RowNumber
         ' 100 kg/ha on the two fields of 2.5 ha each.
         Assert.Equal(500.0, ws.Cell(zeile, "F").GetDouble(), 6)
-        Assert.Empty(ws.CellsUsed(Function(c) c.GetString() = "Kalk ungewählt"))
+        ' 40 kg/ha on the chosen field's 2.5 ha, not on the unchosen field's.
+        Assert.Equal(100.0, ws.Cell(ws.CellsUsed(Function(c) c.GetString() = "Kalk geteilt").Single.Address.RowNumber, "F").GetDouble(), 6)
     End Sub
 End Class

@@ -197,12 +197,12 @@ Namespace Buchen
 
         ''' <summary>
         ''' Assignments whose booking is an order or a plan are left out. RefBetrieb must already be
-        ''' a key when Betriebe is False.
+        ''' a key when Betriebe is False. Given Zuordnungen, only those assignments count.
         ''' </summary>
-        Public Sub BetriebsmittelMenge(MengenMap As Dictionary(Of GrundDaten.Betriebe.Betrieb, Double), BM As Datenmodel.Betriebsmittel.BetriebsmittelElementMaster, Betriebe As Boolean, RefBetrieb As GrundDaten.Betriebe.Betrieb)
+        Public Sub BetriebsmittelMenge(MengenMap As Dictionary(Of GrundDaten.Betriebe.Betrieb, Double), BM As Datenmodel.Betriebsmittel.BetriebsmittelElementMaster, Betriebe As Boolean, RefBetrieb As GrundDaten.Betriebe.Betrieb, Optional Zuordnungen As IEnumerable(Of BuchungsZuordnung) = Nothing)
             Dim Det = Me.Details.FirstOrDefault(Function(Det2) Det2.Mittel Is BM AndAlso Det2.Anzeigen)
             If Not Det Is Nothing Then
-                For Each Zuord In Me.Zuordnungen
+                For Each Zuord In If(Zuordnungen, Me.Zuordnungen)
                     If Zuord.Sammelbuchung.Anzeigen AndAlso Zuord.Sammelbuchung.Status <> BuchungsStatus.Auftrag AndAlso Zuord.Sammelbuchung.Status <> BuchungsStatus.Planung AndAlso Zuord.Anzeigen Then
                         If Betriebe Then
                             If Not MengenMap.ContainsKey(Zuord.Schlag.Betrieb) Then MengenMap.Add(Zuord.Schlag.Betrieb, 0)

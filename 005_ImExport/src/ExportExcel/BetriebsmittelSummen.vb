@@ -25,6 +25,8 @@ Namespace ExportExcel
         Public Sub New(xWS As Object, Umfang As ExportUmfang, Von As DateTime, Bis As DateTime,
                        Optional SchlagListe As List(Of Schlaege.Schlag) = Nothing)
             Dim Sammelbuchungen As List(Of Buchen.Sammelbuchung)
+            ' The chosen fields' allocations of each booking; Nothing when no field list is given.
+            Dim Gewaehlt As Dictionary(Of Buchen.Sammelbuchung, List(Of BuchungsZuordnung)) = Nothing
 
             Select Case Umfang
                 Case ExportUmfang.Erntejahr
@@ -39,13 +41,16 @@ Namespace ExportExcel
                     xWS.range("B4").Value = "Kalenderjahr " & DModell.AktuellesJahr
                 ' With a field list any other scope takes this branch; without one, -1 matches no scope.
                 ' This branch writes no heading into B4. It adds each collective booking once, even
-                ' when several allocations of the chosen fields point to it.
+                ' when several allocations of the chosen fields point to it, and keeps those
+                ' allocations, so only the chosen fields' share is totalled.
                 Case If(SchlagListe Is Nothing, -1, Umfang)
                     Sammelbuchungen = New List(Of Buchen.Sammelbuchung)
+                    Gewaehlt = New Dictionary(Of Buchen.Sammelbuchung, List(Of BuchungsZuordnung))
                     For Each Schlag As Schlaege.Schlag In SchlagListe
                         For Each G In (From S In Schlag.BuchungsZuordnungen.Values
                                        Where S.Anzeigen).GroupBy(Function(S) S.Sammelbuchung, Function(Sammelbuchung, b) New With {Sammelbuchung, b.ToList}).ToList
-                            If Not Sammelbuchungen.Contains(G.Sammelbuchung) Then Sammelbuchungen.Add(G.Sammelbuchung)
+                            If Not Sammelbuchungen.Contains(G.Sammelbuchung) Then Sammelbuchungen.Add(G.Sammelbuchung) : Gewaehlt(G.Sammelbuchung) = New List(Of BuchungsZuordnung)
+                            Gewaehlt(G.Sammelbuchung).AddRange(G.ToList)
                         Next
                     Next
                 Case Else
@@ -65,7 +70,7 @@ Namespace ExportExcel
                         ' the current farm at 0, so each call starts from that one key.
                         MiBetrieb.Clear()
                         MiBetrieb(aktBetrieb) = 0
-                        S.BetriebsmittelMenge(MiBetrieb, D.Mittel, True, aktBetrieb)
+                        S.BetriebsmittelMenge(MiBetrieb, D.Mittel, True, aktBetrieb, If(Gewaehlt Is Nothing, Nothing, Gewaehlt(S)))
                         For Each KV In MiBetrieb
                             ' There is one entry per supply and farm, matched by object identity
                             ' rather than by name.
