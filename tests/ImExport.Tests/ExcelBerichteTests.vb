@@ -125,4 +125,19 @@ Public Class ExcelBerichteTests
         Assert.Equal({50000.0, 50000.0}, {ws.Cell(z, "E").GetDouble(), ws.Cell(z + 2, "E").GetDouble()})
         Assert.Equal("Pfl.", ws.Cell(z, "F").GetString())
     End Sub
+
+    <Fact>
+    Public Sub Aberntung_in_der_Grundeinheit()
+        Dim s = f.NeuerSchlag("Rucolabeet", 98)
+        ' 180 dt/ha (the crop's unit) on 2.5 ha: 450 dt.
+        Buchung(s, BuchungsBereich.Ernte, New ErDetail(ERDetails.Instance(Nothing)) With {.Mittel = s.Hauptkultur, .Menge = 180})
+
+        Call New ExportToExcel().ExportierenSync(ExportModus.GemueseAberntung)
+
+        Dim ws = Ergebnis()
+        Dim z = Zeile(ws, "Rucolabeet")
+        Assert.Equal("dt", s.Hauptkultur.DosierEH.Name)
+        Assert.Equal(45000.0, ws.Cell(z + 1, "G").GetDouble())
+        Assert.Equal("kg", ws.Cell(z + 1, "H").GetString())
+    End Sub
 End Class

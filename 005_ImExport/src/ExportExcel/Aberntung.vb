@@ -32,10 +32,10 @@ Namespace ExportExcel
       End If
       WS.Range("D6").Value = "Saison " & DModell.AktuellesJahr
 
-      Dim ViewListe = New ListCollectionView(DModell.Grunddaten.Schlaege.SchlagListe.Values _
-                                           .Where(Function(S) S.Erntejahr = DModell.AktuellesJahr AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "G" AndAlso Not S.geloescht AndAlso Not S.Hauptkultur.Dauerkultur).ToList)
-      ViewListe.SortDescriptions.Add(New System.ComponentModel.SortDescription("SchlagNr", System.ComponentModel.ListSortDirection.Ascending))
-      ViewListe.SortDescriptions.Add(New System.ComponentModel.SortDescription("NutzNummer", System.ComponentModel.ListSortDirection.Ascending))
+      ' Sorted without WPF's views, so the sheet is written without WPF too.
+      Dim ViewListe = DModell.Grunddaten.Schlaege.SchlagListe.Values _
+                                           .Where(Function(S) S.Erntejahr = DModell.AktuellesJahr AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "G" AndAlso Not S.geloescht AndAlso Not S.Hauptkultur.Dauerkultur) _
+                                           .OrderBy(Function(S) S.SchlagNr).ThenBy(Function(S) S.NutzNummer).ToList
 
 
       ' Field rows start at row 8.
@@ -116,10 +116,12 @@ Namespace ExportExcel
       Dim MBe As Double = 0
       Dim MEr As Double = 0
 
+      ' The totals are in the base unit of their type (factor 1: kg for dt), so its name goes
+      ' beside them.
       For Each de In Dict
         WS.range("D" & i).Value = de.Value
         MBe = de.Value
-        WS.range("E" & i).Value = de.Key.Name
+        WS.range("E" & i).Value = DModell.Stammdaten.DosierEH.MapObject.Values.Cast(Of Einheit).First(Function(EH) EH.EHTyp = de.Key.EHTyp AndAlso EH.Faktor = 1).Name
         i += 1
       Next
       Dim j2 As Integer = i
@@ -127,7 +129,7 @@ Namespace ExportExcel
       For Each de In Dict2
         WS.range("G" & i).Value = de.Value
         MEr = de.Value
-        WS.range("H" & i).Value = de.Key.Name
+        WS.range("H" & i).Value = DModell.Stammdaten.DosierEH.MapObject.Values.Cast(Of Einheit).First(Function(EH) EH.EHTyp = de.Key.EHTyp AndAlso EH.Faktor = 1).Name
         i += 1
       Next
 
