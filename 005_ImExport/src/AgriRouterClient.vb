@@ -20,14 +20,22 @@ Public Class AgriRouterClient
         Return New ucFADEclient With {.DataContext = Me}
     End Function
 
+    ''' <summary>The import's bookings of a received file, handed on to the booking code.</summary>
+    Public Event Buchen(SBListe As List(Of Datenmodel.Buchen.Sammelbuchung), ByRef Ausgefuehrt As Boolean)
+
     ''' <summary>A received task-data file is read and booked by the ISOXML import.</summary>
     Public Sub OnVerarbeiten(param As Object)
         Dim Datei = TryCast(param, FADE.DateiItem)
         If Datei Is Nothing Then Exit Sub
         Dim Analyse As New ISOXML.Lesen.TaskDataAnalyse With {.TaskDataPfad = Datei.Name}
+        AddHandler Analyse.Buchen, AddressOf AnalyseBuchen
         Analyse.ShowAuslesen()
         Datei.Status = FADE.DateiStatus.Verarbeitet
         OnPropertyChanged("Eingang")
+    End Sub
+
+    Private Sub AnalyseBuchen(SBListe As List(Of Datenmodel.Buchen.Sammelbuchung), ByRef Ausgefuehrt As Boolean)
+        RaiseEvent Buchen(SBListe, Ausgefuehrt)
     End Sub
 
     ''' <summary>

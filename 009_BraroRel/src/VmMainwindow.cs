@@ -33,7 +33,12 @@ namespace BraroRel
     {
         internal AgriRouterClient AgriRouter()
         {
-            if (agriRouter == null) agriRouter = new AgriRouterClient();
+            if (agriRouter == null)
+            {
+                agriRouter = new AgriRouterClient();
+                // A received file's bookings go to the booking code as the Smart menu's ISOXML import's do.
+                agriRouter.Buchen += (List<Datenmodel.Buchen.Sammelbuchung> liste, ref bool ausgefuehrt) => ausgefuehrt = VmSchlag.Buchen.OnSammelBuchungsListe(liste);
+            }
 
             return agriRouter;
         }
