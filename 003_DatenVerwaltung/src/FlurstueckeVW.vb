@@ -232,8 +232,7 @@ Public Class FlurstueckeVW
     Public Sub OnEigentümerDelete(ID As Guid)
         Dim x = DModell.Grunddaten.Eigentuemer.GetElement(ID)
         If x Is Nothing Then Exit Sub
-        x.geloescht = True
-        x.Speichern()
+        x.Delete()
     End Sub
     Public Sub OnGemarkungEdit(Optional ID As Guid? = Nothing)
         Dim Gm As Gemarkungen.Gemarkung
@@ -254,8 +253,7 @@ Public Class FlurstueckeVW
     Public Sub OnGemarkungDelete(ID As Guid)
         Dim Gm = DModell.Grunddaten.Gemarkungen.GetElement(ID)
         If Gm Is Nothing Then Exit Sub
-        Gm.geloescht = True
-        Gm.Speichern()
+        Gm.Delete()
     End Sub
     Public Sub OnFlurstückEdit(Optional ID As Guid? = Nothing)
         Dim VM As New VMFlurstueck With {.EGView = EigentümerView, .GMView = GemarkungView, .Parent = Me}
@@ -275,8 +273,7 @@ Public Class FlurstueckeVW
     Public Sub OnFlurstückDelete(ID As Guid)
         Dim FS = DModell.Grunddaten.Flurstuecke.GetElement(ID)
         If FS Is Nothing Then Exit Sub
-        FS.geloescht = True
-        FS.Speichern()
+        FS.Delete()
     End Sub
     Public Property GemarkungsFilterValue As Integer
         Get

@@ -100,8 +100,7 @@ Public Class VmVerpackungen
     Public Sub OnDelete()
         ' Acts on the list's selection; the filter then moves it to the hidden entries.
         If AktuelleVerpackung Is Nothing Then Exit Sub
-        AktuelleVerpackung.geloescht = True
-        AktuelleVerpackung.Speichern(True)
+        AktuelleVerpackung.Delete()
         FilterAnwenden()
     End Sub
 

@@ -13,8 +13,7 @@ Partial Public Class ucArbeitsgangverwaltung
         Dim VM As DatenVerwaltung.ArbeitsgangVerwaltung = TryCast(Me.DataContext, DatenVerwaltung.ArbeitsgangVerwaltung)
         Dim A = VM.DModell.Grunddaten.Arbeitsgaenge.GetElement(args.Parameter)
         If A Is Nothing Then Return
-        A.geloescht = True
-        A.Speichern()
+        A.Delete()
     End Sub
 
     Private Sub btNew_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles btNew.Click

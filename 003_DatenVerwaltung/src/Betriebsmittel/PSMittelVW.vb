@@ -240,8 +240,7 @@ Public Class PSMittelVW
 
     Public Sub OnPSMDelete()
         If AktuellesPSM Is Nothing OrElse Not Prüfen.Rückfrage(AktuellesPSM.Daten, "") Then Exit Sub
-        AktuellesPSM.Daten.geloescht = True
-        AktuellesPSM.Daten.Speichern(True, True, Nothing)
+        AktuellesPSM.Daten.Delete()
     End Sub
 
     Public Sub OnInidikaEdit(Neu As Boolean)
@@ -281,8 +280,7 @@ Public Class PSMittelVW
     End Sub
     Public Sub OnIndikaDelete()
         If AktuelleIndikation Is Nothing OrElse Not Prüfen.Rückfrage(AktuelleIndikation, "") Then Exit Sub
-        AktuelleIndikation.geloescht = True
-        AktuelleIndikation.Speichern(True, True, Nothing)
+        AktuelleIndikation.Delete()
         ' The product's indication list filters on Anzeigen; setting its filter again hides the entry.
         PSMliste.FirstOrDefault(Function(P) P.Daten Is AktuelleIndikation.PSmittel)?.FiltereIndikationen()
     End Sub

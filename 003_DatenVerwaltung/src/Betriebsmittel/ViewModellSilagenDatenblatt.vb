@@ -219,8 +219,7 @@ Namespace Betriebsmittel
 		End Sub
 		Public Sub OnMittelDelete()
 			If AktuellerMD Is Nothing OrElse Not Prüfen.Rückfrage(AktuellerMD.Daten, "") Then Exit Sub
-			AktuellerMD.Daten.geloescht = True
-			AktuellerMD.Daten.Speichern(True)
+			AktuellerMD.Daten.Delete()
 		End Sub
 
 

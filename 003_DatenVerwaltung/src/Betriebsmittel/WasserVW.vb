@@ -89,8 +89,7 @@ Public Class WasserVW
 
     Public Sub OnMittelDelete()
         If AktuellesWasser Is Nothing OrElse Not Prüfen.Rückfrage(AktuellesWasser, "") Then Exit Sub
-        AktuellesWasser.geloescht = True
-        AktuellesWasser.Speichern(True, True)
+        AktuellesWasser.Delete()
     End Sub
 
     Public Overrides Sub MittelBestand(Menge As Double, BM As BetriebsmittelElementMaster)

@@ -128,8 +128,7 @@ Namespace Betriebsmittel
         End Sub
         Public Sub OnMittelDelete()
             If AktuelleZwischenfrucht Is Nothing OrElse Not Prüfen.Rückfrage(AktuelleZwischenfrucht.Daten, "") Then Exit Sub
-            AktuelleZwischenfrucht.Daten.geloescht = True
-            AktuelleZwischenfrucht.Daten.Speichern(True, True, Nothing)
+            AktuelleZwischenfrucht.Daten.Delete()
         End Sub
 
         ''' <summary>

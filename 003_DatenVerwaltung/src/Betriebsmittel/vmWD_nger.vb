@@ -378,8 +378,7 @@ Namespace Betriebsmittel
         End Sub
         Public Sub OnMittelDelete()
             If AktuellerWD Is Nothing OrElse Not Prüfen.Rückfrage(AktuellerWD, "") Then Exit Sub
-            AktuellerWD.geloescht = True
-            AktuellerWD.Speichern(True)
+            AktuellerWD.Delete()
         End Sub
 
         Public Property WDTyp As WDTypen

@@ -121,8 +121,7 @@ Public Class KulturenVW
         If ID Is Nothing Then Exit Sub
         Dim KG = DModell.Grunddaten.KulturGruppen.GetElement(ID)
         If KG Is Nothing Then Exit Sub
-        KG.geloescht = True
-        KG.Speichern()
+        KG.Delete()
     End Sub
     Private _BWCode As String
     Public Sub OnAlleAbwählen()

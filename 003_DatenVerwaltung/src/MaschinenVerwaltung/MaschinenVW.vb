@@ -418,8 +418,7 @@ Public Class MaschinenVW
         ' user confirms.
         If AktuelleMaschine Is Nothing Then Return
         If MsgBox("Löschen?", vbQuestion + vbYesNo) = vbYes Then
-            AktuelleMaschine.geloescht = True
-            AktuelleMaschine.Speichern()
+            AktuelleMaschine.Delete()
         End If
     End Sub
     Public Sub OnMaschineStill()
@@ -609,8 +608,7 @@ Public Class MaschinenVW
     Public Sub OnKombiDelete()
         If AktuelleMaschKombi Is Nothing Then Return
         If MsgBox("Löschen?", vbQuestion + vbYesNo) = vbYes Then
-            AktuelleMaschKombi.geloescht = True
-            AktuelleMaschKombi.Speichern()
+            AktuelleMaschKombi.Delete()
             UneindeutigeMK.CheckKombis()
         End If
     End Sub

@@ -73,18 +73,8 @@ Public Class MitarbeiterVW
                     Dim Ansicht = New ucMitarbeiter
                     Ansicht.DataContext = Me
                     ucMitarbeiterVW.panDetail.Children.Add(Ansicht)
-                Case MitarbeiterModus.Dienstleister
-                    Dim Ansicht = New ucDienstleister
-                    Ansicht.DataContext = Me
-                    Dim df = New DienstleisterFilter
-                    DienstleisterView.Filter = New Predicate(Of Object)(AddressOf df.Filter)
-                    ucMitarbeiterVW.panDetail.Children.Add(Ansicht)
-                Case MitarbeiterModus.Berater
-                    Dim Ansicht = New ucBereater
-                    Ansicht.DataContext = Me
-                    Dim df = New DienstleisterFilter
-                    DienstleisterView.Filter = New Predicate(Of Object)(AddressOf df.Filter)
-                    ucMitarbeiterVW.panDetail.Children.Add(Ansicht)
+                Case MitarbeiterModus.Dienstleister, MitarbeiterModus.Berater
+                    ucMitarbeiterVW.panDetail.Children.Add(GetControlDetail(_VModus))
             End Select
             OnPropertyChanged("VerwaltungsModus")
         End Set
@@ -302,13 +292,18 @@ Public Class MitarbeiterVW
     Public Sub OnMitarbeiterDelete()
         ' Acts on the list's selection; the filter then moves the entry to the hidden ones.
         If AktuellerMitarbeiter Is Nothing Then Exit Sub
-        AktuellerMitarbeiter.Daten.geloescht = True
-        AktuellerMitarbeiter.Daten.Speichern()
+        AktuellerMitarbeiter.Daten.Delete()
     End Sub
 
     Public Sub OnNeuDienstleister()
+        ImportZeigen(ImportDienstleister.AnlageModi.Dienstleister)
+    End Sub
+    ''' <summary>
+    ''' The take-over list of providers or advisers, as Modus; its "Neu" opens the proposal form.
+    ''' </summary>
+    Private Sub ImportZeigen(Modus As ImportDienstleister.AnlageModi)
         Dim dla = New ImportDienstleister(Me)
-        dla.AnlageModus = ImportDienstleister.AnlageModi.Dienstleister
+        dla.AnlageModus = Modus
         AddHandler dla.NeuDiestleisterVorschlagen, Sub() OnVorschlag(dla.AnlageModus)
         Dim Fenster = New fwpDiensstleisterImport
         Fenster.Owner = Owner
@@ -318,17 +313,10 @@ Public Class MitarbeiterVW
     Public Sub OnDienstleisterDelete(Id As Guid)
         Dim DL = DModell.Grunddaten.Mitarbeiter.GetElement(Id)
         If DL Is Nothing Then Exit Sub
-        DL.geloescht = True
-        DL.Speichern()
+        DL.Delete()
     End Sub
     Public Sub OnNeuBerater()
-        Dim dla = New ImportDienstleister(Me)
-        dla.AnlageModus = ImportDienstleister.AnlageModi.Berater
-        AddHandler dla.NeuDiestleisterVorschlagen, Sub() OnVorschlag(dla.AnlageModus)
-        Dim Fenster = New fwpDiensstleisterImport
-        Fenster.Owner = Owner
-        Fenster.DataContext = dla
-        Fenster.ShowDialog()
+        ImportZeigen(ImportDienstleister.AnlageModi.Berater)
     End Sub
     Public Sub OnBeraterDelete(Id As Guid)
         ' Advisers are taken over as Mitarbeiter like service providers.
