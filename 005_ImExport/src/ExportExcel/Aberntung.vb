@@ -118,10 +118,11 @@ Namespace ExportExcel
 
       ' The totals are in the base unit of their type (factor 1: kg for dt), so its name goes
       ' beside them.
+      Dim BasisEH = Function(EH As Einheit) DModell.Stammdaten.DosierEH.MapObject.Values.Cast(Of Einheit).First(Function(U) U.EHTyp = EH.EHTyp AndAlso U.Faktor = 1).Name
       For Each de In Dict
         WS.range("D" & i).Value = de.Value
         MBe = de.Value
-        WS.range("E" & i).Value = DModell.Stammdaten.DosierEH.MapObject.Values.Cast(Of Einheit).First(Function(EH) EH.EHTyp = de.Key.EHTyp AndAlso EH.Faktor = 1).Name
+        WS.range("E" & i).Value = BasisEH(de.Key)
         i += 1
       Next
       Dim j2 As Integer = i
@@ -129,7 +130,7 @@ Namespace ExportExcel
       For Each de In Dict2
         WS.range("G" & i).Value = de.Value
         MEr = de.Value
-        WS.range("H" & i).Value = DModell.Stammdaten.DosierEH.MapObject.Values.Cast(Of Einheit).First(Function(EH) EH.EHTyp = de.Key.EHTyp AndAlso EH.Faktor = 1).Name
+        WS.range("H" & i).Value = BasisEH(de.Key)
         i += 1
       Next
 
