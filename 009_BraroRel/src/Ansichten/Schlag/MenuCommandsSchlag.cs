@@ -415,10 +415,7 @@ namespace BraroRel.Ansichten.Schlag
                     }
                 case MenuSchlagCommand.SmartIsoXML:
                     {
-                    ImExport.ISOXML.Lesen.TaskDataAnalyse datemlog = new ImExport.ISOXML.Lesen.TaskDataAnalyse();
-                    // The recognised bookings are confirmed and saved by the booking part.
-                    datemlog.Buchen += (List<Sammelbuchung> liste, ref bool ausgefuehrt) => ausgefuehrt = parent.Buchen.OnSammelBuchungsListe(liste);
-                    datemlog.ShowAuslesen();
+                    parent.TaskDataLesen();
                     break;
                         }
                 case MenuSchlagCommand.SmartTracking:

@@ -69,17 +69,10 @@ namespace BraroRel.Ansichten.Schlag
                 }
             };
             sb.Buchen.ShowArbeitsgang += () => MenuCommands.OnMenuExecute(MenuSchlagCommand.DatenHandarbeit);
-            // A task file is read in the ISOXML import as the Smart menu's entry does: unbooked task
-            // data listed when the field view opens, and a task file whose booking was saved in the
-            // booking dialog.
-            Action<string> taskDataLesen = datei =>
-            {
-                var analyse = new ImExport.ISOXML.Lesen.TaskDataAnalyse { TaskDataPfad = datei };
-                analyse.Buchen += (List<Sammelbuchung> liste, ref bool ausgefuehrt) => ausgefuehrt = Buchen.OnSammelBuchungsListe(liste);
-                analyse.ShowAuslesen();
-            };
-            sb.ISOxmlVerarbeiten += datei => taskDataLesen(datei);
-            sb.IsoXMLGebucht += datei => taskDataLesen(datei);
+            // Unbooked task data listed when the field view opens, and a task file whose booking was
+            // saved in the booking dialog, are read in the ISOXML import.
+            sb.ISOxmlVerarbeiten += datei => TaskDataLesen(datei);
+            sb.IsoXMLGebucht += datei => TaskDataLesen(datei);
             sb.UngebuchteTSK.PrüfeAnzeigen();
             // An order for a cloud terminal goes through the exchange portal; a plant-protection
             // order with spray programmes to the sprayer cloud, with the login of the settings.
@@ -346,6 +339,17 @@ namespace BraroRel.Ansichten.Schlag
             if (neu) liste.Add(schlag);
             MapViewSchlagwahl.AddRemoveSchlag(schlag, neu, false);
             Multiwahl.SetSchlagListe(liste);
+        }
+
+        /// <summary>
+        /// Reads a task file (the user picks one when datei is null) in the ISOXML import, whose
+        /// recognised bookings are confirmed and saved by the booking part.
+        /// </summary>
+        internal void TaskDataLesen(string datei = null)
+        {
+            var analyse = new ImExport.ISOXML.Lesen.TaskDataAnalyse { TaskDataPfad = datei };
+            analyse.Buchen += (List<Sammelbuchung> liste, ref bool ausgefuehrt) => ausgefuehrt = Buchen.OnSammelBuchungsListe(liste);
+            analyse.ShowAuslesen();
         }
 
         /// <summary>The sketch of the current field in the field header.</summary>
