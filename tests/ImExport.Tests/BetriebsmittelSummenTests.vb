@@ -1,4 +1,3 @@
-Imports ClosedXML.Excel
 Imports ImExport.ExportExcel
 
 ''' <summary>
@@ -6,13 +5,10 @@ Imports ImExport.ExportExcel
 ''' chosen fields, read back from the Excel stand-in's workbook.
 ''' </summary>
 Public Class BetriebsmittelSummenTests
-    Inherits DatenbankTest
-
-    Private ReadOnly ausgabe As String = IO.Path.Combine(IO.Path.GetTempPath(), "excel_" & Guid.NewGuid.ToString("N"))
+    Inherits ExcelTest
 
     Public Sub New(fixture As DatenbankFixture)
         MyBase.New(fixture)
-        Excel.Application.Ausgabeordner = ausgabe
     End Sub
 
     ''' <summary>A booked fertilising of the supply on the fields, held in the fields as loaded.</summary>
@@ -47,11 +43,10 @@ Public Class BetriebsmittelSummenTests
                            New List(Of GrundDaten.Schlaege.Schlag) From {a, b})
 
         Assert.True(fertig.Wait(30000))
-        Dim ws = New XLWorkbook(Assert.Single(IO.Directory.GetFiles(ausgabe))).Worksheet(1)
-        Dim zeile = ws.CellsUsed(Function(c) c.GetString() = "KAS gewählt").Single.Address.RowNumber
+        Dim ws = Ergebnis()
         ' 100 kg/ha on the two fields of 2.5 ha each.
-        Assert.Equal(500.0, ws.Cell(zeile, "F").GetDouble(), 6)
+        Assert.Equal(500.0, ws.Cell(Zeile(ws, "KAS gewählt"), "F").GetDouble(), 6)
         ' 40 kg/ha on the chosen field's 2.5 ha, not on the unchosen field's.
-        Assert.Equal(100.0, ws.Cell(ws.CellsUsed(Function(c) c.GetString() = "Kalk geteilt").Single.Address.RowNumber, "F").GetDouble(), 6)
+        Assert.Equal(100.0, ws.Cell(Zeile(ws, "Kalk geteilt"), "F").GetDouble(), 6)
     End Sub
 End Class

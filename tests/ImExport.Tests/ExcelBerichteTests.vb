@@ -7,23 +7,13 @@ Imports ImExport.ExportExcel
 ''' CreateObject("Excel.Application") and read back from the workbook shown.
 ''' </summary>
 Public Class ExcelBerichteTests
-    Inherits DatenbankTest
+    Inherits ExcelTest
 
-    Private ReadOnly ausgabe As String = IO.Path.Combine(IO.Path.GetTempPath(), "excel_" & Guid.NewGuid.ToString("N"))
     Private ReadOnly jahr As New ZeitModell With {.Umfang = ExportUmfang.AktuellesJahr, .Von = New Date(Now.Year, 1, 1), .Bis = New Date(Now.Year, 12, 31)}
 
     Public Sub New(fixture As DatenbankFixture)
         MyBase.New(fixture)
-        Excel.Application.Ausgabeordner = ausgabe
     End Sub
-
-    Private Function Ergebnis() As IXLWorksheet
-        Return New XLWorkbook(Assert.Single(IO.Directory.GetFiles(ausgabe))).Worksheet(1)
-    End Function
-
-    Private Shared Function Zeile(ws As IXLWorksheet, text As String) As Integer
-        Return ws.CellsUsed(Function(c) c.GetString() = text).Single.Address.RowNumber
-    End Function
 
     ''' <summary>A booked collective booking of one field on 2 April of this year, saved as the program saves it.</summary>
     Private Function Buchung(s As GrundDaten.Schlaege.Schlag, bereich As BuchungsBereich, ParamArray details As BuchungsDetailElementMaster()) As Sammelbuchung

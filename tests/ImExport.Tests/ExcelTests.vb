@@ -1,4 +1,3 @@
-Imports ClosedXML.Excel
 Imports ImExport.ExportExcel
 
 ''' <summary>
@@ -6,29 +5,11 @@ Imports ImExport.ExportExcel
 ''' stand-in on ClosedXML): the workbook the user would see is read back cell by cell.
 ''' </summary>
 Public Class ExcelTests
-    Inherits DatenbankTest
-
-    Private ReadOnly ausgabe As String = IO.Path.Combine(IO.Path.GetTempPath(), "excel_" & Guid.NewGuid.ToString("N"))
+    Inherits ExcelTest
 
     Public Sub New(fixture As DatenbankFixture)
         MyBase.New(fixture)
-        Excel.Application.Ausgabeordner = ausgabe
     End Sub
-
-    ''' <summary>The one workbook shown.</summary>
-    Private Function Mappe() As XLWorkbook
-        Return New XLWorkbook(Assert.Single(IO.Directory.GetFiles(ausgabe)))
-    End Function
-
-    ''' <summary>The first sheet of the one workbook shown.</summary>
-    Private Function Ergebnis() As IXLWorksheet
-        Return Mappe().Worksheet(1)
-    End Function
-
-    ''' <summary>The row of the one cell that holds the text.</summary>
-    Private Shared Function Zeile(ws As IXLWorksheet, text As String) As Integer
-        Return ws.CellsUsed(Function(c) c.GetString() = text).Single.Address.RowNumber
-    End Function
 
     <Fact>
     Public Sub Schlagliste_ab_Zeile_5()

@@ -1,4 +1,3 @@
-Imports ClosedXML.Excel
 Imports ImExport.ExportExcel
 
 ''' <summary>
@@ -6,13 +5,10 @@ Imports ImExport.ExportExcel
 ''' (latitude) and "lng" (longitude).
 ''' </summary>
 Public Class SymedexListeTests
-    Inherits DatenbankTest
-
-    Private ReadOnly ausgabe As String = IO.Path.Combine(IO.Path.GetTempPath(), "excel_" & Guid.NewGuid.ToString("N"))
+    Inherits ExcelTest
 
     Public Sub New(fixture As DatenbankFixture)
         MyBase.New(fixture)
-        Excel.Application.Ausgabeordner = ausgabe
     End Sub
 
     <Fact>
@@ -26,7 +22,7 @@ Public Class SymedexListeTests
 
         Call New ExportToExcel().ExportierenSync(ExportModus.SymedexAnbau)
 
-        Dim ws = New XLWorkbook(Assert.Single(IO.Directory.GetFiles(ausgabe))).Worksheet("Tabelle1")
+        Dim ws = Mappe().Worksheet("Tabelle1")
         Assert.Equal("lat", ws.Cell("N7").GetString())
         Assert.Equal("lng", ws.Cell("O7").GetString())
         Dim z = ws.Column("C").CellsUsed(Function(c) c.GetString() = "Hopfengarten").Single.Address.RowNumber
