@@ -97,10 +97,10 @@ Public Class BiogasAnlagenVW
     Private _JahresListe As Generic.List(Of Integer)
     Private _AktuellesJahr As Integer
     Public Overrides Function GetControl() As Controls.UserControl
-        ' Each call resets the period filter to the current calendar year and points only the
-        ' movement filter at the model's current farm.
-        AktuellesJahr = Now.Year
+        ' Each call points only the movement filter at the model's current farm, then resets the
+        ' period filter to the current calendar year, which filters the movements at once.
         BewegungsFilter.Referenzbetrieb = DModell.AktuellerBetrieb
+        AktuellesJahr = Now.Year
         Dim UC As System.Windows.Controls.UserControl = New ucBiogasAnlage
         UC.DataContext = Me
         Return UC
