@@ -15,6 +15,7 @@ Public Class ucBereater
     End Sub
 
     Private Sub btAktuall_Click(sender As Object, e As RoutedEventArgs) Handles btAktuall.Click
-
+        Dim DC = TryCast(DataContext, MitarbeiterVerwaltung.MitarbeiterVW)
+        DC.DienstleisterView.Refresh()
     End Sub
 End Class

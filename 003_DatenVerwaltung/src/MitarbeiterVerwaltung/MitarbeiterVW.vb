@@ -456,10 +456,12 @@ Public Class MitarbeiterVW
     End Sub
 
     ''' <summary>
-    ''' This refilters whenever the model reports a changed employee, so edits show up in the list.
+    ''' This refilters whenever the model reports a changed employee, so edits and removals show up
+    ''' in the lists of employees, providers and advisers.
     ''' </summary>
     Private Sub MAListe_MapObjectChanged(ID As Guid) Handles MAListe.MapObjectChanged
         FiltereMitarbeiter()
+        DienstleisterView.Refresh()
     End Sub
 
     ''' <summary>
