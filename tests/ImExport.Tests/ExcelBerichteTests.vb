@@ -130,4 +130,20 @@ Public Class ExcelBerichteTests
         Assert.Equal(45000.0, ws.Cell(z + 1, "G").GetDouble())
         Assert.Equal("kg", ws.Cell(z + 1, "H").GetString())
     End Sub
+
+    <Fact>
+    Public Sub Aberntung_in_Gebinden()
+        Dim s = f.NeuerSchlag("Kistenbeet", 84)
+        Dim kiste As New GrundDaten.Verpackungen.Verpackung(f.Daten.Grunddaten.Verpackungen) With {
+            .Name = "Kiste 1 t", .DosierEH = f.Daten.Stammdaten.DosierEH.getEinheit("t"), .Menge = 1}
+        kiste.CreateNewId()
+        f.Daten.Query(kiste.Speichern(False, True), True)
+        ' 10 crates of 1 t as the booking screen stores them: the total in the crate's unit (t).
+        Buchung(s, BuchungsBereich.Ernte, New ErDetail(ERDetails.Instance(Nothing)) With {.Mittel = s.Hauptkultur, .Verpackung = kiste, .Gebinde = 10, .GesamtMenge = 10})
+
+        Call New ExportToExcel().ExportierenSync(ExportModus.GemueseAberntung)
+
+        Dim ws = Ergebnis()
+        Assert.Equal(10000.0, ws.Cell(Zeile(ws, "Kistenbeet") + 1, "G").GetDouble())
+    End Sub
 End Class

@@ -104,7 +104,8 @@ Namespace ExportExcel
           If ED IsNot Nothing AndAlso Not ED.geloescht Then
             If Not Dict2.ContainsKey(ED.Mittel.DosierEH) Then Dict2(ED.Mittel.DosierEH) = 0.0
             If ED.GesamtMenge IsNot Nothing Then
-              Dict2(ED.Mittel.DosierEH) += ED.GesamtMenge * ED.Mittel.DosierEH.Faktor
+              ' A harvest total is in the unit it was entered in: the packaging's, else the crop's.
+              Dict2(ED.Mittel.DosierEH) += ED.GesamtMenge * If(ED.Verpackung IsNot Nothing, ED.Verpackung.DosierEH, ED.Mittel.DosierEH).Faktor
             Else
               Dict2(ED.Mittel.DosierEH) += ED.GrundMenge * B.Einsatzflaeche
             End If
