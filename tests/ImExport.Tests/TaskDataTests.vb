@@ -23,6 +23,18 @@ Public Class TaskDataTests
     ' ISO 11783 ClientNAME of a fertiliser spreader (device class 5).
     Private Const Streuer As String = "A00A000000000001"
 
+    ''' <summary>A known ISOXML machine used alone in the combination, saved with it.</summary>
+    Private Sub BekannteMaschine(clientName As String, name As String, kombi As GrundDaten.MaschinenKombinationen.MaschinenKombi)
+        Dim iso As New GrundDaten.MaschinenISOxml.MaschineISOxml(f.Daten.Grunddaten.MaschinenISOxml) With {.ClientName = clientName, .Name = name}
+        iso.CreateNewId()
+        kombi.CreateNewId()
+        Dim solo As New GrundDaten.MaschinenISOsolo.MaschineISOsolo(f.Daten.Grunddaten.MaschinenISOsolo) With {.ISOMaschine = iso, .MaschinenKombiation = kombi}
+        solo.CreateNewId()
+        For Each r In New DatenElemetMaster() {iso, kombi, solo}
+            f.Daten.Query(r.Speichern(False, True), True)
+        Next
+    End Sub
+
     ''' <summary>Binary log at one position (degrees × 10⁷): per record the time, operating state, worked area (m²) and applied weight (kg).</summary>
     Private Shared Sub Binaerlog(datei As String, beginn As Date, breite As Integer, laenge As Integer, ParamArray werte()() As Integer)
         Using w As New IO.BinaryWriter(IO.File.Create(datei))
@@ -56,15 +68,7 @@ Public Class TaskDataTests
         auftrag.Zuordnungen.Add(zuordnung)
         f.Daten.Query(auftrag.Speichern(False, True), True)
         ' The spreader is known as an ISOXML machine, used alone in a machine combination.
-        Dim iso As New GrundDaten.MaschinenISOxml.MaschineISOxml(f.Daten.Grunddaten.MaschinenISOxml) With {.ClientName = Streuer, .Name = "Streuer"}
-        iso.CreateNewId()
-        Dim kombi As New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = "Schlepper + Streuer"}
-        kombi.CreateNewId()
-        Dim solo As New GrundDaten.MaschinenISOsolo.MaschineISOsolo(f.Daten.Grunddaten.MaschinenISOsolo) With {.ISOMaschine = iso, .MaschinenKombiation = kombi}
-        solo.CreateNewId()
-        For Each r In New DatenElemetMaster() {iso, kombi, solo}
-            f.Daten.Query(r.Speichern(False, True), True)
-        Next
+        BekannteMaschine(Streuer, "Streuer", New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = "Schlepper + Streuer"})
 
         Dim ordner = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "terminal_" & Guid.NewGuid.ToString("N"))).FullName
         Dim taskdata = IO.Path.Combine(ordner, "TASKDATA.XML")
@@ -128,15 +132,7 @@ Public Class TaskDataTests
         f.Daten.Query(schlag.GeoDaten.Speichern(False, True), True)
         f.Daten.Grunddaten.Schlaege.TrackingSchlaege = Nothing
         ' A known spreader (device class 5), used alone for mineral fertilising.
-        Dim iso As New GrundDaten.MaschinenISOxml.MaschineISOxml(f.Daten.Grunddaten.MaschinenISOxml) With {.ClientName = "A00A000000000002", .Name = "Streuer 2"}
-        iso.CreateNewId()
-        Dim kombi As New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = "Streuer 2 solo", .Einsatzbereich = f.Daten.Stammdaten.Einsatzbereich.GetElement(4)}
-        kombi.CreateNewId()
-        Dim solo As New GrundDaten.MaschinenISOsolo.MaschineISOsolo(f.Daten.Grunddaten.MaschinenISOsolo) With {.ISOMaschine = iso, .MaschinenKombiation = kombi}
-        solo.CreateNewId()
-        For Each r In New DatenElemetMaster() {iso, kombi, solo}
-            f.Daten.Query(r.Speichern(False, True), True)
-        Next
+        BekannteMaschine("A00A000000000002", "Streuer 2", New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = "Streuer 2 solo", .Einsatzbereich = f.Daten.Stammdaten.Einsatzbereich.GetElement(4)})
 
         Dim ordner = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "terminal_" & Guid.NewGuid.ToString("N"))).FullName
         Dim taskdata = IO.Path.Combine(ordner, "TASKDATA.XML")
