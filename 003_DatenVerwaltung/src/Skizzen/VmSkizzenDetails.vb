@@ -135,7 +135,7 @@ Namespace Skizzen
 
             End If
 
-            If Not SkizzenDetailED.TypAenderbar Then DetailDaten.Remove(SkizzenDetailED.GeoDaten)
+            If Not SkizzenDetailED.TypAenderbar Then DetailDaten.Remove(DetailDaten.FirstOrDefault(Function(D) D.Id.Equals(SkizzenDetailED.GeoDaten.Id)))
             DetailDaten.Add(SkizzenDetailED.GeoDaten)
             SkizzenDetailED.GeoDaten.Speichern(True, True, Nothing)
             MapView.DrawDetailInfo(SkizzenDetailED.GeoDaten, False)
