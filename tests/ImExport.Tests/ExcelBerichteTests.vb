@@ -121,6 +121,12 @@ Public Class ExcelBerichteTests
         Dim s = f.NeuerSchlag("Rucolabeet", 98)
         ' 180 dt/ha (the crop's unit) on 2.5 ha: 450 dt.
         Buchung(s, BuchungsBereich.Ernte, New ErDetail(ERDetails.Instance(Nothing)) With {.Mittel = s.Hauptkultur, .Menge = 180})
+        Dim sorte As New Datenmodel.Betriebsmittel.Sorten.Sorte(f.Daten.Betriebsmittel.Saatgut) With {
+            .Name = "Kohlrabi Azur", .KulturGruppe = f.Daten.Grunddaten.KulturGruppen(New Guid("AAAAAAAA-AAAA-AAAA-0008-000000000096")), .DosierEH = f.Daten.Stammdaten.DosierEH.getEinheit("Pfl.")}
+        sorte.CreateNewId()
+        f.Daten.Query(sorte.Speichern(False, True), True)
+        ' 12000 plants/ha on 2.5 ha: 30000 plants, so 45000 kg give 1.5 kg/Pfl.
+        Buchung(s, BuchungsBereich.Bestellung, New BeDetail(BEDetails.Instance(Nothing)) With {.Mittel = sorte, .Menge = 12000})
 
         Call New ExportToExcel().ExportierenSync(ExportModus.GemueseAberntung)
 
@@ -129,6 +135,8 @@ Public Class ExcelBerichteTests
         Assert.Equal("dt", s.Hauptkultur.DosierEH.Name)
         Assert.Equal(45000.0, ws.Cell(z + 1, "G").GetDouble())
         Assert.Equal("kg", ws.Cell(z + 1, "H").GetString())
+        Assert.Equal(1.5, ws.Cell(z + 1, "J").GetDouble())
+        Assert.Equal("kg/Pfl.", ws.Cell(z + 1, "K").GetString())
     End Sub
 
     <Fact>

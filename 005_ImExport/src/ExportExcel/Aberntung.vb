@@ -141,7 +141,7 @@ Namespace ExportExcel
       If Dict.Count = 1 AndAlso Dict2.Count = 1 AndAlso MBe > 0 AndAlso MEr > 0 Then
         Dim EH1 = Dict.First.Key
         Dim EH2 = Dict2.First.Key
-        If (EH1.EHTyp = Einheit.EinheitTyp.Volumen OrElse EH1.EHTyp = Einheit.EinheitTyp.Anzahl) Then
+        If (EH1.EHTyp = Einheit.EinheitTyp.Volumen OrElse EH1.EHTyp = Einheit.EinheitTyp.Anzahl OrElse EH1.EHTyp = Einheit.EinheitTyp.Pflanzen) Then
           If EH2.EHTyp = Einheit.EinheitTyp.Prozent Then
             ' The yield goes on the last harvest row, i - 1.
             WS.range("J" & i - 1).Value = Math.Round(MEr / MBe * 100.0, 1)
