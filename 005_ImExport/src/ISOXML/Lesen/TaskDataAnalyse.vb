@@ -934,21 +934,25 @@ Namespace ISOXML.Lesen
         ''' prevents a second start, since both AddPFD and AddDVC call this method.
         ''' </summary>
         Public Sub PFDundDVCgelesen()
-            If PFDcomlpet = PFDcount AndAlso DVCcomplet = DVCcount Then
-                If Not TSKlesenGestartet Then
-                    TSKlesenGestartet = True
-                    For Each Ts In TSKs
-                        Dim Reader As New TSKreader(Me)
-                        AddHandler Reader.TSKeingelesen, AddressOf AddTSK
-                        ' Tasks are read in parallel on the thread pool and are not awaited; each
-                        ' one reports through AddTSK.
-                        Task.Run(Function() Reader.StartRead(Ts))
-                    Next
-                    ' Also covers a file without tasks: 0 equals 0, so evaluation completes right
-                    ' away.
-                    CloseLadeHinweis()
+            ' Without a dispatcher the task readers report on their own threads; the lock holds
+            ' their AddTSK back until this check is done, so the evaluation runs once.
+            SyncLock Me
+                If PFDcomlpet = PFDcount AndAlso DVCcomplet = DVCcount Then
+                    If Not TSKlesenGestartet Then
+                        TSKlesenGestartet = True
+                        For Each Ts In TSKs
+                            Dim Reader As New TSKreader(Me)
+                            AddHandler Reader.TSKeingelesen, AddressOf AddTSK
+                            ' Tasks are read in parallel on the thread pool and are not awaited;
+                            ' each one reports through AddTSK.
+                            Task.Run(Function() Reader.StartRead(Ts))
+                        Next
+                        ' Also covers a file without tasks: 0 equals 0, so evaluation completes
+                        ' right away.
+                        CloseLadeHinweis()
+                    End If
                 End If
-            End If
+            End SyncLock
 
         End Sub
 
@@ -958,15 +962,17 @@ Namespace ISOXML.Lesen
         Private Sub AddTSK(value As TSKinfo)
             Dim d As System.Windows.Threading.Dispatcher = If(fTaus Is Nothing, DModell.Dispatcher, fTaus.Dispatcher)
             If d Is Nothing OrElse d.CheckAccess Then
-                TSKErgebnis(value.Key) = True
-                TaskListe.Add(value)
-                Try
-                    TSKcomplet = (From T In TSKErgebnis Where T.Value).Count
-                Catch ex As Exception
+                SyncLock Me
+                    TSKErgebnis(value.Key) = True
+                    TaskListe.Add(value)
+                    Try
+                        TSKcomplet = (From T In TSKErgebnis Where T.Value).Count
+                    Catch ex As Exception
 
-                End Try
-                OnPropertyChanged("TSKcomplet")
-                CloseLadeHinweis()
+                    End Try
+                    OnPropertyChanged("TSKcomplet")
+                    CloseLadeHinweis()
+                End SyncLock
             Else
                 d.Invoke(New Action(Of TSKinfo)(AddressOf AddTSK), value)
             End If
