@@ -32,9 +32,9 @@ Public Class PflanzenschutzTests
 
         Assert.True(New PSautoUpdate().UpdateStarten(False))
 
-        ' The products are written in the background.
+        ' The products are written in the background, their indications after them.
         Dim bis = Now.AddSeconds(20)
-        While Now < bis AndAlso Not "Neuname".Equals(f.Wert($"SELECT Name FROM psmittel WHERE Id='{id}'"))
+        While Now < bis AndAlso f.Wert($"SELECT Name FROM psindikation WHERE PSmittel='{id}'") Is Nothing
             Threading.Thread.Sleep(200)
         End While
         Assert.Equal("Neuname", f.Wert($"SELECT Name FROM psmittel WHERE Id='{id}'"))
