@@ -1,6 +1,9 @@
 Imports MySql.Data.MySqlClient
 Imports Xunit
 
+' Mono's runtime crashed now and then in its class loader when the test classes ran side by side.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Opens one farm database on the local MariaDB the way the program does after the login:
 ''' Daten.createInstance, the login's configuration record pointing at the database server, and
