@@ -30,6 +30,15 @@ Public Class ExcelBerichteTests
         Return sb
     End Function
 
+    ''' <summary>A variety sown in plants (Pfl.), saved as the program saves it.</summary>
+    Private Function SorteInPflanzen(name As String, gruppe As GrundDaten.KulturGruppen.KulturGruppe) As Datenmodel.Betriebsmittel.Sorten.Sorte
+        Dim sorte As New Datenmodel.Betriebsmittel.Sorten.Sorte(f.Daten.Betriebsmittel.Saatgut) With {
+            .Name = name, .KulturGruppe = gruppe, .DosierEH = f.Daten.Stammdaten.DosierEH.getEinheit("Pfl.")}
+        sorte.CreateNewId()
+        f.Daten.Query(sorte.Speichern(False, True), True)
+        Return sorte
+    End Function
+
     ''' <summary>Runs the export in the background, as the output menu does, and waits for its end.</summary>
     Private Function ImHintergrund(modus As ExportModus) As IXLWorksheet
         Dim export As New ExportToExcel
@@ -99,10 +108,7 @@ Public Class ExcelBerichteTests
     <Fact>
     Public Sub Gemuesesorten_einer_Pflanzung()
         Dim s = f.NeuerSchlag("Gartenland", 97)
-        Dim sorte As New Datenmodel.Betriebsmittel.Sorten.Sorte(f.Daten.Betriebsmittel.Saatgut) With {
-            .Name = "Rucola Runway", .KulturGruppe = s.Hauptkultur.Kulturgruppe, .DosierEH = f.Daten.Stammdaten.DosierEH.getEinheit("Pfl.")}
-        sorte.CreateNewId()
-        f.Daten.Query(sorte.Speichern(False, True), True)
+        Dim sorte = SorteInPflanzen("Rucola Runway", s.Hauptkultur.Kulturgruppe)
         ' 20000 plants/ha on 2.5 ha.
         Buchung(s, BuchungsBereich.Bestellung, New BeDetail(BEDetails.Instance(Nothing)) With {.Mittel = sorte, .Menge = 20000})
 
@@ -121,10 +127,7 @@ Public Class ExcelBerichteTests
         Dim s = f.NeuerSchlag("Rucolabeet", 98)
         ' 180 dt/ha (the crop's unit) on 2.5 ha: 450 dt.
         Buchung(s, BuchungsBereich.Ernte, New ErDetail(ERDetails.Instance(Nothing)) With {.Mittel = s.Hauptkultur, .Menge = 180})
-        Dim sorte As New Datenmodel.Betriebsmittel.Sorten.Sorte(f.Daten.Betriebsmittel.Saatgut) With {
-            .Name = "Kohlrabi Azur", .KulturGruppe = f.Daten.Grunddaten.KulturGruppen(New Guid("AAAAAAAA-AAAA-AAAA-0008-000000000096")), .DosierEH = f.Daten.Stammdaten.DosierEH.getEinheit("Pfl.")}
-        sorte.CreateNewId()
-        f.Daten.Query(sorte.Speichern(False, True), True)
+        Dim sorte = SorteInPflanzen("Kohlrabi Azur", f.Daten.Grunddaten.KulturGruppen(New Guid("AAAAAAAA-AAAA-AAAA-0008-000000000096")))
         ' 12000 plants/ha on 2.5 ha: 30000 plants, so 45000 kg give 1.5 kg/Pfl.
         Buchung(s, BuchungsBereich.Bestellung, New BeDetail(BEDetails.Instance(Nothing)) With {.Mittel = sorte, .Menge = 12000})
 
