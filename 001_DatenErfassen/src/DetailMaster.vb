@@ -50,7 +50,15 @@ Public MustInherit Class DetailMaster
     ''' <summary>
     ''' True: amounts are entered per hectare; False: as a total for the worked area.
     ''' </summary>
-    Public Overridable Property HaBezug As Boolean = True
+    Public Overridable Property HaBezug As Boolean
+        Get
+            Return _HaBezug
+        End Get
+        Set(value As Boolean)
+            _HaBezug = value
+        End Set
+    End Property
+    Private _HaBezug As Boolean = True
 
     ''' <summary>
     ''' Under glass: set by VMBuchen when a chosen field or variety is under glass.
