@@ -105,7 +105,7 @@ Public Enum NminModi
 ''' <summary>
 ''' Ids of the standard work operations (Arbeitsgang) that bookings preset.
 ''' </summary>
-Public Enum Arbeitstaetigkeit
-    DüngerStreuen = 35
-    WasserBerechnung = 80
-End Enum
+Public Class Arbeitstaetigkeit
+    Public Const DüngerStreuen As Integer = 35
+    Public Const WasserBerechnung As Integer = 80
+End Class
