@@ -3,8 +3,8 @@ Imports Datenmodel.Buchen
 Imports Datenmodel.GrundDaten
 
 ''' <summary>
-''' A mineral fertiliser booking on two fields with its detail record, saved as the booking dialog
-''' saves it, and loaded by the next start (Daten.Init on the same database).
+''' A mineral fertiliser booking on two fields with its detail record and a manure detail, saved as
+''' the booking dialog saves it, and loaded by the next start (Daten.Init on the same database).
 ''' </summary>
 <Collection("MariaDB")>
 Public Class BuchungNeustartTests
@@ -30,6 +30,9 @@ Public Class BuchungNeustartTests
         Dim det As New MdDetail(MDDetails.Instance(d)) With {.Mittel = d.Betriebsmittel.Mineralduenger.MDListe.Values.First(Function(m) m.Name = "ALZON 47"), .Menge = 200, .Sammelbuchung = sb}
         det.CreateNewId()
         sb.Details.Add(det)
+        Dim wd As New WdDetail(WDDetails.Instance(d)) With {.Mittel = d.Betriebsmittel.Wirtschftsduenger.WDListe.Values.First(), .Menge = 20, .Sammelbuchung = sb}
+        wd.CreateNewId()
+        sb.Details.Add(wd)
         d.Query(sb.Speichern(False, True), True)
 
         ' The next start: the database exists now.
@@ -41,8 +44,11 @@ Public Class BuchungNeustartTests
         Dim geladen As Sammelbuchung = d.Buchungen.Sammelbuchungen.GetElement(sb.Id.Value)
         Assert.NotSame(sb, geladen)
         Assert.Equal({"Acker A", "Acker B"}, geladen.Zuordnungen.Select(Function(z) z.Schlag.Name).OrderBy(Function(n) n))
-        Dim detail = Assert.Single(geladen.Details)
+        Dim detail = Assert.Single(geladen.Details.OfType(Of MdDetail))
         Assert.Equal(det.Id, detail.Id)
         Assert.Equal(200, detail.Menge, 6)
+        Dim guelle = Assert.Single(geladen.Details.OfType(Of WdDetail))
+        Assert.Equal(wd.Mittel.Id, guelle.Mittel.Id)
+        Assert.Equal(20, guelle.Menge, 6)
     End Sub
 End Class

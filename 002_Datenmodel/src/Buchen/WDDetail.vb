@@ -38,11 +38,11 @@ Public Class WDDetails
                                     New Dictionary(Of String, Spalte) From {
                                         {"Id", New Spalte("WDID", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.WdDetail, Nothing)},
                                         {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
-                                        {"Mittel", New Spalte("WDüngemittel", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Wirtschaftdünger)},
+                                        {"Mittel", New Spalte("WDüngemittel", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Wirtschaftdünger, "Id")},
                                         {"GrundPreis", New Spalte("PreisWD", Datenbank.DatenArt.DOUBLE_)},
                                         {"GrundMenge", New Spalte("Menge", Datenbank.DatenArt.DOUBLE_)},
                                         {"GesamtMenge", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
-                                        {"Sammelbuchung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung)}
+                                        {"Sammelbuchung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung, "Id")}
                                         })
     End Sub
 

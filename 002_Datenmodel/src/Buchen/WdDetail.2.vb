@@ -83,7 +83,7 @@ Namespace Buchen
             {"GrundPreis", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
             {"GrundMenge", New Spalte("WasserMenge", Datenbank.DatenArt.DOUBLE_)},
             {"GesamtMenge", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
-            {"Sammelbuchung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung)}
+            {"Sammelbuchung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sammelbuchung, "Id")}
             })
 
         End Sub
