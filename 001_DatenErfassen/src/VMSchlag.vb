@@ -454,7 +454,7 @@ Public Class VMSchlag
     ''' </summary>
     Public Sub GesamtwahlEintragen(ZuOrdnung As BuchungsZuordnung)
 
-        Zuordnung = ZuOrdnung
+        Me.Zuordnung = ZuOrdnung
 
         If HatKeineSorten Then
             'Immer gewählt 
