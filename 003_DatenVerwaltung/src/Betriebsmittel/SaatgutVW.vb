@@ -125,6 +125,7 @@ Namespace Betriebsmittel
         End Sub
 
         Public Overrides Sub BestandswerteClear()
+            If SortenListe Is Nothing Then Exit Sub
             For Each S In SortenListe
                 S.Bestand = Nothing
             Next
