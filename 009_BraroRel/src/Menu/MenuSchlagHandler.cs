@@ -266,12 +266,14 @@ namespace BraroRel.Menu
                 case SubMenuEvents.AnbauSkizzenZeichnen:
                     Befehl(MenuSchlagCommand.DatenSkizzen);
                     break;
+                case SubMenuEvents.BuZuordnen:
+                    Zeigen(new DatenVerwaltung.Boden.vmProbenZuordnen(jahr), "Bodenuntersuchung", e);
+                    break;
                 case SubMenuEvents.StammdatenBodenuntersuchung:
                 case SubMenuEvents.BuProben:
-                case SubMenuEvents.BuZuordnen:
                     var boden = new DatenVerwaltung.Boden.vmBodenuntersuchung { Jahr = jahr };
                     Zeigen(boden, "Bodenuntersuchung", e);
-                    boden.VerwaltungsModus = e == SubMenuEvents.BuZuordnen ? DatenVerwaltung.BodenprobenModus.Zuordnen : DatenVerwaltung.BodenprobenModus.Erfassen;
+                    boden.VerwaltungsModus = DatenVerwaltung.BodenprobenModus.Erfassen;
                     break;
                 case SubMenuEvents.BuGehaltsklassen:
                     new DatenVerwaltung.Boden.vmBuStufen().ShowBUStufen();
