@@ -82,13 +82,13 @@ Public Class ArbeitsgangVerwaltung
     End If
   End Sub
   ''' <summary>
-  ''' Hides standard operations. Items that are not an Arbeitsgang are also excluded.
+  ''' Hides standard and deleted operations. Items that are not an Arbeitsgang are also excluded.
   ''' </summary>
   Private Class ArbeitsgangFilter
     Public Function Filter(item As Object) As Boolean
       Dim A As Arbeitsgaenge.Arbeitsgang = TryCast(item, Arbeitsgaenge.Arbeitsgang)
       If A IsNot Nothing Then
-        Return Not A.Standard
+        Return Not A.Standard AndAlso A.Anzeigen
       End If
       Return False
     End Function
