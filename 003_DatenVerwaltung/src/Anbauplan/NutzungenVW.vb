@@ -43,6 +43,11 @@ Namespace Anbauplan
                     F.Ertrag = NeueKultur.Ertrag
                 End If
                 Querys.AddRange(F.Speichern(False, True, Nothing))
+                If F.SatzListe IsNot Nothing Then
+                    For Each Sa In F.SatzListe
+                        Querys.AddRange(Sa.Speichern(False, True, Nothing))
+                    Next
+                End If
             Next
             DModell.Query(Querys, False, False)
             Return NeuesJahr
