@@ -273,7 +273,7 @@ namespace BraroRel.Menu
                 case SubMenuEvents.BuProben:
                     var boden = new DatenVerwaltung.Boden.vmBodenuntersuchung { Jahr = jahr };
                     Zeigen(boden, "Bodenuntersuchung", e);
-                    boden.VerwaltungsModus = DatenVerwaltung.BodenprobenModus.Erfassen;
+                    boden.VerwaltungsModus = e == SubMenuEvents.BuZuordnen ? DatenVerwaltung.BodenprobenModus.Zuordnen : DatenVerwaltung.BodenprobenModus.Erfassen;
                     break;
                 case SubMenuEvents.BuGehaltsklassen:
                     new DatenVerwaltung.Boden.vmBuStufen().ShowBUStufen();
