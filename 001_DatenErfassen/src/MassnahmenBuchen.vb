@@ -292,7 +292,8 @@ Public Class MassnahmenBuchen
                 End If
                 If Bereich = BuchungsBereich.Bestellung Then
                     Dim xBE As BEDetail = Nothing
-                    For Each D In xBuchung.Daten.Details
+                    ' The seed amount as saved: the clone's is recomputed before the area is known.
+                    For Each D In AltBuchung.Details
                         If TypeOf D Is BEDetail Then xBE = D
                     Next
                     If xBE IsNot Nothing Then
