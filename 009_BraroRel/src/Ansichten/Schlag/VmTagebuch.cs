@@ -46,7 +46,7 @@ namespace BraroRel.Ansichten.Schlag
         private List<Mitarbeiter>? MitarbeiterListe;
         ucMapForm? ucMapControl;
 
-        internal TagebuchFilter buchungsViewFilter = new TagebuchFilter() ;
+        public TagebuchFilter buchungsViewFilter { get; } = new TagebuchFilter() ;
 
         public VmTagebuch(VmSchlagMain parent)
         {

@@ -52,5 +52,10 @@ namespace BraroRel.Ansichten.Schlag
             VmSchlagMain model = DataContext as VmSchlagMain;
             if (model != null) model.TageBuch.OnBuchungSpur((Guid)e.Parameter);
         }
+        private void OnStatusWechsel(object sender, RoutedEventArgs e)
+        {
+            VmSchlagMain model = DataContext as VmSchlagMain;
+            if (model != null) model.TageBuch.OnFiltern();
+        }
     }
 }
