@@ -157,7 +157,7 @@ Namespace GrundDaten
 
             ' The placeholder is added after loading, so it sits next to the loaded cultures under
             ' the shared xNullGuid key.
-            Kulturen.KulturListe.Add(xNullGuid, New Kulturen.Kultur(Nothing) With {.Id = xNullGuid, .Name = "[Kultur festlegen]"})
+            Kulturen.KulturListe.Add(xNullGuid, New Kulturen.Kultur(Kulturen) With {.Id = xNullGuid, .Name = "[Kultur festlegen]"})
 
 
             If Parent.LogErweitert Then Parent.OnPrint("Grunddaten -> init -> Kulturen", Daten.MsgTyps.LogLokal)
