@@ -54,6 +54,8 @@ Namespace Anbauplan
             Dim Querys As New List(Of Datenbank.Query)
             Querys.AddRange(Schlag.Speichern(False, True, Nothing))
             Querys.AddRange(NeuerSchlag.Speichern(False, True, Nothing))
+            Querys.AddRange(Schlag.GeoDaten.Speichern(False, True, Nothing))
+            Querys.AddRange(NeuerSchlag.GeoDaten.Speichern(False, True, Nothing))
             DModell.Query(Querys, False, False)
             Return True
         End Function
@@ -69,7 +71,7 @@ Namespace Anbauplan
         End Function
 
         Private Sub MapView_PoistionClick(X As Double, Y As Double) Handles MapView.PoistionClick
-            SchnittLinie.Add(New Punkt(X, Y))
+            SchnittLinie.Add(New Punkt(Y, X))
             MapView.ClearRouten(False)
             MapView.DrawRoute(SchnittLinie, System.Drawing.Color.Red, False)
         End Sub
