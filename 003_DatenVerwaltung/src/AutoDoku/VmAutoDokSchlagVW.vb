@@ -53,7 +53,7 @@ Namespace AutoDoku
                         If (Not SF.ErsterSchlag?.AutoDokAktiv = SF.EAktiv) OrElse (SF.EAktiv AndAlso Not SF.ErsterSchlag?.AutoDokAktiv.HasValue) Then
                             SF.ErsterSchlag.AutoDokAktiv = SF.EAktiv
                         Else
-                            SF.ErsterSchlag.AutoDokAktiv = False
+                            SF.ErsterSchlag.AutoDokAktiv = SF.EAktiv
                         End If
                         Save.AddRange(SF.ErsterSchlag.Speichern(False, True, Nothing))
                     End If
@@ -61,7 +61,7 @@ Namespace AutoDoku
                         If (Not SF.ZweiteNutzung?.AutoDokAktiv = SF.ZAktiv) OrElse (SF.ZAktiv AndAlso Not SF.ZweiteNutzung?.AutoDokAktiv.HasValue) Then
                             SF.ZweiteNutzung.AutoDokAktiv = SF.ZAktiv
                         Else
-                            SF.ZweiteNutzung.AutoDokAktiv = False
+                            SF.ZweiteNutzung.AutoDokAktiv = SF.ZAktiv
                         End If
                         Save.AddRange(SF.ZweiteNutzung.Speichern(False, True, Nothing))
                     End If
@@ -69,7 +69,7 @@ Namespace AutoDoku
                         If (Not SF.DritteNutzung?.AutoDokAktiv = SF.DAktiv) OrElse (SF.DAktiv AndAlso Not SF.DritteNutzung?.AutoDokAktiv.HasValue) Then
                             SF.DritteNutzung.AutoDokAktiv = SF.DAktiv
                         Else
-                            SF.DritteNutzung.AutoDokAktiv = False
+                            SF.DritteNutzung.AutoDokAktiv = SF.DAktiv
                         End If
                         Save.AddRange(SF.DritteNutzung.Speichern(False, True, Nothing))
                     End If
@@ -77,7 +77,7 @@ Namespace AutoDoku
                         If (Not SF.FolgeJahrSchlag?.AutoDokAktiv = SF.FAktiv) OrElse (SF.FAktiv AndAlso Not SF.FolgeJahrSchlag?.AutoDokAktiv.HasValue) Then
                             SF.FolgeJahrSchlag.AutoDokAktiv = SF.FAktiv
                         Else
-                            SF.FolgeJahrSchlag.AutoDokAktiv = False
+                            SF.FolgeJahrSchlag.AutoDokAktiv = SF.FAktiv
                         End If
                         Save.AddRange(SF.FolgeJahrSchlag.Speichern(False, True, Nothing))
                     End If
