@@ -375,10 +375,10 @@ Namespace Betriebsmittel
         Public Function BestandsWert(BM As BetriebsmittelElementMaster, WerteAusweisen As Boolean) As Double
 
             Dim Anfang As Double = 0
-            ' When values are shown, the cached opening record is used, so an edited StartMenge
-            ' counts before it is saved.
-            If AktuellesMittelStartWert IsNot Nothing AndAlso AktuellesMittelStartWert.Menge.HasValue And WerteAusweisen Then
-                Anfang = AktuellesMittelStartWert.Menge.Value
+            ' When values are shown, the typed StartMenge is used, so an edited or first opening
+            ' stock counts before it is saved.
+            If StartMenge.HasValue And WerteAusweisen Then
+                Anfang = StartMenge.Value
             Else
                 If DModell.ProgrammConfig.Mutibetrieb AndAlso EinzelLager Then
                     Dim mittel As IEnumerable(Of BetriebsmittelJahresStartMenge) = DModell.Betriebsmittel.JahresStartMengen.StartMengen.Values.Where(
@@ -587,8 +587,7 @@ Namespace Betriebsmittel
                 If Not (_StartMenge.HasValue And value.HasValue) OrElse _StartMenge <> value Then
                     _StartMenge = value
                     StartwertVerändert = True
-                    ' The value is written through to the cached record, which BestandsWert reads
-                    ' before anything is saved.
+                    ' The value is written through to the cached record before anything is saved.
                     If AktuellesMittelStartWert IsNot Nothing Then AktuellesMittelStartWert.Menge = value
                 End If
                 BestandsWert(AktuellesMittel, True)
