@@ -64,8 +64,8 @@ Namespace Betriebsmittel
 				Return Not Daten.Standard
 			End Get
 		End Property
-		Public Property DosierEHView As New ListCollectionView(DModell.Stammdaten.DosierEH.EinheitenListe(EinheitBereich.WDuenger, True))
-		Public Property PreisEHView As New ListCollectionView(DModell.Stammdaten.PreisEH.EinheitenListe(EinheitBereich.WDuenger, True))
+		Public Property DosierEHView As New ListCollectionView(DModell.Stammdaten.DosierEH.EinheitenListe(EinheitBereich.MDuenger, True))
+		Public Property PreisEHView As New ListCollectionView(DModell.Stammdaten.PreisEH.EinheitenListe(EinheitBereich.MDuenger, True))
 
 		Public Property PreisEH As Datenmodel.Stammdaten.Einheiten.Einheit
 			Set(value As Datenmodel.Stammdaten.Einheiten.Einheit)
