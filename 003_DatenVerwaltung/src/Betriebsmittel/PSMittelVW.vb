@@ -207,9 +207,9 @@ Public Class PSMittelVW
             vmPSM.Daten.Gefahrenklasse = vmPSM.Daten.Gefahrenklasse
             vmPSM.Daten.Speichern()
             If Daten Is Nothing Then
-                For Each P As Datenmodel.Betriebsmittel.BetriebsmittelElementMaster In PSMittelView
-                    If P.Id = vmPSM.Daten.Id Then
-                        AktuellesMittel = P
+                For Each P As VMPSlistElement In PSMittelView
+                    If P.Daten.Id = vmPSM.Daten.Id Then
+                        AktuellesMittel = P.Daten
                         OnPropertyChanged("AktuellesMittel")
                         Exit For
                     End If
