@@ -451,7 +451,7 @@ namespace BraroRel.Ansichten.Schlag
         /// </summary>
         private void PlanungPS_PlanungEdit(ref bool result, Sammelbuchung Buchung)
             {
-            result = parent.Buchen.OnBuchungEdit(Buchung);
+            result = parent.Buchen.OnBuchungEdit((Sammelbuchung)Buchung.Clone());
             }
 
 
