@@ -95,7 +95,7 @@ Public Class VmSpurTrennen
                     NeueSequenz.Device = TrennSequenz.Device
                     ' Zeitpunkt is read as seconds since 1970-01-01, taken from the first point of
                     ' the first segment in ML2.
-                    NeueSequenz.Beginn = New DateTime(1970, 1, 1, 0, 0, 0, 0).AddSeconds(Element2.Punkte(0).Zeitpunkt)
+                    NeueSequenz.Beginn = Stuff.timestampToDateTime(Element2.Punkte(0).Zeitpunkt)
                     NeueSequenz.abgeschlossen = True
                     Dim NeueSammelbuchung As New Sammelbuchung(DModell.Buchungen.Sammelbuchungen)
                     NeueSammelbuchung.CreateNewId()
