@@ -48,10 +48,10 @@ Namespace Lagerung
             Tabelle = New Datenbank.Tabelle(Me, "LagerBehandlung", "",
             New Dictionary(Of String, Spalte) From {{"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerReinigung, Nothing)},
                                         {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
-                                        {"LagerNutzung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerNutzung)},
-                                        {"Mitarbeiter", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter)},
+                                        {"LagerNutzung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.LagerNutzung, "Id")},
+                                        {"Mitarbeiter", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Mitarbeiter, "Id")},
                                         {"Datum", New Spalte("", Datenbank.DatenArt.DATETIME)},
-                                        {"Mittel", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Pflanzenschutzmittel)},
+                                        {"Mittel", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Pflanzenschutzmittel, "Id")},
                                         {"Menge", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
                                         {"Grund", New Spalte("", Datenbank.DatenArt.VARCHAR(50))}
         })
