@@ -251,6 +251,8 @@ Namespace LagerVerwaltung
                     bWert = WertCheck(Vorfall.Auswirkung, sTxt, 3)
                 Case "Vorfall"
                     bWert = WertCheck(Vorfall.Vorfall, sTxt, 3)
+                Case "Massnahme"
+                    bWert = WertCheck(Schaedling.Massnahme, sTxt, 3)
                 Case "Reinigungsverfahren"
                     If Reinigung.Reinigungsverfahren IsNot Nothing Then
                         bWert = True
@@ -379,7 +381,7 @@ Namespace LagerVerwaltung
                     Case LagerAktionsTyp.Luft
                         Return bMenge
                     Case LagerAktionsTyp.Reinigung
-                        Return bWert And bWert2
+                        Return bWert
                     Case LagerAktionsTyp.Kontrolle
                         Return bMenge Or bWert
                     Case LagerAktionsTyp.Auslagerung
