@@ -35,10 +35,7 @@ Public Class BuchungNeustartTests
         sb.Details.Add(wd)
         d.Query(sb.Speichern(False, True), True)
 
-        ' The next start: the database exists now.
-        d.ProgrammConfig.DatenBankStandort = DatenBankStandorte.AllesServer
-        Dim ergebnis = d.Init(Function(x) True, DatenbankFixture.Betrieb).Result
-        d.DiensteStoppen()
+        Dim ergebnis = f.Neustart()
 
         Assert.True(ergebnis)
         Dim geladen As Sammelbuchung = d.Buchungen.Sammelbuchungen.GetElement(sb.Id.Value)

@@ -58,6 +58,16 @@ Public Class DatenbankFixture
         Return dt.Rows(0)(0)
     End Function
 
+    ''' <summary>
+    ''' The next start: the database exists now, so Init loads what was saved.
+    ''' </summary>
+    Public Function Neustart() As Boolean
+        Daten.ProgrammConfig.DatenBankStandort = DatenBankStandorte.AllesServer
+        Dim ergebnis = Daten.Init(Function(x) True, Betrieb).Result
+        Daten.DiensteStoppen()
+        Return ergebnis
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         ProgrammServer.Dispose()
     End Sub

@@ -30,10 +30,7 @@ Public Class LagerAktionenNeustartTests
             d.Query(e.Speichern(False, True), True)
         Next
 
-        ' The next start: the database exists now.
-        d.ProgrammConfig.DatenBankStandort = DatenBankStandorte.AllesServer
-        Dim ergebnis = d.Init(Function(x) True, DatenbankFixture.Betrieb).Result
-        d.DiensteStoppen()
+        Dim ergebnis = f.Neustart()
 
         Assert.True(ergebnis)
         Dim geladen As LagerNutzungen.LagerNutzung = d.Lagerung.Lagernutzungen.NutzungsListe(nutzung.Id.Value)

@@ -22,10 +22,7 @@ Public Class SchlagPlatzhalterTests
         s.CreateNewId()
         d.Query(s.Speichern(False, True), True)
 
-        ' The next start: the database exists now.
-        d.ProgrammConfig.DatenBankStandort = DatenBankStandorte.AllesServer
-        Assert.True(d.Init(Function(x) True, DatenbankFixture.Betrieb).Result)
-        d.DiensteStoppen()
+        Assert.True(f.Neustart())
 
         Dim geladen As Schlaege.Schlag = d.Grunddaten.Schlaege.GetElement(s.Id.Value)
         Assert.NotSame(s, geladen)
