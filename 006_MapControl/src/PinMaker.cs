@@ -265,7 +265,7 @@ namespace MapControl
                     sizePin = (int)Math.Round(textSize.Width);
 
 
-                bmp = new System.Drawing.Bitmap(sizePin + 1, 25, System.Drawing.Imaging.PixelFormat.Format32bppArgb);
+                bmp = new System.Drawing.Bitmap(sizePin + 1, sizePin + 1, System.Drawing.Imaging.PixelFormat.Format32bppArgb);
 
                 g = System.Drawing.Graphics.FromImage(bmp);
 
