@@ -1150,7 +1150,7 @@ namespace MapControl
                     // With no position on the current farm, falls back to the farm found by
                     // Landesnummer key 1, as long as it is a different farm and has a position.
                     var BE = (Betrieb)DModell.Grunddaten.Betriebe.get_GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Landesnummer, 1).Value);
-                    if (BE != DModell.AktuellerBetrieb && !string.IsNullOrWhiteSpace(BE.GeoPosition))
+                    if (BE != null && BE != DModell.AktuellerBetrieb && !string.IsNullOrWhiteSpace(BE.GeoPosition))
                     {
                         var split = BE.GeoPosition.Split(',');
                         NewMapX = Conversions.ToDouble(split[0].Replace(".", ","));
@@ -1557,7 +1557,7 @@ namespace MapControl
             {
                 if (RoutenOverlay.Polygons.Count == 1)
                 {
-                    if (Equals(RoutenOverlay.Polygons[0].Tag, value.Id))
+                    if (value != null && Equals(RoutenOverlay.Polygons[0].Tag, value.Id))
                     {
                         RoutenOverlay.Clear();
                         return;
