@@ -72,6 +72,7 @@ namespace BraroRel.Ansichten.Biogas
         public void AktuellerBetrieb(Betrieb betrieb)
         {
             FiltereBewegung();
+            biogasAnlagenVW = null;
             // BetriebeFilter drops the current farm from the partner list. So if the new farm is
             // the selected partner, the selection falls back to the " Alle " placeholder.
             if (partner == betrieb) Partner = DModell.Grunddaten.Betriebe.BetriebsListe[Guid.Empty];
@@ -114,7 +115,7 @@ namespace BraroRel.Ansichten.Biogas
             get
             {
                 // Created on first use for the farm current at that moment. A later farm change
-                // does not rebuild it.
+                // discards it, so the next use rebuilds it.
                 if (biogasAnlagenVW == null)
                 {
                     biogasAnlagenVW = new BiogasAnlagenVW(DModell.AktuellerBetrieb);
