@@ -138,7 +138,7 @@ namespace BraroRel.Ansichten.Lager
 
 
                 
-                VNFilter.Zelle = aktiveNutzung.Lagerzelle;
+                VNFilter.Zelle = aktiveNutzung?.Lagerzelle;
                 
                 // Assigning Filter makes the view re-evaluate its items against the newly selected
                 // cell.
@@ -460,7 +460,7 @@ namespace BraroRel.Ansichten.Lager
             public bool Filter(object item)
             {
                 if (!(item is LagerNutzung nutzung)) return false;
-                if (nutzung != null && nutzung.Anzeigen && nutzung.LagerZelle.Id == Zelle.Id && nutzung.FolgeNutzungsID != null )
+                if (nutzung != null && Zelle != null && nutzung.Anzeigen && nutzung.LagerZelle.Id == Zelle.Id && nutzung.FolgeNutzungsID != null )
                 {
                     return true;
                 }
