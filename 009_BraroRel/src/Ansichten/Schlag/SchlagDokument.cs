@@ -32,6 +32,7 @@ namespace BraroRel.Ansichten.Schlag
                 MemoryStream memory = new MemoryStream();
                 DSymbol = new BitmapImage();
                 GetIcon(Path.Combine(parent.parent.DungePfad(), Datei)).ToBitmap().Save(memory, System.Drawing.Imaging.ImageFormat.Png);
+                memory.Position = 0;
                 DSymbol.BeginInit();
                 DSymbol.StreamSource = memory;
                 DSymbol.EndInit();
