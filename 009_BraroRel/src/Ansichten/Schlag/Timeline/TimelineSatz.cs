@@ -52,10 +52,10 @@ namespace BraroRel.Ansichten.Schlag.Timeline
 
         internal void OnBuchungenFiltern(BuchnungsFilter BF)
         {
-            // The Satz is written into the filter object before its Filter method becomes the
-            // view's predicate.
+            // The Satz is written into the shared filter object each time the view's predicate
+            // runs, so every lane filters by its own Satz.
             BF.Satz = Satz;
-            BuchungsView.Filter = new Predicate<object>(BF.Filter);
+            BuchungsView.Filter = new Predicate<object>(o => { BF.Satz = Satz; return BF.Filter(o); });
         }
 
         public bool NurSchlag { get; set; }
