@@ -188,9 +188,9 @@ namespace BraroRel.Ansichten.Schlag.Timeline
 
             int position;
 
-            // Dates before AktuellesJahr use their day of the year. Dates in later years are
-            // shifted by 182, e.g. 1 Feb gives 32 + 182 = 214.
-            if (datum.Year < AktuellesJahr) position = datum.DayOfYear;
+            // Dates before AktuellesJahr are shifted the same way, less the length of their year.
+            // Dates in later years are shifted by 182, e.g. 1 Feb gives 32 + 182 = 214.
+            if (datum.Year < AktuellesJahr) position = datum.DayOfYear + 182 - (DateTime.IsLeapYear(datum.Year) ? 366 : 365);
             else position = datum.DayOfYear + 182;
             // The target is placed 0.7 of the visible days from the left edge: width 700 with day
             // width 10 gives 49 days.
@@ -358,7 +358,7 @@ namespace BraroRel.Ansichten.Schlag.Timeline
                 DateTime now = DateTime.Now;
                 if (now.Year < AktuellesJahr)
                 {
-                    position = now.DayOfYear;
+                    position = now.DayOfYear + 182 - (DateTime.IsLeapYear(now.Year) ? 366 : 365);
                 }
                 else
                 {
