@@ -2,6 +2,7 @@ using Datenmodel;
 using Datenmodel.GrundDaten;
 using System;
 using System.Threading;
+using System.Threading.Tasks;
 using System.Windows;
 
 namespace BraroRel.Formulare
@@ -18,13 +19,13 @@ namespace BraroRel.Formulare
         /// Checks every five seconds until a restart is requested or the lock is lifted. Restart is
         /// checked again after the loop, so it takes precedence over resuming.
         /// </summary>
-        private void Window_ContentRendered(object sender, EventArgs e)
+        private async void Window_ContentRendered(object sender, EventArgs e)
         {
             Daten d = Daten.get_Instance();
            
             while (true)
             {
-                Thread.Sleep(5000);
+                await Task.Delay(5000);
                 if (d.Grunddaten?.Settings?.readRestart()==true)
                 {
                     d.OnRestart();
