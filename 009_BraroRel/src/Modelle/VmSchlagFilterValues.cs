@@ -215,7 +215,7 @@ namespace BraroRel.Modelle
                 {
                     // Fields whose main crop has AltId 398 are included as well as fields of the
                     // chosen crop; within them only plantings of the chosen crop count.
-                    IEnumerable<Schlag> Schlaege = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(S=>(S.Erntejahr==DModell.AktuellesJahr && S.Betrieb ==DModell.AktuellerBetrieb && (S.Hauptkultur == Kult || S.Hauptkultur.AltId == 398)) & S.SatzListe !=null);
+                    IEnumerable<Schlag> Schlaege = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(S=>(S.Erntejahr==DModell.AktuellesJahr && S.Betrieb ==DModell.AktuellerBetrieb && (S.Hauptkultur == Kult || S.Hauptkultur?.AltId == 398)) & S.SatzListe !=null);
                     foreach (Schlag S in Schlaege)
                     {
                         foreach(Satz St in S.SatzListe)
@@ -368,6 +368,7 @@ namespace BraroRel.Modelle
                         .Where(So => So.Erntejahr == Parent.AktuellesJahr)
                         .Where(So => So.Betrieb == DModell.AktuellerBetrieb)
                         .Where(So => So.Hauptkultur == Kultur)
+                        .Where(So => So.Vorkultur != null)
                         .GroupBy(So => So.Vorkultur.Kulturgruppe);
 
                     foreach (var gr in GVorfrüchte)
