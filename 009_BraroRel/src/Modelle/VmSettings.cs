@@ -287,7 +287,7 @@ namespace BraroRel.Modelle
                 // The client is created lazily, as in BeraterListe.
                 if (DModell.Mandanten is null)
                     DModell.Mandanten = new MandatenClient(true);
-                DModell.Mandanten.MitMandantenverwaltungVerbinden(Convert.ToInt32(NeuMandantenId));
+                DModell.Mandanten.MitMandantenverwaltungVerbinden(Convert.ToInt32(Convert.ToDouble(NeuMandantenId)));
                 OnPropertyChanged("BeraterListe");
             }
         }
