@@ -203,8 +203,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
     public void StatusAnzeigen(string meldung)
     {
         var disp = fStart.Dispatcher;
-        // Umziehen calls this from a worker thread through InfoVerarbeiten, so the call is moved
-        // onto the UI thread.
+        // A call from a worker thread is moved onto the UI thread.
         if (disp == null || disp.CheckAccess())
         {
             fStart.panZusatz.Children.Clear();
@@ -285,11 +284,13 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
     private async Task<HttpResult> Umziehen()
     {
         await Task.Delay(1);
-        // The move request and the repeated login both run on the worker thread started by
-        // Task.Run.
+        // The move request runs on the worker thread started by Task.Run; the repeated login
+        // runs on the UI thread.
         var resultat = Datenmodel.Stuff.Http.getHttp("DB/CreateDatabase");
         // The login is repeated with the stored key if one exists, otherwise with user and
         // password. It reuses the save flags from the last InfoVerarbeiten call.
+        fStart.Dispatcher.Invoke(new System.Action(() =>
+        {
         if (!string.IsNullOrWhiteSpace(DModel.LoginDaten.FKey))
         {
             InfoVerarbeiten(true, DModel.LoginDaten.FKey, SaveUserFKey);
@@ -298,6 +299,7 @@ internal class vmProgrammStart : System.ComponentModel.INotifyPropertyChanged
         {
             InfoVerarbeiten(true, null, false,DModel.LoginDaten.UserName, DModel.LoginDaten.Password, SaveUserPWD);
         }
+        }));
         // Only the result of the move request decides the error handling in StartMitPrüfen; the
         // login outcome does not.
         return resultat;
