@@ -156,8 +156,8 @@ Public Class PinMaker
 				Return bmp
 			End If
 		Else
-			' Plain pin: at least 24 px wide and widened to the measured text. The height stays
-			' 25.
+			' Plain pin: at least 24 px wide and widened to the measured text. The height grows
+			' with it, so the tip at y x stays inside.
 			Dim x As Integer = 24
 			Dim bmpS = New Bitmap(25, 25, PixelFormat.Format32bppArgb)
 			Dim txS As Graphics = Graphics.FromImage(bmpS)
@@ -168,7 +168,7 @@ Public Class PinMaker
 				x = CInt(sS.Width)
 			End If
 
-			Dim bmp = New Bitmap(x + 1, 25, PixelFormat.Format32bppArgb)
+			Dim bmp = New Bitmap(x + 1, x + 1, PixelFormat.Format32bppArgb)
 			Dim g As Graphics = Graphics.FromImage(bmp)
 
 			g.SmoothingMode = SmoothingMode.AntiAlias

@@ -49,7 +49,7 @@ Public Class PinMakerTests
     Public Sub TextPin_LongText_WidensThePin()
         Dim pin = Maker.CreatPin("Weizen Nord 12")
         Assert.True(pin.Width > 25, $"width {pin.Width}")
-        Assert.Equal(25, pin.Height)
+        Assert.Equal(pin.Width, pin.Height)
     End Sub
 
     <Fact>
