@@ -1355,7 +1355,7 @@ Public Class ucMapForm
     ''' </summary>
     Public Sub AddRemoveSchlag(value As DM.GrundDaten.Schlaege.Schlag, Add As Boolean, Optional ClearOld As Boolean = True)
         If Add Then
-            If RoutenOverlay.Polygons.Count = 1 AndAlso CType(RoutenOverlay.Polygons(0).Tag, Guid?) = value.Id Then
+            If RoutenOverlay.Polygons.Count = 1 AndAlso value IsNot Nothing AndAlso CType(RoutenOverlay.Polygons(0).Tag, Guid?) = value.Id Then
                 RoutenOverlay.Clear()
             Else
                 If value Is Nothing Then Exit Sub
