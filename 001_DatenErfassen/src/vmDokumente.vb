@@ -247,6 +247,7 @@ Public Class VmDokumente
             If System.IO.File.Exists(System.IO.Path.Combine(Parent.DungePfad, Datei)) Then
                 Dim s As New MemoryStream
                 Parent.GetIcon(System.IO.Path.Combine(Parent.DungePfad, Datei)).ToBitmap.Save(s, System.Drawing.Imaging.ImageFormat.Png)
+                s.Position = 0
 
                 Me.DSymbol = New BitmapImage()
                 Me.DSymbol.BeginInit()
