@@ -174,7 +174,7 @@ Public Class SchlagFilterWerte
 		' Varieties are collected only for crops whose category key is "O". For any other crop the
 		' list stays empty and ZeigeSorten turns False.
 		If GK IsNot Nothing AndAlso GK.Kulturgruppe.KulturKategorie.Key = "O" Then
-			For Each Schlag In DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Erntejahr = DModell.AktuellesJahr And S.Betrieb Is DModell.AktuellerBetrieb And (S.Hauptkultur Is GK Or S.Hauptkultur.AltId = 398) And S.SatzListe IsNot Nothing)
+			For Each Schlag In DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Erntejahr = DModell.AktuellesJahr And S.Betrieb Is DModell.AktuellerBetrieb And (S.Hauptkultur Is GK OrElse (S.Hauptkultur IsNot Nothing AndAlso S.Hauptkultur.AltId = 398)) And S.SatzListe IsNot Nothing)
 				For Each Satz In Schlag.SatzListe
 					If Satz.Kultur Is GK Then
 						' Several plots can share a variety. Contains keeps each variety in the
