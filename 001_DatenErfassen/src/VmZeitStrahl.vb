@@ -226,7 +226,7 @@ Public Class VmZeitStrahl
 			Dim Breite = ScrollWidth
 			Dim TAgevonAnfang As Integer
 			If Now.Year < AktuellesJahr Then
-				TAgevonAnfang = Now.DayOfYear
+				TAgevonAnfang = Now.DayOfYear + 182 - If(Date.IsLeapYear(Now.Year), 366, 365)
 			Else
 				TAgevonAnfang = Now.DayOfYear + 182
 			End If
@@ -248,7 +248,7 @@ Public Class VmZeitStrahl
 		Try
 			Dim TagesDifferenz As Integer
 			If Datum.Year < AktuellesJahr Then
-				TagesDifferenz = Datum.DayOfYear
+				TagesDifferenz = Datum.DayOfYear + 182 - If(Date.IsLeapYear(Datum.Year), 366, 365)
 			Else
 				TagesDifferenz = Datum.DayOfYear + 182
 			End If
