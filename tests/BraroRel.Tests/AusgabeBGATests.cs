@@ -7,7 +7,7 @@ using Xunit;
 
 namespace BraroRel.Tests
 {
-    /// <summary>The period of the biogas account statement (VmAusgabeBGA, J96).</summary>
+    /// <summary>The period of the biogas account statement (VmAusgabeBGA).</summary>
     public class AusgabeBGATests
     {
         [Fact]

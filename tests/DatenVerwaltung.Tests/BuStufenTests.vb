@@ -3,7 +3,7 @@ Imports Datenmodel.GrundDaten
 Imports DatenVerwaltung.Boden
 
 ''' <summary>
-''' Content-class thresholds per soil group (J63): resetting puts the stored values back on show.
+''' Content-class thresholds per soil group: resetting puts the stored values back on show.
 ''' </summary>
 Public Class BuStufenTests
     Inherits DeutscheKultur

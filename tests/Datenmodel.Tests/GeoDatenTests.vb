@@ -2,7 +2,7 @@ Imports Xunit
 Imports Datenmodel.GrundDaten
 
 ''' <summary>
-''' The geometry a sketch is captured with (J90, J91): its area in hectares and whether a point lies
+''' The geometry a sketch is captured with: its area in hectares and whether a point lies
 ''' inside it.
 ''' </summary>
 Public Class GeoDatenTests

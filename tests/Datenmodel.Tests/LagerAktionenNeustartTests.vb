@@ -16,10 +16,10 @@ Public Class LagerAktionenNeustartTests
     <Fact>
     Public Sub Belueftung_und_Behandlung_kommen_beim_naechsten_Start_zurueck()
         Dim d = f.Daten
-        Dim zelle As New LagerZellen.LagerZelle(d.Lagerung.LagerZellen) With {.Name = "Zelle J39", .Kapazitaet = 100}
+        Dim zelle As New LagerZellen.LagerZelle(d.Lagerung.LagerZellen) With {.Name = "Zelle 1", .Kapazitaet = 100}
         Dim nutzung As New LagerNutzungen.LagerNutzung(d.Lagerung.Lagernutzungen) With {.LagerZelle = zelle}
         Dim ma As New GrundDaten.Mitarbeitende.Mitarbeiter(d.Grunddaten.Mitarbeiter)
-        Dim mittel As New Betriebsmittel.PsMittel(d.Betriebsmittel.Pflanzenschutzmittel) With {.Name = "Lagerschutz J39"}
+        Dim mittel As New Betriebsmittel.PsMittel(d.Betriebsmittel.Pflanzenschutzmittel) With {.Name = "Lagerschutz"}
         Dim luft As New LagerBelueftungen.LagerBelueftung(d.Lagerung.LagerBelueftungen) With {.LagerNutzung = nutzung, .Mitarbeiter = ma, .Datum = #3/12/2026#, .Dauer = 3600}
         Dim beh As New LagerBehandlungen.LagerBehandlung(d.Lagerung.LagerBehandlungen) With {.LagerNutzung = nutzung, .Mitarbeiter = ma, .Datum = #3/13/2026#, .Mittel = mittel, .Menge = 2, .Grund = "Keimhemmung"}
         Dim alle As DatenElemetMaster() = {zelle, nutzung, ma, mittel, luft, beh}
@@ -41,6 +41,6 @@ Public Class LagerAktionenNeustartTests
         Dim b = Assert.Single(geladen.LagerAktionsListe.OfType(Of LagerBehandlungen.LagerBehandlung))
         Assert.Equal(beh.Id, b.Id)
         Assert.Equal(ma.Id, b.Mitarbeiter.Id)
-        Assert.Equal("Lagerschutz J39", b.Mittel.Name)
+        Assert.Equal("Lagerschutz", b.Mittel.Name)
     End Sub
 End Class

@@ -1,7 +1,7 @@
 Imports ImExport.ExportExcel
 
 ''' <summary>
-''' Supplies used on the fields chosen in the field menu (J112): the export the menu starts with the
+''' Supplies used on the fields chosen in the field menu: the export the menu starts with the
 ''' chosen fields, read back from the Excel stand-in's workbook.
 ''' </summary>
 Public Class BetriebsmittelSummenTests
