@@ -1,7 +1,6 @@
 using Datenmodel;
 using Datenmodel.GrundDaten;
 using System;
-using System.Threading;
 using System.Threading.Tasks;
 using System.Windows;
 
