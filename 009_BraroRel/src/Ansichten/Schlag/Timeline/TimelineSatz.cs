@@ -54,7 +54,6 @@ namespace BraroRel.Ansichten.Schlag.Timeline
         {
             // The Satz is written into the shared filter object each time the view's predicate
             // runs, so every lane filters by its own Satz.
-            BF.Satz = Satz;
             BuchungsView.Filter = new Predicate<object>(o => { BF.Satz = Satz; return BF.Filter(o); });
         }
 
