@@ -57,7 +57,7 @@ Public Class Prüfen
             End If
             ' The list is only consulted when all earlier checks passed, so its message never
             ' replaces another one.
-            If HatFehler AndAlso ValueList IsNot Nothing Then
+            If HatFehler AndAlso ValueList IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(value) Then
                 HatFehler = ValueList.Contains(CInt(value))
                 If Not HatFehler Then
                     result = "Ungültiger Wert"
