@@ -600,9 +600,9 @@ Public Class SchlagBuchungen
 		If value Then
 			AnzeigeModus = AnzeigeModi.MultiWahl
 		ElseIf AktuellerSchlag Is Nothing Then
-			AnzeigeModus = AnzeigeModi.Schlagkarte
-		Else
 			AnzeigeModus = AnzeigeModi.KeinSchlag
+		Else
+			AnzeigeModus = AnzeigeModi.Schlagkarte
 		End If
 	End Sub
 
@@ -1034,7 +1034,7 @@ Public Class SchlagBuchungen
 				Dim ftpRequest As System.Net.FtpWebRequest = System.Net.FtpWebRequest.Create(path)
 				ftpRequest.Credentials = DModell.FTPCredntials
 				ftpRequest.Method = System.Net.WebRequestMethods.Ftp.GetFileSize
-				Dim r As System.Net.FtpWebResponse = ftpRequest.GetResponse
+				Using r As System.Net.FtpWebResponse = ftpRequest.GetResponse
 				' The size is queried first, and the download only happens for a non-empty
 				' file. The target folder is created beforehand.
 				If r.ContentLength > 0 Then
@@ -1043,9 +1043,10 @@ Public Class SchlagBuchungen
 					Dim mas As Byte() = client.DownloadData(path)
 					Try
 						Dim fleP As String = IO.Path.Combine(Stuff.Stuff.DungePfad(DModell.IstMandantenVersion, DModell.BetriebsId), Datei)
-						Dim newFile As IO.FileStream = IO.File.Create(fleP)
-						newFile.Write(mas, 0, mas.Length)
-						newFile.Close()
+						Using newFile As IO.FileStream = IO.File.Create(fleP)
+							newFile.Write(mas, 0, mas.Length)
+							newFile.Close()
+						End Using
 					Catch ebn As Exception
 						MessageBox.Show(ebn.Message)
 					End Try
@@ -1053,7 +1054,9 @@ Public Class SchlagBuchungen
 				Else
 					MsgBox(Datei & vbNewLine & vbNewLine & "nicht gefunden! (auch Server)", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "ProFlura")
 				End If
+				End Using
 			Catch ex As Exception
+				MsgBox(Datei & vbNewLine & vbNewLine & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "ProFlura")
 			End Try
 		Else
 			MsgBox(Datei & vbNewLine & vbNewLine & "nicht gefunden!", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "ProFlura")
@@ -1109,10 +1112,14 @@ Public Class SchlagBuchungen
 			response = request1.GetResponse()
 		Catch eb As Net.WebException
 			response = DirectCast(eb.Response, System.Net.FtpWebResponse)
-			Datenmodel.Print.Fehler("Datenerfassen -> Schlagbuchungen -> FTP_Delete: " & CInt(response.StatusCode) & "-" & response.StatusDescription)
+			If response Is Nothing Then
+				Datenmodel.Print.Fehler("Datenerfassen -> Schlagbuchungen -> FTP_Delete: " & eb.Message)
+			Else
+				Datenmodel.Print.Fehler("Datenerfassen -> Schlagbuchungen -> FTP_Delete: " & CInt(response.StatusCode) & "-" & response.StatusDescription)
+			End If
 		End Try
 
-		response.Close()
+		If response IsNot Nothing Then response.Close()
 
 	End Sub
 
@@ -2034,13 +2041,13 @@ Public Class SchlagBuchungen
 			' BuchenWeide cases only run for values outside this range.
 			Case SchlagEventTyp.BuchenMM To SchlagEventTyp.BuchenER, SchlagEventTyp.BuchenKO
 				If AktuellerSchlag IsNot Nothing Then
+					Buchen.Jahr = AktuellesJahr
 					If ZuordnungsListe().Count = 0 Then
 						Dim SL As New ObjectModel.ObservableCollection(Of Schlaege.Schlag) From {_AktuellerSchlag}
 						Buchen.OnBuchungEdit(Nothing, Eintrag, SL, Nothing, Nothing, Nothing, Nothing)
 					Else
 						Buchen.OnBuchungEdit(Nothing, Eintrag, Nothing, Nothing, ZuordnungsListe(), Nothing, Nothing)
 					End If
-					Buchen.Jahr = AktuellesJahr
 				End If
 			Case SchlagEventTyp.BuchenArtenreich
 				Dim AV As New VmArtenreich(Me)
