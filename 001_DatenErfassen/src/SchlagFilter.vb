@@ -161,16 +161,13 @@ Class SchlagFilter
                                     Return False
                                 End If
                             ElseIf SFilter.AnzahlVergleichsModus = VergleichsModi.Kleiner Then
-                                ' When the limit is 1 or less, only fields with no count pass.
-                                ' This returns at once, so the demo, active and free-text checks
-                                ' below are skipped for this case.
-                                If SFilter.Anzahl <= 1 Then
-                                    Return Not ZahlAnzahl.HasValue
-                                End If
+                                ' Fields with no count pass only when the limit is 1 or less.
+                                ' The demo, active and free-text checks below still apply.
                                 If Not ZahlAnzahl.HasValue Then
-                                    Return False
-                                End If
-                                If ZahlAnzahl >= SFilter.Anzahl Then
+                                    If SFilter.Anzahl > 1 Then
+                                        Return False
+                                    End If
+                                ElseIf ZahlAnzahl >= SFilter.Anzahl Then
                                     Return False
                                 End If
                             Else
