@@ -77,6 +77,7 @@ Public Class SchlagHeader
             If _AktuellerSchlag?.FlurstueckZuordnungen IsNot Nothing Then
                 FSView = New ListCollectionView(_AktuellerSchlag.FlurstueckZuordnungen)
                 FSView.Filter = AddressOf FsZoFilter.Filter
+                OnPropertyChanged("FSView")
             End If
             FiltereBuchungen()
             OnPropertyChanged("AktuellerSchlag")
