@@ -304,7 +304,7 @@ Partial Public Class VMBuchen
 
         ' When nothing matches, combinations marked Entfaellt are also admitted and the filter is
         ' applied again.
-        If MaschinenView.Count = 0 Then
+        If MaschinenView.Count = 0 AndAlso Not MaschinenFilter.ShowEntfällt Then
             MaschinenFilter.ShowEntfällt = True
             FiltereMaschinen()
 
@@ -1246,7 +1246,7 @@ Partial Public Class VMBuchen
         Set(value As Datenmodel.GrundDaten.Arbeitsgaenge.Arbeitsgang)
             Daten.Taetigkeit = Value
             OnPropertyChanged("Taetigkeit")
-            Detail.TaetigkeitAnwenden(value)
+            Detail?.TaetigkeitAnwenden(value)
         End Set
     End Property
     Public Property AktuellerMitarbeiter As Datenmodel.GrundDaten.Mitarbeitende.Mitarbeiter
@@ -1390,7 +1390,7 @@ Partial Public Class VMBuchen
         End Get
         Set(value As String)
             Daten.EC = Value
-            Detail.OnBBCHchanged()
+            Detail?.OnBBCHchanged()
             OnPropertyChanged("EC")
         End Set
     End Property
@@ -1517,7 +1517,7 @@ Partial Public Class VMBuchen
             OnPropertyChanged("ZeigeDirektDruck")
             ' Universal employees are allowed only for orders (1 and 21), so booking as a measure
             ' drops one.
-            If Value = 10 AndAlso AktuellerMitarbeiter.Universal Then
+            If Value = 10 AndAlso AktuellerMitarbeiter IsNot Nothing AndAlso AktuellerMitarbeiter.Universal Then
 
                 AktuellerMitarbeiter = Nothing
             End If
