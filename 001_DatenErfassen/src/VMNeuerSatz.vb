@@ -66,7 +66,7 @@ Public Class VmNeuerSatz
 
         Else 'veraltet <> G haben wir oben schond egacht
             ' irgendein Rest - wenn möglich die Vorfrucht des Vorschlags nehmen
-            VorKultur = D.Schlag.Vorschlag.Hauptkultur
+            If D.Schlag.Vorschlag IsNot Nothing Then VorKultur = D.Schlag.Vorschlag.Hauptkultur
             ZeigeFolgeKulturWahl = False
         End If
 
