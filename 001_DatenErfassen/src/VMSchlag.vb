@@ -163,7 +163,7 @@ Public Class VMSchlag
         Get
             If Parent.Bereich = 1 Then
                 Dim L As BuchungsZuordnung = Daten.LetzteMechanischeBuchung(True)
-                Return If(L Is Nothing, Nothing, L.Sammelbuchung.Taetigkeit.Name)
+                Return If(L Is Nothing, Nothing, L.Sammelbuchung.Taetigkeit?.Name)
 
             End If
             Return Nothing
