@@ -324,7 +324,7 @@ Public Class VmAutoDoku
                         Z.geloescht = True
                     End If
                 End If
-                For Each Detail In Z.Sammelbuchung.Details
+                For Each Detail In SQ.Sammelbuchung.Details
                     Detail.geloescht = True
                 Next
             Next
@@ -357,7 +357,7 @@ Public Class VmAutoDoku
     Public Property PunktListe As New ObjectModel.ObservableCollection(Of DatenVerwaltung.Skizzen.ClickPos)
     Public Sub OnSkizzenSpeichern()
         Dim VmS As New VmSkizze
-        If VmS.ShowSpeichern(DModell.MainWindow) Then
+        If VmS.ShowSpeichern(DModell.MainWindow) AndAlso PunktListe.Count > 0 Then
             Dim GeoDataOut As New Datenmodel.GrundDaten.GeoDaten.GeoData(DModell.Grunddaten.GeoDaten)
             GeoDataOut.Name = VmS.Skizzenname
             GeoDataOut.Datum = Now
@@ -383,9 +383,9 @@ Public Class VmAutoDoku
                 If EditVm.OnSchlagEdit(Nothing, InitData, VmS.AktuellerBetrieb) Then
                     EditVm.EditetSchlag.GeoDaten = GeoDataOut
                     EditVm.EditetSchlag.Speichern()
+                    NeuerSchlagangelegt = True
+                    OnPropertyChanged("NeuerSchlagangelegt")
                 End If
-                NeuerSchlagangelegt = True
-                OnPropertyChanged("NeuerSchlagangelegt")
             End If
         End If
         ' Sketch points are cleared both after saving and after cancelling.
