@@ -243,7 +243,7 @@ Public Class VmBestellungSorte
                     GesamtBuchung = False
                     For Each SO In ParentSchlag.Sorten
                         SO.GesamtBuchung = False
-                        SO.Gewählt = False
+                        If SO IsNot Me Then SO.Gewählt = False
                     Next
                 End If
             End If
