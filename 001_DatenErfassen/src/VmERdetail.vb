@@ -196,7 +196,7 @@ Public Class VmERdetail
             Else
                 Gebinde = Nothing
                 GebMng = _Menge
-                Kürzel = AktuellePackung.Name
+                Kürzel = AktuellePackung.DosierEH.Name
             End If
             MengenInfo = GebMng & " " & Kürzel
             'gesamtmenge zur bearbeitungsfläche
