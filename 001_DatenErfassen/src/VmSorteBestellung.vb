@@ -21,7 +21,7 @@ Public Class VmSorteBestellung
         End Get
         Set(value As Sorte)
             Daten.Mittel = value
-            Me.SaatgutPreis = value.Preis
+            If Not value Is Nothing Then Me.SaatgutPreis = value.Preis
             OnPropertyChanged("SaatgutPreis")
             OnPropertyChanged("Sorte")
             FlächeRechnen()
