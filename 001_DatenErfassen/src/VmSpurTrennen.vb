@@ -40,13 +40,14 @@ Public Class VmSpurTrennen
                 Next
                 ' With the split fixed, the route is still redrawn but the separator stays where
                 ' it is.
-                If TrennungFix Then Exit Property
+                If Not TrennungFix Then
                 ' Segment RPos values step by 10, so +1 puts the separator right after the
                 ' selected segment (30 gives 31, before 40). The sort description is re-added so
                 ' the view re-sorts for the new separator position.
                 HitTrenner.RPos = _AktuelleSequenz.RPos + 1
                 HitViewer.SortDescriptions.Clear()
                 HitViewer.SortDescriptions.Add(New SortDescription("RPos", ComponentModel.ListSortDirection.Ascending))
+                End If
             End If
             MapView.DrawRouteTOP(RouteListe)
 
@@ -85,7 +86,7 @@ Public Class VmSpurTrennen
             ' The comparisons are strict and segment RPos values never equal the separator's, so
             ' the separator belongs to neither side.
             Dim ML1 = From H In HitListe Where H.RPos < HitTrenner.RPos Order By H.Sequenznummer
-            Dim ML2 = From H In HitListe Where H.RPos > HitTrenner.RPos Order By H.Sequenznummer
+            Dim ML2 = From H In HitListe Where H.RPos > HitTrenner.RPos Order By H.RPos
             ' Nothing is split unless at least one segment lies after the separator.
             If ML2.Count > 0 Then
                 Dim Element2 = ML2.ElementAtOrDefault(0)
@@ -104,8 +105,15 @@ Public Class VmSpurTrennen
 
                     Dim ListeBuchungen1 As New List(Of Schlag)
                     For Each HD As SequensDetail In ML1
-                        If HD.SequenArt = SequenzArten.Schlag AndAlso Not ListeBuchungen1.Contains(HD.Schlag) Then
-                            ListeBuchungen1.Add(HD.Schlag)
+                        If HD.SequenArt = SequenzArten.Schlag AndAlso Not ListeBuchungen1.Contains(GebuchterSchlag(HD.Schlag)) Then
+                            ListeBuchungen1.Add(GebuchterSchlag(HD.Schlag))
+                        End If
+                    Next
+                    ' Collected before the bookings move, while the split sequence still holds them all.
+                    Dim ListeBuchungen2 As New List(Of Schlag)
+                    For Each HD As SequensDetail In ML2
+                        If HD.SequenArt = SequenzArten.Schlag AndAlso Not ListeBuchungen2.Contains(GebuchterSchlag(HD.Schlag)) Then
+                            ListeBuchungen2.Add(GebuchterSchlag(HD.Schlag))
                         End If
                     Next
                     ' Runs backwards because RemoveAt shifts later indices. Any booking whose
@@ -117,13 +125,6 @@ Public Class VmSpurTrennen
                             BZ.Sammelbuchung = NeueSammelbuchung
                             NeueSammelbuchung.Zuordnungen.Add(BZ)
                             TrennSequenz.Sammelbuchung.Zuordnungen.RemoveAt(i)
-                        End If
-                    Next
-
-                    Dim ListeBuchungen2 As New List(Of Schlag)
-                    For Each HD As SequensDetail In ML2
-                        If HD.SequenArt = SequenzArten.Schlag AndAlso Not ListeBuchungen2.Contains(HD.Schlag) Then
-                            ListeBuchungen2.Add(HD.Schlag)
                         End If
                     Next
                     ' Fields visited after the separator that still lack a booking get a new one.
@@ -169,6 +170,21 @@ Public Class VmSpurTrennen
             End If
         End If
     End Sub
+
+    ''' <summary>
+    ''' Returns the booked field of the split sequence that is, or contains as sub-field, the given segment field.
+    ''' </summary>
+    Private Function GebuchterSchlag(S As Object) As Schlag
+        For Each BZ In TrennSequenz.Sammelbuchung.Zuordnungen
+            If BZ.Schlag Is S Then Return BZ.Schlag
+            If BZ.Schlag.TeilschlagSkizzen AndAlso BZ.Schlag.SatzListe IsNot Nothing Then
+                For Each TS In BZ.Schlag.SatzListe
+                    If TS Is S Then Return BZ.Schlag
+                Next
+            End If
+        Next
+        Return Nothing
+    End Function
 
     Private _ZeigeLinie As Boolean
     Public Property ZeigeLinie As Boolean
