@@ -29,20 +29,20 @@ Public Class VmDokumente
         If DModell.LogErweitert Then DModell.OnPrint("VmDokumente -> New -> Add")
 
         ' Only communication logs with a non-blank file that exists under DungePfad are loaded
-        ' here; fertiliser requirements are not added. An exception is only logged, and documents
-        ' added before it stay in the list.
-        Try
-            For Each Itm In DModell.Grunddaten.KommunikationsLog.LogListe.Values
+        ' here; fertiliser requirements are not added. An exception for one document is logged
+        ' and only that document is skipped.
+        For Each Itm In DModell.Grunddaten.KommunikationsLog.LogListe.Values
+            Try
                 If Not String.IsNullOrWhiteSpace(Itm.Datei) Then
                     If System.IO.File.Exists(System.IO.Path.Combine(DungePfad, Itm.Datei)) Then
                         DokumentListe.Add(New Dokument(Me, Itm))
                     End If
                 End If
-            Next
-        Catch ex As Exception
-            If DModell.LogErweitert Then DModell.OnPrint("VmDokumente -> New -> Error: ")
-            If DModell.LogErweitert Then DModell.OnPrint(ex.ToString)
-        End Try
+            Catch ex As Exception
+                DModell.OnPrint("VmDokumente -> New -> Error: ")
+                DModell.OnPrint(ex.ToString)
+            End Try
+        Next
 
         If DModell.LogErweitert Then DModell.OnPrint("VmDokumente -> New -> Filtere")
 
