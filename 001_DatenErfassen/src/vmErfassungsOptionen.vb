@@ -262,7 +262,7 @@ Public Class vmErfassungsOptionen
 				If KulturGruppenView.Count > 0 Then
 					NeueKGruppe = KulturGruppenView(0)
 					Dim GNeuWin = New fwpNeuEGruppe With {.DataContext = Me, .Owner = DModell.MainWindow}
-					If GNeuWin.ShowDialog Then
+					If GNeuWin.ShowDialog AndAlso Not KategorieListe.Any(Function(R) R.KGruppe Is NeueKGruppe) Then
 						Dim VorlagenListe As List(Of Datenmodel.GrundDaten.ErfassungsVorlagen.ErfassungsVorlage)
 						' Copies are taken from DModell's VorlagenListe, one per template of the
 						' selected category or group.
