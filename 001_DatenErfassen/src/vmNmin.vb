@@ -102,7 +102,7 @@ Public Class vmNmin
             AktuelleBuchung.NminHerkunft = value
             ' Which value fields apply depends on the origin, so all three are refreshed for
             ' display and validation.
-            IstProbe = value.Id = 1
+            IstProbe = value IsNot Nothing AndAlso value.Id = 1
             OnPropertyChanged("IstProbe")
             OnPropertyChanged("N0030")
             OnPropertyChanged("Nmin")
