@@ -179,9 +179,11 @@ Public Class vmPS
             Return DModell.Grunddaten.SpritzDuesen.GetElement(PSRaDaten.Duesen)
         End Get
         Set(value As SpritzDuese)
-            ' Nothing is ignored, so the stored nozzle Id stays as it was.
+            ' Nothing stores Guid.Empty, which means no nozzle.
             If value IsNot Nothing Then
                 PSRaDaten.Duesen = value.Id
+            Else
+                PSRaDaten.Duesen = Guid.Empty
             End If
         End Set
     End Property
@@ -293,10 +295,11 @@ Public Class vmPS
                 End If
             Next
             ' Clears the slots after the last one filled. For example, with two selected, Ind3 to
-            ' Ind5 become Nothing. Ind1 has no case, so with none selected it keeps the value from
-            ' the clone.
+            ' Ind5 become Nothing. With none selected, Ind1 becomes Nothing as well.
             For iRemoveInd As Integer = i + 1 To 5
                 Select Case iRemoveInd
+                    Case 1
+                        vmMitel.Daten.Ind1 = Nothing
                     Case 2
                         vmMitel.Daten.Ind2 = Nothing
                     Case 3
@@ -542,9 +545,6 @@ Public Class vmPS
                         Vorhanden = True
                     End If
                 Next
-                ' The brew volume is always taken from the template, even when the booking already
-                ' has a frame detail that is kept.
-                BruehMenge = Bh.Menge
                 ' A booking keeps only its existing frame detail. The template's frame is added
                 ' only when none exists, with its rating cleared and a new Id.
                 If Not Vorhanden Then
@@ -553,6 +553,9 @@ Public Class vmPS
                     Rahmen.CreateNewId()
                     Parent.Daten.Details.Add(Rahmen)
                 End If
+                ' The brew volume is always taken from the template, even when the booking already
+                ' has a frame detail that is kept.
+                BruehMenge = Bh.Menge
             Else
 
                 ' Each template entry is cloned under a new Id, so the booking never shares
