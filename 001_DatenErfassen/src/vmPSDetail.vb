@@ -521,7 +521,7 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
                     If AktuellesMittel IsNot Nothing Then
                         ' Products with none of the three main bits pass here whatever the
                         ' indication count.
-                        bIndi = Not CBool((AktuellesMittel.WirkbereichsWert And PsMittel.Wirkbereichswerte.Insektizid) = 0 AndAlso
+                        bIndi = CBool((AktuellesMittel.WirkbereichsWert And PsMittel.Wirkbereichswerte.Insektizid) = 0 AndAlso
                                                                     (AktuellesMittel.WirkbereichsWert And PsMittel.Wirkbereichswerte.Fungizid) = 0 AndAlso
                                                                                                                 (AktuellesMittel.WirkbereichsWert And PsMittel.Wirkbereichswerte.Herbizid) = 0) OrElse Prüfen.WertCheck(IndiZahl, Grund, 0, True, False, Nothing, Nothing)
                     Else : bIndi = False
@@ -586,7 +586,7 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
                             For Each KZ As KulturZuOrdnungen.KulturZuOrdnung In Ind.KulturListe
                                 ' For VL/BL/VS indications, only NNN crop assignments count.
                                 If Vorlauf AndAlso Not KZ.PsKultur.Id.StartsWith("NNN") Then Continue For
-                                If KZ.PsKultur Is kul AndAlso KZ.Ausschluss = False Then
+                                If KZ.PsKultur Is kul AndAlso KZ.Ausschluss = False AndAlso Not liste1.Contains(Ind) Then
                                     liste1.Add(Ind)
                                 End If
                             Next
@@ -645,7 +645,7 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
             IndiFilter.KGruppen = KGruppen
             IndiFilter.UG = Unterglas
             IndiFilter.BabyLeaf = DModell.AktuelleSettings.BabyLeaf
-        IndiFilter.BuchungsDatum = BuchungsDatum
+        IndiFilter.BuchungsDatum = BuchungsDatum.GetValueOrDefault()
         UG = Unterglas
         AuflagenView.SortDescriptions.Add(New ComponentModel.SortDescription("Id", ComponentModel.ListSortDirection.Ascending))
 
