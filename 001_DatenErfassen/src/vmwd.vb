@@ -111,7 +111,7 @@ Public Class vmWD
         End Get
         Set(value As Double?)
             ' The raw entry is kept and interpreted later by MengeRechnen according to HaBezug.
-            _Aufwand = value
+            _Aufwand = If(value, 0)
             MengeRechnen()
         End Set
     End Property
@@ -136,6 +136,7 @@ Public Class vmWD
             If Parent.IstNeuBuchung AndAlso Not AktuellerWD Is Nothing AndAlso Not AktuellerWD.GrundPreis Is Nothing Then
                 AktuelleBuchung.Preis = value.GrundPreis * value.PreisEH.Faktor
             End If
+            MengeRechnen()
             Me.OnPropertyChanged("Preis")
             Me.OnPropertyChanged("AktuellerWD")
         End Set
@@ -250,7 +251,7 @@ Public Class vmWD
             Dim WD As WirtschaftsDuenger = TryCast(item, WirtschaftsDuenger)
             ' AndAlso binds tighter than OrElse, so the booked manure passes whatever its type or
             ' visibility.
-            Return WD IsNot Nothing AndAlso WD.ReferenzTyp IsNot Nothing AndAlso WD.Anzeigen AndAlso WD.WirtschaftsduengerTyp.Id <> 104 AndAlso WD.WirtschaftsduengerTyp.Id <> -998 OrElse RefWD Is WD
+            Return WD IsNot Nothing AndAlso WD.ReferenzTyp IsNot Nothing AndAlso WD.WirtschaftsduengerTyp IsNot Nothing AndAlso WD.Anzeigen AndAlso WD.WirtschaftsduengerTyp.Id <> 104 AndAlso WD.WirtschaftsduengerTyp.Id <> -998 OrElse RefWD Is WD
         End Function
     End Class
 End Class
