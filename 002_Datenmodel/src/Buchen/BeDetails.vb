@@ -89,7 +89,7 @@ Public Class BEDetails
                                             {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
                                             {"Mittel", New Spalte("Sorte", DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Sorte, "Id")},
                                             {"IstZwischenfrucht", New Spalte("ZF", Datenbank.DatenArt.BOOL)},
-                                            {"ZwischenfruchtAbfuhr", New Spalte("ZF", Datenbank.DatenArt.BOOL)},
+                                            {"ZwischenfruchtAbfuhr", New Spalte("", Datenbank.DatenArt.BOOL)},
                                             {"KennNr", New Spalte("KennNr", Datenbank.DatenArt.VARCHAR(20))},
                                             {"SaatgutTyp", New Spalte("Saatguttyp", Datenbank.DatenArt.INT, Stuff.KeyFunktionen.UUIDArt.Stammdaten)},
                                             {"GrundPreis", New Spalte("Saatgutkosten", Datenbank.DatenArt.DOUBLE_)},
