@@ -162,6 +162,7 @@ Public Class BeratungsBilder
                         V.EndInit()
 
                     End Using
+                    i.Dispose()
 
                     Return V
                 Else
@@ -188,11 +189,11 @@ Public Class BeratungsBilder
 
     End Class
     Public Sub LadeBildRenci(DateiName As String, Id As Guid)
-        Dim r = FTPconnection & "/" & DateiName
+        Dim r = New Uri(CStr(FTPconnection)).AbsolutePath.TrimStart("/"c) & DateiName
 
 
         Try
-            Using client As New SftpClient(CStr(FTPconnection), "<ftp-user>", "<ftp-password>")
+            Using client As New SftpClient(New Uri(CStr(FTPconnection)).Host, "<ftp-user>", "<ftp-password>")
                 client.Connect()
 
                 If client.Exists(r) Then
@@ -252,6 +253,8 @@ Public Class BeratungsBilder
                 MsgBox(DateiName & vbCrLf & vbCrLf & "nicht gefunden! (auch Server)", vbInformation, "DorreTec")
             End If
 
+        Catch ex As System.Net.WebException When TypeOf ex.Response Is System.Net.FtpWebResponse AndAlso DirectCast(ex.Response, System.Net.FtpWebResponse).StatusCode = System.Net.FtpStatusCode.ActionNotTakenFileUnavailable
+            MsgBox(DateiName & vbCrLf & vbCrLf & "nicht gefunden! (auch Server)", vbInformation, "DorreTec")
         Catch ex As Exception
 
         End Try
