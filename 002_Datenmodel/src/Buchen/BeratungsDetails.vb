@@ -56,14 +56,14 @@ Public Class BeratungsDetails
             Me.Datenmodel.Buchungen.BeratungsZuordnungsListe.Add(CInt(getDBItem(row, "Id", Nothing)), SB)
 
             o.SammelBuchung = SB
-            SB.Mitarbeiter = Me.Datenmodel.Grunddaten.Schlaege(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Mitarbeiter, getDBItem(row, "Berater", DatenArt.UUID), Nothing).Value)
+            SB.Mitarbeiter = Me.Datenmodel.Grunddaten.Mitarbeiter(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Mitarbeiter, getDBItem(row, "Berater", DatenArt.UUID), Nothing).Value)
 
             SB.Bereich = BuchungsBereich.Beratung
 
 
             Dim B = New BuchungsZuordnung(Me.Datenmodel.Buchungen.BuchungsZuordnungen)
             B.Schlag = Me.Datenmodel.Grunddaten.Schlaege(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Schlag, getDBItem(row, "Schlag", DatenArt.UUID), Nothing).Value)
-            B.Satz = Me.Datenmodel.Grunddaten.Schlaege(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Satz, getDBItem(row, "Satz", DatenArt.UUID), Nothing).Value)
+            B.Satz = Me.Datenmodel.Grunddaten.SatzDaten(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Satz, getDBItem(row, "Satz", DatenArt.UUID), Nothing).Value)
             B.Datum = CDate(getDBItem(row, "Datum", Nothing))
             ' Rows whose field cannot be resolved are dropped before the booking is added to the
             ' maps.
