@@ -36,7 +36,7 @@ Public MustInherit Class BuchungsDetailMaster
         If disp Is Nothing OrElse disp.CheckAccess Then
             Return addToMap3(o)
         Else
-            Return disp.Invoke(New Action(Of Object)(AddressOf addToMap2), o)
+            Return disp.Invoke(New Func(Of Object, Object)(AddressOf addToMap2), o)
         End If
     End Function
     Private Function addToMap3(ByVal o As Object) As Object
