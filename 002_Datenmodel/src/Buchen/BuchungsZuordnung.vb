@@ -174,8 +174,10 @@ Namespace Buchen
 
                 For Each KA As Sammelbuchung.AuflagenDetail In AuflagenListe
                     ' Every entry is returned in the input order, whether or not it turns out
-                    ' relevant. Relevanz and Grund are only ever set, never cleared, so a value
-                    ' from an earlier call remains.
+                    ' relevant. Relevanz and Grund are cleared first, so no value from an
+                    ' earlier call remains.
+                    KA.Relevanz = 0
+                    KA.Grund = Nothing
                     IL.Add(KA)
                     Select Case KA.Auflage.Id
                         Case "NG238", "NG239"
