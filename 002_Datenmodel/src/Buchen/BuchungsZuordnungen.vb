@@ -57,7 +57,14 @@ Public Class BuchungsZuordnungen
         If Not Tabelle.AccessAlt Then
             ' A newly added booking may be the earliest one, so the first date of the collective
             ' booking is refreshed.
-            o.Sammelbuchung.Zuordnungen.Add(o)
+            Dim vorhanden As Boolean = False
+            For Each vz In o.Sammelbuchung.Zuordnungen
+                If vz.Id = o.Id Then
+                    vorhanden = True
+                    Exit For
+                End If
+            Next
+            If Not vorhanden Then o.Sammelbuchung.Zuordnungen.Add(o)
             o.Sammelbuchung.OnRefreshFirstDate()
             ' Requirements are recomputed only when this Id is already in the list.
             If BuchungsZuordnungsListe.ContainsKey(o.Id) Then
