@@ -185,7 +185,7 @@ Namespace Buchen
                                 If Not MengenMap.ContainsKey(Zuord.Schlag.Betrieb) Then MengenMap.Item(Zuord.Schlag.Betrieb) = 0
                                 MengenMap.Item(Zuord.Schlag.Betrieb) += (Zuord.Einsatzflaeche * Zuord.Faktor * Det.GrundMenge / Det.Mittel.DosierEH.Faktor * Det.Anteil)
                             Else
-                                MengenMap.Item(RefBetrieb) += (Zuord.Einsatzflaeche * Zuord.Faktor * Det.GrundMenge / Det.Mittel.DosierEH.Faktor)
+                                MengenMap.Item(RefBetrieb) += (Zuord.Einsatzflaeche * Zuord.Faktor * Det.GrundMenge / Det.Mittel.DosierEH.Faktor * Det.Anteil)
                             End If
 
                         End If
@@ -208,7 +208,7 @@ Namespace Buchen
                             If Not MengenMap.ContainsKey(Zuord.Schlag.Betrieb) Then MengenMap.Add(Zuord.Schlag.Betrieb, 0)
                             MengenMap.Item(Zuord.Schlag.Betrieb) += (Zuord.Einsatzflaeche * Zuord.Faktor * Det.Menge * Det.Anteil)
                         Else
-                            MengenMap.Item(RefBetrieb) += (Zuord.Einsatzflaeche * Zuord.Faktor * Det.GrundMenge * Det.Anteil)
+                            MengenMap.Item(RefBetrieb) += (Zuord.Einsatzflaeche * Zuord.Faktor * Det.Menge * Det.Anteil)
                         End If
 
                     End If
