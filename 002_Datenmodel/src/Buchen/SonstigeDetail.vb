@@ -59,7 +59,7 @@ Namespace Buchen
           ' before it is registered, so Zuordnungen(0) exists.
           If sb2.Bereich = BuchungsBereich.SonstigeKosten Then
             For Each de As SonstigeDetail In sb2.Details
-              If de.Preis = o.Preis AndAlso de.Zweck = o.Zweck Then
+              If de.Preis = o.Preis AndAlso de.Zweck = o.Zweck AndAlso de.Einnahme = o.Einnahme Then
                 If sb2.Zuordnungen(0).Datum = getDBItem(row, "Datum", Nothing) Then
                   'there is a fitting Sammelbuchung
                   Dim zuordnung As New BuchungsZuordnung(Datenmodel.Buchungen.BuchungsZuordnungen) With {
