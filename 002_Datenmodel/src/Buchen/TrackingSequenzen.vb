@@ -203,6 +203,7 @@ Public Class TrackingSequenzen
 
         Public Sub readPunkte()
             _PunktListe = New List(Of TrackingPunkt)
+            AusPunkte = False
 
             If abgeschlossen Then
                 ' A closed sequence is read from its stored track blob first. If no track row
