@@ -253,7 +253,7 @@ Public Class DatenElemetMaster
                     isClone = True
                     Print.Fehler("Datenmodel -> DatenElementMaster -> speichernQuery: Clone! " & parent.MyType.Name)
                     parent.MapObject(Id).CopyFrom(Me)
-                    Return parent.MapObject(Id).Speichern
+                    Return CType(parent.MapObject(Id), DatenElemetMaster).speichernQuery()
                 End If
             Else
                 Print.Fehler("Datenmodel -> DatenElementMaster -> speichernQuery: Insert! " & parent.MyType.Name & " parent.MapObject.Count: " & parent.MapObject.Count)
@@ -478,6 +478,7 @@ Public Class DatenElemetMaster
 
             Catch ex As Exception
                 Print.Fehler("Datenmodel -> DatenElementMaster -> Clone: Catch ausgelöst bei prop.PropertyType().Name: " & prop.PropertyType.Name & " // prop.Name: " & prop.Name & " // ex: " & ex.ToString)
+                Throw
             End Try
         Next
 #Disable Warning BC42016 ' Implizite Konvertierung von "Object" in "List(Of DatenElemetMaster)".
