@@ -52,9 +52,9 @@ Public MustInherit Class DatenViewMaster
             If res <> System.Windows.MessageBoxResult.Yes Then Exit Sub
             ' The flag is cleared before raising Reload, so a handler sees no pending changes.
             SpeichernAbfragen = False
-
-            RaiseEvent Reload(ReLoadType)
         End If
+
+        RaiseEvent Reload(ReLoadType)
     End Sub
 
     Public Overridable Sub Speichern()
