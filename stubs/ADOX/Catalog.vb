@@ -9,7 +9,12 @@ Public Class Catalog
     Public Function Create(ConnectString As String) As Object
         Dim t = Type.GetTypeFromProgID("ADOX.Catalog")
         If t Is Nothing OrElse t Is GetType(Catalog) Then Throw New PlatformNotSupportedException("ADOX.Catalog (Jet/ACE) ist auf diesem System nicht installiert")
-        Return t.InvokeMember("Create", BindingFlags.InvokeMethod, Nothing, Activator.CreateInstance(t), {ConnectString})
+        Dim c = Activator.CreateInstance(t)
+        Dim r = t.InvokeMember("Create", BindingFlags.InvokeMethod, Nothing, c, {ConnectString})
+        ' The new file stays locked while the catalog's connection is open.
+        Dim conn = t.InvokeMember("ActiveConnection", BindingFlags.GetProperty, Nothing, c, Nothing)
+        conn.GetType().InvokeMember("Close", BindingFlags.InvokeMethod, Nothing, conn, Nothing)
+        Return r
     End Function
 End Class
 

@@ -40,6 +40,7 @@ Namespace Datenbank
                     Dim key As RegistryKey = Nothing
                     key = Registry.LocalMachine.OpenSubKey("SOFTWARE\FENNETO_Solutions\ProFlura")
                     If key IsNot Nothing Then pfad = key.GetValue("DatenPfad")
+                    If key IsNot Nothing Then key.Close()
 
                     Try
                         If key Is Nothing Then
@@ -49,7 +50,9 @@ Namespace Datenbank
                                 If newSoftKey IsNot Nothing Then
 
                                     pfad = newSoftKey.GetValue("DatenPfad")
+                                    newSoftKey.Close()
                                 End If
+                                key64.Close()
                             End If
                         End If
                     Catch ex As Exception
@@ -172,18 +175,18 @@ Namespace Datenbank
 
                     Try
                         Print.er(abfrage.eb)
-                        Dim command As OleDbCommand = New OleDbCommand(abfrage.eb, verbindung)
-                        Dim dt As New DataTable
+                        Using command As OleDbCommand = New OleDbCommand(abfrage.eb, verbindung)
+                            Dim dt As New DataTable
 
-                        If nonQuery Then
-                            command.ExecuteNonQuery()
-                        Else
-                            Dim Adapter As New OleDbDataAdapter(command)
-                            Adapter.Fill(dt)
-                            Adapter.Dispose()
-                        End If
-                        command.Dispose()
-                        ret.Add(dt)
+                            If nonQuery Then
+                                command.ExecuteNonQuery()
+                            Else
+                                Using Adapter As New OleDbDataAdapter(command)
+                                    Adapter.Fill(dt)
+                                End Using
+                            End If
+                            ret.Add(dt)
+                        End Using
                     Catch ex As Exception
                         If Not Quiet Then
                             Print.Fehler($"Datenmodel -> {Me.DatenbankArt} -> Query: {abfrage.eb}{vbCrLf}{ex.Message}")
@@ -334,7 +337,7 @@ Namespace Datenbank
                 Case DatenbankArt.Access, DatenbankArt.AccessAlt
                     Return $"'{{{Id.ToString}}}'"
                 Case Else
-                    Return $"`{Id}`"
+                    Return $"'{Id}'"
             End Select
         End Function
         Public Shared Function getValue(spalte As Spalte, element As DatenElemetMaster) As Object
@@ -358,7 +361,7 @@ Namespace Datenbank
                     If wert.Contains("'") Then
                         wert = wert.Replace("'", "´")
                     End If
-                    If wert.Contains("\") Then
+                    If wert.Contains("\") AndAlso element.Tabelle.DatenbankArt <> DatenbankArt.Access AndAlso element.Tabelle.DatenbankArt <> DatenbankArt.AccessAlt Then
                         wert = wert.Replace("\", "\\")
                     End If
                     If wert.Length > spalte.type.length AndAlso spalte.type IsNot DatenArt.LONGTEXT Then
