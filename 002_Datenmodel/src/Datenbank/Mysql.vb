@@ -108,6 +108,7 @@ Public Class Mysql
 				Conn.ChangeDatabase(GetSchema())
 			Catch ex As Exception
 				If testConnection Then
+					Close()
 					If ex.Message.StartsWith("Access denied") Then Return False
 					Return Nothing
 				End If
@@ -136,7 +137,7 @@ Public Class Mysql
 
 
 	Function DatabaseExist() As Boolean
-		Return Connect(True)
+		Return Connect(True).GetValueOrDefault()
 	End Function
 
 	Private Function ExecuteNonQuery(query As String, Quiet As Boolean) As Boolean
@@ -271,7 +272,7 @@ Public Class Mysql
 								dr.SetField(i, v)
 
 							Case 8
-								Dim v As ULong = Nothing
+								Dim v As ULong? = Nothing
 								If TypeOf add IsNot DBNull Then v = CULng(add)
 								dr.SetField(i, v)
 							Case Else
@@ -289,10 +290,14 @@ Public Class Mysql
 					Print.Fehler(ex.StackTrace)
 					If ex.Message = "There is already an open DataReader associated with this Connection which must be closed first." Then
 						Print.Fehler("Versuche erneut 1")
-						Return Query(abfragen, nonQuery, Quiet)
+						Dim erneut = Query(abfragen, nonQuery, Quiet)
+						_isInUse = False
+						Return erneut
 					ElseIf ex.Message = "Fatal error encountered during command execution." Then
 						Print.Fehler("Versuche erneut 2")
-						Return Query(abfragen, nonQuery, Quiet)
+						Dim erneut = Query(abfragen, nonQuery, Quiet)
+						_isInUse = False
+						Return erneut
 					End If
 				End If
 			Finally
