@@ -57,7 +57,7 @@ Partial Public Class Tabelle
 
 	Public Sub create()
 		If Datenmodel.IstServer Then Exit Sub
-		If DatenbankArt = Nothing Then Print.Fehler("Datenmodel -> Datenbak -> Tabelle -> create(): keine DatenbankArt bei " & Name & " -> " & dataParent.ToString) : Exit Sub
+		If DatenbankArt = Nothing Then Print.Fehler("Datenmodel -> Datenbak -> Tabelle -> create(): keine DatenbankArt bei " & Name & " -> " & If(dataParent Is Nothing, "", dataParent.ToString)) : Exit Sub
 		Dim abfrage As String
 		If DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt Then
 			abfrage = String.Format("SELECT * FROM {0} WHERE ", Query.getTabellenname(DatenbankArt, Name)) & If(Name = "trackingpunkt", "Zeitpunkt=-5", "Id='{AAAAAAAA-AAAA-AAAA-AAAA-AAAAAAAAAAAA}'")
@@ -100,7 +100,7 @@ Partial Public Class Tabelle
 				If mod1 OrElse mod2 Then
 					Dim arg = If(DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt, "ALTER COLUMN", "MODIFY COLUMN")
 					If mod1 Then arg = "ADD COLUMN"
-					Datenmodel.Query(New Query("ALTER TABLE " & Name & " " & arg & " " & kvp.Value.Name & " " & kvp.Value.type.getString(DatenbankArt) & " " & If(kvp.Value.notNull, "NOT ", "") & "NULL" & If(kvp.Value.Default2 Is Nothing, "", " DEFAULT " & kvp.Value.Default2), DatenbankArt, Nothing, False), True)
+					Datenmodel.Query(New Query("ALTER TABLE " & Query.getTabellenname(DatenbankArt, Name) & " " & arg & " " & Query.getSpaltenname(DatenbankArt, kvp.Value.Name) & " " & kvp.Value.type.getString(DatenbankArt) & " " & If(kvp.Value.notNull, "NOT ", "") & "NULL" & If(kvp.Value.Default2 Is Nothing OrElse DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt, "", " DEFAULT " & kvp.Value.Default2), DatenbankArt, Nothing, False), True)
 				End If
 			Next
 		End If
