@@ -344,6 +344,7 @@ Namespace Datenbank
                 ' Inserts go out in batches of 1000 rows.
                 If anz >= 1000 Then
                     Datenmodel.AccessALT.Query(Versions, True, False)
+                    Versions.Clear()
                     anz = 0
                 End If
                 index += 1
@@ -462,6 +463,7 @@ Namespace Datenbank
                 End If
             Next
             Dim anz = aufgaben.Count
+            Dim alleAufgaben As New List(Of Task)(aufgaben)
             Dim c = 0
             While c < anz
                 For i = 0 To aufgaben.Count - 1
@@ -478,6 +480,8 @@ Namespace Datenbank
                 Datenmodel.OnRaiseDatenEvent(DatenEventTyp.Ladefortschritt, "Schreibe Daten in Datenbank " & c.ToString & "/" & anz.ToString, c, anz, Nothing)
                 Await Task.Delay(100)
             End While
+            ' Failed table writes are rethrown here once all tasks have finished.
+            Await Task.WhenAll(alleAufgaben)
         End Function
 
         Public Async Function Backup(path As String, Optional trackingPunkte As Boolean = True) As Task(Of Boolean)
@@ -490,34 +494,37 @@ Namespace Datenbank
             ' The current storage of both groups is saved so it can be restored after the backup.
             Dim DatenbankART1 = DatenbankArten(1)
             Dim DatenbankART2 = DatenbankArten(2)
-            Datenmodel.AccessALT = New Access(DatenbankArt.AccessAlt)
-            Datenmodel.AccessALT.setConnectionString(path)
-            ' Any existing file at path is replaced by a fresh database.
-            IO.File.Delete(path)
-            Datenmodel.AccessALT.CreateDatabase()
-            Datenmodel.AccessALT.Connect()
-            ' If a group already uses AccessAlt, setDatenbankArt returns at once and that group's
-            ' data is not copied. Both groups and the tracking points run concurrently; each one
-            ' runs synchronously until its first Await.
-            Dim batask = setDatenbankArt(1, DatenbankArt.AccessAlt, True)
-            Dim mysqltask = setDatenbankArt(2, DatenbankArt.AccessAlt, True)
-            Dim punktetask = BackupTrackingPunkte(trackingPunkte)
-            Await batask
-            Await mysqltask
-            Await punktetask
-            Debug.WriteLine("FERTIG")
+            Try
+                Datenmodel.AccessALT = New Access(DatenbankArt.AccessAlt)
+                Datenmodel.AccessALT.setConnectionString(path)
+                ' Any existing file at path is replaced by a fresh database.
+                IO.File.Delete(path)
+                Datenmodel.AccessALT.CreateDatabase()
+                Datenmodel.AccessALT.Connect()
+                ' If a group already uses AccessAlt, setDatenbankArt returns at once and that group's
+                ' data is not copied. Both groups and the tracking points run concurrently; each one
+                ' runs synchronously until its first Await.
+                Dim batask = setDatenbankArt(1, DatenbankArt.AccessAlt, True)
+                Dim mysqltask = setDatenbankArt(2, DatenbankArt.AccessAlt, True)
+                Dim punktetask = BackupTrackingPunkte(trackingPunkte)
+                Await batask
+                Await mysqltask
+                Await punktetask
+                Debug.WriteLine("FERTIG")
 
-            ' The version list is written last, after all table data is in the file.
-            writeAllToDatabase(DatenbankArt.AccessAlt)
-            Datenmodel.AccessALT.Close()
-            Datenmodel.AccessALT = Nothing
-            setDatenbankArtSync(1, DatenbankART1)
-            setDatenbankArtSync(2, DatenbankART2)
+                ' The version list is written last, after all table data is in the file.
+                writeAllToDatabase(DatenbankArt.AccessAlt)
+            Finally
+                If Datenmodel.AccessALT IsNot Nothing Then Datenmodel.AccessALT.Close()
+                Datenmodel.AccessALT = Nothing
+                setDatenbankArtSync(1, DatenbankART1)
+                setDatenbankArtSync(2, DatenbankART2)
+
+                Datenmodel.OnRaiseDatenEvent(DatenEventTyp.LadenKomplett, "", 0, -1, Nothing)
+                Datenmodel.DiensteStarten()
+            End Try
             Print.LogLokal("Backup in " & Stuff.Stuff.round((Now - time).TotalMilliseconds / 1000, 1) & "s erstellt: " & path)
-
-            Datenmodel.OnRaiseDatenEvent(DatenEventTyp.LadenKomplett, "", 0, -1, Nothing)
-            Datenmodel.DiensteStarten()
-            ' Always returns True.
+            ' Returns True when no exception was thrown.
             Return True
 
         End Function
