@@ -72,7 +72,7 @@ Public Class DatenbankSicherung
     End Sub
 
     ''' <summary>
-    ''' Returns False when the dialog is cancelled or the backup throws.
+    ''' Returns False when the dialog is cancelled or the backup fails or throws.
     ''' </summary>
     Public Async Function DatenbankSichern(Optional ByVal Pfad As String = "") As Task(Of Boolean)
         Dim FileDialog As SaveFileDialog
@@ -84,6 +84,7 @@ Public Class DatenbankSicherung
             If FileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Dim dateiInfo = New FileInfo(System.IO.Path.Combine(FileDialog.FileName))
                 Dim ok = Await Daten.Instance.Tabellen.Backup(dateiInfo.FullName)
+                If Not ok Then Return False
                 If Not Datenmodel.IstSupportConfig Then
                     If System.IO.Directory.Exists(System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments), "ProFlura", "Düngebedarf")) Then
                         MsgBox("Die PDF-Dateien der Düngebedarfsberechnung sind auf Ihrem Rechner gespeichert unter:" & vbNewLine & vbNewLine & "Dokumente\Proflura\Düngebedarf" & vbNewLine & vbNewLine & "Bitte führen Sie auch hier eine Datensicherung durch." & vbNewLine & vbNewLine & "Kopieren Sie den Ordner 'Düngebedarf' an den Speicherort der Datenbank.", vbInformation, "ProFlura")
@@ -122,6 +123,7 @@ Public Class DatenbankSicherung
                         res = Await Me.BackupLesen(.FileName, True)
 
                     Catch ex As Exception
+                        Print.Fehler("Datenmodel -> DatenbankSicherung -> DatenbankWiederherstellen: " & ex.ToString)
                         ' Dateien sind geöffnet. Beginnen wir also von vorne
                         Datenmodel.OnRaiseDatenEvent(DatenEventTyp.LadenKomplett, "")
                     End Try
@@ -164,7 +166,12 @@ Public Class DatenbankSicherung
             File.Delete(ConnectionString)
             File.Copy(path, ConnectionString)
             .Access.setConnectionString(ConnectionString)
-            If .Access.Connect = False Then Return False
+            If .Access.Connect = False Then
+                .Access.setConnectionString("")
+                .OnRaiseDatenEvent(DatenEventTyp.LadenKomplett, "")
+                .DiensteStarten()
+                Return False
+            End If
 
             ' Points both groups at the temp file so the Init calls below load everything from the
             ' backup.
