@@ -356,8 +356,8 @@ Public Class DatenMaster
         ' references held elsewhere stay valid; the stored instance is returned.
         If MapObject.ContainsKey(o.Id) Then
             MapObject(o.Id).CopyFrom(o)
-            o.OnPropertyChangedAll()
             o = MapObject(o.Id)
+            o.OnPropertyChangedAll()
         Else
             MapObject(o.Id) = o
         End If
