@@ -136,11 +136,14 @@ Public Class Betriebe
                 ' Values above 16 give no number. An Ortsnummer and LfdNr that are both zero also
                 ' give none.
                 If BLand > 16 Then Return ""
-                If CInt(Ortsnummer) = 0 AndAlso CInt(LfdNr) = 0 Then Return ""
+                Dim ort As Integer, lfd As Integer
+                Integer.TryParse(Ortsnummer, ort)
+                Integer.TryParse(LfdNr, lfd)
+                If ort = 0 AndAlso lfd = 0 Then Return ""
                 ' Example: BLand 8, Ortsnummer "123", LfdNr "45", PZ "7" gives "08 0001230045 7".
                 Dim bet As String = Format(BLand, "00") & " "
-                bet &= Format(CInt(Ortsnummer), "000000")
-                bet &= Format(CInt(LfdNr), "0000")
+                bet &= Format(ort, "000000")
+                bet &= Format(lfd, "0000")
                 ' The check digit PZ is appended only for BLand 8.
                 If BLand = 8 Then
                     bet &= " " & PZ
