@@ -41,10 +41,10 @@ Namespace GrundDaten
                 skizze.Tabelle = Tabelle
             End If
             For Each geo In GeometrieListe.Values
-                If geo.ParentGeoDataID.HasValue Then
+                If geo.ParentGeoDataID.HasValue AndAlso GeometrieListe.ContainsKey(geo.ParentGeoDataID.Value) Then
                     Dim parentGeo As GeoData = GeometrieListe(geo.ParentGeoDataID.Value)
                     ' The ContainsKey check keeps a repeated Init from adding a child twice.
-                    If Not parentGeo.GeoChilds.ContainsKey(geo.Id.Value) Then parentGeo.GeoChilds(geo.Id.Value) = geo
+                    If parentGeo IsNot Nothing AndAlso Not parentGeo.GeoChilds.ContainsKey(geo.Id.Value) Then parentGeo.GeoChilds(geo.Id.Value) = geo
                 End If
             Next
             Return True
@@ -158,6 +158,9 @@ Namespace GrundDaten
                     rect = Nothing
                     _Flaeche = Nothing
                     _InPunkt = Nothing
+                    _InnerPolygon = Nothing
+                    bucketsAussen = Nothing
+                    bucketsInnen = Nothing
                 End Set
             End Property
 
@@ -225,9 +228,9 @@ Namespace GrundDaten
                         Dim d As Double = 9
                         Do 'Flächenberechngun um Falscheingabren zu rergulieren
                             _InnerPolygon = CreateInnerPolygon(d)
-                            ' This call also overwrites Drehrichtung with the winding of the inner
-                            ' polygon.
-                            Dim fl As Double = KalkuliereFäche(_InnerPolygon)
+                            ' The area is taken directly, so Drehrichtung keeps the winding of the
+                            ' outer polygon.
+                            Dim fl As Double = Math.Round(Math.Abs(PolygonFlaeche(_InnerPolygon)), 4)
                             d -= 1
                             ' Offsets 9 down to 1 are tried. The loop stops at the first inner
                             ' polygon whose area is more than 1/3 of the full area (2/3 when
@@ -587,8 +590,8 @@ Namespace GrundDaten
                 Dim result As New List(Of Punkt)
                 Dim xx As Double = 1000
                 Dim yx As Double = 1000
-                Dim xy As Double = 0
-                Dim yy As Double = 0
+                Dim xy As Double = -1000
+                Dim yy As Double = -1000
                 Dim PunkteRechnen As New List(Of Punkt)
 
                 Dim refY1 As Double = refY
@@ -596,7 +599,7 @@ Namespace GrundDaten
                     Dim xw As Double = p.X
                     Dim yw As Double = p.Y
                     If refY1 = 0 Then
-                        refY1 = -1 / Math.Cos(yw)
+                        refY1 = 1 / Math.Cos(yw * Math.PI / 180)
                     End If
                     If xw / refY1 < xx Then xx = xw / refY1
                     If xw / refY1 > yy Then yy = xw / refY1
@@ -697,6 +700,7 @@ Namespace GrundDaten
             End Sub
             Public Sub setPolygon(Polygon As List(Of Punkt))
                 time = Now
+                xMin = 500 : xMax = -500 : yMin = 500 : yMax = -500
                 For Each p In Polygon
                     If xMin > p.X Then xMin = p.X
                     If xMax < p.X Then xMax = p.X
