@@ -153,7 +153,7 @@ Namespace GrundDaten
 
 
             Kulturen = New Kulturen(Datenmodel)
-            Kulturen.Init()
+            If Not Kulturen.Init Then Return False
 
             ' The placeholder is added after loading, so it sits next to the loaded cultures under
             ' the shared xNullGuid key.
