@@ -70,7 +70,7 @@ Namespace GrundDaten
             Dim a1 = Http.getHttp("Service/GetBetriebsDaten", Nothing, True, Nothing)
             Dim m As New MandantenClient
             m.fromJson(a1.data)
-            If Not m Is Nothing Then
+            If Not m Is Nothing AndAlso Not String.IsNullOrEmpty(m.Name) Then
                 With o
                     .Name = m.Name
                     .Vorname = m.Vorname
