@@ -67,6 +67,7 @@ Namespace GrundDaten
                                 Loop Until String.IsNullOrWhiteSpace(CurPSPath)
                             End If
                         Catch ex As Exception
+                            _PSHierarchie = Nothing
                             Return Nothing
                         End Try
                         Return _PSHierarchie
