@@ -13,7 +13,7 @@ Namespace GrundDaten
             ' to its Kultur or Verpackung here.
             Tabelle = New Datenbank.Tabelle(Me, "KulturVerpackung", "",
                      New Dictionary(Of String, Spalte) From {
-                     {"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Verpackung)},
+                     {"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.KulturVerpackung)},
                      {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
                      {"Kultur", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Kultur, "Id")},
                      {"Verpackung", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.Verpackung, "Id")}
