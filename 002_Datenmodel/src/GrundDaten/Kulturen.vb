@@ -185,6 +185,8 @@ Namespace GrundDaten
                         Case 67 To 69, 72 To 74, 332 To 337, 401 To 418
                             b.BiogasTSAbbau = 0.3
                             b.BiogasGaerrest = 0.8
+                            If HatKO AndAlso b.AltId >= 401 AndAlso b.AltId <= 403 Then b.Anzeigen = True
+                            If HatSO AndAlso b.AltId >= 410 AndAlso b.AltId <= 418 Then b.Anzeigen = True
                         Case 70
                             b.BiogasTSAbbau = 0.38
                             b.BiogasGaerrest = 0.9
@@ -418,7 +420,7 @@ Namespace GrundDaten
             Public ReadOnly Property KontrastSchrift
                 Get
                     If Helligkeit = 0 Then
-                        Dim Farbcode As Color = ColorConverter.ConvertFromString(If(_FarbValue Is Nothing, "#FFFFFFFF", _FarbValue))
+                        Dim Farbcode As Color = ColorConverter.ConvertFromString(If(String.IsNullOrWhiteSpace(_FarbValue), "#FFFFFFFF", _FarbValue))
                         Helligkeit = Farbcode.R * 0.299 + Farbcode.G * 0.587 + Farbcode.B * 0.114
                     End If
                     If Helligkeit > 128 Then Return Brushes.Black Else Return Brushes.White
@@ -435,6 +437,7 @@ Namespace GrundDaten
                 Set(value)
                     ' Stores the value's text form without running it through setFarbValue.
                     _FarbValue = value.ToString
+                    Helligkeit = 0
                     FarbValueChange()
                 End Set
             End Property
