@@ -250,7 +250,7 @@ Namespace GrundDaten
                 If speichern = True Then
                     Querys.AddRange(nV.Speichern(False, False, Nothing))
                 Else
-                    GDaten.Kontakte.addToMap(nV)
+                    DModell.Grunddaten.Verpackungen.addToMap(nV)
                 End If
             Next
 
@@ -270,7 +270,7 @@ Namespace GrundDaten
                 If speichern = True Then
                     Querys.AddRange(nV.Speichern(False, False, Nothing))
                 Else
-                    GDaten.Kontakte.addToMap(nV)
+                    DModell.Grunddaten.Verpackungen.addToMap(nV)
                 End If
             Next
 
@@ -300,9 +300,9 @@ Namespace GrundDaten
                 Querys.AddRange(KV3.Speichern(False, False, Nothing))
 
             Else
-                GDaten.Kontakte.addToMap(KV1)
-                GDaten.Kontakte.addToMap(KV2)
-                GDaten.Kontakte.addToMap(KV3)
+                DModell.Grunddaten.KulturVerpackungen.addToMap(KV1)
+                DModell.Grunddaten.KulturVerpackungen.addToMap(KV2)
+                DModell.Grunddaten.KulturVerpackungen.addToMap(KV3)
 
             End If
 
