@@ -84,7 +84,7 @@ Namespace GrundDaten
             AddKulturGruppe("{AAAAAAAA-AAAA-AAAA-0008-000000000051}", "", "Stilllegung >70% Legum.", "YSTIL", "", 1, False, 150, 1, False, False, 0)
 
             'Grassland
-            AddKulturGruppe("{AAAAAAAA-AAAA-AAAA-0008-000000000052}", "", "Weidelgras", "LOLSS", "", 1, False, 0, 152, False, False, 0)
+            AddKulturGruppe("{AAAAAAAA-AAAA-AAAA-0008-000000000052}", "", "Weidelgras", "LOLSS", "", 1, False, 152, 0, False, False, 0)
 
             ' The trailing space is part of the name passed in. Trimming it changes the stored
             ' value. Borretsch, Goldrute, Johanniskraut, Mutterkraut and Schöllkraut below end in
