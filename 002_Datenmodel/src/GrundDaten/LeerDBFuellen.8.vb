@@ -20,6 +20,7 @@ Namespace GrundDaten
             tmp.Id = Guid.Parse(Id)
             tmp.Name = Name
             tmp.BWCode = BWCode
+            tmp.Grundpreis = Grundpreis
             tmp.Dichte = Dichte
             tmp.DosierEH = SDaten.DosierEH.getEinheit(DoEH)
             tmp.PreisEH = SDaten.PreisEH.getEinheit(PrEH)
