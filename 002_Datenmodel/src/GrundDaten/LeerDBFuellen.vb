@@ -127,6 +127,8 @@ Namespace GrundDaten
 
 
             Setting2.Wert = DModell.ProgammVersion
+            Querys.AddRange(
+                Setting2.Speichern(False, True))
 
             Dim Diff = Now - Start
             System.Diagnostics.Debug.WriteLine("Anlegen " & Diff.TotalMilliseconds & " msec")
