@@ -10,7 +10,7 @@ Namespace GrundDaten
             _datenArt = Stuff.KeyFunktionen.UUIDArt.MaschineISOsolo
             Tabelle = New Datenbank.Tabelle(Me, "MaschinenISOsolo", "",
                       New Dictionary(Of String, Spalte) From {
-                      {"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.MaschinenEinsatz)},
+                      {"Id", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.MaschineISOsolo)},
                       {"geloescht", New Spalte("", Datenbank.DatenArt.BOOL)},
                       {"ISOMaschine", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.MaschineISOxml, "Id")},
                       {"MaschinenKombiation", New Spalte("", Datenbank.DatenArt.UUID, Stuff.KeyFunktionen.UUIDArt.MaschinenKombi, "Id")}
