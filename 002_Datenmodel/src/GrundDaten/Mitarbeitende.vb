@@ -153,6 +153,7 @@ Namespace GrundDaten
                     Catch ex As Exception
 
                     End Try
+                    If MA.Rechte Is Nothing Then MA.RechteErstellen()
 
                 Else
                     MA.RechteErstellen()
