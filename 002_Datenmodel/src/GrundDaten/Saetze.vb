@@ -29,7 +29,7 @@ Namespace GrundDaten
 				{"NutzCode", New Spalte("NutzCode", DatenArt.VARCHAR(10))},
 				{"Flaeche", New Spalte("Fläche", DatenArt.DOUBLE_)},
 				{"Kronenhoehe", New Spalte("Kronenhöhe", DatenArt.DOUBLE_)},
-				{"PflHa", New Spalte("Fläche", DatenArt.INT)},
+				{"PflHa", New Spalte("PflHa", DatenArt.INT)},
 				{"Pflanzabstand", New Spalte("Pflanzabstand", DatenArt.DOUBLE_)},
 				{"Reihenabstand", New Spalte("Reihenabstand", DatenArt.DOUBLE_)},
 				{"Faktor", New Spalte("Faktor", DatenArt.DOUBLE_)},
@@ -307,7 +307,7 @@ Namespace GrundDaten
 							Return Me.Sorte.Name
 						End If
 					Else
-						Return String.Format("{0}({1})", Me.Mutant.Name, Me.Sorte.Name)
+						Return String.Format("{0}({1})", Me.Mutant.Name, Me.Sorte?.Name)
 					End If
 				End Get
 			End Property
