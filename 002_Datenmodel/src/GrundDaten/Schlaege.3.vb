@@ -214,8 +214,8 @@ Partial Public Class Schlaege
             Get
                 ' Max throws on an empty sequence, so both empty cases return Nothing first.
                 If BodenUntersuchungsZuordnungen.Count = 0 Then Return Nothing
-                If BodenUntersuchungsZuordnungen.Where(Function(B) B.Anzeigen = True).Count = 0 Then Return Nothing
-                Return BodenUntersuchungsZuordnungen.Where(Function(B) B.Anzeigen = True).Max(Function(B) B.Probe.Datum)
+                If BodenUntersuchungsZuordnungen.Where(Function(B) B.Anzeigen = True AndAlso B.Probe IsNot Nothing).Count = 0 Then Return Nothing
+                Return BodenUntersuchungsZuordnungen.Where(Function(B) B.Anzeigen = True AndAlso B.Probe IsNot Nothing).Max(Function(B) B.Probe.Datum)
 
             End Get
         End Property
