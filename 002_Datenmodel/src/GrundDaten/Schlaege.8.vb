@@ -72,7 +72,7 @@ Namespace GrundDaten
                                         ' Grazing counts as a nutrient input only when the main
                                         ' crop is not pasture. On pasture a WeideDetail falls
                                         ' through to the fertiliser checks below.
-                                        If Hauptkultur.Weide = False AndAlso WD IsNot Nothing Then
+                                        If (Hauptkultur Is Nothing OrElse Hauptkultur.Weide = False) AndAlso WD IsNot Nothing Then
                                             Dim CatDetail = WD
                                             If CatDetail.Tierart.DungInfo IsNot Nothing Then
                                                 ' Share of a full animal-year, so DungInfo values
@@ -120,8 +120,8 @@ Namespace GrundDaten
                                         ' A non-mineral booking dated before October of the year
                                         ' before harvest, on a field with catch-crop cultivation,
                                         ' is marked as catch-crop fertilisation. It is left out of
-                                        ' this balance whether or not the 20-day check below
-                                        ' clears the flag.
+                                        ' this balance unless the 20-day check below clears the
+                                        ' flag.
                                         If ZUO.Datum.Month < 10 AndAlso ZUO.Datum.Year = Erntejahr - 1 AndAlso ZwischenfruchtAnbau() <> 0 Then
                                             ZUO.ZuZwischenfrucht = True
 
@@ -133,8 +133,9 @@ Namespace GrundDaten
 
                                             End If
 
-                                            Continue For
-                                        Else
+                                            If ZUO.ZuZwischenfrucht Then Continue For
+                                        End If
+                                        If Not ZUO.ZuZwischenfrucht Then
                                             If Wirtduenger IsNot Nothing Then
                                                 ' Contents here are per 1000 units of GrundMenge.
                                                 ' For example, NGehalt 4 with GrundMenge 20000 on
@@ -142,7 +143,7 @@ Namespace GrundDaten
                                                 SchlagInfo.WdNges += Wirtduenger.NGehalt * element.GrundMenge * ZUO.Einsatzflaeche / Flaeche / 1000 * ZUO.Faktor
                                                 ' The plant-available share depends on the crop
                                                 ' category and on the year of the booking.
-                                                SchlagInfo.WdNver += Wirtduenger.Nwirksam(Hauptkultur.Kulturgruppe.KulturKategorie.Key, ZUO.Datum.Year) * element.GrundMenge * ZUO.Einsatzflaeche / Flaeche / 1000 * ZUO.Faktor
+                                                SchlagInfo.WdNver += Wirtduenger.Nwirksam(Hauptkultur?.Kulturgruppe.KulturKategorie.Key, ZUO.Datum.Year) * element.GrundMenge * ZUO.Einsatzflaeche / Flaeche / 1000 * ZUO.Faktor
                                                 SchlagInfo.WdP += Wirtduenger.PGehalt * element.GrundMenge * ZUO.Einsatzflaeche / Flaeche / 1000 * ZUO.Faktor
                                                 SchlagInfo.WdK += Wirtduenger.KGehalt * element.GrundMenge * ZUO.Einsatzflaeche / Flaeche / 1000 * ZUO.Faktor
                                                 SchlagInfo.WdMg += Wirtduenger.MgGehalt * element.GrundMenge * ZUO.Einsatzflaeche / Flaeche / 1000 * ZUO.Faktor
