@@ -295,6 +295,7 @@ Partial Public Class Schlaege
             o.BodenUntersuchungsZuordnungen = os.BodenUntersuchungsZuordnungen
             o.SatzListe = os.SatzListe
             o.Vorschlag = os.Vorschlag
+            o.FolgeSchlag = os.FolgeSchlag
         End If
 
         ' Every field shares the one display-options object held by Grunddaten.
