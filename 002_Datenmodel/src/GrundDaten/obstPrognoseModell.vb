@@ -31,7 +31,7 @@ Public Class ObstPrognoseModelle
 
         sp.Add("Spritzmenge", New Spalte("Spritzmenge", Datenbank.DatenArt.DOUBLE_))
         sp.Add("GesamtStunden", New Spalte("GesamtStunden", Datenbank.DatenArt.DOUBLE_))
-        sp.Add("EmpfindlicheStunden", New Spalte("GesamtStunden", Datenbank.DatenArt.DOUBLE_))
+        sp.Add("EmpfindlicheStunden", New Spalte("EmpfindlicheStunden", Datenbank.DatenArt.DOUBLE_))
 
         Tabelle = New Datenbank.Tabelle(Me, "ObstPrognoseModell", "tblBetriebObst", sp, False, Nothing)
     End Sub
