@@ -59,7 +59,7 @@ Public Class KulturZuOrdnungen
                 KZO.Indikation.AusschlussListe = New List(Of Stammdaten.PSKulturen.PSKultur)
             End If
 
-            KZO.Indikation.AusschlussListe.Add(KZO.PSKultur)
+            If KZO.PSKultur IsNot Nothing Then KZO.Indikation.AusschlussListe.Add(KZO.PSKultur)
 
             tb = ListeMittel.kulturCodeToAusschluss
         End If
