@@ -169,7 +169,7 @@ Namespace Lagerung
                 {"Feuchte", New Spalte("", Datenbank.DatenArt.DOUBLE_)},
                 {"ProduktId", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Betriebsmittel)},
                 {"ProduktTyp", New Spalte("", Datenbank.DatenArt.INT)},
-                {"Sammelbuchung", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Stammdaten)}
+                {"Sammelbuchung", New Spalte("", Datenbank.DatenArt.UUID, KeyFunktionen.UUIDArt.Sammelbuchung, "Id")}
                                   })
         End Sub
 
