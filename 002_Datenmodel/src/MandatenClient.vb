@@ -122,7 +122,9 @@ Public Class MandatenClient
     ''' </summary>
     Public Sub MandantenListeLaden()
         Dim res = Stuff.Http.getHttp("Mandanten/Clientenliste")
+        If res.status <> Stuff.HttpStatus.ok OrElse String.IsNullOrWhiteSpace(res.data) Then Exit Sub
         Dim mandanten = DirectCast(JsonConvert.DeserializeObject(res.data, GetType(List(Of MandantenClient))), List(Of MandantenClient))
+        If mandanten Is Nothing Then Exit Sub
         For Each M In mandanten
             MandantenListe.Add(M)
         Next
@@ -138,7 +140,7 @@ Public Class MandatenClient
             If MsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "ProFlura") = MsgBoxResult.Yes Then
                 Dim Res2 = NeuenClientAnlagen(MandID)
                 If Res2 IsNot Nothing Then
-                    _BeraterListe.Add(Res2)
+                    _BeraterListe?.Add(Res2)
                 End If
             End If
         Else
@@ -158,7 +160,9 @@ Public Class MandatenClient
                 If Config IsNot Nothing Then
                     ' Only clients whose server path contains this host name are moved.
                     If Config.DBServerPfad.Contains("domainxyz.de") Then
-                        UmZugliste.Add(Config.Betrieb)
+                        SyncLock UmzugLock
+                            UmZugliste.Add(Config.Betrieb)
+                        End SyncLock
                         UmzugZahl()
                         Task.Run(Function() ClientUmziehen(Config))
                     End If
@@ -172,6 +176,7 @@ Public Class MandatenClient
     End Sub
 
     Private UmZugliste As List(Of Integer)
+    Private ReadOnly UmzugLock As New Object
     Private Sub UmzugZahl()
         Dim dispatcher As Dispatcher = DModell.Dispatcher
 
@@ -179,7 +184,11 @@ Public Class MandatenClient
         ' re-enters itself through the dispatcher and only raises OnClientUmzug there.
         If dispatcher Is Nothing OrElse dispatcher.CheckAccess() Then
             ' Wir sind im UI-Thread oder kein Dispatcher angegeben
-            DModell.OnClientUmzug(UmZugliste.Count > 0, UmZugliste.Count)
+            Dim anzahl As Integer
+            SyncLock UmzugLock
+                anzahl = UmZugliste.Count
+            End SyncLock
+            DModell.OnClientUmzug(anzahl > 0, anzahl)
         Else
             ' Wir sind nicht im UI-Thread, also stellen wir den Aufruf an den UI-Thread aus
             dispatcher.Invoke(System.Windows.Threading.DispatcherPriority.Send, New Action(AddressOf UmzugZahl))
@@ -194,7 +203,9 @@ Public Class MandatenClient
         End If
         ' The entry is removed whether or not the request failed, so the pending count still
         ' reaches zero after errors.
-        UmZugliste.Remove(Config.Betrieb)
+        SyncLock UmzugLock
+            UmZugliste.Remove(Config.Betrieb)
+        End SyncLock
         UmzugZahl()
     End Function
 
@@ -238,8 +249,9 @@ Public Class MandatenClient
     End Sub
 
     Public Sub OnClientVerknuepfen(value As Boolean, Betrieb As MandantenClient)
-        Betrieb.Angenommen = True
+        Betrieb.Angenommen = value
         Dim res = Stuff.Http.postHttp("Mandanten/BetreuerZustimmung", Betrieb.toJson)
+        If res.status <> Stuff.HttpStatus.ok Then Exit Sub
         Betrieb.fromJson(res.data)
         Dim s = Path.Combine(MandantenPfad, "Mandanten", Betrieb.Id.ToString)
         If Not Directory.Exists(s) Then
