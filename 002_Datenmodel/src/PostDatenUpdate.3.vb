@@ -44,11 +44,12 @@ Partial Public Class PostDatenUpdate
                     End If
                 End Using
 
-                Dim Datei As New WebClient
+                Using Datei As New WebClient
                 Datei.Credentials = Data.FTPCredntials
 
                 For Each x In Files
                     Dim req As WebRequest = WebRequest.Create(Data.FTPconnectionPfad & "/" & x)
+                    req.Credentials = Data.FTPCredntials
                     req.Method = System.Net.WebRequestMethods.Ftp.GetDateTimestamp
                     ' The timestamp request only checks whether the file exists. Any exception
                     ' leads to an upload, so a file already on the server is never replaced, even
@@ -62,6 +63,7 @@ Partial Public Class PostDatenUpdate
 
 
                 Next
+                End Using
 
             End If
 
