@@ -23,7 +23,7 @@ Partial Public Class PostDatenUpdate
         mdb = GetUUIDfromValue(UUIDArt.Mineraldünger, 140, Nothing)
         bmm = CType(Data.Betriebsmittel.Mineralduenger(mdb.Value), Betriebsmittel.MineralDuenger)
         bmm.ZnGehalt = 0.1
-        bmm.MgGehalt = 1
+        bmm.MnGehalt = 1
         bmm.MgGehalt = 5
         bmm.SGehalt = 12
         NewSql.AddRange(bmm.Speichern(False, True, Nothing))
