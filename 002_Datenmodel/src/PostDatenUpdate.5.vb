@@ -236,8 +236,10 @@ Partial Public Class PostDatenUpdate
         End If
 
         Dim Kult As Kultur = Data.Grunddaten.Kulturen(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Kultur, 70))
-        Kult.Name = "Hopfen"
-        Kult.Speichern(True, True)
+        If Kult IsNot Nothing Then
+            Kult.Name = "Hopfen"
+            Kult.Speichern(True, True)
+        End If
 
     End Sub
 
@@ -313,7 +315,7 @@ Partial Public Class PostDatenUpdate
             Dim KGZE As KulturGruppe = Data.Grunddaten.KulturGruppen(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppe, 139))
 
             Dim KultKGZE = From k In Data.Grunddaten.Kulturen.KulturListe.Values
-                           Where (k.Kulturgruppe Is KGZE)
+                           Where KGZE IsNot Nothing AndAlso (k.Kulturgruppe Is KGZE)
 
             For Each K In KultKGZE
                 K.Kulturgruppe = ZE_HG
@@ -322,7 +324,7 @@ Partial Public Class PostDatenUpdate
 
             'Untergruppe Zuckererbse austauschen
             Dim SortenZe = From S In Data.Betriebsmittel.Saatgut.SortenListe.Values
-                           Where S.KulturGruppe Is KGZE
+                           Where KGZE IsNot Nothing AndAlso S.KulturGruppe Is KGZE
 
 
             For Each S In SortenZe
@@ -332,7 +334,8 @@ Partial Public Class PostDatenUpdate
 
             ' These deletes come after every crop and variety has been moved off groups 156
             ' and 139 in the same list, so no saved row still points at a deleted group.
-            Dim LoescheGruppen As New List(Of Guid) From {KG.Id.Value, KGZE.Id.Value}
+            Dim LoescheGruppen As New List(Of Guid) From {KG.Id.Value}
+            If KGZE IsNot Nothing Then LoescheGruppen.Add(KGZE.Id.Value)
             Dim LoescheAbfragen As New List(Of Query)
 
             ' From here on the Kulturen table's database type is used to build the
