@@ -174,9 +174,9 @@ Partial Public Class PostDatenUpdate
 
             If satz.Kultur Is Nothing Then
 
-                ' Fields are processed above before this loop, so a planting record without a crop
-                ' inherits the field's already replaced main crop rather than an obsolete one.
-                satz.Kultur = satz.Schlag.Hauptkultur
+                ' A planting record without a crop inherits the field's main crop. Fields skipped above
+                ' may still hold an obsolete one, so it is mapped to its replacement here.
+                satz.Kultur = If(satz.Schlag.Hauptkultur IsNot Nothing AndAlso Kulturen.ContainsKey(satz.Schlag.Hauptkultur.Id.Value), GetKultur(Kulturen(satz.Schlag.Hauptkultur.Id.Value).Id), satz.Schlag.Hauptkultur)
                 Loeschliste.AddRange(satz.Speichern(False))
                 Continue For
 
