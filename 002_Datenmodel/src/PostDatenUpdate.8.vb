@@ -195,15 +195,13 @@ Partial Public Class PostDatenUpdate
         Dim Q As New List(Of Query)
         For Each schlag In Schlagliste
             If schlag.BodenUntersuchungsZuordnungen.Count > 1 Then
-                Dim ExistingUnter As GrundDaten.BodenuntersuchungsZuordnungen.BUZuodnung = Nothing
+                Dim ExistingUnter As New List(Of GrundDaten.BodenuntersuchungsZuordnungen.BUZuodnung)
                 For Each BU In schlag.BodenUntersuchungsZuordnungen
-                    If ExistingUnter Is Nothing Then
-                        ExistingUnter = BU
+                    If ExistingUnter.Any(Function(E) E.Probe Is BU.Probe) Then
+                        BU.geloescht = True
+                        Q.AddRange(BU.Speichern(False, True))
                     Else
-                        If ExistingUnter.Probe Is BU.Probe Then
-                            ExistingUnter.geloescht = True
-                            Q.AddRange(ExistingUnter.Speichern(False, True))
-                        End If
+                        ExistingUnter.Add(BU)
                     End If
                 Next
             End If
