@@ -87,6 +87,7 @@ Partial Public Class PostDatenUpdate
                     For Each Satz In S.SatzListe
                         ' With several groups, each planting gets the crop for its own variety's
                         ' group.
+                        If cnt > 1 AndAlso Satz.Sorte Is Nothing Then Continue For
                         Satz.Kultur = If(cnt = 1, GetKultur(KMUGruppen(0)), GetKultur(Satz.Sorte.KulturGruppe))
                         Query.AddRange(Satz.Speichern(False, True))
                     Next
@@ -95,6 +96,7 @@ Partial Public Class PostDatenUpdate
             Next
 
         Catch ex As Exception
+            Print.Log("Datenmodel -> DatenUpdate: UpdateObst " & ex.Message)
 
         End Try
 
@@ -132,6 +134,7 @@ Partial Public Class PostDatenUpdate
             End Try
 
         Next
+        RTFConverter.Dispose()
         If Query.Count > 0 Then Data.Query(Query, False, False)
         ' This counts the queued statements, not the converted fields.
         Return Query.Count
@@ -319,9 +322,8 @@ Partial Public Class PostDatenUpdate
 
         'Saatgutkonfekt
         For Each Kult In Data.Grunddaten.Kulturen.KulturListe.Values
-            ' AndAlso binds tighter than OrElse, so a missing DosierEH selects the crop even when
-            ' its Id is empty.
-            If Kult.DosierEH Is Nothing OrElse Kult.PreisEH Is Nothing AndAlso Not Kult.Id = Guid.Empty Then
+            ' The unit checks are grouped, so a crop with an empty Id is never selected.
+            If (Kult.DosierEH Is Nothing OrElse Kult.PreisEH Is Nothing) AndAlso Not Kult.Id = Guid.Empty Then
                 ' Crops in category key "O" get units 2; all others get units 24.
                 If Not Kult.Kulturgruppe Is Nothing AndAlso Kult.Kulturgruppe.KulturKategorie.Key = "O" Then
                     Kult.DosierEH = Data.Stammdaten.DosierEH.getEinheit(2)
@@ -369,8 +371,10 @@ Partial Public Class PostDatenUpdate
             ' If either crop is missing, the exception is swallowed.
             Dim kult As Kultur = Data.Grunddaten.Kulturen.Item(GetUUIDfromValue(UUIDArt.Kultur, 398))
             kult.Dauerkultur = True
+            kult.Speichern(True, True)
             kult = Data.Grunddaten.Kulturen.Item(GetUUIDfromValue(UUIDArt.Kultur, 399))
             kult.Dauerkultur = False
+            kult.Speichern(True, True)
         Catch ex As Exception
 
         End Try
