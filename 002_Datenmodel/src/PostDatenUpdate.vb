@@ -71,9 +71,9 @@ Partial Public Class PostDatenUpdate
                 Update13()
             End If
             If CDbl(versionSetting.Wert) < 14 Then
-                ' This runs in the background and is not awaited. The version below is saved
-                ' whatever its outcome, and errors inside it never reach the Catch at the end.
-                Task.Run(Function() Update14Async())
+                ' This runs here, on the calling thread, so errors inside it reach the Catch at
+                ' the end and the version below is not saved.
+                Update14Async()
             End If
             If CDbl(versionSetting.Wert) < 16 Then
                 NeueObstsorten()
@@ -254,14 +254,14 @@ Partial Public Class PostDatenUpdate
             End If
             Dim intDaten As Integer = getVersionInt(Data.ProgammVersion)
             Dim intVersion As Integer = getVersionInt(versionSetting.Wert)
-            ' "/" divides as floating point and CInt rounds to the nearest whole number, with
-            ' halves going to the even side, so 12600 gives 13 and 12500 gives 12. A higher
+            ' "\" divides as whole numbers and drops the remainder, so 12600 and 12500 both
+            ' give 12. A higher
             ' program version is stored. A restart is requested only when the stored value's
             ' thousands part is higher than the running program's; otherwise nothing happens.
             If intDaten > intVersion Then
                 versionSetting.Wert = Data.ProgammVersion
                 versionSetting.Speichern()
-            ElseIf CInt(intDaten / 1000) < CInt(intVersion / 1000) Then
+            ElseIf intDaten \ 1000 < intVersion \ 1000 Then
                 'Programmneustart wenn Grossversion ungleich mit DBSQl
                 Data.OnRestart()
             End If
