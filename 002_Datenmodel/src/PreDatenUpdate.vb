@@ -223,6 +223,7 @@ Public Class PreDatenUpdate
             Liste.Add(New Datenbank.Query(String.Format("ALTER TABLE {0} CHANGE COLUMN ZeitpunktCODE ZeitpunktCODE VARCHAR(30) NULL DEFAULT NULL ;", getTabellenname(Art, "psindikation")), Art))
 
         End If
+        Datenmodel.Query(Liste)
     End Sub
 
     Public Sub WirkstoffePruefen()
@@ -694,7 +695,9 @@ Public Class PreDatenUpdate
             Liste.Add(New Datenbank.Query(String.Format("ALTER TABLE {0} ADD COLUMN Zeitpunkt Long;",
                                                         getTabellenname(Art, "beaconzuordnung")), Art))
 
-            Liste.Add(New Datenbank.Query(String.Format("ALTER TABLE  {0} DROP COLUMN PGehalt;",
+            Liste.Add(New Datenbank.Query(String.Format("UPDATE {0} SET Zeitpunkt = Dauer;",
+                                                        getTabellenname(Art, "beaconzuordnung")), Art))
+            Liste.Add(New Datenbank.Query(String.Format("ALTER TABLE  {0} DROP COLUMN Dauer;",
                                                         getTabellenname(Art, "beaconzuordnung")), Art))
         Else
             ' Renames Dauer and keeps its values under Zeitpunkt.
@@ -815,7 +818,7 @@ Public Class PreDatenUpdate
                 ' quoted.
                 FeldWerte &= If(Item Is Nothing, "NULL, ",
                                 If(TypeOf row(Spalte.Name) Is Boolean,
-                                Item, $"'{Item.ToString}'") & ", ")
+                                Item, $"'{If(TypeOf Item Is Double, CDbl(Item).ToString(System.Globalization.CultureInfo.InvariantCulture), Item.ToString).Replace("'", "''")}'") & ", ")
             Next
             ' Trims the trailing ", ". Example: "Id, Name, " becomes "Id, Name". A table with only
             ' Version yields no INSERT.
