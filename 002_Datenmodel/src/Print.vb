@@ -67,12 +67,14 @@ Public NotInheritable Class Print
 
             ' Each distinct text is sent once per process run, because ErrorMap is only ever added
             ' to.
-            If Print.Instance.ErrorMap.ContainsKey(s) Then
-                Exit Sub
-            End If
+            SyncLock Print.Instance.ErrorMap
+                If Print.Instance.ErrorMap.ContainsKey(s) Then
+                    Exit Sub
+                End If
 
-            ' The text is marked before posting, so a failed post is not retried.
-            Print.Instance.ErrorMap.Add(s, 1)
+                ' The text is marked before posting, so a failed post is not retried.
+                Print.Instance.ErrorMap.Add(s, 1)
+            End SyncLock
             Dim datenInstanz = Daten.Instance
             If datenInstanz Is Nothing Then Exit Sub
             Dim para As New Dictionary(Of String, String)
@@ -96,9 +98,10 @@ Public NotInheritable Class Print
                 IO.Directory.CreateDirectory(folder)
             End If
             Dim fileName = IO.Path.Combine(folder, "ProFlura.log")
-            Dim sw As IO.StreamWriter = IO.File.AppendText(fileName)
-            sw.WriteLine(Now & " " & s)
-            sw.Close()
+            Using sw As IO.StreamWriter = IO.File.AppendText(fileName)
+                sw.WriteLine(Now & " " & s)
+                sw.Close()
+            End Using
             Return True
         Catch ex As Exception
             If versuch > 10 Then
