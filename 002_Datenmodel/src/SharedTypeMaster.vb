@@ -38,8 +38,8 @@ Public MustInherit Class SharedTypeMaster
                             End If
                         ElseIf t Is GetType(Double) Then
                             Dim val As Double = 0
-                            ' Parsing follows the current culture's decimal and group separators.
-                            If Double.TryParse(map(key), val) Then
+                            ' Parsing follows the invariant culture's decimal and group separators, as written by toJson.
+                            If Double.TryParse(map(key), Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands, Globalization.CultureInfo.InvariantCulture, val) Then
                                 p.SetValue(Me, val)
                             End If
                         ElseIf t Is GetType(Boolean) Then
