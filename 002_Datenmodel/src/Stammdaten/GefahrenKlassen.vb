@@ -24,7 +24,7 @@ Public Class GefahrenKlassen
 		Add(2048, "GHS02", "", 4)
 		Add(4096, "GHS03", "", 2)
 		Add(8192, "GHS04", "", 0)
-		Add(16384, "GHS05", "", 0)
+		Add(16384, "GHS05", "", 512)
 		Add(32768, "GHS06", "", 32)
 		Add(65536, "GHS07", "", 128)
 		Add(131072, "GHS08", "", 256)
