@@ -28,7 +28,7 @@ Namespace Stammdaten
             Add(438, "R", 29, 1, 1.4, "Zuchtbulle / Bullenmast älter 24 Monate", "buma4", WeidetierNDS.Ochsen)
             Add(453, "Z", 16, 5, 0.06, "Lämmer. Schafe bis 1 Jahr. konv", "lamm1", WeidetierNDS.Schafe)
             Add(455, "Z", 16, 5, 0.15, "Mutterschaf (1.5 Lämmer). 40 kg Zuw..konv", "mus15", WeidetierNDS.Schafe)
-            Add(460, "Z", 16, 5, 0.14, "Mutterziege (1.5 Lämmer). 800 kg Milch. andere Ziegen", "muz15", WeidetierNDS.Schafe)
+            Add(460, "Z", 16, 5, 0.14, "Mutterziege (1.5 Lämmer). 800 kg Milch. andere Ziegen", "muz15", WeidetierNDS.Ziegen)
             Add(466, "P", 28, 8, 0.74, "Aufzucht Pferd 6. - 36. Monat", "azpfe", WeidetierNDS.Pferde)
             Add(468, "P", 28, 8, 1.2, "Zuchtstuten Pferd  600 kg LM 0.5 Fohl. p. a.", "zspfe", WeidetierNDS.Pferde)
             Add(478, "E", 16, 5, 0.1, "Damwild Alttier", "dwalt", WeidetierNDS.Sonstige)
