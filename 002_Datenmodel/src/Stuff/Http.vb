@@ -102,7 +102,7 @@ Public Module Http
     End Function
 
     Private Function getMapData(data2 As Dictionary(Of String, Object), name As String) As String
-        Return If(data2.ContainsKey(name), data2(name).ToString(), Nothing)
+        Return If(data2.ContainsKey(name) AndAlso data2(name) IsNot Nothing, data2(name).ToString(), Nothing)
     End Function
 
     Private Function _getUrlString(data As Dictionary(Of String, String)) As String
@@ -113,7 +113,7 @@ Public Module Http
         Dim first As Boolean = True
         For Each d In data
             If Not first Then result &= "&"
-            result &= d.Key & "=" & d.Value
+            result &= Uri.EscapeDataString(d.Key) & "=" & Uri.EscapeDataString(If(d.Value, ""))
             first = False
         Next
 
@@ -157,9 +157,12 @@ Public Module Http
                 End If
             End If
 
-            Dim response As WebResponse = Request.GetResponse()
-
-            Dim tmp = New StreamReader(response.GetResponseStream()).ReadToEnd()
+            Dim tmp As String
+            Using response As WebResponse = Request.GetResponse()
+                Using reader As New StreamReader(response.GetResponseStream())
+                    tmp = reader.ReadToEnd()
+                End Using
+            End Using
             If dorreTecServer Then
                 Return _parseServerData(tmp)
             End If
