@@ -183,7 +183,7 @@ Public Module KeyFunktionen
 				Return val
 			End If
 		Catch ex As Exception
-			Return 0
+			Return Nothing
 		End Try
 	End Function
 
