@@ -60,8 +60,8 @@ Public Module Stuff
 				Return o.ToString.Replace(",", ".")
 			ElseIf TypeOf o Is String Then
 				If o.Contains("'") Then o = o.Replace("'", "´")
+				If o.Length > spalte.type.length AndAlso Not spalte.type Is Datenbank.DatenArt.LONGTEXT Then o = o.Substring(0, spalte.type.length)
 				If o.Contains("\") Then o = o.Replace("\", "\\")
-				If o.Length > spalte.type.length AndAlso Not spalte.type Is Datenbank.DatenArt.LONGTEXT Then Return o.Substring(0, spalte.type.length)
 				Return o
 			ElseIf TypeOf o Is Guid Then
 				Return o.ToString
