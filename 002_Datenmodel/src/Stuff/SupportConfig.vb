@@ -7,10 +7,11 @@ Public Class SupportConfig
 		Dim path As String = $"{Daten.Instance.Pfad()}\SupportNeu.cfg"
 		If File.Exists(path) Then
 			Dim ser As New XmlSerializer(GetType(SupportConfigNeu))
-			Dim reader As New FileStream(path, FileMode.Open)
-			Dim conf As SupportConfigNeu = DirectCast(ser.Deserialize(reader), SupportConfigNeu)
-			reader.Close()
-			Return conf
+			Using reader As New FileStream(path, FileMode.Open)
+				Dim conf As SupportConfigNeu = DirectCast(ser.Deserialize(reader), SupportConfigNeu)
+				reader.Close()
+				Return conf
+			End Using
 		End If
 		Return Nothing
 	End Function
