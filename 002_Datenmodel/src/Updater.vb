@@ -50,6 +50,7 @@ Public Class Updater
             init(Datenmodel)
         End If
         If updating Then Exit Sub
+        If token.IsCancellationRequested Then token = New Threading.CancellationTokenSource
 
         updating = True
         ' The first refresh comes 10 s after start, and the first version check after 500 ms.
@@ -129,9 +130,9 @@ Public Class Updater
 
     End Sub
     Public Sub Stoppen()
-        ' The loop ends at its next wake-up, within about 500 ms.
+        ' The pending delay is cancelled, so the loop ends at its next wake-up at once.
         updating = False
-        token.Token.ThrowIfCancellationRequested()
+        token.Cancel()
     End Sub
     ''' <summary>
     ''' run calls itself without Await. Each pass returns at its first Await, so the stack does not
@@ -139,7 +140,11 @@ Public Class Updater
     ''' </summary>
     Private Async Sub run()
         Dim delay As Integer = CInt((nextVersionsliste - Now).TotalMilliseconds)
-        If delay > 0 Then Await Threading.Tasks.Task.Delay(delay, token.Token)
+        Try
+            If delay > 0 Then Await Threading.Tasks.Task.Delay(delay, token.Token)
+        Catch ex As OperationCanceledException
+            Exit Sub
+        End Try
         nextVersionsliste = Now.AddMilliseconds(intervallVersionsliste)
         ' Checked after the wait, so Stoppen takes effect before the next flush.
         If Not updating Then Exit Sub
