@@ -163,7 +163,10 @@ Namespace Anbauplan
                 SpeichernAbfragen = True
                 SchlagEinsortieren(SZW.AktuellNeuer, SZW.AktuellNeuer)
                 For Each s In SZW.EntfernteSlg
-                    SchlagEinsortieren(Nothing, s)
+                    ' The view holds clones, so the removed field's view copy is found by Id.
+                    Dim vSL = If(GesamtSchlagListe.FirstOrDefault(Function(x) x.Id = s.Id), s)
+                    GesamtSchlagListe.Remove(vSL)
+                    SchlagEinsortieren(Nothing, vSL)
                 Next
             End If
         End Sub
@@ -183,6 +186,7 @@ Namespace Anbauplan
                     vmKU.Schläge.Remove(vmSL)
                     vmKU.OnFlächeverändert()
                 End If
+                If Schlag Is Nothing Then Return
 
                 ' A field without a main crop gets a fixed default crop from master data so that
                 ' it can still be placed under a node.
@@ -214,6 +218,7 @@ Namespace Anbauplan
                         ' parcel is not in FlurstückListe.
                         For i = 0 To AlterSchlag.FlurstueckZuordnungen.Count - 1
                             Dim FSZuord = AlterSchlag.FlurstueckZuordnungen(i)
+                            If FSZuord.Flurstueck Is Nothing Then Continue For
                             Dim vmFS = (From FS In FlurstückListe Where FS.Flurstück.Id = FSZuord.Flurstueck.Id).First
                             vmFS.ZuordnungsListe.Remove(FSZuord)
                             vmFS.Refresh()
@@ -303,6 +308,8 @@ Namespace Anbauplan
                 GesamtSchlagListe.Remove(AlterSchlag)
                 If Not DirektEdit Then
                     SchlagEinsortieren(Schlagverwaltung.EditetSchlag, AlterSchlag)
+                Else
+                    GesamtSchlagListe.Add(Schlagverwaltung.EditetSchlag)
                 End If
                 OnPropertyChanged("SortenUmfang")
                 If DirektEdit Then
@@ -451,6 +458,7 @@ Namespace Anbauplan
                             Where S.Id = SM.Schlag.Id).First
                         VeränderteSchläge.Remove(vSL)
                         VeränderteSchläge.Add(SM.Schlag)
+                        GesamtSchlagListe.Remove(vSL)
                         SchlagEinsortieren(SM.Schlag, vSL)
                     End If
                 Next
@@ -532,14 +540,14 @@ Namespace Anbauplan
                             For Each SA In S.SatzListe
                                 If SA.Anzeigen Then
                                     hf -= SA.Flaeche
-                                    Result(SA.Kultur) = SA.Flaeche
+                                    FlaecheAddieren(Result, SA.Kultur, SA.Flaeche)
                                 End If
                             Next
                             If hf > 0 Then
-                                Result(S.Hauptkultur) += hf
+                                FlaecheAddieren(Result, S.Hauptkultur, hf)
                             End If
                         Else
-                            Result(S.Hauptkultur) += S.Flaeche
+                            FlaecheAddieren(Result, S.Hauptkultur, S.Flaeche)
                         End If
                     End If
                 Next
@@ -552,6 +560,11 @@ Namespace Anbauplan
                 Return erg
             End Get
         End Property
+        Private Shared Sub FlaecheAddieren(Result As Dictionary(Of GrundDaten.Kulturen.Kultur, Double), Kultur As GrundDaten.Kulturen.Kultur, Flaeche As Double)
+            Dim bisher As Double
+            Result.TryGetValue(Kultur, bisher)
+            Result(Kultur) = bisher + Flaeche
+        End Sub
         Private Sub KulturListe_PropertyChanged(id As Guid) Handles KulturListe.MapObjectChanged
             kulturenFiltern()
 
