@@ -340,7 +340,7 @@ Namespace Anbauplan
                 ' Where a Kontur1 point lies near several Kontur2 points, the candidate numbered
                 ' closest to the neighbouring match's RNummer is taken; on a tie the last one
                 ' wins. 100000 only has to exceed any gap between point numbers.
-                If PunktMatchtList.First.MehrAlsEinPunkt Then
+                If PunktMatchtList.Count > 1 AndAlso PunktMatchtList.First.MehrAlsEinPunkt Then
                     Dim MinAbstand = 100000
                     For Each Nr In PunktMatchtList.First.GefundenPunkte
                         Dim Abw = Math.Abs(Nr - PunktMatchtList(1).RNummer)
@@ -351,7 +351,7 @@ Namespace Anbauplan
                     Next
                 End If
 
-                If PunktMatchtList.Last.MehrAlsEinPunkt Then
+                If PunktMatchtList.Count > 1 AndAlso PunktMatchtList.Last.MehrAlsEinPunkt Then
                     Dim Nachbar = PunktMatchtList.Count - 2
                     Dim MinAbstand = 100000
                     For Each Nr In PunktMatchtList.Last.GefundenPunkte
@@ -435,7 +435,7 @@ Namespace Anbauplan
             For Grad As Integer = 0 To 359 Step 10
                 Dim Richtung As Double = toRad(Grad)
                 Dim NeueBreite = Math.Asin(Math.Sin(Breite) * Math.Cos(Winkel) + Math.Cos(Breite) * Math.Sin(Winkel) * Math.Cos(Richtung))
-                Dim NeueLaenge = Laenge + Math.Atan2(Math.Sin(Richtung) * Math.Sin(Winkel) * Math.Cos(Breite), Math.Cos(Winkel) - Math.Sin(Breite) * Math.Sin(NeueBreite)) / 1.6
+                Dim NeueLaenge = Laenge + Math.Atan2(Math.Sin(Richtung) * Math.Sin(Winkel) * Math.Cos(Breite), Math.Cos(Winkel) - Math.Sin(Breite) * Math.Sin(NeueBreite))
                 Umkreis.Add(New System.Drawing.PointF(CSng(toDeg(NeueLaenge)), CSng(toDeg(NeueBreite))))
             Next
 
