@@ -102,6 +102,7 @@ Public Class VMAnbauKultur
     ''' Every derived total and visibility flag is re-announced here because none of them is stored.
     ''' </summary>
     Private Sub SL_CollectionChanged(sender As Object, e As Specialized.NotifyCollectionChangedEventArgs) Handles SL.CollectionChanged
+        OnPropertyChanged("UmfangErst")
         OnPropertyChanged("UmfangZweit")
         OnPropertyChanged("UmfangGesamt")
         OnPropertyChanged("AnzahlZweit")
