@@ -137,7 +137,7 @@ Namespace AutoDoku
             Set(value As VmEinzelPunkt)
                 _AktuellerPunkt = value
                 OnPropertyChanged("AktuellerPunkt")
-                ZeichnePunkt(value.Daten, True)
+                If value IsNot Nothing Then ZeichnePunkt(value.Daten, True)
             End Set
         End Property
 
