@@ -108,6 +108,7 @@ Namespace AutoDoku
             End Get
             Set(ByVal value As String)
                 _ZeitPunkt = value
+                ItemCheck("ZeitPunkt")
                 If bZeit Then
                     Daten.Trennzeitpunkt = value
                 End If
