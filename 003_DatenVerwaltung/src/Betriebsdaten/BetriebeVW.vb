@@ -122,8 +122,8 @@ Namespace Betriebsdaten
             w.DataContext = VM
 
             If w.ShowDialog Then
-                ' Coordinates are looked up on every save; a failed lookup stores Nothing over any
-                ' earlier position.
+                ' Coordinates are looked up on every save; a failed lookup keeps any earlier
+                ' position, while an address without results stores Nothing.
                 VM.Daten.GeoPosition = GetStandort(VM.Daten)
                 VM.Daten.Speichern()
             End If
@@ -132,8 +132,8 @@ Namespace Betriebsdaten
             OnPropertyChanged("AllowNeuBetrieb")
         End Sub
         ''' <summary>
-        ''' Returns "lat, lng" of the first geocoding result, or Nothing when there is no result or
-        ''' any step throws.
+        ''' Returns "lat, lng" of the first geocoding result, Nothing when there is no result, or the
+        ''' farm's stored position when any step throws or the service answers with an error.
         ''' </summary>
         Private Function GetStandort(Betrieb As Datenmodel.GrundDaten.Betriebe.Betrieb) As String
             Dim Result As String
@@ -158,11 +158,13 @@ Namespace Betriebsdaten
                             Dim eLat = locationNode.Element("lat")
                             Dim eLng = locationNode.Element("lng")
                             Result = eLat.Value & ", " & eLng.Value
+                        ElseIf CStr(xDoc.Element("GeocodeResponse").Element("status")) <> "ZERO_RESULTS" Then
+                            Result = Betrieb.GeoPosition
                         End If
                     End Using
                 End Using
             Catch ex As Exception
-
+                Result = Betrieb.GeoPosition
             End Try
             Return Result
         End Function
