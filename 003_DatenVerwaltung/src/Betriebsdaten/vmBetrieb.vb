@@ -199,7 +199,7 @@ Namespace Betriebsdaten
 
     Public Property AktuelleNummer As BetriebsNummer
         ''' <summary>
-        ''' A new number gets its parent collection, the Betrieb from DModell.AktuellerBetrieb and a
+        ''' A new number gets its parent collection, the Betrieb being edited here and a
         ''' fresh Id. An existing number is edited through AktuelleNummer.Clone, and nothing is
         ''' stored unless the dialog returns True.
         ''' </summary>
@@ -207,7 +207,7 @@ Namespace Betriebsdaten
             Dim __VmBetriebsNummer As New VmBetriebsNummer
             If Neu Then
                 __VmBetriebsNummer.Daten = New BetriebsNummer(DModell.Grunddaten.BetriebsNummern)
-                __VmBetriebsNummer.Daten.Betrieb = DModell.AktuellerBetrieb
+                __VmBetriebsNummer.Daten.Betrieb = Daten
                 __VmBetriebsNummer.Daten.CreateNewId()
 
             Else
