@@ -152,6 +152,7 @@ Namespace Betriebsmittel
                 If Not Neu Then
                     ' An existing movement whose receiver is the current farm is always edited as
                     ' a receipt.
+                    If AktuelleBewegung Is Nothing OrElse AktuelleBewegung.BewegungsDaten Is Nothing Then Exit Sub
                     If AktuelleBewegung.BewegungsDaten.Aufnehmer Is AktuellerBetrieb Then IstZugang = True
                 End If
 
@@ -259,6 +260,7 @@ Namespace Betriebsmittel
                     End If
 
                 Else
+                    If AktuelleBewegung Is Nothing OrElse AktuelleBewegung.BewegungsDaten Is Nothing Then Exit Sub
                     fwpVM.Daten = AktuelleBewegung.BewegungsDaten.Clone(Nothing)
                     fwpVM.Mittel = AktuellesMittel
                     ' As in the manure branch, the direction of an existing movement comes from
@@ -617,7 +619,7 @@ Namespace Betriebsmittel
             If AktuellesMittelStartWert Is Nothing Then
                 AktuellesMittelStartWert = New BetriebsmittelJahresStartMenge(DModell.Betriebsmittel.JahresStartMengen)
 
-                AktuellesMittelStartWert.Betrieb = _AktuellerBetrieb
+                AktuellesMittelStartWert.Betrieb = AktBetrieb()
                 AktuellesMittelStartWert.Mittel = _AktuellesMittel
                 AktuellesMittelStartWert.Jahr = _AktuellesJahr
             End If
@@ -843,6 +845,7 @@ Namespace Betriebsmittel
 
             Dim jahrsMengen As IEnumerable(Of BetriebsmittelJahresStartMenge) = DModell.Betriebsmittel.JahresStartMengen.StartMengen.Values.Where(
                 Function(SM As BetriebsmittelJahresStartMenge) As Boolean
+                    If SM.Mittel Is Nothing Then Return False
                     If SM.Mittel.Id <> BM.Id Then Return False
                     If SM.Betrieb IsNot AktBetrieb() Then Return False
                     Return SM.Jahr = AktuellesJahr + 1
