@@ -134,8 +134,8 @@ Public Class VMZuAbgang
             End If
         End Get
         Set(value As Date?)
-            ' Assigning Nothing throws, because Value is read from an empty Nullable.
-            Daten.Datum = value.Value
+            ' Assigning Nothing stores the default Date (year 1), which reads back as empty.
+            Daten.Datum = value.GetValueOrDefault()
         End Set
     End Property
 
