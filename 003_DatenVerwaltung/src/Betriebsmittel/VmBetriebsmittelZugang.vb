@@ -40,7 +40,7 @@ Public Class VmBetriebsmittelZugang : Inherits ViewModellMaster : Implements IDa
             If MittelView.Count = 0 Then
                 AktuellesMittel = Nothing
             Else
-                AktuellesMittel = MittelView(0)
+                AktuellesMittel = DirectCast(MittelView.GetItemAt(0), Datenmodel.Betriebsmittel.BetriebsmittelElementMaster)
             End If
             OnPropertyChanged("MittelView")
         End Set
