@@ -136,8 +136,8 @@ Public Class VmWDZuAbgang
     Public ReadOnly Property ButtonMode As Visibility
         Get
 
-            ' Hidden keeps the button's layout space, while Collapsed removes it.
-            If Editable Then Return Visibility.Hidden Else Return Visibility.Collapsed
+            ' Only editable rows show the button; Collapsed also removes its layout space.
+            If Editable Then Return Visibility.Visible Else Return Visibility.Collapsed
         End Get
     End Property
 
