@@ -151,8 +151,8 @@ Public Class WDBerechnen
                     _WDünger.P += (Dung.P * Bestand.Anzahl * Stallanteil)
                     _WDünger.K += (Dung.K * Bestand.Anzahl * Stallanteil)
                     _WDünger.Mg += (Dung.Mg * Bestand.Anzahl * Stallanteil)
-                    _WDünger.LagerVerlust += Dung.GülleLagerVerlust * Bestand.Anzahl * Dung.Menge_Fest_wenig * Stallanteil
-                    _WDünger.AusVerlust += Dung.GülleAusVerlust * Bestand.Anzahl * Dung.Menge_Fest_wenig * Stallanteil
+                    _WDünger.LagerVerlust += Dung.MistLagerVerlust * Bestand.Anzahl * Dung.Menge_Fest_wenig * Stallanteil
+                    _WDünger.AusVerlust += Dung.MistAusVerlust * Bestand.Anzahl * Dung.Menge_Fest_wenig * Stallanteil
                     _WDünger.NwirkGrün += Dung.NwirkGülleGrün * Bestand.Anzahl * Dung.Menge_Fest_wenig * Stallanteil
                     _WDünger.NwirkAcker += Dung.NwirkGülleAcker * Bestand.Anzahl * Dung.Menge_Fest_wenig * Stallanteil
 
