@@ -220,6 +220,7 @@ Namespace Betriebsmittel
             End Get
             Set(value As Double)
                 Daten.NGehalt = value
+                WirksamkeitBerechnen()
             End Set
         End Property
         ''' <summary>
