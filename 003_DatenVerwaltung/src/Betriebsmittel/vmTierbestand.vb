@@ -162,7 +162,7 @@ Public Class vmTierbestand
     End Sub
 
     Public Sub OnWDRechnen()
-        ' Every error is swallowed without a message; records saved before the failure stay saved.
+        ' Errors are reported with a message; records saved before the failure stay saved.
         Try
 
             Dim Rechner As New WDBerechnen
@@ -209,9 +209,7 @@ Public Class vmTierbestand
                     WD.TS = -100
                     Bez = "Dunganfall Weide (" & AktuellesJahr & ")"
                 Else
-                    ' Matches only records whose type Id is 1 or 5; the first clause already
-                    ' covers Id 1, so the OrElse adds nothing.
-                    Menge = AlleMengen.FirstOrDefault(Function(w) Not (DirectCast(w.Mittel, WirtschaftsDuenger).WirtschaftsduengerTyp.Id <> 1 AndAlso DirectCast(w.Mittel, WirtschaftsDuenger).WirtschaftsduengerTyp.Id <> 5) OrElse DirectCast(w.Mittel, WirtschaftsDuenger).WirtschaftsduengerTyp.Id = 1)
+                    ' The record is looked up by the type Id determined below.
                     If WD.EnthältGülle And WD.EnthältJauche = False Then
                         Bez = "Eigene Gülle (" & AktuellesJahr & ")"
                         WDArt = 1
@@ -223,6 +221,7 @@ Public Class vmTierbestand
                         Bez = "Eigene Gülle/Jauche (" & AktuellesJahr & ")"
                         WDArt = 6
                     End If
+                    Menge = AlleMengen.FirstOrDefault(Function(w) DirectCast(w.Mittel, WirtschaftsDuenger).WirtschaftsduengerTyp.Id = WDArt)
                 End If
 
                 If Menge Is Nothing Then
@@ -327,7 +326,7 @@ Public Class vmTierbestand
             Next
             OnPropertyChanged("HatAnfallListe")
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "ProFlura")
         End Try
     End Sub
 
