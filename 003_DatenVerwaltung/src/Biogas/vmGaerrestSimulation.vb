@@ -193,7 +193,7 @@ Public Class vmGaerrestsimulation
 
         If Prüfen.Rückfrage() Then
             If DModell.Betriebsmittel.JahresStartMengen.StartMengen.ContainsKey(AktuelleBewegung.Id.Value) = True Then
-                AktuelleBewegung.geloescht = False
+                AktuelleBewegung.geloescht = True
                 ChangeLog.Remove(ChangeLog.FirstOrDefault(Function(B) B.Id = AktuelleBewegung.Id))
                 ChangeLog.Add(AktuelleBewegung)
                 LokaleBewegungsListe.Remove(AktuelleBewegung)
@@ -249,7 +249,7 @@ Public Class vmGaerrestsimulation
             MgGehalt += Mat.MgGehalt * B.Menge * Faktor
             ' This sum is divided by total N later, giving the N-weighted average of NTier over
             ' all deliveries.
-            NTier += Mat.NGehalt * Mat.NTier * B.Menge
+            NTier += Mat.NGehalt * Mat.NTier * B.Menge * Faktor
 
             Menge += B.Menge
             ' Each delivery yields Menge times BiogasGaerrest of digestate, e.g. 100 at 0.9 gives
