@@ -19,9 +19,13 @@ Public Class vmMaterialWahl : Inherits ViewModellMaster
         End Get
         Set(value As Datenmodel.Betriebsmittel.WirtschaftsDuenger)
             EditedBewegung.Mittel = value
-            ' value must not be Nothing, because its TS is read. The material's TS is copied to
+            ' value may be Nothing when the selection is cleared. The material's TS is copied to
             ' OrginalTS so the binding can show it next to the edited TS.
-            OrginalTS = value.TS
+            If value IsNot Nothing Then
+                OrginalTS = value.TS
+            Else
+                OrginalTS = Nothing
+            End If
             OnPropertyChanged("AktuellesMaterial")
             OnPropertyChanged("OrginalTS")
         End Set
