@@ -24,9 +24,9 @@ Public Class VmProbenViewer
 
    
     Private Sub Einrichten()
-        ' Min and Max throw InvalidOperationException if the current farm has no fields.
-        Dim MinJahr As Integer = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Betrieb Is DModell.AktuellerBetrieb).Min(Function(S) S.Erntejahr)
-        Dim MaxJahr As Integer = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Betrieb Is DModell.AktuellerBetrieb).Max(Function(S) S.Erntejahr)
+        ' If the current farm has no fields, only the current year is listed.
+        Dim MinJahr As Integer = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Betrieb Is DModell.AktuellerBetrieb).Select(Function(S) S.Erntejahr).DefaultIfEmpty(DModell.AktuellesJahr).Min()
+        Dim MaxJahr As Integer = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Betrieb Is DModell.AktuellerBetrieb).Select(Function(S) S.Erntejahr).DefaultIfEmpty(DModell.AktuellesJahr).Max()
         ' Every year in the range is listed, even years without fields. For example, fields in
         ' 2019 and 2022 give 2019, 2020, 2021 and 2022.
         For Jahr As Integer = MinJahr To MaxJahr
