@@ -37,7 +37,7 @@ Public Class vmBodenuntersuchung
                 Case BodenprobenModus.Alter
                 Case BodenprobenModus.Gehaltsklassen
             End Select
-            ucBoden.panDetail.Children.Add(UC)
+            If UC IsNot Nothing Then ucBoden.panDetail.Children.Add(UC)
         End Set
     End Property
 
