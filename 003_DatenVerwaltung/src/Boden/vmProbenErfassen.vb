@@ -106,6 +106,7 @@ Public Class vmProbenErfassen
             ' until one is saved.
             vm.Datum = LastEditedDate
         Else
+            If AktuelleProbe Is Nothing Then Exit Sub
             ' The edit runs on a clone, so cancelling leaves the listed sample unchanged.
             vm.Daten = AktuelleProbe.Clone(Nothing)
         End If
