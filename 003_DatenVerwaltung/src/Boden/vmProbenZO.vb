@@ -29,6 +29,9 @@ Public Class vmProbenZO
         End Get
         Set(value As ObjectModel.ObservableCollection(Of vmZuodrnung))
             _Zuordnungen = value
+            ZuordnungsView = New ListCollectionView(_Zuordnungen)
+            FiltereProben()
+            OnPropertyChanged("ZuordnungsView")
         End Set
     End Property
 
