@@ -693,7 +693,7 @@ Namespace Duengebedarf
 
             If Satz IsNot Nothing Then
                 NRequest.Schlaggroesse = Satz.Flaeche
-                NRequest.Schlagname &= " - " & CType(Satz, SchlagSatzMaster).Name
+                NRequest.Schlagname = CType(Schlag, SchlagSatzMaster).Name & " - " & CType(Satz, SchlagSatzMaster).Name
                 NRequest.AbdeckungFolieVlies = Satz.IstVerfrueht
                 BErg.Satz = Satz
             End If
@@ -808,7 +808,7 @@ Namespace Duengebedarf
             'Sicherheitsabfrage damit es kein Crash geben kann
 
             If PKRequest IsNot Nothing Then
-                Select Case DirectCast(PKRequest, PortalClient.DüngeportalV3.AbstractRequest).KulturCode
+                Select Case True
                     Case If(Schlag.Hauptkultur.Kulturgruppe.PSCode = "PHSVV", True, False), If(Schlag.Hauptkultur.Kulturgruppe.PSCode = "RHERH", True, False), If(Schlag.Hauptkultur.Kulturgruppe.PSCode = "ASPOF", True, False)
                         BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.Hinweis, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler, .Info = "GNS-Berechnung für diese Kultur nicht möglich!"})
                     Case Else
@@ -831,9 +831,11 @@ Namespace Duengebedarf
                                 BErg.OnNeuBewerten()
                             End If
                         Catch exx As PortalClient.DüngeportalV3.SwaggerException(Of PortalClient.DüngeportalV3.GnsBerechnungWsResponse)
-                            For Each E In exx.Result.ErrorDetails
-                                AddError(E, BErg)
-                            Next
+                            If exx.Result?.ErrorDetails IsNot Nothing Then
+                                For Each E In exx.Result.ErrorDetails
+                                    AddError(E, BErg)
+                                Next
+                            End If
                             BErg.OnNeuBewerten()
                         Catch ex As PortalClient.DüngeportalV3.SwaggerException
                             Try
@@ -866,6 +868,8 @@ Namespace Duengebedarf
                                 End If
                             End Try
                         Catch ex As Exception
+                            BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.SystemFehler, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler, .Info = ex.Message})
+                            BErg.OnNeuBewerten()
 
                         End Try
                 End Select
