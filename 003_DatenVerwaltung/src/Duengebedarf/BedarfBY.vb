@@ -142,7 +142,7 @@ Namespace Duengebedarf
                 Me.WDüKat.Add("gja2", "Milchviehgülle (Acker, 7,5 % TM)")
                 Me.WDüKat.Add("gmg1", "Milchviehgülle (Grünland, 6 % TM)")
                 Me.WDüKat.Add("gmg2", "Milchviehgülle (Grünland, 7,5 % TM)")
-                Me.WDüKat.Add("ga1", "Milchviehgülle (Acker, 6 % TM)")
+                Me.WDüKat.Add("gma1", "Milchviehgülle (Acker, 6 % TM)")
                 Me.WDüKat.Add("gma2", "Milchviehgülle (Acker, 7,5 % TM)")
                 Me.WDüKat.Add("gbu1", "Mastbullengülle (7,5 % TM)")
                 Me.WDüKat.Add("gbu2", "Mastbullengülle (7,5 % TM)")
@@ -270,7 +270,7 @@ Namespace Duengebedarf
                 iZ = 15
 
                 For Each MD In MDilisten
-                    OnFortschritt("Mineraldünger anlegen", iZ - 32, MDilisten.Count)
+                    OnFortschritt("Mineraldünger anlegen", iZ - 14, MDilisten.Count)
                     wsV.Range("AH" & iZ).Value = "eigener Mineraldünger"
                     wsV.Range("AI" & iZ).Value = MD.Name
                     wsV.Range("AJ" & iZ).Value = MD.NGehalt
@@ -670,7 +670,12 @@ Namespace Duengebedarf
 
                 For Each Det In SB.Sammelbuchung.Details
                     Dim WdD = TryCast(Det, WdDetail)
-                    If WdD IsNot Nothing Then
+                    If WdD IsNot Nothing AndAlso Me.WDünger.ContainsKey(CType(WdD.Mittel, WirtschaftsDuenger)) Then
+                        For Each Zu In SB.Sammelbuchung.Zuordnungen
+                            If Zu.ZuZwischenfrucht Then WDVorhanden = True
+                        Next
+                        If WDVorhanden Then Exit For
+
                         For Each Zu In SB.Sammelbuchung.Zuordnungen
                             ' Once a catch-crop assignment is met, the booking gets no header
                             ' cells and the column is not advanced.
@@ -688,8 +693,7 @@ Namespace Duengebedarf
 
                         WWS.Range(strC & "6").Value = SB.Sammelbuchung.FirstDate
 
-                        ' The indexer throws KeyNotFoundException for a fertilizer outside the ten
-                        ' numbered in Rechnen.
+                        ' Only fertilizers among the ten numbered in Rechnen reach this point.
                         WWS.Range(strC & "8").Value = "*" & Me.WDünger(CType(WdD.Mittel, WirtschaftsDuenger)) & " " & WdD.Mittel.Name
 
                         If SB.Sammelbuchung.FirstDate.Year < DModell.AktuellesJahr Then
