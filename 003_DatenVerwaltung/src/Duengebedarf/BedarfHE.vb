@@ -445,7 +445,7 @@ Namespace Duengebedarf
                             If BU Is Nothing Then
                                 Erg.Details.Add(New BerechnungErgebnis.Detailwert(Erg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.Hinweis, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Bodenuntersuchung, .Info = "Kein Bodenuntersuchung vorhanden!", .Hinweis = "Es wurde Versorgungsstufe C angenommen"})
                             Else
-                                xSheet.Range("P" & Zeile) = BU.Datum
+                                xSheet.Range("P" & Zeile + 2) = BU.Datum
                                 xSheet.Range("R" & Zeile + 2) = BU.PGehalt
                                 xSheet.Range("T" & Zeile + 2) = BU.KGehalt
                             End If
@@ -493,7 +493,7 @@ Namespace Duengebedarf
             ' The file is semicolon-separated. Column 0 is the group, 1 the name, 2 the main ID, 3
             ' to 9 further IDs, and 10 the preceding-crop text. Rows whose column 2 is not
             ' numeric, such as a header, are skipped.
-            Dim sr As New StreamReader(Path.Combine({PFad}), System.Text.Encoding.UTF7)
+            Using sr As New StreamReader(Path.Combine({PFad}), System.Text.Encoding.UTF7)
             Dim inhalt As String
             Do
                 Zeile += 1
@@ -502,7 +502,7 @@ Namespace Duengebedarf
                     'read the values
                     Dim vals As String() = inhalt.Split(";")
                     'Create Objects
-                    If IsNumeric(vals(2)) Then
+                    If vals.Length > 2 AndAlso IsNumeric(vals(2)) Then
                         ' If the main ID already exists, or the row has fewer than eleven fields,
                         ' the exception is swallowed. The row is dropped from that point on, so
                         ' later alias IDs of the row are lost too.
@@ -522,6 +522,7 @@ Namespace Duengebedarf
                     End If
                 End If
             Loop Until IsNothing(inhalt)
+            End Using
         End Sub
 
         ''' <summary>
