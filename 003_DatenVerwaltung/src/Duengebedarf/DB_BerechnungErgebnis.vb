@@ -61,6 +61,10 @@ Public Class BerechnungErgebnis
             ' Reassigning the filter makes the view re-evaluate, which hides the detail just
             ' marked Erledigt.
             Filtern()
+        Else
+            Dim Det = Details.FirstOrDefault(Function(D) D.Kategorie = Detailwert.Kategorien.Nmin)
+            If Det IsNot Nothing Then Det.Erledigt = False
+            Filtern()
         End If
     End Sub
     Private DetFilter As New DetailFilter
