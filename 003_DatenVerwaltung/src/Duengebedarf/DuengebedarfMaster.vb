@@ -107,11 +107,13 @@ Public MustInherit Class DuengebedarfMaster
                     If IO.File.Exists(IO.Path.Combine(DungePfad(DModell.IstMandantenVersion, DModell.BetriebsId), Neu.PdfN)) Then
                         IO.File.Delete(IO.Path.Combine(DungePfad(DModell.IstMandantenVersion, DModell.BetriebsId), Neu.PdfN))
                     End If
+                    Neu.PdfN = Nothing
                 End If
                 If Not String.IsNullOrWhiteSpace(Neu.PdfPK) Then
                     If IO.File.Exists(IO.Path.Combine(DungePfad(DModell.IstMandantenVersion, DModell.BetriebsId), Neu.PdfPK)) Then
                         IO.File.Delete(IO.Path.Combine(DungePfad(DModell.IstMandantenVersion, DModell.BetriebsId), Neu.PdfPK))
                     End If
+                    Neu.PdfPK = Nothing
                 End If
             Else
                 Neu = New DungBedarfswerte.DuengeBedarf(DModell.Grunddaten.DuengeBedarfsWerte)
@@ -163,13 +165,14 @@ Public MustInherit Class DuengebedarfMaster
     Public Overridable Sub SammelRechnung(Liste As List(Of Schlag))
         ' Runs on a worker task, so the return value is dropped and results arrive only through
         ' the Fertig event, raised on that task.
-        Task.Run(Function() _SammelRechnung(Liste))
+        Task.Run(Function() _SammelRechnung(Liste)).ContinueWith(Sub(t) FehlerWindow(t.Exception.GetBaseException(), "DatenVerwaltung -> DuengebedarfMaster -> SammelRechnung", 100, False, Nothing), TaskContinuationOptions.OnlyOnFaulted)
     End Sub
     Friend Function _SammelRechnung(Liste As List(Of Schlag)) As Ergebnis
         ' Sorts the caller's list in place, by name.
         Liste.Sort(Function(a, b) a.Name.CompareTo(b.Name))
         Dim SLAnz As Integer = Liste.Count
         Dim mmm As Integer = 0
+        Try
         For Each aSchlag In Liste
             ' Counted before the skips, so progress keeps each field's position even when skipped
             ' fields raise no progress.
@@ -194,12 +197,14 @@ Public MustInherit Class DuengebedarfMaster
             End If
         Next
         Postrechnen()
+        Finally
         ' An empty message with 0 of 0 marks the end of progress.
         OnFortschritt(Nothing, 0, 0)
         ' When DBEAbbruch is set, no Fertig event is raised.
         If Not DBEAbbruch Then
             RaiseEvent Fertig(Me, Ergebnis)
         End If
+        End Try
         Return Ergebnis
     End Function
     Public Overridable Sub Postrechnen()
