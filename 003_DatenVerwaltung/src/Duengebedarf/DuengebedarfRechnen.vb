@@ -61,6 +61,7 @@ Public Class DuengebedarfRechnen : Inherits ViewModellMaster
         End If
 
         If ModellErmitteln() Then
+            BedarfRechner = Nothing
             Select Case AktuellesModell.Id
                 Case 108
                     BedarfRechner = New BedarfBW()
@@ -73,6 +74,7 @@ Public Class DuengebedarfRechnen : Inherits ViewModellMaster
                 Case 8
 
             End Select
+            If BedarfRechner Is Nothing Then Return Nothing
             ' Set before the calculation runs, so the calculator knows whether to store its
             ' results.
             BedarfRechner.SchreibeErgensisse = ErgebnissSpeichern
@@ -201,6 +203,7 @@ Public Class DuengebedarfRechnen : Inherits ViewModellMaster
             Dim liste As New List(Of Schlaege.Schlag)
             ' Takes every field the view currently shows, regardless of Gewaehlt.
             If _AktuellerUmfang = AuswahlModus.AlleErstkulturen Then
+                SchlagView.Filter = New Predicate(Of Object)(AddressOf SchlagFilter.Filter)
                 Dim S As vmSchlagWahl
                 For Each S In SchlagView
                     liste.Add(S.Schlag)
@@ -258,6 +261,7 @@ Public Class DuengebedarfRechnen : Inherits ViewModellMaster
             ZeigeSchlagwahl = _AktuellerUmfang
             OnPropertyChanged("ZeigeSchlagwahl")
             KulturenListe.Clear()
+            AuswahlPrüfen()
             ' Untyped, so item.Hauptkultur is resolved at run time. It stays Nothing in
             ' AlleErstkulturen mode, which leaves KulturenListe empty.
             Dim Gruppierung
@@ -316,6 +320,7 @@ Public Class DuengebedarfRechnen : Inherits ViewModellMaster
     Public Sub SammelRechnung(Liste As List(Of Schlaege.Schlag))
         ' Batch mode skips the model dialog once a model with Id > 0 is current.
         If ModellErmitteln(True) Then
+            BedarfRechner = Nothing
             Select Case AktuellesModell.Id
                 Case 108
                     BedarfRechner = New BedarfBW()
@@ -329,6 +334,7 @@ Public Class DuengebedarfRechnen : Inherits ViewModellMaster
 
 
             End Select
+            If BedarfRechner Is Nothing Then Exit Sub
             BedarfRechner.SammelRechnung(Liste)
         End If
     End Sub
