@@ -111,9 +111,9 @@ Namespace Duengebedarf.ENNI
         ''' </summary>
         Private Function ModellErstellen(Schlaege As List(Of Schlaege.Schlag), Optional Kulturwechsel As Boolean = False) As List(Of EnniDBE2023.schlag)
             If Not Kulturwechsel Then
-                ' KulturListe is never cleared, and Dictionary.Add rejects keys it already holds.
-                ' The table may therefore be read only once per instance, which is why the
-                ' recursive change pass skips this call.
+                ' KulturListe is cleared before each read, because Dictionary.Add rejects keys it
+                ' already holds. The recursive change pass reuses the table and skips this call.
+                KulturListe.Clear()
                 ListenLesen()
             End If
 
@@ -188,10 +188,11 @@ Namespace Duengebedarf.ENNI
 
                 If sS.DuenegeVerbot > 0 OrElse sS.GuelleVerbot > 0 Then
                     KwGefunden = True
-                    ' Example: Flaeche 2, FlaecheAr 200 and bans of 20 + 30 give 170 / 2 * 150 =
-                    ' 12750, rounded to 6 decimals. A Flaeche of 0 makes the Double division
-                    ' Infinity, and CDec then throws OverflowException. In the change pass this
-                    ' value replaces the 0 set above.
+                    ' All areas are in ha (FlaecheAr is the area cut down to whole ar). Example:
+                    ' Flaeche 2 and bans of 0.2 + 0.3 give 170 / 2 * 1.5 = 127.5, rounded to 6
+                    ' decimals. A Flaeche of 0 makes the Double division Infinity, and CDec then
+                    ' throws OverflowException. In the change pass this value replaces the 0 set
+                    ' above.
                     XSchlag.nrestriktionkgproha = Math.Round(CDec(170.0 / sS.Flaeche * (sS.FlaecheAr - (sS.DuenegeVerbot + sS.GuelleVerbot))), 6)
                     XSchlag.nrestriktionkgprohaSpecified = True
                 End If
@@ -417,10 +418,9 @@ Namespace Duengebedarf.ENNI
 
             xEnni.duengebedarf.betriebsdaten = xBetriebsDaten
             If Not Kulturwechsel AndAlso KulturWechselListe.Count > 0 Then
-                ModellErstellen(KulturWechselListe, True)
                 ' The field list returned by the change pass is appended here, so fields with a
                 ' crop-area change end up in the same schlaege array as the rest.
-                XSchlaege.AddRange(ModellErstellen(KulturWechselListe, True))
+                XSchlaege.AddRange(ModellErstellen(KulturWechselListe.ToList, True))
             End If
             If Kulturwechsel Then
                 Return XSchlaege
@@ -438,6 +438,7 @@ Namespace Duengebedarf.ENNI
 
                 Dim diaSave As New System.Windows.Forms.SaveFileDialog
                 diaSave.Filter = "Enni-XML|*.xml"
+                diaSave.RestoreDirectory = True
                 diaSave.FileName = $"EnniExport{DModell.AktuellesJahr}.xml"
                 If diaSave.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                     Dim xmla As New XmlSerializer(GetType(EnniDBE2023.enni))
@@ -486,7 +487,7 @@ Namespace Duengebedarf.ENNI
 
             ' Vegetable uses, and the crop code 399, are built by the vegetable path instead.
             If PSchlag.Hauptkultur.AltId = 399 OrElse (HKult IsNot Nothing AndAlso HKult.IstGemüse) Then
-                If PSchlag.Erntejahr > DModell.AktuellesJahr AndAlso Not HKult.HerbstBedarf Then Return ABack
+                If PSchlag.Erntejahr > DModell.AktuellesJahr AndAlso (HKult Is Nothing OrElse Not HKult.HerbstBedarf) Then Return ABack
                 Return GemüseAnbauErstellen(PSchlag)
             End If
 
@@ -772,9 +773,6 @@ Namespace Duengebedarf.ENNI
                          .Fläche = Satz.Flaeche,
                          .NDSKultur = NDSKult
                      }
-                GemNutzListe.Add(Gem)
-
-
                 If Satz?.Vorkultur Is Nothing Then
                     Anbau.kulturfolge = Folgenr
                     Gem.KulturFolgeNr = Folgenr
@@ -826,6 +824,7 @@ Namespace Duengebedarf.ENNI
 
                 End If
 
+                GemNutzListe.Add(Gem)
                 Anbau.kulturfolgeSpecified = True
                 Anbau.fruchtartbezeichnung = NDSKult.Name
                 Anbau.fruchtart = NDSKult.FruchtID
@@ -1150,6 +1149,10 @@ Namespace Duengebedarf.ENNI
                     Else
                         Vorkult = KulturListe(VSchlag.Hauptkultur.AltId)
                     End If
+                    If Vorkult Is Nothing Then
+                        If Not UnbekannteKulturen.Contains(VSchlag.Hauptkultur) Then UnbekannteKulturen.Add(VSchlag.Hauptkultur)
+                        Return Anbau
+                    End If
 
                     If HKult IsNot Nothing AndAlso HKult.IstGemüse Then
                         If Vorkult.FruchtKlasse = "Nebenfrucht" Then
@@ -1329,6 +1332,7 @@ Namespace Duengebedarf.ENNI
             If VSchlag IsNot Nothing Then
                 If VSchlag.Hauptkultur.AltId = 399 Then
                     VKult = VKGemüseKulturen(VSchlag)
+                    If VKult Is Nothing Then VKult = KulturListe(93)
                 ElseIf KulturListe.ContainsKey(VSchlag.Hauptkultur.AltId) Then
                     VKult = KulturListe(VSchlag.Hauptkultur.AltId)
                 Else
@@ -1480,8 +1484,8 @@ Namespace Duengebedarf.ENNI
         End Function
 
         ''' <summary>
-        ''' Example: Nothing or 0 gives without legumes, 30.5 gives up to 30 %, 74 gives 31-75 %, 75
-        ''' gives above 75 %.
+        ''' Example: Nothing or 0 gives without legumes, 30.5 gives up to 30 %, 75 gives 31-75 %,
+        ''' 75.5 gives above 75 %.
         ''' </summary>
         Public Function GetZF(ZF As Datenmodel.Betriebsmittel.Zwischenfrucht) As ZfNDS
             Dim ZfDaten As New ZfNDS
@@ -1491,7 +1495,7 @@ Namespace Duengebedarf.ENNI
             ElseIf ZF.Leguminosenanteil < 31 Then
                 ZfDaten.Name = "ZF Gründüngung bis 30% Leguminosen"
                 ZfDaten.FruchtID = "ZFrucht032"
-            ElseIf ZF.Leguminosenanteil < 75 Then
+            ElseIf ZF.Leguminosenanteil <= 75 Then
                 ZfDaten.Name = "ZF Gründüngung 31-75%"
                 ZfDaten.FruchtID = "ZFrucht033"
             Else
