@@ -136,6 +136,7 @@ Namespace Duengebedarf.EndoSH
         Private Function ModellErstellen(Schlaege As List(Of GrundDaten.Schlaege.Schlag), Optional Kulturwechsel As Boolean = False) As List(Of schlag)
 
             If Kulturwechsel = False Then
+                KulturWechselListe.Clear()
                 ListenLesen()
             End If
 
@@ -221,9 +222,9 @@ Namespace Duengebedarf.EndoSH
 
                 If Schlag.DuenegeVerbot > 0 OrElse Schlag.GuelleVerbot > 0 Then
                     IstDuengeverbot = True
-                    ' Example: Flaeche 2, FlaecheAr 200 and bans adding up to 50 give 170 / 2 *
-                    ' 150 = 12750. If Flaeche is 0, the Double result is infinite and CDec throws
-                    ' OverflowException.
+                    ' All areas are in ha (FlaecheAr is the area cut down to whole ar). Example:
+                    ' Flaeche 2 and bans adding up to 0.5 give 170 / 2 * 1.5 = 127.5. If Flaeche
+                    ' is 0, the Double result is infinite and CDec throws OverflowException.
                     einSchlag.nrestriktionkgproha = Math.Round(CDec(170 / Schlag.Flaeche * (Schlag.FlaecheAr - (Schlag.DuenegeVerbot + Schlag.GuelleVerbot))), 6)
                     einSchlag.nrestriktionkgprohaSpecified = True
 
@@ -440,7 +441,7 @@ Namespace Duengebedarf.EndoSH
                 End If
                 einSchlag.anbauten = AnbauListe.ToArray
             Next
-            Dim BtEb As New betriebsdaten
+            Dim BtEb As betriebsdaten = If(Kulturwechsel, XEndo.duengebedarf.betriebsdaten, New betriebsdaten)
 
             If IstKompost Then
                 BtEb.kompostausgebracht = True
@@ -480,6 +481,7 @@ Namespace Duengebedarf.EndoSH
                 If AbbruchKriteriumGefunden = False Then
                     Dim SaveDialog As New SaveFileDialog
                     SaveDialog.Filter = "EndoSH-XML|*.xml"
+                    SaveDialog.RestoreDirectory = True
                     SaveDialog.FileName = $"EndoSHExport{DModell.AktuellesJahr}.xml"
                     If SaveDialog.ShowDialog() = DialogResult.OK Then
                         Dim XmlSerial As New XmlSerializer(GetType(endo))
@@ -1144,6 +1146,7 @@ Namespace Duengebedarf.EndoSH
 
             Dim Dungliste As New List(Of duenger)
             Dim unvolleriste As New List(Of WirtschaftsDuenger)
+            AbbruchKriteriumGefunden = False
 
 
             For Each DD In WDungliste
@@ -1270,6 +1273,7 @@ Namespace Duengebedarf.EndoSH
         ''' </summary>
         Private Sub ListenLesen()
             Dim ZeilenNr As Integer = 0
+            KulturListe.Clear()
 
             Dim NDSTxt As String = IO.Path.Combine(System.Environment.CurrentDirectory, "Duengebedarf", DateiPfad)
 
@@ -1317,8 +1321,7 @@ Namespace Duengebedarf.EndoSH
                             End If
 
                             ' Dictionary.Add throws ArgumentException when a key repeats, whether
-                            ' within a row, across rows or on a second read into the same
-                            ' KulturListe.
+                            ' within a row or across rows.
                             KulturListe.Add(CInt(ZeileWerte(43)), KulturNDS)
 
                             If IsNumeric(ZeileWerte(36)) Then
