@@ -234,9 +234,9 @@ Public Class vmBedarfSchlagHand
                         OnPropertyChanged("NBedarf")
                         OnPropertyChanged("PBedarf")
                     Else
+                        bDatum = False
                         If NBedarf.HasValue Or PBedarf.HasValue Then
                             Msg = "Datum wählen"
-                            bDatum = False
                         End If
                     End If
 
@@ -246,9 +246,9 @@ Public Class vmBedarfSchlagHand
                         If Not bDatum Then OnPropertyChanged("Datum")
                         If Not bPBed Then OnPropertyChanged("PBedarf")
                     Else
+                        bNBed = False
                         If Datum.HasValue And Not bPBed Then
                             Msg = "Wert erforderlich"
-                            bNBed = False
                         End If
                     End If
 
@@ -258,9 +258,9 @@ Public Class vmBedarfSchlagHand
                         If Not bDatum Then OnPropertyChanged("Datum")
                         If Not bNBed Then OnPropertyChanged("NBedarf")
                     Else
+                        bPBed = False
                         If Datum.HasValue And Not bNBed Then
                             Msg = "Wert erforderlich"
-                            bPBed = False
                         End If
                     End If
             End Select
