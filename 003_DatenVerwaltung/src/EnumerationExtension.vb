@@ -31,7 +31,7 @@ Public Class EnumerationExtension
 
             If actualType.IsEnum = False Then Throw New ArgumentException("Type must be an Enum.")
 
-            _enumType = value
+            _enumType = actualType
 
         End Set
     End Property
