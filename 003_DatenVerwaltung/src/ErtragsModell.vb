@@ -93,6 +93,7 @@ Public Class ErtragsModell
         ' jetzt alle Saetze einlesen
         Dim Listesa = DModell.Grunddaten.SatzDaten.SatzListe.Values
         Dim SatzGruppe = From Satz In Listesa Where Satz.Schlag IsNot Nothing AndAlso Satz.Schlag.Erntejahr = DModell.AktuellesJahr _
+                                                       AndAlso Satz.Schlag.Betrieb Is DModell.AktuellerBetrieb _
                                                        And Satz.Anzeigen _
                                                        Group By Kultur = Satz.Kultur Into Ku = Group, Flaeche = Sum(Satz.Flaeche), Anzahl = Count()
 
