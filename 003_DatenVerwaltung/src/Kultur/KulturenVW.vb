@@ -62,8 +62,8 @@ Public Class KulturenVW
         Else
             EditKultur.Daten = New Datenmodel.GrundDaten.Kulturen.Kultur(DModell.Grunddaten.Kulturen)
             EditKultur.Kategorie = DModell.Stammdaten.KulturKategorie.GetElement("A")
-            EditKultur.Daten.PreisEH = DModell.Stammdaten.DosierEH.getEinheit(24)
-            EditKultur.Daten.DosierEH = DModell.Stammdaten.PreisEH.getEinheit(24)
+            EditKultur.Daten.PreisEH = DModell.Stammdaten.PreisEH.getEinheit(24)
+            EditKultur.Daten.DosierEH = DModell.Stammdaten.DosierEH.getEinheit(24)
         End If
         If DModell.AktuellerBetrieb.IstValnoniaKunde Then
             EditKultur.VMValnoniaKultur.Inital(EditKultur.Daten.ValnoniaKultur)
@@ -189,7 +189,7 @@ Public Class KulturenVW
     ''' Answering No discards them at the next crop switch or when the window closes.
     ''' </summary>
     Public Sub ÄnderungSpeichern()
-        If Verändert Then
+        If Verändert AndAlso _AktuelleKultur IsNot Nothing Then
             Dim Ant = MsgBox("Änderungen speichern?", vbQuestion + vbYesNo, "ProFlura")
             If Ant = vbYes Then
                 _AktuelleKultur.Daten.BWCode = BWCode
@@ -235,11 +235,13 @@ Public Class KulturenVW
 
         BWKult.KulturListeEintragen(RefDataBW.HauptKulturListe)
 
-        Dim BWucKulturView As New ucBWKulturen
+        If BWucKulturView IsNot Nothing Then ucKult.panBWKultur.Children.Remove(BWucKulturView)
+        BWucKulturView = New ucBWKulturen
         BWucKulturView.DataContext = BWKult
         ucKult.panBWKultur.Children.Add(BWucKulturView)
     End Sub
 
+    Private BWucKulturView As ucBWKulturen
     Private ucKult As ucKulturen
     Public Property KulturGruppenView As ListCollectionView
     Public Sub ShowKulturgruppen()
