@@ -119,11 +119,15 @@ Public Class MaschinenVW
 
         ' Sorting by type Id before Name puts the groups in type Id order and sorts machines by
         ' name inside each group.
+        MaschinenView.SortDescriptions.Clear()
+        MaschinenView.GroupDescriptions.Clear()
         MaschinenView.SortDescriptions.Add(New SortDescription("MaschinenTyp.Id", ListSortDirection.Ascending))
         MaschinenView.SortDescriptions.Add(New SortDescription("Name", ListSortDirection.Ascending))
         MaschinenView.GroupDescriptions.Add(New PropertyGroupDescription("MaschinenTyp.Name"))
 
         ' Combinations are likewise grouped by area name in area Id order.
+        KombinationenView.SortDescriptions.Clear()
+        KombinationenView.GroupDescriptions.Clear()
         KombinationenView.SortDescriptions.Add(New SortDescription("Einsatzbereich.Id", ListSortDirection.Ascending))
         KombinationenView.SortDescriptions.Add(New SortDescription("Name", ListSortDirection.Ascending))
         KombinationenView.GroupDescriptions.Add(New PropertyGroupDescription("Einsatzbereich.Name"))
@@ -131,7 +135,9 @@ Public Class MaschinenVW
         MaschinenFilterAnwenden()
         KombinationenFilterAnwenden()
         FiltereSoloMaschinen()
+        SoloIsoMaschinenView.SortDescriptions.Clear()
         SoloIsoMaschinenView.SortDescriptions.Add(New SortDescription("ISOMaschine.Name", ListSortDirection.Ascending))
+        IsoMachinenView.SortDescriptions.Clear()
         IsoMachinenView.SortDescriptions.Add(New SortDescription("Name", ListSortDirection.Ascending))
 
         ' Runs the combination ambiguity check once the views are set up. It is run again after
