@@ -223,12 +223,13 @@ Namespace MaschinenVerwaltung
                 Daten.Name = ""
                 ' Builds the name in collection order. Machines "A" and "B" give "A + B".
                 For Each Maschine In GewählteMaschinen
+                    If Maschine.geloescht Then Continue For
                     If Daten.Name <> "" Then
                         Daten.Name += " + "
                     End If
                     Daten.Name += Maschine.Maschine.Name
                 Next
-                bMaschinen = GewählteMaschinen.Count > 0
+                bMaschinen = GewählteMaschinen.Any(Function(M) Not M.geloescht)
                 Daten.OnPropertyChanged("Name")
             End If
             ' Assigning the filter again refreshes the view, so MaschinenZahl counts the current
