@@ -250,10 +250,6 @@ Namespace MaschinenVerwaltung
                         End If
                     Next
                 End If
-            Else
-                If Not apm.Id Is Nothing Then
-                    Daten.DuesenListe.First(Function(D) D.Id = apm.Id).geloescht = True
-                End If
             End If
         End Sub
         Property AbdriftListe As List(Of Integer) = New List(Of Integer) From {0, 50, 75, 90}
