@@ -29,8 +29,12 @@ Namespace MaschinenVerwaltung
             End Get
             Set(value As MaschineISOsolo)
                 _Daten = value
-                ' RefMaschine is only set by the IsoMaschine setter, so replacing Daten keeps the
-                ' previous reference machine.
+                ' RefMaschine follows the ISO machine of the new entry.
+                If value IsNot Nothing AndAlso value.ISOMaschine IsNot Nothing Then
+                    KombiFilter.RefMaschine = value.ISOMaschine.Maschine
+                Else
+                    KombiFilter.RefMaschine = Nothing
+                End If
                 FilterMaKombi()
             End Set
         End Property
@@ -61,9 +65,8 @@ Namespace MaschinenVerwaltung
             End Get
             Set(value As MaschineISOxml)
                 Daten.ISOMaschine = value
-                ' Requires a non-Nothing value; the combination list narrows to combinations using
-                ' its machine.
-                KombiFilter.RefMaschine = Daten.ISOMaschine.Maschine
+                ' The combination list narrows to combinations using its machine.
+                KombiFilter.RefMaschine = If(value Is Nothing, Nothing, value.Maschine)
                 FilterMaKombi()
             End Set
         End Property
