@@ -130,8 +130,8 @@ Public Class vmMitarbeiter : Inherits ViewModellMaster : Implements System.Compo
     End Property
     Public ReadOnly Property DatenOK As Boolean
         Get
-            ' Evaluates as (bName And bVorname And Not ShowLogin) OrElse (bUser And bPWD).
-            Return bName And bVorname And Not ShowLogin OrElse bUser And bPWD
+            ' Evaluates as bName And bVorname And (Not ShowLogin OrElse (bUser And bPWD)).
+            Return bName And bVorname And (Not ShowLogin OrElse (bUser And bPWD))
         End Get
     End Property
 
@@ -358,7 +358,7 @@ Public Class vmMitarbeiter : Inherits ViewModellMaster : Implements System.Compo
 
     Private Sub OnCheckLoginVergeben()
         Dim Tempdic As New Dictionary(Of String, String)
-        Dim Result = Http.getHttp("User/ExistLogin?Loginname=" & UserName, Nothing, True, Nothing)
+        Dim Result = Http.getHttp("User/ExistLogin?Loginname=" & Uri.EscapeDataString(UserName), Nothing, True, Nothing)
         If Result.status = HttpStatus.OK Then
             OnlineNameGesperrt = CBool(Result.data)
             OnPropertyChanged("UserName")
