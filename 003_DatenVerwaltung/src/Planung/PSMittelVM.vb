@@ -87,10 +87,10 @@ Namespace Planung
             If MaxAnzahl = 0 Then
                 Bewertung = 0
             Else
-                If Anzahl < Math.Round(MaxAnzahl, 1) Then
+                If Math.Round(Anzahl, 1) < MaxAnzahl Then
                     Bewertung = 1
                 Else
-                    If Anzahl = Math.Round(MaxAnzahl, 1) Then
+                    If Math.Round(Anzahl, 1) = MaxAnzahl Then
                         Bewertung = 2
                     Else
                         Bewertung = 3
