@@ -181,16 +181,16 @@ Public Class PlanungOrganischJahr
         For Each Z As ZuAbgangMenge In (From A As ZuAbgangMenge In Me.DModell.Betriebsmittel.ZuAbGaenge.BewegungsListe.Values Where A.Anzeigen _
              AndAlso A.Datum.Year = Me.DModell.AktuellesJahr _
              And A.Lieferant Is Me.DModell.AktuellerBetrieb AndAlso TypeOf A.Mittel Is WirtschaftsDuenger)
-            ' Assumes every delivery of a WirtschaftsDuenger is a WdZuAbgangMenge; any other
-            ' movement type makes DirectCast throw.
-            Dim WDMenge = DirectCast(Z, WdZuAbgangMenge)
+            ' WDMenge is Nothing when the delivery is not a WdZuAbgangMenge; then the contents of
+            ' the fertiliser itself are used.
+            Dim WDMenge = TryCast(Z, WdZuAbgangMenge)
             Dim WD As WirtschaftsDuenger = TryCast(Z.Mittel, WirtschaftsDuenger)
             If WD Is Nothing Then Continue For
 
             If WD.WirtschaftsduengerTyp.Id = -999 Then Continue For 'sonstige
             ' For type -998 with no N and P on the fertiliser itself, the contents stored on the
             ' movement are used, e.g. 10 t at 5 kg N/t gives 50 kg N.
-            If WD.WirtschaftsduengerTyp.Id = -998 AndAlso WD.NGehalt + WD.PGehalt = 0 Then
+            If WD.WirtschaftsduengerTyp.Id = -998 AndAlso WD.NGehalt + WD.PGehalt = 0 AndAlso WDMenge IsNot Nothing Then
                 Me.JahresWert.Abgabe.N += WDMenge.NGehalt * Z.Menge
                 Me.JahresWert.Abgabe.P += WDMenge.PGehalt * Z.Menge
                 Me.JahresWert.Abgabe.K += WDMenge.KGehalt * Z.Menge
