@@ -57,8 +57,8 @@ Namespace Planung
                                                 AddPlanPS(D.Mittel, Sx, ZO)
                                             Next
                                         Else
-                                            Dim ZielSatz = VmS.SatzListe.First(Function(Sx) Sx.Satz Is ZO.Satz)
-                                            AddPlanPS(D.Mittel, ZielSatz, ZO)
+                                            Dim ZielSatz = VmS.SatzListe.FirstOrDefault(Function(Sx) Sx.Satz Is ZO.Satz)
+                                            If ZielSatz IsNot Nothing Then AddPlanPS(D.Mittel, ZielSatz, ZO)
                                         End If
                                     Else
                                         Dim ZielSatz = VmS.SatzListe(0)
@@ -185,6 +185,7 @@ Namespace Planung
         Public Function Bewerten(BestandGebucht As Double) As Double
             ' The count is reset so that rating again starts from the booked count passed in.
             Anzahl = 0
+            WSmap.Clear()
             Dim SumGaben As Double
             Dim Faktor As Double
             Dim Waufl As New List(Of PSAuflage)
@@ -209,7 +210,7 @@ Namespace Planung
                             If Waufl.Contains(A.PSAuflage) = False Then Waufl.Add(A.PSAuflage)
                         Next
                     End If
-                    SumGaben = De.Menge * Zuordnung.Faktor
+                    SumGaben += De.Menge * Zuordnung.Faktor
                     Dim PSM = TryCast(De.Mittel, PsMittel)
                     For Each WS In PSM.WirkstoffListe
                         Dim Bisher As Double = 0
@@ -238,9 +239,9 @@ Namespace Planung
             ' 0 means no maximum is known, 1 below the maximum, 2 exactly at it, 3 above it.
             If MaxAnzahl = 0 Then
                 Bewertung = 0
-            ElseIf Anzahl < Math.Round(MaxAnzahl, 1) Then
+            ElseIf Math.Round(Anzahl, 1) < MaxAnzahl Then
                 Bewertung = 1
-            ElseIf Anzahl = Math.Round(MaxAnzahl, 1) Then
+            ElseIf Math.Round(Anzahl, 1) = MaxAnzahl Then
                 Bewertung = 2
             Else
                 Bewertung = 3
