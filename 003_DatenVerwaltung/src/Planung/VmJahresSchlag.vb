@@ -75,7 +75,6 @@ Public Class VmJahresSchlag
 				Nutzung3 = SchlagView(1)
 				Breite3 = New GridLength(365 - dat1, GridUnitType.Star)
 			End If
-			Breite2 = New GridLength(1, GridUnitType.Star)
 		Else
 			Nutzung1 = SchlagView(0)
 			If SchlagView(1).Erntejahr < SchlagView(2).Erntejahr Then
@@ -142,7 +141,7 @@ Public Class VmJahresSchlag
 			Else
 				' Anything else is taken as grazing, from its first detail only, with no split
 				' into plan and actual.
-				Dim wd As WeideDetail = TryCast(dd.Zuordnung.Sammelbuchung.Details(0), WeideDetail)
+				Dim wd As WeideDetail = If(dd.Zuordnung.Sammelbuchung.Details.Count > 0, TryCast(dd.Zuordnung.Sammelbuchung.Details(0), WeideDetail), Nothing)
 				If Not wd Is Nothing Then
 					' Input is animal hours per animal kind code: 10 days x 8 hours x 20 animals =
 					' 1600.
