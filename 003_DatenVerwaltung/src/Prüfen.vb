@@ -56,7 +56,7 @@ Public Class Prüfen
                     End If
 
                     If GroesserNull Then
-                        If CDbl(value) = 0 Then
+                        If CDbl(value) <= 0 Then
                             result = "Eingabe größer Null erforderlich"
                             ok = False
                         End If
