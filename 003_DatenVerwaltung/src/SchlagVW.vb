@@ -123,7 +123,7 @@ Public Class SchlagVW
     ''' Reassigning the filter refreshes the three crop views when the crop list changes.
     ''' </summary>
     Private Sub KulturListe_PropertyChanged(id As Guid) Handles KulturListe.MapObjectChanged
-        KulturenFiltern()
+        If xSchlag IsNot Nothing Then KulturenFiltern()
     End Sub
     Private xSchlag As VMSchlag
     Public EditetSchlag As Schlag
@@ -138,8 +138,8 @@ Public Class SchlagVW
         xSchlag.GemarkungsListe.Filter = AddressOf KulturFilter.Filter
         xSchlag.GemarkungsListe.SortDescriptions.Add(New SortDescription("Name", ComponentModel.ListSortDirection.Ascending))
         KulturFilter.IstKultur = True
+        KulturFilter.RefKultur.Clear()
         If Schlag IsNot Nothing Then
-            KulturFilter.RefKultur.Clear()
             KulturFilter.RefKultur.Add(Schlag.Hauptkultur)
             KulturFilter.RefKultur.Add(Schlag.Vorkultur)
             KulturFilter.RefKultur.Add(Schlag.VorVorkultur)
