@@ -146,6 +146,7 @@ Namespace Skizzen
             PunktListe.Clear()
             GeoDaten.Polygon = Nothing
             GeoDaten.Punkt = Nothing
+            If GeoDaten.PolyLine IsNot Nothing Then GeoDaten.PolyLine.Clear()
         End Sub
         Public Sub OnAddPunkt(p As Punkt)
             ' For a point type each click replaces the previous point, so the list holds at most
