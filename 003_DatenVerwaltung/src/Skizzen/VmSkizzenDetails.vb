@@ -90,6 +90,10 @@ Namespace Skizzen
                 ' Evaluated after GeoDaten is set, since AktuellerTyp reads its LinienTyp.
                 If SkizzenDetailED.AktuellerTyp.Punkfoermig Then
                     SkizzenDetailED.PunktListe.Add(AktuellesDetail.Punkt)
+                ElseIf SkizzenDetailED.AktuellerTyp.Flaechig Then
+                    For Each e In AktuellesDetail.Polygon
+                        SkizzenDetailED.PunktListe.Add(e)
+                    Next
                 Else
                     For Each e In AktuellesDetail.PolyLine
                         SkizzenDetailED.PunktListe.Add(e)
@@ -123,6 +127,7 @@ Namespace Skizzen
         End Sub
         Public Sub OnOK()
 
+            If SkizzenDetailED.AktuellerTyp.Punkfoermig AndAlso SkizzenDetailED.PunktListe.Count = 0 Then Exit Sub
             If Not SkizzenDetailED.GeoDaten.Id.HasValue Then SkizzenDetailED.GeoDaten.CreateNewId()
             SkizzenDetailED.GeoDaten.ClearGData()
             If SkizzenDetailED.AktuellerTyp.Punkfoermig Then
