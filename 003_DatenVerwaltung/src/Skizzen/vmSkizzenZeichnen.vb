@@ -199,6 +199,7 @@ Public Class vmSkizzenZeichnen : Inherits Datenmodel.DatenViewMaster : Implement
 
         If fw.ShowDialog = True Then
             'Z.B. in Datenbank Speichern
+            If PositionListe.Count = 0 Then Return
 
             Dim GeoData As New Datenmodel.GrundDaten.GeoDaten.GeoData(DModell.Grunddaten.GeoDaten)
             GeoData.Name = SkizzenName
@@ -212,8 +213,8 @@ Public Class vmSkizzenZeichnen : Inherits Datenmodel.DatenViewMaster : Implement
                 Str.AppendFormat("{1},{0} ", SK.Lat.ToString.Replace(",", "."), SK.Lng.ToString.Replace(",", "."))
             Next
 
-            ' Repeating the first point closes the ring. With no clicked points, PositionListe(0)
-            ' throws.
+            ' Repeating the first point closes the ring. A save with no clicked points returns
+            ' above, so PositionListe(0) exists here.
             Str.AppendFormat("{1},{0}", PositionListe(0).Lat.ToString.Replace(",", "."), PositionListe(0).Lng.ToString.Replace(",", "."))
             GeoData.GData = Str.ToString
             GeoData.Speichern(True, True, Nothing)
