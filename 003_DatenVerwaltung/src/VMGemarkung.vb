@@ -71,7 +71,7 @@ Public Class VMGemarkung
                     End If
                 Case "Nummer"
                     ' Numbers below 100 count as missing; 99 fails, 100 passes.
-                    If Nummer < 100 Then
+                    If Not IsNumeric(Nummer) OrElse CDbl(Nummer) < 100 Then
                         ErrorMessage = "Nummer erforderlich"
                         bNummer = False
                     Else
