@@ -153,9 +153,9 @@ Public Class VmLogDaten
                     Dim response1 As Byte() = request1.DownloadData(FPfad)
                     Try
                         ' File.Create overwrites an existing local copy.
-                        Dim FileStream1 As IO.FileStream = IO.File.Create(neueDatei)
-                        FileStream1.Write(response1, 0, response1.Length)
-                        FileStream1.Close()
+                        Using FileStream1 As IO.FileStream = IO.File.Create(neueDatei)
+                            FileStream1.Write(response1, 0, response1.Length)
+                        End Using
 
                         ShowFile(neueDatei)
                     Catch ex As Exception
@@ -185,7 +185,7 @@ Public Class VmLogDaten
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     ''' <summary>
