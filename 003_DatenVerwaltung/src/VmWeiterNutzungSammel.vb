@@ -49,6 +49,7 @@ Public Class VmWeiterNutzungSammel
             OnPropertyChanged("ZeigeGemueseZusatz")
             OnPropertyChanged("NminSpaet")
             OnPropertyChanged("ErnteresteAbgefahren")
+            OnPropertyChanged("GemueseSatz")
 
         End Set
     End Property
