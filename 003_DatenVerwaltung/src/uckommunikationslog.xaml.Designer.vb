@@ -19,7 +19,7 @@ Partial Public Class ucKommunikationslog
             Return
         End If
         _contentLoaded = true
-        Dim resourceLocater As System.Uri = New System.Uri("/DatenVewaltung;component/loganzeige/uckommunikationslog.xaml", System.UriKind.Relative)
+        Dim resourceLocater As System.Uri = New System.Uri("/DatenVewaltung;component/kommunikationslog/uckommunikationslog.xaml", System.UriKind.Relative)
         
         #ExternalSource("..\..\KommunikationsLog\uckommunikationslog.xaml",1)
         System.Windows.Application.LoadComponent(Me, resourceLocater)
