@@ -65,13 +65,14 @@ Public Class Kontenblatt
         Dim wNGehalt = NGehalt
         Dim wPGehalt = PGehalt
         Dim wKGehalt = KGehalt
-        Dim wMenge As Double
+        Dim wMenge As Double = Menge
         createAbgabe()
         ' Turns N, P and K into received minus delivered, e.g. 500 kg N in and 320 kg out gives
         ' 180 kg.
         NGehalt = wNGehalt - NGehalt
         PGehalt = wPGehalt - PGehalt
         KGehalt = wKGehalt - KGehalt
+        Menge = wMenge - Menge
         ' Drawn 15 points above y, in the gap left by the y += 20 at the end of createAbgabe.
         drawString("Saldo Zu- und Abgang", 45, y - 15, H1)
         createErgebnis()
