@@ -240,10 +240,10 @@ Public MustInherit Class MasterPDF
                 Else
                     'Wort passt schon allein nicht in die zeile
                     'rest-lange bestimmen
-                    laengeTextInZeile = laengeWort
-                    ' A word wider than the line on its own adds one line per started width. A
-                    ' 250-wide word in a 100-wide line adds 3 lines.
-                    result += (font.Height * Math.Ceiling(laengeWort / width))
+                    laengeTextInZeile = laengeWort Mod width
+                    ' A word wider than the line on its own takes one line per started width. A
+                    ' 250-wide word in a 100-wide line takes 3 lines.
+                    result += (font.Height * (Math.Ceiling(laengeWort / width) - 1))
                 End If
 
             End If
@@ -401,6 +401,7 @@ Public MustInherit Class MasterPDF
                 width = width / faktor2
             End If
             gfx.DrawImage(CustomerLogo, x, y, width, height)
+            CustomerLogo.Dispose()
             y += height + 5
         Else
             gfx.DrawImage(logoPF, x, y, 150, 42)
