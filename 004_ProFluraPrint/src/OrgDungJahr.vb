@@ -68,12 +68,12 @@ Public Class OrgDungJahr
         ' Allgemeinflächen abziehen
         DFlaeche -= DuFlaeche
 
-        ' DFlaeche is already net of the fertilizer-banned area here. When it reaches 0, these
-        ' Double divisions give Infinity or NaN, and that text is printed, not an error. Example:
+        ' DFlaeche is already net of the fertilizer-banned area here. When it reaches 0, the
+        ' averages are shown as 0. Example:
         ' 1200 kg N applied plus 300 kg grazing over 30 ha gives 50.0 kg/ha.
-        Dim D_R As Double = (JDung.Ausgberacht.N + JDung.Weide.N) / DFlaeche
-        Dim D_P As Double = JDung.Geplant.N / DFlaeche
-        Dim D_ges As Double = (JDung.Ausgberacht.N + JDung.Geplant.N + JDung.Weide.N) / DFlaeche
+        Dim D_R As Double = If(DFlaeche <> 0, (JDung.Ausgberacht.N + JDung.Weide.N) / DFlaeche, 0)
+        Dim D_P As Double = If(DFlaeche <> 0, JDung.Geplant.N / DFlaeche, 0)
+        Dim D_ges As Double = If(DFlaeche <> 0, (JDung.Ausgberacht.N + JDung.Geplant.N + JDung.Weide.N) / DFlaeche, 0)
 
 
         drawString("Düngefläche", x + 40, y)
