@@ -13,6 +13,7 @@ Public Class Printer
     Private keyLeft As String
     Private keyRight As String
     Private keyTop As String
+    Private pendingRestores As Integer
 
     ''' <summary>
     ''' The current default printer is read before the switch so it can be set back later. If the
@@ -61,8 +62,8 @@ Public Class Printer
 
     ''' <summary>
     ''' A missing registry value is kept as Nothing, so the restore deletes that value instead of
-    ''' writing it back. The saved values live in fields, so a second call before the restore has
-    ''' run would save the changed values as the originals.
+    ''' writing it back. The saved values live in fields and are read only when no restore is
+    ''' pending, so a second call before the restore has run keeps the first originals.
     ''' </summary>
     Private Sub setPrintSettings()
 
@@ -70,6 +71,7 @@ Public Class Printer
 
         Basiskey = "HKEY_CURRENT_USER\Software\Microsoft\Internet Explorer\PageSetup"
 
+        If pendingRestores = 0 Then
         keyDuplex = My.Computer.Registry.GetValue(Basiskey, "duplex", Nothing)
         keyOrientation = My.Computer.Registry.GetValue(Basiskey, "orientation", Nothing)
         keyHeader = My.Computer.Registry.GetValue(Basiskey, "header", Nothing)
@@ -78,6 +80,8 @@ Public Class Printer
         keyLeft = My.Computer.Registry.GetValue(Basiskey, "margin_left", Nothing)
         keyRight = My.Computer.Registry.GetValue(Basiskey, "margin_right", Nothing)
         keyTop = My.Computer.Registry.GetValue(Basiskey, "margin_top", Nothing)
+        End If
+        pendingRestores += 1
 
         My.Computer.Registry.SetValue(Basiskey, "duplex", "1")
         My.Computer.Registry.SetValue(Basiskey, "orientation", "2")
@@ -108,9 +112,10 @@ Public Class Printer
 
         Await Task.Delay(1000)
 
-        Dim Key As RegistryKey
+        If pendingRestores > 0 Then pendingRestores -= 1
+        If pendingRestores > 0 Then Exit Sub
 
-        Key = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Internet Explorer\PageSetup", True)
+        Using Key As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Internet Explorer\PageSetup", True)
 
         If keyDuplex Is Nothing Then
             Key.DeleteValue("duplex")
@@ -159,6 +164,7 @@ Public Class Printer
         Else
             Key.SetValue("margin_top", keyTop)
         End If
+        End Using
 
     End Sub
 
