@@ -67,8 +67,8 @@ Public Class Schlagkarte
     End Sub
 
     ''' <summary>
-    ''' Once set, this stays set for the whole document. The parcel box is therefore printed only
-    ''' for the first field that qualifies and is never repeated after a page break.
+    ''' Once set, this stays set until the next page of create begins. The parcel box is therefore
+    ''' printed once per field page and is never repeated after a page break.
     ''' </summary>
     Private FlurstueckeAusgegeben As Boolean
 
@@ -90,6 +90,7 @@ Public Class Schlagkarte
 
                 Me.createPage()
                 Me.createBetrieb(Schlag.Betrieb)
+                FlurstueckeAusgegeben = False
                 Me.createSchlag(Schlag)
 
                 ' Reset for each field, so a field without Sätze never picks up the previous
@@ -132,6 +133,7 @@ Public Class Schlagkarte
 
                 Me.createPage()
                 Me.createBetrieb(Satz.Schlag.Betrieb)
+                FlurstueckeAusgegeben = False
                 Me.createSchlag(Satz.Schlag)
                 Me.createSatz(Satz.Schlag, Satz)
                 Me.createBuchungsListe(Satz.Schlag, Satz)
@@ -640,7 +642,7 @@ Public Class Schlagkarte
 
                         Dim PSRD = CType(DS.detail, Datenmodel.Buchen.PSRahmenDetail)
 
-                        If Not PSRD.Duesen = Guid.Empty Then
+                        If Not PSRD.Duesen = Guid.Empty AndAlso Not Z.Sammelbuchung.MaschinenKombi Is Nothing Then
 
                             For Each M In Z.Sammelbuchung.MaschinenKombi.MaschinenEinsatzListe
 
@@ -693,7 +695,7 @@ Public Class Schlagkarte
             End If
 
             For Each Detail In BuchungsDetailListe
-                Detail.draw(schlag.Hauptkultur.Kulturgruppe.KulturKategorie.Key, Z.Datum.Year)
+                Detail.draw(schlag.Hauptkultur?.Kulturgruppe?.KulturKategorie?.Key, Z.Datum.Year)
             Next
 
             y += 3
@@ -861,6 +863,9 @@ Public Class Schlagkarte
             img.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
             Dim GeoImage = XImage.FromStream(ms)
             gfx.DrawImage(GeoImage, page.Width.Point - 200, y, 50, 50)
+            g.Dispose()
+            img.Dispose()
+            ms.Dispose()
 
         End If
 
@@ -1042,7 +1047,9 @@ Public Class Schlagkarte
 
             Dim img As New Bitmap(250, 250)
             Dim g As Graphics = Graphics.FromImage(img)
-            g.DrawPolygon(New Pen(System.Drawing.Color.Black, 3), pts.ToArray())
+            Using umrissPen As New Pen(System.Drawing.Color.Black, 3)
+                g.DrawPolygon(umrissPen, pts.ToArray())
+            End Using
 
             If Not Satz?.GeoDaten Is Nothing AndAlso Satz.GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Polygon Then
                 'in das bild hier kommt der Satz' (nicht der Schlag) egal wie er aktuell gezeichnet wird 
@@ -1073,6 +1080,9 @@ Public Class Schlagkarte
             Dim GeoImage = XImage.FromStream(ms)
             ' The image is raised by the H2 height so it lines up with the Satz heading.
             gfx.DrawImage(GeoImage, page.Width.Point - 200, y - H2.Height + 3, 50, 50)
+            g.Dispose()
+            img.Dispose()
+            ms.Dispose()
 
         End If
 
@@ -1623,7 +1633,7 @@ Public Class Schlagkarte
             ' parserSchlagkarte must be set here, so this path needs a Schlagkarte parser.
             If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Ernte AndAlso parserSchlagkarte.Umfang.VorernteDokumentation Then
 
-                If zuordnung.Schlag.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "O" OrElse zuordnung.Schlag.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "G" OrElse zuordnung.Schlag.Hauptkultur.Kulturgruppe.Id = Guid.Parse("AAAAAAAA-AAAA-AAAA-0008-000000000035") Then
+                If zuordnung.Schlag.Hauptkultur?.Kulturgruppe?.KulturKategorie?.Key = "O" OrElse zuordnung.Schlag.Hauptkultur?.Kulturgruppe?.KulturKategorie?.Key = "G" OrElse zuordnung.Schlag.Hauptkultur?.Kulturgruppe?.Id = Guid.Parse("AAAAAAAA-AAAA-AAAA-0008-000000000035") Then
 
                     Dim ErDetail = CType(detail, Datenmodel.Buchen.ErDetail)
 
