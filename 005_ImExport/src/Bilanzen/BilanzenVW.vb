@@ -209,7 +209,7 @@ Public Class BilanzenVW
 
             Dim DokuErtrag As Double = 0
             'Ertrag der Kultur
-            Dim Schläge = From S In DModell.Grunddaten.Schlaege.SchlagListe.Values Where S.Anzeigen AndAlso S.Erntejahr = AktuellesJahr.Jahr AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Hauptkultur Is kult.Hauptkultur AndAlso kult.BioGas = S.BioGas AndAlso If(kultEintrag.NutzNummer = 0, S.NutzNummer = 0, S.NutzNummer > 0)
+            Dim Schläge = From S In DModell.Grunddaten.Schlaege.SchlagListe.Values Where S.Anzeigen AndAlso S.Erntejahr = AktuellesJahr.Jahr AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Hauptkultur Is kult.Hauptkultur AndAlso kult.BioGas = S.BioGas AndAlso S.NutzNummer = kult.NutzNummer
 
             ' GrobFutterKeyList holds StoffStromTyp Ids and is compared with BWCode, not
             ' BWcodeBilanz. Only ruminant keepers get crops marked as roughage.
