@@ -157,11 +157,11 @@ Public Class VmBilanzviewer
                 Dim xSplit = IO.Path.GetFileName(BiFile).Split("_")
                 BII.BilanzName = If(xSplit(0) = "Bilanz", "Nährstoffvergleich", "Stoffstrombilanz")
                 ' A non-numeric second part leaves Jahr at 0 and adds nothing to the year list.
-                If IsNumeric(xSplit(1)) Then
+                If xSplit.Count > 1 AndAlso IsNumeric(xSplit(1)) Then
                     If Not JahresListe.Contains(CInt(xSplit(1))) Then JahresListe.Add(CInt(xSplit(1)))
                 End If
 
-                If IsNumeric(xSplit(1)) Then
+                If xSplit.Count > 1 AndAlso IsNumeric(xSplit(1)) Then
                     BII.Jahr = CInt(xSplit(1))
                 End If
 
@@ -172,7 +172,7 @@ Public Class VmBilanzviewer
                     ' the first space.
                     Dim bsplit = IO.Path.GetFileName(BiFile).Split(" ")
                     Dim betsplit = bsplit(0).Split("_")
-                    BII.Betrieb = betsplit(2)
+                    If betsplit.Count > 2 Then BII.Betrieb = betsplit(2)
                 End If
 
 
@@ -191,9 +191,11 @@ Public Class VmBilanzviewer
     Public Sub OnBilanzDelete()
         If AktuelleBilanz Is Nothing Then Exit Sub
         If MsgBox("Soll die Bilanz" & vbCrLf & "gelöscht werden?", vbQuestion + vbYesNo, "ProFlura") = MsgBoxResult.Yes Then
-            ' The item is only flagged; the filter then hides it.
+            ' The item is flagged and its file removed; the filter then hides it.
+            Dim Pfad = Me.AktuelleBilanz.Pfad
             Me.AktuelleBilanz.Geloescht = True
             Me.AktuelleBilanz = Nothing
+            IO.File.Delete(Pfad)
             FilterBilanz()
         End If
     End Sub
@@ -347,9 +349,9 @@ Public Class VmDauerGruenland
         Me.OnPropertyChanged("Legu10to20")
         Me.OnPropertyChanged("LeguGt20")
 
-        ' Example: three 2 ha fields, one without a share, give "4.0000 ha /(4)": the area leaves
-        ' out unassigned fields and the count adds them a second time.
-        Me.GesamtFlaeche = $"{GLGesamt - GLLeerFläche:0.0000} ha /({ i + GLLeerAnz})"
+        ' Example: three 2 ha fields, one without a share, give "4.0000 ha /(2)": the area and
+        ' the count both leave out unassigned fields.
+        Me.GesamtFlaeche = $"{GLGesamt - GLLeerFläche:0.0000} ha /({ i - GLLeerAnz})"
 
         Me.OnPropertyChanged("GesamtFlaeche")
         Me.OnPropertyChanged("DatenOK")
