@@ -184,7 +184,7 @@ Public Class VmMDwerte
             For Each Zuordnung As BuchungsZuordnung In Slag.BuchungsZuordnungen.Values
                 If Zuordnung.Sammelbuchung.Anzeigen Then
                     For Each buchungsDetail As BuchungsDetailElementMaster In Zuordnung.Sammelbuchung.Details
-                        If TypeOf buchungsDetail.Mittel Is MineralDuenger Then
+                        If TypeOf buchungsDetail.Mittel Is MineralDuenger AndAlso buchungsDetail.Anzeigen Then
 
                             Dim Mimi As VmMDjahr
                             If Not MDMap.ContainsKey(buchungsDetail.Mittel) Then
@@ -228,7 +228,7 @@ Public Class VmMDwerte
 
             Dim ZukaufMengen = From Z In DModell.Betriebsmittel.ZuAbGaenge.BewegungsListe.Values
                                Where Z.Anzeigen AndAlso Z.Aufnehmer Is DModell.AktuellerBetrieb AndAlso
-                           ((Z.Datum.Year = Jahr - 1 AndAlso Z.Datum.Month > 6) OrElse (Z.Datum.Year = Jahr AndAlso Z.Datum.Month < 7)) AndAlso TypeOf Z.Mittel Is MineralDuenger
+                           (Z.Datum.Year = Jahr - 1 AndAlso Z.Datum.Month < 7) AndAlso TypeOf Z.Mittel Is MineralDuenger
                                Select Z
 
             For Each GrupNoZugang In (From Z In ZukaufMengen Group By Mittel = Z.Mittel Into Group, GMenge = Sum(Z.GrundMenge)).ToList
@@ -356,6 +356,7 @@ Public Class VmMDwerte
         Next
 
         ' Notify and let the parent recheck once the rebuild is complete.
+        MDOK = False
         OnPropertyChanged("DatenOK")
         Parent.DatenPrüfen()
 
