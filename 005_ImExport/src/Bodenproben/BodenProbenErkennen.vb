@@ -70,6 +70,8 @@ Public Class BodenProbenErkennen
 
 						Dim Header As String() = .ReadFields
 						.Close()
+						' An empty file has no header row and nothing to import.
+						If Header Is Nothing Then Exit Sub
 
 						Dim l As BodenprobenMaster = Nothing
 						' On reload, detection is skipped, so the file always goes to the
