@@ -79,10 +79,10 @@ Namespace Bodenproben
                     Dim SNr As Integer = 0
                     ' An unparsable field number leaves SNr at 0.
                     Integer.TryParse(Values(SchlagNr), SNr)
-                    Schlag = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Erntejahr = tbn AndAlso S.SchlagNr = SNr).FirstOrDefault
+                    Schlag = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Erntejahr = tbn AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.SchlagNr = SNr).FirstOrDefault
                 ElseIf SpalteName > -1 Then
                     ' Names match after trimming and ignoring case.
-                    Schlag = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Erntejahr = tbn AndAlso S.Name.Trim.ToLower = Values(SpalteName).Trim.ToLower).FirstOrDefault
+                    Schlag = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Erntejahr = tbn AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Name.Trim.ToLower = Values(SpalteName).Trim.ToLower).FirstOrDefault
 
                 End If
             End If
@@ -95,7 +95,8 @@ Namespace Bodenproben
                 Else
                     ' A stored sample with the same number and date makes this one a duplicate: it
                     ' is still filled but never added to ProbenListe and gets no field assignment.
-                    Dim BuWert = DModell.Grunddaten.BodenProben.BodenProbenListe.Values.Where(Function(B) B.ProbenNr = Values(SpalteNummer) AndAlso B.Datum = CDate(Values(SpalteDatum))).FirstOrDefault
+                    Dim PDatum As Date = If(SpalteDatum > -1, CDate(Values(SpalteDatum)), CDate(ProbenDatum))
+                    Dim BuWert = DModell.Grunddaten.BodenProben.BodenProbenListe.Values.Where(Function(B) B.ProbenNr = Values(SpalteNummer) AndAlso B.Datum = PDatum).FirstOrDefault
                     BU = New Datenmodel.GrundDaten.BodenProben.BUWert(DModell.Grunddaten.BodenProben)
                     BU.CreateNewId()
                     BU.ProbenNr = Values(SpalteNummer)
@@ -106,7 +107,7 @@ Namespace Bodenproben
                     ' The acute accent is stripped before the soil type lookup.
                     bo = bo.Replace("´", "")
                     BU.Bodenart = DModell.Stammdaten.Bodenart.GetElement(bo)
-                    BU.Datum = Values(SpalteDatum)
+                    BU.Datum = PDatum
                     If BuWert Is Nothing Then
                         ProbenListe.Add(BU)
                         Dim Z As New Datenmodel.GrundDaten.BodenuntersuchungsZuordnungen.BUZuodnung(DModell.Grunddaten.ProbenZuodrnung)
@@ -171,7 +172,7 @@ Namespace Bodenproben
                     End If
                     Dim Z As New Buchen.BuchungsZuordnung(DModell.Buchungen.BuchungsZuordnungen)
                     Z.Sammelbuchung = SmB
-                    Z.Datum = Values(SpalteDatum)
+                    Z.Datum = If(SpalteDatum > -1, CDate(Values(SpalteDatum)), CDate(ProbenDatum))
                     Z.CreateNewId()
                     If SchlagNr > -1 Then SmB.Kommentar = Values(SchlagNr) & " "
 
@@ -181,7 +182,7 @@ Namespace Bodenproben
                         ' An existing Nmin booking on the same date leaves this booking without a
                         ' field. The comment keeps the field number and name so the user can
                         ' reassign it.
-                        Dim bz = Schlag.BuchungsZuordnungen.Values.Where(Function(S) S.Datum = CDate(Values(SpalteDatum)) AndAlso S.Sammelbuchung.Bereich = Buchen.BuchungsBereich.NminWert).FirstOrDefault
+                        Dim bz = Schlag.BuchungsZuordnungen.Values.Where(Function(S) S.Datum = Z.Datum AndAlso S.Sammelbuchung.Bereich = Buchen.BuchungsBereich.NminWert).FirstOrDefault
                         If bz Is Nothing Then
                             Z.Schlag = Schlag
                             ' Once the field is assigned, the comment keeps only the field suffix.
