@@ -57,7 +57,8 @@ Public Class VmBuUniversal
                         Case DBSpalte.ColTyp.Nummer
                             NProbe.ProbenNr = Spalte.Werte(i)
                         Case DBSpalte.ColTyp.Datum
-                            NProbe.Datum = Spalte.Werte(i)
+                            Dim tDatum As Date
+                            If Date.TryParse(Spalte.Werte(i), tDatum) Then NProbe.Datum = tDatum
                         Case DBSpalte.ColTyp.PGehalt
                             ' A value that does not parse becomes 0, because TryParse writes its
                             ' result back even when it fails. Parsing uses the current culture.
@@ -115,8 +116,8 @@ Public Class VmBuUniversal
                 ' the sample's soil group are checked in ascending Stufe order, and the first
                 ' whose PSchwelle is at least the value wins. With thresholds 5, 10 and 20, a
                 ' value of 12 gives the stage with 20. A value above every threshold leaves the
-                ' class Nothing. This relies on Bodenart having been set by the mapping above.
-                If NProbe.PKlasse Is Nothing Then
+                ' class Nothing. Without a Bodenart from the mapping above, no class is derived.
+                If NProbe.PKlasse Is Nothing AndAlso NProbe.Bodenart IsNot Nothing Then
                     For Each BStufe In From B In DModell.Grunddaten.BUSufen.StufenListe.Values Where B.BodenartGruppe Is NProbe.Bodenart.Bodenartgruppe Order By B.Stufe
                         If NProbe.P2O5Gehalt <= BStufe.PSchwelle Then
                             NProbe.PKlasse = DModell.Stammdaten.PKlasse.GetElement(BStufe.Stufe)
@@ -126,7 +127,7 @@ Public Class VmBuUniversal
 
                 End If
 
-                If NProbe.KKlasse Is Nothing Then
+                If NProbe.KKlasse Is Nothing AndAlso NProbe.Bodenart IsNot Nothing Then
                     For Each BStufe In From B In DModell.Grunddaten.BUSufen.StufenListe.Values Where B.BodenartGruppe Is NProbe.Bodenart.Bodenartgruppe Order By B.Stufe
                         If NProbe.K2OGehalt <= BStufe.KSchwelle Then
                             NProbe.KKlasse = DModell.Stammdaten.KKlasse.GetElement(BStufe.Stufe)
@@ -137,7 +138,7 @@ Public Class VmBuUniversal
 
                 ' Unlike P and K, the Mg class is derived only for a positive MgGehalt, so an
                 ' empty or unparseable Mg cell does not fall into the lowest stage.
-                If NProbe.MgKlasse Is Nothing AndAlso NProbe.MgGehalt > 0 Then
+                If NProbe.MgKlasse Is Nothing AndAlso NProbe.MgGehalt > 0 AndAlso NProbe.Bodenart IsNot Nothing Then
                     For Each BStufe In From B In DModell.Grunddaten.BUSufen.StufenListe.Values Where B.BodenartGruppe Is NProbe.Bodenart.Bodenartgruppe Order By B.Stufe
                         If NProbe.MgGehalt <= BStufe.MgSchwelle Then
                             NProbe.MgKlasse = DModell.Stammdaten.MgKlasse.GetElement(BStufe.Stufe)
@@ -253,9 +254,9 @@ Public Class VmBuUniversal
         Anforderungen()
 
 
-        ' Reads semicolon-separated fields, honouring quotes, as UTF-7. DateiName must have been
-        ' set, for example by Laden.
-        Using parser As New FileIO.TextFieldParser(DateiName, System.Text.Encoding.UTF7)
+        ' Reads semicolon-separated fields, honouring quotes, in the system's default code page.
+        ' DateiName must have been set, for example by Laden.
+        Using parser As New FileIO.TextFieldParser(DateiName, System.Text.Encoding.Default)
 
             With parser
                 .HasFieldsEnclosedInQuotes = True
@@ -289,6 +290,11 @@ Public Class VmBuUniversal
                         i += 1
 
 
+                    Next
+                    ' Missing trailing fields count as empty cells, so every column keeps one
+                    ' value per row.
+                    For j = i To Spaltenliste.Count - 1
+                        Spaltenliste(j).Werte.Add("")
                     Next
 
                 Loop
@@ -349,6 +355,8 @@ Public Class VmBuUniversal
     End Property
 
     Dim HandDatum As Boolean
+
+    Dim BodenartQuelle As BuSpalte
 
     ''' <summary>
     ''' Rebuilds every requirement from scratch after any column type change, so no state from the
@@ -416,8 +424,10 @@ Public Class VmBuUniversal
 
         If hatBodenart Then
             ' The mapping list is built only while it is empty. Switching directly to another
-            ' Bodenart column keeps the old mapping, until the column type is removed and the list
-            ' is cleared below. Distinct values keep their first-seen order.
+            ' Bodenart column clears it so it is rebuilt from the new column, and removing the
+            ' column type clears it below. Distinct values keep their first-seen order.
+            If SBodenart IsNot BodenartQuelle Then BodenArten.Clear()
+            BodenartQuelle = SBodenart
             If BodenArten.Count = 0 Then
                 Dim Bodenliste As New List(Of String)
                 For Each Wert In SBodenart.Werte
