@@ -59,7 +59,7 @@ Public Class DateienZentralAblage
 
         ' No connection is opened when no local file qualifies.
         If L.Count > 0 Then
-            Dim Client = New FtpClient
+            Using Client = New FtpClient
             Client.Host = Host
             Client.Credentials = Credentials
 
@@ -81,6 +81,7 @@ Public Class DateienZentralAblage
                 End If
             Next
             Client.Disconnect()
+            End Using
         End If
 
     End Sub
@@ -89,7 +90,7 @@ Public Class DateienZentralAblage
     ''' name.
     ''' </summary>
     Public Shared Sub DateiUpload(Betrieb As Integer, Name As String, Data() As Byte)
-        Dim Client = New FtpClient
+        Using Client = New FtpClient
         Client.Host = Host
         Client.Credentials = Credentials
 
@@ -106,9 +107,10 @@ Public Class DateienZentralAblage
         Client.UploadBytes(Data, Name, FtpRemoteExists.Overwrite)
 
         Client.Disconnect()
+        End Using
     End Sub
     Public Shared Function DateiDownload(Betrieb As Integer, Name As String) As Byte()
-        Dim Client = New FtpClient
+        Using Client = New FtpClient
         Client.Host = Host
         Client.Credentials = Credentials
 
@@ -134,11 +136,12 @@ Public Class DateienZentralAblage
         Client.Disconnect()
 
         Return data
+        End Using
 
     End Function
     Public Shared Function DateiDelete(Betrieb As Integer, Name As String) As Boolean
 
-        Dim Client = New FtpClient
+        Using Client = New FtpClient
         Client.Host = Host
         Client.Credentials = Credentials
 
@@ -166,6 +169,7 @@ Public Class DateienZentralAblage
         Client.Disconnect()
 
         Return ret
+        End Using
 
     End Function
 
