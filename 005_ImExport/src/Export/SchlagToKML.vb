@@ -64,7 +64,7 @@ Public Class SchlagToKML
                     Dim adress As String = bz.Schlag.Betrieb.Name
                     ' A raw & would break the XML.
                     adress = adress.Replace("&", "+")
-                    Dim flaechename = bz.Schlag.SchlagNr & " (" & bz.Schlag.Name & "), " & bz.Schlag.Flaeche
+                    Dim flaechename = bz.Schlag.SchlagNr & " (" & System.Security.SecurityElement.Escape(bz.Schlag.Name) & "), " & bz.Schlag.Flaeche
                     Dim hID As Integer
 
                     If lBuche = True Then
@@ -79,7 +79,7 @@ Public Class SchlagToKML
                     ' "13.1,52.4,0".
                     Dim p1teil = bz.Schlag.GeoDaten.GData.Split(CChar(" "))
                     ' CDATA lets the description carry HTML markup.
-                    builder.AppendFormat("<Placemark><name>{3}</name><description><![CDATA[<div>{2}</div>]]></description><styleUrl>#iconNr{0}</styleUrl><Point><coordinates>{1}</coordinates></Point></Placemark>", hID, p1teil(0), adress, bz.Schlag.Name)
+                    builder.AppendFormat("<Placemark><name>{3}</name><description><![CDATA[<div>{2}</div>]]></description><styleUrl>#iconNr{0}</styleUrl><Point><coordinates>{1}</coordinates></Point></Placemark>", hID, p1teil(0), adress, System.Security.SecurityElement.Escape(bz.Schlag.Name))
 
                     Dim styleurl = "#transRedPoly"
 
