@@ -158,6 +158,7 @@ Namespace ExportExcel
 				Dim hauptkulturFläche As Double
 				Dim row As Integer
 				For Each bz As BuchungsZuordnung In SB.Zuordnungen
+					If Not (bz.Anzeigen AndAlso bz.Schlag.Anzeigen AndAlso bz.Schlag.Erntejahr = DModell.AktuellesJahr AndAlso bz.Schlag.Betrieb Is DModell.AktuellerBetrieb) Then Continue For
 					row = 0
 					Zeile += 1
 					xWS.range("B" & Zeile).Value = bz.Schlag.SchlagNr
