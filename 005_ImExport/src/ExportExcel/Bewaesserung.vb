@@ -24,6 +24,7 @@ Namespace ExportExcel
             Dim x As Integer
             For Each xKvP As KeyValuePair(Of Datenmodel.Betriebsmittel.Wasser, List(Of Buchen.Sammelbuchung)) In xList
                 Dim lMenge As Double = 0
+                x = 0
                 i += 1
                 xWS.range("A" & i).Value = xKvP.Key.Name
 
@@ -34,8 +35,8 @@ Namespace ExportExcel
                     xWS.range("B" & i).Value = SB.FirstDate.ToShortDateString
 
                     For Each BE In SB.Details
-                        If TypeOf BE Is Buchen.WaDetail Then
-                            ' Only the first water detail is used, and its quantity is the
+                        If TypeOf BE Is Buchen.WaDetail AndAlso BE.Mittel Is xKvP.Key Then
+                            ' Only the first water detail for this source is used, and its quantity is the
                             ' per-hectare rate for every field.
                             WaBE = BE
                             Exit For
@@ -66,9 +67,8 @@ Namespace ExportExcel
                     ' field is shown.
                     xWS.range("L" & i).Value = lGesMenge
                     xWS.range("M" & i).Value = xKvP.Key.DosierEH.Name
-                    ' x counts field rows across all water sources and is never reset. Once it
-                    ' passes 1000, the rest of this source's bookings are skipped, and each later
-                    ' source writes only its first booking.
+                    ' x counts this source's field rows and is reset for each source. Once it
+                    ' passes 1000, the rest of this source's bookings are skipped.
                     If x > 1000 Then Exit For
 
                 Next
