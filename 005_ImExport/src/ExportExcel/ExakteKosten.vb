@@ -59,6 +59,7 @@ Namespace ExportExcel
 
             'Ernteerträge im Satz aufführen
             Dim ErnteZuordungen As New List(Of Datenmodel.Buchen.BuchungsZuordnung)
+            Dim ErnteDetails As New List(Of Datenmodel.Buchen.ErDetail)
 
             ' Incremented before the first write, so entries start at row 8. The total formulas
             ' start at row 7.
@@ -155,7 +156,7 @@ Namespace ExportExcel
 
                                             eintragszeile += 1
                                             xWS.range("C" & eintragszeile).Value = maschEinsatz.Maschine.Name
-                                            Dim einsatz As Double
+                                            Dim einsatz As Double = 0
                                             ' Id 0 bills per hour of RealDauer, Id 1 per ha, and
                                             ' Ids 2 and 3 per quantity of the first detail.
                                             Select Case maschEinsatz.Maschine.Abrechnungsmodus.Id
@@ -200,12 +201,13 @@ Namespace ExportExcel
                                 ElseIf bd.Anzeigen AndAlso TypeOf bd Is Datenmodel.Buchen.ErDetail Then
                                     'Nebenprodukte bereithalten
                                     ErnteZuordungen.Add(zu)
+                                    ErnteDetails.Add(DirectCast(bd, Datenmodel.Buchen.ErDetail))
 
                                 ElseIf bd.Anzeigen AndAlso TypeOf bd Is Datenmodel.Buchen.SonstigeDetail Then
                                     'Zeile 2 - Bezahlter Eintrag
                                     Dim det As Datenmodel.Buchen.SonstigeDetail = bd
-                                    ' No row is added for this type. It writes into the row last
-                                    ' used.
+                                    ' A new row is added for this type.
+                                    eintragszeile += 1
                                     xWS.range("C" & eintragszeile).Value = det.Zweck
                                     ' Income is kept positive; anything else is entered as
                                     ' negative.
@@ -242,10 +244,10 @@ Namespace ExportExcel
                                         'Wenn Sammelbuchung eine Satzoption enthält diese verwenden, um den prozentual gerechten AnteilLotigkeitsfaktor zu erkennen
                                         Dim SatzFaktor = zu.Schlag.SatzListe.Where(Function(S) S.Anzeigen).Sum(Function(S) S.Flaeche)
 
-                                        ' The compound assignment divides by the whole product.
-                                        ' Example: 100 / (10 * 4) = 2.5. A SatzFaktor of zero
+                                        ' Scales to the Satz share of all shown Satz areas.
+                                        ' Example: 100 * 4 / 10 = 40. A SatzFaktor of zero
                                         ' gives Infinity.
-                                        HelferLohnSumme /= SatzFaktor * Satz.Flaeche
+                                        HelferLohnSumme *= Satz.Flaeche / SatzFaktor
                                     End If
                                     If Satz Is Nothing AndAlso zu.Satz IsNot Nothing Then
 
@@ -286,14 +288,14 @@ Namespace ExportExcel
                 xWS.range("B" & eintragszeile).Value = "Ertrag"
                 eintragszeile += 1
                 ' An assignment appears once for each shown ErDetail of its booking.
-                For Each zu In ErnteZuordungen
+                For i = 0 To ErnteZuordungen.Count - 1
+                    Dim zu = ErnteZuordungen(i)
                     eintragszeile += 1
                     xWS.range("B" & eintragszeile).Value = zu.Datum.Date
                     If zu.Sammelbuchung.Details.Count > 0 Then
 
-                        ' Only the first detail is read. If it is not an ErDetail, the row keeps
-                        ' just its date.
-                        Dim SummeZeile As Datenmodel.Buchen.ErDetail = TryCast(zu.Sammelbuchung.Details.Item(0), Datenmodel.Buchen.ErDetail)
+                        ' Reads the ErDetail collected together with this assignment.
+                        Dim SummeZeile As Datenmodel.Buchen.ErDetail = ErnteDetails(i)
                         If SummeZeile IsNot Nothing Then
                             ' Unlike cost rows, the deviating area goes into column C of the same
                             ' row.
