@@ -28,6 +28,7 @@ Public Class ExportToExcel
     Private WithEvents EExport As ExcelExportMaster
 
     Private Excel As Object
+    Private ReadOnly ExcelJeThread As New System.Threading.ThreadLocal(Of Object)
 
     Public Sub Exportieren(ByVal Modus As ExportModus, ByVal Zeiten As ZeitModell,
                            Optional Data1 As Object = Nothing, Optional Data2 As Object = Nothing)
@@ -92,6 +93,7 @@ Public Class ExportToExcel
         ' Progress -1/-1 marks the start of an export with no known total. 0/0 at the end marks
         ' completion.
         RaiseEvent AusgabeFortschritt(Me, -1, -1, Modus.ToString)
+        ExcelJeThread.Value = Nothing
 
         Try
             Select Case Modus
@@ -256,10 +258,10 @@ Public Class ExportToExcel
             ' failure too.
             Datenmodel.Print.FehlerWindow(ex, "ImExport -> ExportToExcel -> _Exportieren", 81, False, Nothing)
         End Try
-        ' Excel is only made visible after the exporter has written the sheet. The field keeps the
-        ' instance from the last OpenExcel call, even across calls.
-        If Excel IsNot Nothing Then
-            Excel.Visible = True
+        ' Excel is only made visible after the exporter has written the sheet. Only the
+        ' instance opened during this call on this thread is shown.
+        If ExcelJeThread.Value IsNot Nothing Then
+            ExcelJeThread.Value.Visible = True
         End If
 
         RaiseEvent AusgabeErfolgt(Modus)
@@ -286,9 +288,10 @@ Public Class ExportToExcel
     Private Function OpenExcel(Datei As String) As Object
         ' Every call starts a separate Excel instance.
         Excel = CreateObject("Excel.Application")
+        ExcelJeThread.Value = Excel
         ' The template is opened read-only from the Excel folder under the current working
         ' directory. A change of working directory breaks the lookup.
-        Return Excel.Workbooks.Open(Path.Combine(Environment.CurrentDirectory, "Excel", Datei), , True)
+        Return ExcelJeThread.Value.Workbooks.Open(Path.Combine(Environment.CurrentDirectory, "Excel", Datei), , True)
     End Function
 
     Private Sub EExport_Progress(Akutell As Integer, Gesamt As Integer, Name As String) Handles EExport.Progress
