@@ -132,11 +132,11 @@ Namespace ExportExcel
 
                 Dim fr As New FruchtFolge
                 Dim s As Datenmodel.GrundDaten.Schlaege.Schlag = sla
-                ' Walks back through predecessor fields until one is missing or a field from two
-                ' years ago or earlier has been reached. The field from that year is still added.
+                ' Walks back through predecessor fields until one is missing or a field from
+                ' before two years ago has been reached. That older field is not added.
                 While (s.Erntejahr > AktJahr - 3)
                     s = s.Vorschlag
-                    If Not s Is Nothing Then
+                    If Not s Is Nothing AndAlso s.Erntejahr > AktJahr - 3 Then
                         fr.SListe.Add(s)
                     Else
                         Exit While
