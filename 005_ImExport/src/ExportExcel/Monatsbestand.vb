@@ -134,7 +134,7 @@ Namespace ExportExcel
                 If Einzelbetrieb Then
                     StartM = DModell.Betriebsmittel.JahresStartMengen.StartMengen.Values.Where(Function(xMit) xMit.Mittel Is xM AndAlso xMit.Betrieb Is xBetrieb AndAlso xMit.Jahr = xJahr).FirstOrDefault
                 Else
-                    StartM = DModell.Betriebsmittel.JahresStartMengen.StartMengen.Values.Where(Function(xMit) xMit.Mittel Is xM AndAlso xMit.Jahr = xJahr).FirstOrDefault
+                    StartM = DModell.Betriebsmittel.JahresStartMengen.StartMengen.Values.Where(Function(xMit) xMit.Mittel Is xM AndAlso xMit.Betrieb Is xBetrieb AndAlso xMit.Jahr = xJahr).FirstOrDefault
                 End If
 
                 ' Index 0 is the opening stock. A missing, zero or negative start quantity leaves
