@@ -254,7 +254,7 @@ Class NaehrstoffJahr
         WD = (From L In DModell.Betriebsmittel.Wirtschftsduenger.WDListe.Values Where L.Betrieb Is DModell.AktuellerBetrieb AndAlso L.Jahr = Jahr AndAlso L.WirtschaftsduengerTyp.Id = 4).FirstOrDefault
         If WD IsNot Nothing Then
             Dim JahresMeng = (From BT In DModell.Betriebsmittel.JahresStartMengen.StartMengen.Values Where BT.Jahr = Jahr AndAlso BT.Betrieb Is DModell.AktuellerBetrieb AndAlso BT.Anzeigen AndAlso BT.Mittel Is WD).FirstOrDefault
-            If WD IsNot Nothing Then
+            If JahresMeng IsNot Nothing Then
                 ' Dung and DungP are nullable because the contents may be missing.
                 Dim Dung As Double? = WD.NGehalt * WD.NwirkGruenland / 100 * JahresMeng.Menge
                 Dim DungP As Double? = WD.PGehalt * JahresMeng.Menge
