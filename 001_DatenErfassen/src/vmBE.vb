@@ -461,7 +461,7 @@ Public Class vmBE
       If Not Neu Then Parent.Daten.Details.Remove(AkutellesListenMittel)
       Dim i As Integer
       ' Selected indications fill Ind1 to Ind5 in list order. Any beyond the fifth match no case
-      ' and are dropped, and slots 2 to 5 after the last selected one are cleared.
+      ' and are dropped, and the slots after the last selected one are cleared.
       For Each Ind As vmIndikation In VM.IndikationenView
         If Ind.Gewählt Then
           i += 1
@@ -481,6 +481,8 @@ Public Class vmBE
       Next
       For j = i + 1 To 5
         Select Case j
+          Case 1
+            VM.Daten.Ind1 = Nothing
           Case 2
             VM.Daten.Ind2 = Nothing
           Case 3
@@ -545,6 +547,8 @@ Public Class vmBE
       Next
       For j = i + 1 To 5
         Select Case j
+          Case 1
+            VM.Daten.Ind1 = Nothing
           Case 2
             VM.Daten.Ind2 = Nothing
           Case 3
