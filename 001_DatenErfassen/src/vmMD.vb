@@ -132,7 +132,7 @@ Public Class vmMD
             End If
         End Get
         Set(value As Double?)
-            _Aufwand = value
+            _Aufwand = If(value, 0)
             MengeRechnen()
         End Set
     End Property
