@@ -129,7 +129,7 @@ Public Class vmWA
             End If
         End Get
         Set(value As Double?)
-            _Aufwand = value
+            _Aufwand = If(value, 0)
             MengeRechnen()
         End Set
     End Property
