@@ -62,6 +62,17 @@ Public Class PruefenTests
         Assert.Equal("Ungültiger Wert", Meldung)
     End Sub
 
+    ''' <summary>
+    ''' An optional code (empty input allowed) may stay empty even when a catalogue is given.
+    ''' </summary>
+    <Fact>
+    Public Sub LeererOptionalerKatalogwertIstErlaubt()
+        Dim Erlaubt As New List(Of Integer) From {0, 31, 32, 65}
+        Dim Meldung As String = ""
+        Assert.True(Prüfen.WertCheck("", Meldung, 0, False, True, Nothing, Erlaubt))
+        Assert.Equal("", Meldung)
+    End Sub
+
     <Fact>
     Public Sub AuswahlFehltBisEinEintragGewaehltIst()
         Dim Meldung As String = "alt"
