@@ -403,7 +403,7 @@ Namespace Duengebedarf.ENNI
                 XSchlag.anbauten = xAnbauten.ToArray
             Next
 
-            Dim xBetriebsDaten As New EnniDBE2023.betriebsdaten
+            Dim xBetriebsDaten As EnniDBE2023.betriebsdaten = If(Kulturwechsel, xEnni.duengebedarf.betriebsdaten, New EnniDBE2023.betriebsdaten)
 
 
             ' These flags are only ever set to True. When nothing was found they keep their False
