@@ -459,8 +459,7 @@ Namespace Duengebedarf.EndoSH
                 ' Fields queued by AnbauErstellen during this pass are exported as their own
                 ' entries, with a fertilization ban and an N limit of 0.
                 If KulturWechselListe.Count > 0 Then
-                    ModellErstellen(KulturWechselListe, True)
-                    SchlagListe.AddRange(ModellErstellen(KulturWechselListe, True))
+                    SchlagListe.AddRange(ModellErstellen(KulturWechselListe.ToList, True))
                 End If
             End If
 
@@ -1500,14 +1499,14 @@ Namespace Duengebedarf.EndoSH
 
             Else
                 ' Ids without a numeric fifth part are classed by legume share. A value of 30.5
-                ' still falls into the "bis 30%" class, and 75 gives ">75%".
+                ' still falls into the "bis 30%" class, and 75 gives "31-75%".
                 If ZF.Leguminosenanteil = 0 Then
                     zfneu.Name = "ZF Gründüngung ohne Leguminosen"
                     zfneu.FruchtID = "ZFrucht028"
                 ElseIf ZF.Leguminosenanteil < 31 Then
                     zfneu.Name = "ZF Gründüngung bis 30% Leguminosen"
                     zfneu.FruchtID = "ZFrucht032"
-                ElseIf ZF.Leguminosenanteil < 75 Then
+                ElseIf ZF.Leguminosenanteil <= 75 Then
                     zfneu.Name = "ZF Gründüngung 31-75%"
                     zfneu.FruchtID = "ZFrucht033"
                 Else
