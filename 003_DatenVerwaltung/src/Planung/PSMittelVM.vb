@@ -28,13 +28,16 @@ Namespace Planung
         End Property
         Public Property Status As Object = 0
         ''' <summary>
-        ''' Anzahl, Menge, MaxAnzahl and WSmap are added to, never reset, so every call adds the
-        ''' same bookings again.
+        ''' Anzahl, Menge and WSmap are reset first, so rating again starts from zero.
         ''' </summary>
         Public Sub Bewerten()
             Dim Fache As Double
             Dim GMenge As Double
+            Anzahl = 0
+            Menge = 0
+            WSmap.Clear()
             For Each BZ1 As Buchen.BuchungsZuordnung In Zuodrnungen
+                GMenge = 0
                 For Each Det1 As Buchen.BuchungsDetailElementMaster In BZ1.Sammelbuchung.Details
                     If Det1.Mittel Is PSMittel Then
                         Dim DET2 As Buchen.PsDetail = TryCast(Det1, Buchen.PsDetail)
@@ -43,9 +46,8 @@ Namespace Planung
                             If MaxAnzahl < DET2.Ind1.MaxAnwendung Then MaxAnzahl = DET2.Ind1.MaxAnwendung
 
                         End If
-                        ' Overwritten by each matching detail, so only the last one's amount
-                        ' reaches Menge.
-                        GMenge = DET2.Menge * BZ1.Faktor
+                        ' Summed over all matching details of the booking.
+                        GMenge += DET2.Menge * BZ1.Faktor
                         ' Same object as the PSMittel property, because only details whose Mittel
                         ' Is PSMittel reach this point.
                         Dim PSMittel As Datenmodel.Betriebsmittel.PsMittel = DET2.Mittel
@@ -185,6 +187,7 @@ Namespace Planung
         Public Overrides Sub Bewerten()
             Dim AnzList As Dictionary(Of Datenmodel.Betriebsmittel.PsMittel, PSAnzhl) = New Dictionary(Of Datenmodel.Betriebsmittel.PsMittel, PSAnzhl)
             Dim WSM As WirkStoffMenge
+            WSMap.Clear()
             For Each ps As VmPSMittel In PSMittel
                 ps.Bewerten()
                 For Each Ws As KeyValuePair(Of GrundDaten.PSWirkstoffe.PSwirkstoff, Double) In ps.WSmap
