@@ -5,7 +5,7 @@ Public Class ucGemarkung
 
 
     Public Sub DoppelClick()
-        Dim item
+        Dim item = TryCast(Keyboard.FocusedElement, FrameworkElement)?.DataContext
 
         Try
             If item Is Nothing Then
