@@ -114,6 +114,7 @@ Namespace Duengebedarf.ENNI
                 ' KulturListe is cleared before each read, because Dictionary.Add rejects keys it
                 ' already holds. The recursive change pass reuses the table and skips this call.
                 KulturListe.Clear()
+                KulturWechselListe.Clear()
                 ListenLesen()
             End If
 
@@ -1537,12 +1538,12 @@ Namespace Duengebedarf.ENNI
         Private Sub DüngerlistenEintragen()
             Dim XDuenger As New List(Of EnniDBE2023.duenger)
             Dim KompostPflicht As New List(Of Datenmodel.Betriebsmittel.WirtschaftsDuenger)
+            AbbruchKriteriumGefunden = False
 
             For Each WD In WDungliste
 
                 If WD.ReferenzTyp Is Nothing Then
-                    ' One manure without a reference type blocks the whole file. The flag is never
-                    ' reset, so it also blocks later exports on this instance.
+                    ' One manure without a reference type blocks the whole file.
                     AbbruchKriteriumGefunden = True
 
                     KompostPflicht.Add(WD)
