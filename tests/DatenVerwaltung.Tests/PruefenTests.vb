@@ -68,4 +68,11 @@ Public Class PruefenTests
         Assert.False(Prüfen.UhrzeitCheck(Nothing, Meldung))
         Assert.Equal("Eingabe erforderlich", Meldung)
     End Sub
+
+    <Fact>
+    Public Sub NegativeZahlIstNichtGroesserNull()
+        Dim Meldung As String = ""
+        Assert.False(Prüfen.WertCheck(-5, Meldung, 0, True))
+        Assert.Equal("Eingabe größer Null erforderlich", Meldung)
+    End Sub
 End Class
