@@ -25,7 +25,7 @@ Namespace Bodenproben
         Protected Friend Querys As New List(Of Datenmodel.Datenbank.Query)
 
         Public Overridable Sub Verarbeiten(Datei As String, Labor As Integer)
-            Using parser As New FileIO.TextFieldParser(Datei, System.Text.Encoding.UTF7)
+            Using parser As New FileIO.TextFieldParser(Datei, System.Text.Encoding.Default)
                 parser.HasFieldsEnclosedInQuotes = True
                 parser.SetDelimiters(";")
                 ' The header must be analysed first because every Spalte index is set there. Rows
