@@ -63,7 +63,7 @@ Public Class BodenProbenErkennen
 
 				' Reads only the header row and then closes. The lab reader opens the file again
 				' itself.
-				Using Lesen As New Microsoft.VisualBasic.FileIO.TextFieldParser(Datei, System.Text.Encoding.UTF7)
+				Using Lesen As New Microsoft.VisualBasic.FileIO.TextFieldParser(Datei, System.Text.Encoding.Default)
 					With Lesen
 						.HasFieldsEnclosedInQuotes = True
 						.SetDelimiters(";")
