@@ -40,7 +40,7 @@ Namespace Bodenproben
 
         Public Overrides Sub Verarbeiten(Datei As String, Labor As Integer)
 
-            Using r As New TextFieldParser(Datei, System.Text.Encoding.UTF7)
+            Using r As New TextFieldParser(Datei, System.Text.Encoding.Default)
                 With r
                     .HasFieldsEnclosedInQuotes = True
                     .SetDelimiters(";")
