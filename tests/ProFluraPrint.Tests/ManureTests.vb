@@ -72,6 +72,7 @@ Public Class ManureTests
         Assert.Contains("50 kg", text)
         Assert.Contains("8 kg", text)
         Assert.Contains("42 kg 16 kg 40 kg", text)   ' N, P2O5, K2O received minus delivered
+        Assert.Contains("Saldo Zu- und Abgang 6 m³(t)", text)   ' 10 m³ received minus 4 m³ delivered
         Assert.DoesNotContain("777", text)           ' the 2025 delivery lies outside the period
     End Sub
 
