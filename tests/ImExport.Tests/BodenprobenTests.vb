@@ -81,6 +81,29 @@ Public Class BodenprobenTests
     End Sub
 
     <Fact>
+    Public Sub Universeller_Import_mit_unlesbarem_Datum_und_kurzer_Zeile()
+        Dim pfad = IO.Path.Combine(IO.Path.GetTempPath(), "universal_" & Guid.NewGuid.ToString("N") & ".csv")
+        IO.File.WriteAllLines(pfad, {
+            "Probe;Feld;Datum;P2O5;K2O;Boden;Nutzung",
+            "21;Rain;unbekannt;12;20;sL;GL",
+            "22;Senke;06.04.2025;18;25"})
+        Dim uni As New VmBuUniversal With {.DateiName = pfad, .Datum = #5/1/2025#}
+        uni.DateiAuswerten()
+        For Each z In {(0, DBSpalte.ColTyp.Nummer), (1, DBSpalte.ColTyp.Name), (2, DBSpalte.ColTyp.Datum), (3, DBSpalte.ColTyp.P2O5Gehalt),
+                       (4, DBSpalte.ColTyp.K2OGehalt), (5, DBSpalte.ColTyp.Bodenart), (6, DBSpalte.ColTyp.AGTyp)}
+            uni.Spaltenliste(z.Item1).AktuelleSpalte = uni.Spaltenliste(z.Item1).Spalten.First(Function(s) s.SpaltenTyp = z.Item2)
+        Next
+
+        uni.ProbenErstellen()
+
+        ' The unreadable date takes the date entered in the dialog; the cells missing at the end
+        ' of the second row count as empty.
+        Assert.Equal({#5/1/2025#, #4/6/2025#}, uni.ProbenListe.Select(Function(p) p.Datum))
+        Assert.Equal(18.0, uni.ProbenListe(1).P2O5Gehalt)
+        Assert.Null(uni.ProbenListe(1).Bodenart)
+    End Sub
+
+    <Fact>
     Public Sub Valnonia_Datei_Bodenprobe_und_Nmin_Buchung_dem_Schlag_zugeordnet()
         Dim j = Now.Year
         Dim breite = f.NeuerSchlag("Breite", 31)
