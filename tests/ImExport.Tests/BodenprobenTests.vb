@@ -139,4 +139,25 @@ Public Class BodenprobenTests
         Assert.Equal(25, CInt(f.Wert("SELECT N0030 FROM nmindetail WHERE ProbeNr='N-11'")))
         Assert.Null(f.Wert("SELECT N0030 FROM nmindetail WHERE ProbeNr='N-12'"))
     End Sub
+
+    <Fact>
+    Public Sub Valnonia_Datei_ordnet_nur_Schlaege_des_aktuellen_Betriebs_zu()
+        Dim j = Now.Year
+        ' A field of another farm with the same number, listed before the farm's own.
+        Dim fremd = f.NeuerSchlag("Fremdacker", 47)
+        fremd.Betrieb = New GrundDaten.Betriebe.Betrieb(f.Daten.Grunddaten.Betriebe) With {.Id = Guid.NewGuid}
+        Dim eigen = f.NeuerSchlag("Eigenacker", 47)
+        Dim pfad = IO.Path.Combine(IO.Path.GetTempPath(), "valnonia_" & Guid.NewGuid.ToString("N") & ".csv")
+        IO.File.WriteAllLines(pfad, {
+            "Jahr;Auftrag vom;AuftragsNr;Probenahme;Nmin-Analyse am;PK-Analyse am;Nmin-Nr;PK-Nr. 1;Schlag-Nr.;Schlagbezeichnung;Schlagzusatz;Bodenart1;Element;0-30cm;30-60cm;60-90cm",
+            $"{j};01.03.{j};A4;11.03.{j};13.03.{j};;N-47;;47;Eigenacker;;sL;Nmin;22;;",
+            $"{j};01.03.{j};A4;11.03.{j};;15.03.{j};;P-47;47;Eigenacker;;sL;Phosphor;15;;"})
+
+        Dim erkennen As New BodenProbenErkennen With {.Datei = pfad}
+        erkennen.Einlesen(False)
+        Dim valnonia = Assert.IsType(Of ValnoniaCSV)(erkennen.Ergebnis)
+
+        Assert.Same(eigen, Assert.Single(valnonia.BUZoListe).Schlag)
+        Assert.Same(eigen, Assert.Single(valnonia.NminProben).Schlag)
+    End Sub
 End Class
