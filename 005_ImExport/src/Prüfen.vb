@@ -23,9 +23,9 @@ Public Class Prüfen
                 End If
 
                 If GroesserNull Then
-                    ' Only an exact zero fails here; negative numbers pass. Text that is not a
-                    ' number makes CDbl throw, and the Catch reports that as "ungültig".
-                    If CDbl(value) = 0 Then
+                    ' Zero and negative numbers fail here. Text that is not a number makes CDbl
+                    ' throw, and the Catch reports that as "ungültig".
+                    If CDbl(value) <= 0 Then
                         result = "Eingabe größer Null erforderlich"
                         r = False
                     End If
