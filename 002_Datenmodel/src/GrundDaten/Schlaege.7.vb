@@ -17,7 +17,7 @@ Namespace GrundDaten
 #Region "Aktuelle Düngerechnung ermitteln: Gemeinsamer Dünensatz bei mehreren BW und reguläre Rechnung bei einzelnen Bw"
             Public ReadOnly Property AktuelleRechnung As DungBedarfswerte.DuengeBedarf
                 Get
-                    If Hauptkultur.MehrereBedarfswerte Then
+                    If Hauptkultur?.MehrereBedarfswerte Then
                         Dim JüngsteRechung = (From R In Duegebedarfsrechnugen Where R.Anzeigen).OrderByDescending(Function(R) R.Datum).FirstOrDefault
                         Dim SummenRechnung As New DungBedarfswerte.DuengeBedarf(Nothing) With {.Schlag = Me, .NBedarf100 = 0, .PBedarf = 0, .KBedarf = 0, .MgBedarf = 0, .AbfuhrK = 0, .AbfuhrP = 0, .AbfuhrMg = 0}
                         Dim HauptrechnungGefunden As Boolean
