@@ -658,15 +658,15 @@ Namespace GrundDaten
 									' not mineral fertiliser.
 									Z.ZuZwischenfrucht = False
 									' Applications before October of the year before harvest, on a
-									' field with a catch crop, never enter the totals. This holds
-									' even when a non-catch-crop booking within 20 days clears the
-									' flag.
+									' field with a catch crop, enter the totals only when a
+									' non-catch-crop booking within 20 days clears the flag.
 									If Z.Datum.Month < 10 AndAlso Z.Datum.Year = Schlag.Erntejahr - 1 AndAlso Schlag.ZwischenfruchtAnbau Then
 										Z.ZuZwischenfrucht = True
 										If WZ.HasValue Then
 											If Math.Abs(DateAndTime.DateDiff(DateInterval.Day, Z.Datum, WZ.Value)) < 20 Then Z.ZuZwischenfrucht = False
 										End If
-									Else
+									End If
+									If Not Z.ZuZwischenfrucht Then
 										If WD IsNot Nothing Then
 											' Organic contents are divided by 1000. For example, 5
 											' N at 20000 over the whole area gives 100.
