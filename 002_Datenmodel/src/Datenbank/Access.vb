@@ -361,14 +361,13 @@ Namespace Datenbank
                     If wert.Contains("'") Then
                         wert = wert.Replace("'", "´")
                     End If
+                    If wert.Length > spalte.type.length AndAlso spalte.type IsNot DatenArt.LONGTEXT Then
+                        wert = wert.Substring(0, spalte.type.length)
+                    End If
                     If wert.Contains("\") AndAlso element.Tabelle.DatenbankArt <> DatenbankArt.Access AndAlso element.Tabelle.DatenbankArt <> DatenbankArt.AccessAlt Then
                         wert = wert.Replace("\", "\\")
                     End If
-                    If wert.Length > spalte.type.length AndAlso spalte.type IsNot DatenArt.LONGTEXT Then
-                        Return wert.Substring(0, spalte.type.length)
-                    Else
-                        Return wert
-                    End If
+                    Return wert
                 ElseIf spalte.type Is DatenArt.MEDIUMBLOB Then
                     Dim hexString As String = BitConverter.ToString(CType(wert, Byte())).Replace("-", "")
                     If hexString.Length = 0 Then
