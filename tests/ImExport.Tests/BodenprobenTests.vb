@@ -81,6 +81,29 @@ Public Class BodenprobenTests
     End Sub
 
     <Fact>
+    Public Sub Universeller_Import_mit_unlesbarem_Datum_und_kurzer_Zeile()
+        Dim pfad = IO.Path.Combine(IO.Path.GetTempPath(), "universal_" & Guid.NewGuid.ToString("N") & ".csv")
+        IO.File.WriteAllLines(pfad, {
+            "Probe;Feld;Datum;P2O5;K2O;Boden;Nutzung",
+            "21;Rain;unbekannt;12;20;sL;GL",
+            "22;Senke;06.04.2025;18;25"})
+        Dim uni As New VmBuUniversal With {.DateiName = pfad, .Datum = #5/1/2025#}
+        uni.DateiAuswerten()
+        For Each z In {(0, DBSpalte.ColTyp.Nummer), (1, DBSpalte.ColTyp.Name), (2, DBSpalte.ColTyp.Datum), (3, DBSpalte.ColTyp.P2O5Gehalt),
+                       (4, DBSpalte.ColTyp.K2OGehalt), (5, DBSpalte.ColTyp.Bodenart), (6, DBSpalte.ColTyp.AGTyp)}
+            uni.Spaltenliste(z.Item1).AktuelleSpalte = uni.Spaltenliste(z.Item1).Spalten.First(Function(s) s.SpaltenTyp = z.Item2)
+        Next
+
+        uni.ProbenErstellen()
+
+        ' The unreadable date takes the date entered in the dialog; the cells missing at the end
+        ' of the second row count as empty.
+        Assert.Equal({#5/1/2025#, #4/6/2025#}, uni.ProbenListe.Select(Function(p) p.Datum))
+        Assert.Equal(18.0, uni.ProbenListe(1).P2O5Gehalt)
+        Assert.Null(uni.ProbenListe(1).Bodenart)
+    End Sub
+
+    <Fact>
     Public Sub Valnonia_Datei_Bodenprobe_und_Nmin_Buchung_dem_Schlag_zugeordnet()
         Dim j = Now.Year
         Dim breite = f.NeuerSchlag("Breite", 31)
@@ -115,5 +138,26 @@ Public Class BodenprobenTests
         Assert.Equal(breite.Id.ToString, f.Wert($"SELECT Schlag FROM buzuordnung WHERE Probe='{probe.Id}'").ToString)
         Assert.Equal(25, CInt(f.Wert("SELECT N0030 FROM nmindetail WHERE ProbeNr='N-11'")))
         Assert.Null(f.Wert("SELECT N0030 FROM nmindetail WHERE ProbeNr='N-12'"))
+    End Sub
+
+    <Fact>
+    Public Sub Valnonia_Datei_ordnet_nur_Schlaege_des_aktuellen_Betriebs_zu()
+        Dim j = Now.Year
+        ' A field of another farm with the same number, listed before the farm's own.
+        Dim fremd = f.NeuerSchlag("Fremdacker", 47)
+        fremd.Betrieb = New GrundDaten.Betriebe.Betrieb(f.Daten.Grunddaten.Betriebe) With {.Id = Guid.NewGuid}
+        Dim eigen = f.NeuerSchlag("Eigenacker", 47)
+        Dim pfad = IO.Path.Combine(IO.Path.GetTempPath(), "valnonia_" & Guid.NewGuid.ToString("N") & ".csv")
+        IO.File.WriteAllLines(pfad, {
+            "Jahr;Auftrag vom;AuftragsNr;Probenahme;Nmin-Analyse am;PK-Analyse am;Nmin-Nr;PK-Nr. 1;Schlag-Nr.;Schlagbezeichnung;Schlagzusatz;Bodenart1;Element;0-30cm;30-60cm;60-90cm",
+            $"{j};01.03.{j};A4;11.03.{j};13.03.{j};;N-47;;47;Eigenacker;;sL;Nmin;22;;",
+            $"{j};01.03.{j};A4;11.03.{j};;15.03.{j};;P-47;47;Eigenacker;;sL;Phosphor;15;;"})
+
+        Dim erkennen As New BodenProbenErkennen With {.Datei = pfad}
+        erkennen.Einlesen(False)
+        Dim valnonia = Assert.IsType(Of ValnoniaCSV)(erkennen.Ergebnis)
+
+        Assert.Same(eigen, Assert.Single(valnonia.BUZoListe).Schlag)
+        Assert.Same(eigen, Assert.Single(valnonia.NminProben).Schlag)
     End Sub
 End Class

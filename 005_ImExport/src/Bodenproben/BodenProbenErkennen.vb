@@ -63,13 +63,15 @@ Public Class BodenProbenErkennen
 
 				' Reads only the header row and then closes. The lab reader opens the file again
 				' itself.
-				Using Lesen As New Microsoft.VisualBasic.FileIO.TextFieldParser(Datei, System.Text.Encoding.UTF7)
+				Using Lesen As New Microsoft.VisualBasic.FileIO.TextFieldParser(Datei, System.Text.Encoding.Default)
 					With Lesen
 						.HasFieldsEnclosedInQuotes = True
 						.SetDelimiters(";")
 
 						Dim Header As String() = .ReadFields
 						.Close()
+						' An empty file has no header row and nothing to import.
+						If Header Is Nothing Then Exit Sub
 
 						Dim l As BodenprobenMaster = Nothing
 						' On reload, detection is skipped, so the file always goes to the
