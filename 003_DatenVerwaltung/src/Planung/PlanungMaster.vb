@@ -205,9 +205,11 @@ Namespace Planung
                                             S.Bewerten()
                                         Next
                                     Else
-                                        Dim VS As VmSatzPS = VSchlag.SatzListe.First(Function(Sx) Sx.Satz Is Z.Satz)
-                                        AddPlanPS(Det.Mittel, VS, Z)
-                                        VS.Bewerten()
+                                        Dim VS As VmSatzPS = VSchlag.SatzListe.FirstOrDefault(Function(Sx) Sx.Satz Is Z.Satz)
+                                        If VS IsNot Nothing Then
+                                            AddPlanPS(Det.Mittel, VS, Z)
+                                            VS.Bewerten()
+                                        End If
                                     End If
                                 Else
                                     ' A field without staggered sowing keeps its booking on its
@@ -226,9 +228,11 @@ Namespace Planung
                                             S.Bewerten()
                                         Next
                                     Else
-                                        Dim VS As VmSatzDung = VSchlag.SatzListe.First(Function(Sx) Sx.Satz Is Z.Satz)
-                                        Me.AddDung(VS, Det.Mittel, Det.Menge, Z)
-                                        VS.Bewerten()
+                                        Dim VS As VmSatzDung = VSchlag.SatzListe.FirstOrDefault(Function(Sx) Sx.Satz Is Z.Satz)
+                                        If VS IsNot Nothing Then
+                                            Me.AddDung(VS, Det.Mittel, Det.Menge, Z)
+                                            VS.Bewerten()
+                                        End If
                                     End If
                                 Else
                                     Dim VS As VmSatzDung = VSchlag.SatzListe(0)
