@@ -13,13 +13,7 @@ Public Class PlanungPSTests
 
     <Fact>
     Public Sub GeplanteAnwendungZaehltAlleDetailsUndRundetDieAnzahl()
-        Dim DModell = Daten.createInstance(False)
-        If DModell.Grunddaten.Schlaege Is Nothing Then DModell.Grunddaten.Schlaege = New Schlaege(DModell)
-        If Not DModell.HasAktuelleSettings Then
-            DModell.Grunddaten.UserSettings = New UserSettings(DModell)
-            Dim s As New UserSettings.UserSetting(DModell.Grunddaten.UserSettings) With {.Id = Guid.NewGuid, .Zuordnungen = Environment.UserName & ":" & Environment.MachineName}
-            DModell.Grunddaten.UserSettings.SettingsListe.Add(s.Id.Value, s)
-        End If
+        Dim DModell = DatenModell()
         Dim Feld As New Schlaege.Schlag(DModell.Grunddaten.Schlaege) With {.Id = Guid.NewGuid, .Name = "Breite", .Flaeche = 3}
         Dim Wirkstoff As New PSWirkstoffe.PSwirkstoff(Nothing) With {.Id = Guid.NewGuid}
         Dim Mittel As New PsMittel(Nothing) With {.Id = Guid.NewGuid, .Name = "Fungizid"}

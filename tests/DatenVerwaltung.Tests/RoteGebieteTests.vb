@@ -12,13 +12,7 @@ Public Class RoteGebieteTests
 
     ''' <summary>A 10 ha field whose latest calculation needs 200 kg N/ha.</summary>
     Private Shared Function Zeile() As VmRoterSchlag
-        Dim DModell = Daten.createInstance(False)
-        If DModell.Grunddaten.Schlaege Is Nothing Then DModell.Grunddaten.Schlaege = New Schlaege(DModell)
-        If Not DModell.HasAktuelleSettings Then
-            DModell.Grunddaten.UserSettings = New UserSettings(DModell)
-            Dim s As New UserSettings.UserSetting(DModell.Grunddaten.UserSettings) With {.Id = Guid.NewGuid, .Zuordnungen = Environment.UserName & ":" & Environment.MachineName}
-            DModell.Grunddaten.UserSettings.SettingsListe.Add(s.Id.Value, s)
-        End If
+        Dim DModell = DatenModell()
         Dim Kultur As New Kulturen.Kultur(Nothing) With {.Id = Guid.NewGuid, .Name = "Winterweizen"}
         Dim Feld As New Schlaege.Schlag(DModell.Grunddaten.Schlaege) With {.Id = Guid.NewGuid, .Name = "Breite", .Flaeche = 10, .Hauptkultur = Kultur, .Nitratgebiet = True}
         Feld.Duegebedarfsrechnugen = New ObservableCollection(Of DungBedarfswerte.DuengeBedarf) From {
