@@ -144,14 +144,16 @@ Namespace ExportExcel
                                 ' RealErtrag and ErtragFlaeche grow together. Their quotient at
                                 ' output is the harvested yield per hectare over the harvested
                                 ' area only.
-                                E.RealErtrag += (DN.GrundMenge / 100.0) * BS.Einsatzflaeche
-                                E.ErtragFlaeche += BS.Einsatzflaeche
+                                If Not DN Is Nothing Then
+                                    E.RealErtrag += (DN.GrundMenge / 100.0) * BS.Einsatzflaeche
+                                    E.ErtragFlaeche += BS.Einsatzflaeche
+                                End If
 
 
                             Case BuchungsBereich.SonstigeKosten
                                 SonstDetail = TryCast(SB.Details(0), SonstigeDetail)
                                 If Not SonstDetail Is Nothing Then
-                                    If SonstDetail.Einnahme = False Then
+                                    If SonstDetail.Einnahme = True Then
                                         E.SoErtrag += CDbl(SonstDetail.Preis * BS.Einsatzflaeche)
                                     Else
                                         E.SoKost += CDbl(SonstDetail.Preis * BS.Einsatzflaeche)
