@@ -114,9 +114,11 @@ Namespace ExportExcel
         xWS.range("M" & iZeile).Value = Fl.Pachtpreis * Fl.NutzFlaeche
       Next
       ' The last owner has no following owner to close the group, so its sum row is written here.
-      iZeile += 2
-      xWS.range("K" & iZeile).Value = "Summe"
-      xWS.range("M" & iZeile) = "=SUM(M" & iStartZeile & ":M" & iZeile - 1 & ")"
+      If Eigentuemer IsNot Nothing Then
+        iZeile += 2
+        xWS.range("K" & iZeile).Value = "Summe"
+        xWS.range("M" & iZeile) = "=SUM(M" & iStartZeile & ":M" & iZeile - 1 & ")"
+      End If
 
     End Sub
 
