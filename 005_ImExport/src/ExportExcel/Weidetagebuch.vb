@@ -21,9 +21,9 @@ Friend Class Weidetagebuch
                 Else
                     WNutz = Nutzung(ZO.Schlag)
                 End If
-            Next
-            For Each WD As Datenmodel.Buchen.WeideDetail In sBW.Details
-                WNutz.Weidegänge.Add(WD)
+                For Each WD As Datenmodel.Buchen.WeideDetail In sBW.Details
+                    WNutz.Weidegänge.Add(WD)
+                Next
             Next
         Next
 
@@ -75,9 +75,9 @@ Friend Class Weidetagebuch
                 End If
             Next
             ' The sum row goes in row Zeile, right under the last period. With no shown periods
-            ' Bis is Start - 1; the range then covers the empty K to P cells of the header row, so
-            ' the sums are 0.
-            Call AbschlussEintragen(xWS, ZeileStart, Zeile - 1)
+            ' Bis is Start - 1 and Start is lowered to Bis; the range then covers only the empty K to P
+            ' cells of the header row, so the sums are 0.
+            Call AbschlussEintragen(xWS, Math.Min(ZeileStart, Zeile - 1), Zeile - 1)
             Zeile += 1
         Next
 
