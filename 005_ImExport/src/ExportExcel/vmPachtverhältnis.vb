@@ -97,6 +97,7 @@ Public Class vmPachtvertrag
             _AktuellerVerpächter = value
             FSFilter.Eigentümer = _AktuellerVerpächter
             FiltereFS()
+            Auswerten()
         End Set
     End Property
     ''' <summary>
