@@ -24,7 +24,7 @@ Public Class NameDaten
                         strID.Append(c)
                     End If
                 Next
-                _ID = CInt(strID.ToString)
+                If strID.Length > 0 Then _ID = CInt(strID.ToString)
             End If
             Return _ID
         End Get
