@@ -161,10 +161,9 @@ Namespace ISOXML.Lesen
                                     Case "B"
                                         dvp.Offset = CDbl(art.Value)
                                     Case "C"
-                                        ' Replacing the point with a comma lets CDbl, which
-                                        ' follows the current culture, read "0.5" as 0.5 under a
-                                        ' culture with a decimal comma.
-                                        dvp.Scale = CDbl(art.Value.Replace(".", ","))
+                                        ' Reading with the invariant culture lets "0.5" be read
+                                        ' as 0.5 whatever the current culture.
+                                        dvp.Scale = Double.Parse(art.Value, System.Globalization.CultureInfo.InvariantCulture)
                                     Case "D"
                                         dvp.Digits = CByte(art.Value)
                                     Case "E"
