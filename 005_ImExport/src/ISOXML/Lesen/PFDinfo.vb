@@ -76,9 +76,9 @@ Public Class PFDinfo
         centroidX = centroidX / (6 * area)
         centroidY = centroidY / (6 * area)
 
-        ' The area is unsigned, so one winding direction yields a negated centroid. A negative X
-        ' is taken as that case, and both coordinates are flipped back.
-        If (centroidX < 0) Then
+        ' The area is unsigned, so one winding direction yields a negated centroid. The signed
+        ' area identifies that case, and both coordinates are flipped back.
+        If (SignedPolygonArea(PColl) > 0) Then
             centroidX = -centroidX
             centroidY = -centroidY
         End If
