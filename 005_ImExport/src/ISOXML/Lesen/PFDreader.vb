@@ -101,12 +101,12 @@ Namespace ISOXML.Lesen
                             For Each att As Xml.XmlAttribute In node.Attributes
                                 Select Case att.Name
                                     Case "C"
-                                        ' XML decimals use a point, which is swapped for a comma
-                                        ' before CDbl parses with the current culture. C holds y
+                                        ' XML decimals use a point and are parsed with the
+                                        ' invariant culture. C holds y
                                         ' and D holds x.
-                                        y = CDbl(att.Value.Replace(".", ","))
+                                        y = Double.Parse(att.Value, System.Globalization.CultureInfo.InvariantCulture)
                                     Case "D"
-                                        x = CDbl(att.Value.Replace(".", ","))
+                                        x = Double.Parse(att.Value, System.Globalization.CultureInfo.InvariantCulture)
                                     Case "A"
                                         aa = CInt(att.Value)
                                     Case "B"
@@ -116,7 +116,7 @@ Namespace ISOXML.Lesen
                             ' Pfad is the chain of ancestor names, each prefixed with "-"; a point
                             ' in a boundary line arrives with "-PFD-PLN-LSG".
                             If Pfad = "-PFD-PLN-LSG" Then
-                                xPFDinfo.SchlagKontur.Add(New Punkt(x, y))
+                                If node.ParentNode?.Attributes?("A")?.Value <> "2" Then xPFDinfo.SchlagKontur.Add(New Punkt(x, y))
                             ElseIf Pfad = "-PFD-LSG" Then
                                 ' The point goes to the line read most recently at field level.
                                 PunktZurLinie(x, y)
@@ -167,7 +167,7 @@ Namespace ISOXML.Lesen
                                     Case "F"
                                         xGPN.F = CInt(att.Value)
                                     Case "G"
-                                        xGPN.G = CDbl(att.Value)
+                                        xGPN.G = Double.Parse(att.Value, System.Globalization.CultureInfo.InvariantCulture)
                                 End Select
                             Next
                             ' The pattern is added to the GGP read most recently, so the document
