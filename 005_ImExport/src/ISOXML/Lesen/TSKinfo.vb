@@ -375,7 +375,7 @@ Namespace ISOXML.Lesen
         End Sub
         Private Function CreateBuchungsWert(value As Integer, Typ As DetailValue.DetailTyp, Schlag As GrundDaten.Schlaege.Schlag, Flaeche As Integer, Device As DVCinfo) As BuchungsWert
             ' Without its own area value, the field's area is used.
-            If Flaeche = 0 Then Flaeche = Schlag.Flaeche
+            If Flaeche = 0 Then Flaeche = CInt(Math.Round(Schlag.Flaeche * 10000))
             Dim BW As New BuchungsWert
             BW.DetailTyp = Typ
             BW.RohMenge = value
@@ -586,6 +586,9 @@ Namespace ISOXML.Lesen
                 ' in the same field.
                 If letzterSchlag IsNot Nothing AndAlso letzterSchlag.GeoDaten.PointInArea(EinPunkt.Punkt, False) Then
                     Found = True
+                    If EinPunkt.AusZeitpunkt IsNot Nothing Then
+                        If Schlag.Endzeitpunkt Is Nothing OrElse Schlag.Endzeitpunkt < EinPunkt.Zeitpunkt Then Schlag.Endzeitpunkt = EinPunkt.Zeitpunkt
+                    End If
                 Else
                     For Each Schlag1 In DModell.Grunddaten.Schlaege.TrackingSchlaege
                         If Schlag1.GeoDaten.PointInArea(EinPunkt.Punkt, False) Then
