@@ -78,6 +78,7 @@ Namespace ISOXML.Lesen
                 OnPropertyChanged("PFDcount")
                 OnPropertyChanged("ShowReadPFD")
                 DVCcount = DVCs.Count
+                OnPropertyChanged("DVCcount")
                 TSKEingelesen = True
                 OnPropertyChanged("TSKEingelesen")
 
