@@ -84,8 +84,8 @@ Namespace ISOXML.Lesen
             For Each SB In TSKBuchen.SBListe
                 ' Used as a set of the tasks behind this booking; the Double value is never read.
                 Dim EnthalteneFlächen As New Dictionary(Of TSKinfo, Double)
+                ZuodrdnungSB.Clear()
                 For Each z In SB.Zuordnungen
-                    ZuodrdnungSB.Clear()
                     If TSKBuchen.ZO2TSKmap.ContainsKey(z) Then
                         If Not EnthalteneFlächen.ContainsKey(TSKBuchen.ZO2TSKmap(z)) Then
                             EnthalteneFlächen(TSKBuchen.ZO2TSKmap(z)) = 0
@@ -149,15 +149,14 @@ Namespace ISOXML.Lesen
                     Dim AnzahlBW As Integer = 0
                     Dim Mengen As New Dictionary(Of BuchungsBereich, Double)
                     Mengen.Clear()
-                    ' This branch walks every task in TaskListe, not only the tasks collected for
-                    ' this booking.
+                    ' This branch walks only the tasks collected for this booking.
                     If DetailsAusBinData Then
                         Dim bw As TSKinfo.BuchungsWert = Nothing
                         Dim Bereichsart As BuchungsBereich
-                        Dim Teilmenge As Double
-                        Dim Rahmenmenge As Double
+                        Dim Teilmenge As Double = 0
+                        Dim Rahmenmenge As Double = 0
 
-                        For Each Tsk In TaskListe
+                        For Each Tsk In EnthalteneFlächen.Keys
                             For Each s In Tsk.SchlagMAP.Values
                                 ' WertEins counts only when it has a value and is finite. The
                                 ' first such field fixes bw and Bereichsart for the whole booking.
