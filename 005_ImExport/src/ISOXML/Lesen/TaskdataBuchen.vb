@@ -96,13 +96,14 @@ Namespace ISOXML.Lesen
                 TSKinfo.Sammelbuchung = SammelBuchung
                 DauerSekunden += TSKinfo.Sekunden
                 For Each Schlag As KeyValuePair(Of Schlag, ISOxmlSchlag) In TSKinfo.SchlagMAP
+                    AngelegteBuchung = False
                     ' An assignment already known for this task is reused and its date and
                     ' duration are refreshed.
                     If Parent.TSKZuodrdnungMAP.ContainsKey(TSKinfo.Key) Then
                         AngelegteBuchung = True
                         ZOrdnung = Parent.TSKZuodrdnungMAP(TSKinfo.Key)
                         ZO2TSKmap(ZOrdnung) = TSKinfo
-                        ZOrdnung.Datum = TSKinfo.ArbeitsEnde.Value
+                        If TSKinfo.ArbeitsEnde.HasValue Then ZOrdnung.Datum = TSKinfo.ArbeitsEnde.Value
                         ' Hours per unit of field area, e.g. 7200 s on a 4.0 field gives 2 / 4 =
                         ' 0.5.
                         ZOrdnung.Dauer = Math.Round(((TSKinfo.Sekunden / 3600) / Schlag.Key.Flaeche), 4)
@@ -127,7 +128,11 @@ Namespace ISOXML.Lesen
                         ' A single field gets the whole task time; with several fields each uses
                         ' its own begin and end window.
                         If TSKinfo.SchlagMAP.Count = 1 Then
-                            ZOrdnung.Datum = TSKinfo.ArbeitsEnde.Value
+                            If TSKinfo.ArbeitsEnde.HasValue Then
+                                ZOrdnung.Datum = TSKinfo.ArbeitsEnde.Value
+                            Else
+                                ZOrdnung.Datum = TSKinfo.SchlagMAP.Item(Schlag.Key).BeginnZeitpunkt
+                            End If
                             ZOrdnung.Dauer = Math.Round(((TSKinfo.Sekunden / 3600) / Schlag.Key.Flaeche), 4)
                         Else
                             If TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt.HasValue Then
@@ -137,13 +142,13 @@ Namespace ISOXML.Lesen
                                 ' Without an end time, no duration is set and the date falls back
                                 ' to the begin, then to the task end.
                                 ZOrdnung.Datum = TSKinfo.SchlagMAP.Item(Schlag.Key).BeginnZeitpunkt
-                                If ZOrdnung.Datum = Nothing Then ZOrdnung.Datum = TSKinfo.ArbeitsEnde.Value
+                                If ZOrdnung.Datum = Nothing AndAlso TSKinfo.ArbeitsEnde.HasValue Then ZOrdnung.Datum = TSKinfo.ArbeitsEnde.Value
                             End If
                         End If
                     End If
                 Next
                 ' Applies to whichever assignment the field loop handled last for this record.
-                If TSKinfo IsNot Nothing AndAlso TSKinfo.TeilFlaeche > 0 Then
+                If TSKinfo IsNot Nothing AndAlso TSKinfo.TeilFlaeche > 0 AndAlso TSKinfo.SchlagMAP.Count > 0 Then
                     ZOrdnung.Teilflaeche = TSKinfo.TeilFlaeche
                 End If
             Next
