@@ -10,7 +10,7 @@ Namespace Invekos
 		Public Id As Integer = -1
 		Public Name As Integer = -1
 		Public Flaeche As Integer = -1
-		Public GeoID As Integer = 1
+		Public GeoID As Integer = -1
 
 		'Optionale Spalten
 		Public Datum As Integer = -1
