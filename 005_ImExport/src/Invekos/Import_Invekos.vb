@@ -12,7 +12,7 @@ Public Class Import_Sachsen
     Public Overrides Sub SpaltenZuordnen(KopfListe As String())
         ' Holds the FB_BEZEICH index until the loop ends, because SCHLAG_BEZ may come later in the
         ' header.
-        Dim Fahrer As Integer = Nothing
+        Dim Fahrer As Integer = -1
 
         ' With an empty header list nothing is assigned, so every attribute keeps its earlier
         ' value.
