@@ -123,6 +123,7 @@ Public Class InvekosReader
                 ImportFormat.AutoSchlagNummern = True
             Case Else
                 ' This type has no importer, so nothing further is read.
+                ImportFormat = Nothing
                 MsgBox("In Vorbereitung")
         End Select
         Dim DateiName = Datei
@@ -131,7 +132,8 @@ Public Class InvekosReader
 
             Dim Reader As DbfReader = Nothing
             Dim Antragsjahr As Integer
-            If IO.Path.GetExtension(Datei) = ".gml" Then
+            Try
+            If IO.Path.GetExtension(Datei).ToLower = ".gml" Then
                 ImportFormat.Id = 0 : ImportFormat.Schlüssel = "SCHLAGNR" : ImportFormat.FLIK = 2
                 ImportFormat.Nummer = 0 : ImportFormat.Jahr = 5
 
@@ -524,6 +526,9 @@ Public Class InvekosReader
                 DModell.Query(Splicher, False, False)
                 Return ReturnData
             End If
+            Finally
+                If Reader IsNot Nothing Then Reader.Dispose()
+            End Try
         End If
         ' Nothing is returned when there is no importer or no geometry was read.
         Return Nothing
@@ -693,6 +698,7 @@ Public Class InvekosReader
                 End If
 
                 Dim dbfReader = New DbfReader(Datei)
+                Try
                 Dim Header = dbfReader.DbfRecordHeader
                 Dim Felder = dbfReader.GetFieldNames
                 ' Signatures are tested by column position, in this order, and the first match
@@ -784,6 +790,9 @@ Public Class InvekosReader
                 System.Windows.Forms.Clipboard.Clear()
                 Windows.Forms.Clipboard.SetText(ColNames)
                 Return ShapeTyps.Unbekannt
+                Finally
+                    dbfReader.Dispose()
+                End Try
             Case ".xml"
                 Select Case XMLFilePrüfen(Datei)
                     Case "NI" : Return ShapeTyps.Niedersachsen
@@ -818,7 +827,7 @@ Public Class InvekosReader
         DName = ""
 
         Dim I As Integer
-        Dim reader As XmlReader = XmlReader.Create(Pfad)
+        Using reader As XmlReader = XmlReader.Create(Pfad)
         Dim SubCheck As String = ""
 
         ' The signature is the first five element names, each followed by a space. It is compared
@@ -867,6 +876,7 @@ Public Class InvekosReader
 
 
         End While
+        End Using
 
         Return DName
 
