@@ -160,10 +160,10 @@ Namespace Invekos
                                             Case "schlag_groesse_vorjahr"
 
                                                 If Schlag.Flaeche = 0 Then
-                                                    ' Dots become commas before CDbl, so this expects a
-                                                    ' culture with a comma decimal separator: "1.25"
-                                                    ' becomes "1,25", giving 1.25.
-                                                    Schlag.Flaeche = CDbl(xmlReader.Value.Replace(".", ","))
+                                                    ' Commas become dots and the value is parsed with
+                                                    ' the invariant culture: "1.25" and "1,25" both
+                                                    ' give 1.25.
+                                                    Schlag.Flaeche = Double.Parse(xmlReader.Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                                                 End If
 
 
