@@ -57,14 +57,14 @@ Public Class OGRreader
     ''' <returns>Dictionary(Of Feldname, Fläche)</returns>
     Public Function OGR_Lesen(ByVal Pfad As String, ByVal FormatInfo As ImportMaster) As Dictionary(Of String, String)
         If TypeOf FormatInfo Is Import_GoogleKMZ Then
-            ' The extension test is case-sensitive, so "x.KML" or any other name goes to ReadKMZ
+            ' The extension test ignores case, so any name not ending in .kml goes to ReadKMZ
             ' and is opened as a zip archive.
-            If Pfad.EndsWith(".kml") Then Return KMLlesen(Pfad, FormatInfo) Else Return ReadKMZ(Pfad, FormatInfo)
+            If Pfad.ToLower.EndsWith(".kml") Then Return KMLlesen(Pfad, FormatInfo) Else Return ReadKMZ(Pfad, FormatInfo)
         Else
             ' Pfad is passed ByRef and may be redirected to a copy under the Import folder.
             SonderZeichenImDateiname(Pfad)
 
-            Dim pfadPrj = Pfad.Replace(".shp", ".prj")
+            Dim pfadPrj = If(Pfad.ToLower.EndsWith(".shp"), System.IO.Path.ChangeExtension(Pfad, ".prj"), Pfad.Replace(".shp", ".prj"))
             Dim PrjVorhanden = System.IO.File.Exists(pfadPrj)
 
             ' An empty .prj counts as missing, so the batch with explicit numeric arguments is
@@ -195,14 +195,13 @@ Public Class OGRreader
                 Next
                 Dim files = System.IO.Directory.GetFiles(System.IO.Path.GetDirectoryName(Pfad))
                 For Each fi In files
-                    ' The match is a substring test on the full path, so any file whose path
-                    ' contains the base name is copied too.
-                    If fi.Contains(FileName) Or System.IO.Path.GetFileNameWithoutExtension(fi).Contains("FlaechenAbfrage") Then
-                        ' Every copy is named Temp plus the source extension. Two matching files
-                        ' with one extension make Copy throw, and the catch then leaves Pfad
-                        ' unchanged.
+                    ' The match compares the file's base name, so only files named like the source
+                    ' (or FlaechenAbfrage files) are copied.
+                    If String.Equals(System.IO.Path.GetFileNameWithoutExtension(fi), FileName, StringComparison.OrdinalIgnoreCase) Or System.IO.Path.GetFileNameWithoutExtension(fi).Contains("FlaechenAbfrage") Then
+                        ' Every copy is named Temp plus the source extension. A file named like the
+                        ' source replaces an earlier copy with the same extension; other files do not.
                         Dim NewCpyFile = "C:\GIStools\Proflura\Import\Temp" & System.IO.Path.GetExtension(fi)
-                        IO.File.Copy(fi, NewCpyFile)
+                        If String.Equals(System.IO.Path.GetFileNameWithoutExtension(fi), FileName, StringComparison.OrdinalIgnoreCase) OrElse Not IO.File.Exists(NewCpyFile) Then IO.File.Copy(fi, NewCpyFile, True)
                     End If
                 Next
 
@@ -227,7 +226,7 @@ Public Class OGRreader
         Dim Feldname As String = "", Feldname2 As String = ""
         'XML lesen
         Try
-            Dim xmlR As XmlReader = XmlReader.Create(Pfad)
+            Using xmlR As XmlReader = XmlReader.Create(Pfad)
 
             xmlR.ReadToFollowing("Schema")
 
@@ -330,12 +329,14 @@ Public Class OGRreader
                                 Ergebniss.Add(CStr(CInt(Feldname.Replace(".", ",")) * 10 + CInt(Feldname2)), xmlR.ReadElementString())
                             End If
                         Catch ex As Exception
+                            Datenmodel.Print.FehlerWindow(ex, "ImExport -> OGRreader -> KMLlesen", 203, False, Nothing)
                         End Try
                         ' Reset after each coordinates element, so the next SimpleData search
                         ' starts the next field's record.
                         findNode = "SimpleData"
                 End Select
             Loop
+            End Using
         Catch ex As Exception
             ' On any read error the caller gets Nothing, not the entries read so far, so callers
             ' must test for Nothing.
@@ -348,11 +349,9 @@ Public Class OGRreader
     Private Function ReadKMZ(ByVal file As String, ImportInfo As ImportMaster) As Dictionary(Of String, String)
         Dim dir = Path.GetTempPath & "KML"
         Dim target = dir & "\doc.kml"
-        ' ExtractToDirectory throws when an entry already exists, so the doc.kml and files folder
-        ' from an earlier archive are removed first. Any other leftover entry still makes
-        ' extraction fail.
-        If IO.File.Exists(target) Then IO.File.Delete(target)
-        If IO.Directory.Exists(dir & "\files") Then IO.Directory.Delete(dir & "\files", True)
+        ' ExtractToDirectory throws when an entry already exists, so the whole folder from an
+        ' earlier archive is removed first.
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
         IO.Compression.ZipFile.ExtractToDirectory(file, dir)
         Return KMLlesen(target, ImportInfo)
     End Function
