@@ -53,7 +53,7 @@ Public Class POST_NRWxml
 
         Dim Betriebnr As Integer = DModell.Grunddaten.Betriebe.BetriebsListe.Count
 
-        Dim Reader As XmlReader = Xml.XmlReader.Create(_Datei)
+        Using Reader As XmlReader = Xml.XmlReader.Create(_Datei)
         Dim LastName As String = ""
 
         Dim AktSchlag As Schlaege.Schlag = Nothing
@@ -165,7 +165,7 @@ Public Class POST_NRWxml
                                     End If
                                 Case "nutzungvj/code", "code"
                                     'Kulturnummer
-                                    If AktSchlag IsNot Nothing Then
+                                    If Modus <> SuchMode.Schlag Then
                                         If Modus = SuchMode.Antragsjahr Then
                                             AKultur = Nothing
                                             ' Stays Nothing when no crop carries this application
@@ -189,6 +189,7 @@ Public Class POST_NRWxml
 
         ' The last field has no following number, so it is saved here.
         If AktSchlag IsNot Nothing Then AktSchlag.Speichern(True, True, Nothing)
+        End Using
 
 
     End Sub
