@@ -99,7 +99,7 @@ Namespace Invekos
 
         Private Sub FSImport()
             Try
-                Dim SR As New IO.StreamReader(_Datei, System.Text.Encoding.UTF8)
+                Using SR As New IO.StreamReader(_Datei, System.Text.Encoding.UTF8)
                 Dim lineN As String
                 Dim lnum As Integer
                 Dim SchlagAnzahl As Integer = DModell.Grunddaten.Betriebe.BetriebsListe.Count
@@ -188,6 +188,7 @@ Namespace Invekos
 
                 DModell.Query(Querys, False, False)
 
+                End Using
             Catch ex As Exception
                 MsgBox(ex.ToString)
             End Try
@@ -202,7 +203,7 @@ Namespace Invekos
         End Enum
 
         Private Sub LeaImport()
-            Dim SR As New IO.StreamReader(_Datei, System.Text.Encoding.UTF8)
+            Using SR As New IO.StreamReader(_Datei, System.Text.Encoding.UTF8)
             Dim lineN As String
             Dim lnum As Integer
             Dim SchlagAnzahl As Integer = DModell.Grunddaten.Betriebe.BetriebsListe.Count
@@ -344,12 +345,13 @@ Namespace Invekos
             Next
 
             DModell.Query(Querys, False, False)
+            End Using
 
         End Sub
 
         Private Sub AltImport()
             Try
-                Dim SR As New IO.StreamReader(_Datei, System.Text.Encoding.UTF7)
+                Using SR As New IO.StreamReader(_Datei, System.Text.Encoding.UTF7)
                 Dim lineN As String
                 Dim lnum As Integer
                 Dim SchlagAnzahl As Integer = DModell.Grunddaten.Betriebe.BetriebsListe.Count
@@ -365,7 +367,7 @@ Namespace Invekos
                         Dim s = lineN.Split(";")
                         ' Rows whose column 8 is exactly "023" are skipped before any other column
                         ' is read.
-                        If s(8) = "023" Then
+                        If s.Length <= 8 OrElse s(8) = "023" Then
                             Continue Do
                         End If
 
@@ -480,6 +482,7 @@ Namespace Invekos
                     Sch.Speichern(True, True)
                 Next
 
+                End Using
             Catch ex As Exception
                 Datenmodel.Print.FehlerWindow(ex, "ImExport -> POST_RLP -> OnImport", 170, False)
             End Try
@@ -496,7 +499,7 @@ Namespace Invekos
         End Sub
 
         Public Function SHPname() As String Implements IExtendedInvekosImort.SHPname
-            Dim pfad As String = System.IO.Path.GetFullPath(_Datei)
+            Dim pfad As String = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(_Datei))
             Dim shape = Path.Combine(pfad, "Schlagdaten.shp")
 
             If IO.File.Exists(shape) Then
