@@ -20,8 +20,9 @@ Public Class KatasterDaten
                 Nummer = t(0)
                 UnterNr = t(1)
             Else
-                ' UnterNr is not reset here.
+                ' Without a slash there is no sub-number.
                 Nummer = value
+                UnterNr = Nothing
             End If
         End Set
         Get
