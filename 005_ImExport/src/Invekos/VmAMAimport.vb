@@ -59,6 +59,7 @@ Public Class VmAMAimport
             Dim sVal As Integer
 
             'Jetzt nach Element Ausschau halten
+            Try
             While reader.Read()
                 Select Case reader.NodeType
                     Case Xml.XmlNodeType.Element                        '<item> wurde erkannt
@@ -93,7 +94,7 @@ Public Class VmAMAimport
                             Case "gml:Point gml:pos"
                                 Pfad = ""
                             Case "bezeichnung"
-                                If E1 = "feldstueck nummer" Then
+                                If E1 = "feldstueck nummer " AndAlso IsNumeric(reader.Value) Then
                                     SI.Schlag.SchlagNr = reader.Value                       'Fälschlicherweise wurde die SchlagNr als String ausgegeben
                                 ElseIf (E1 = "nutzungsart code ") Then
                                     KulturListe(iVal) = reader.Value
@@ -173,6 +174,9 @@ Public Class VmAMAimport
                 End Select
 
             End While
+            Finally
+                reader.Close()
+            End Try
 
 
             ' Zero means the export carried no "foerderart", so the user supplies the year.
