@@ -164,7 +164,7 @@ Public Class vmFionaImport
         EnableImport = False
         OnPropertyChanged("EnableImport")
 
-        Dim reader = New StreamReader(Datei)
+        Using reader = New StreamReader(Datei)
 
         Dim import As Boolean = True
 
@@ -228,7 +228,7 @@ Public Class vmFionaImport
 
                 ' At end of file ReadLine returns Nothing. That pass does nothing, and the loop
                 ' then stops.
-                If EingabeZeile IsNot Nothing Then
+                If EingabeZeile IsNot Nothing AndAlso EingabeZeile.Split(";"c).Length > 22 Then
 
                     Dim DPRohdaten0 As String()
                     DPRohdaten0 = EingabeZeile.Split(";"c)
@@ -467,6 +467,7 @@ Public Class vmFionaImport
             End If
 
         Loop Until IsNothing(EingabeZeile)
+        End Using
 
         ' Nothing about parcels or plots is saved yet; saving happens in
         ' SkizzenZuordnungSpeichern.
