@@ -47,8 +47,8 @@ Namespace LiviningLogic
                         x.Schlag.GeoDaten.Speichern()
                     End If
 
-                    Temp.AppendFormat("<Polygon name =""{0}"" order=""{1}"" gid=""{2}""  geoId=""{3}""", x.Schlag.Name, x.Reihung, Gerät.Kennung, x.Schlag.GeoDaten.GeoID)
-                    Temp.AppendFormat(" landwirt=""{0}"" landwirtID=""{1}""", x.Schlag.Betrieb.Name, x.Schlag.Betrieb.Betrieb)
+                    Temp.AppendFormat("<Polygon name =""{0}"" order=""{1}"" gid=""{2}""  geoId=""{3}""", System.Security.SecurityElement.Escape(x.Schlag.Name), x.Reihung, Gerät.Kennung, x.Schlag.GeoDaten.GeoID)
+                    Temp.AppendFormat(" landwirt=""{0}"" landwirtID=""{1}""", System.Security.SecurityElement.Escape(x.Schlag.Betrieb.Name), x.Schlag.Betrieb.Betrieb)
                     Temp.AppendFormat(" area=""{0}""", x.Schlag.Flaeche)
                     Temp.AppendFormat(">")
                     Temp.AppendLine()
@@ -174,7 +174,7 @@ Namespace LiviningLogic
                 End If
                 hwresponse.Close()
             Catch ex As Exception
-                responseData = "An error occurred: " & vbCrLf & vbCrLf & ex.Message
+                responseData = ""
             End Try
 
             Return responseData
@@ -362,6 +362,7 @@ Namespace LiviningLogic
                         End If
                     Catch ex As Exception
                         Datenmodel.Print.FehlerWindow(ex, "ImExport -> MoPadFuehrung -> DatenAuswerten", 51, False, Nothing)
+                        DatenAnzahl = 0
                     End Try
                     If DatenAnzahl <> 0 Then
                         DatenBestätigen(DataIds, AccessKey) 'Protokollierung
