@@ -139,13 +139,13 @@ Public Class PSMimport
                     End If
                 Next
                 ' If only parallel imports matched, their reference is added as an extra choice.
-                If refvo = False Then
+                If refvo = False AndAlso Referenzmittel IsNot Nothing Then
                     Namesgleiche.Add(Referenzmittel)
                 End If
 
                 Me.Parallelimporte.Clear()
                 ' Matches parallel imports by reference identity, ordered by name and then number.
-                For Each le In From PSMS As PSMittelServer In DModell.PSServerDaten.ServerMittelListe.Where(Function(PSMS) PSMS.ReferenzMittel Is Referenzmittel) Order By PSMS.Name, PSMS.PSNummer
+                For Each le In From PSMS As PSMittelServer In DModell.PSServerDaten.ServerMittelListe.Where(Function(PSMS) Referenzmittel IsNot Nothing AndAlso PSMS.ReferenzMittel Is Referenzmittel) Order By PSMS.Name, PSMS.PSNummer
                     Me.Parallelimporte.Add(le)
                 Next
                 ' With several candidates the user picks one. A single candidate is imported at
@@ -315,11 +315,12 @@ Public Class PSMimport
                         NeueDaten = True
                         EinpfegenIsEnabled = True
                     End If
-                    ' For a parallel import the reference entry must be in ServerMittelListe. It
-                    ' is taken from the local data first, then from RefPSMittel, then from the
-                    ' server. NeueDaten is cleared when the reference already exists, so its uses
-                    ' and ingredients are not loaded again.
-                    If SuchMittel.PSNummer.Length > 9 Then
+                    ' A parallel import whose reference entry is missing from ServerMittelListe
+                    ' becomes its own reference below. The reference is taken from the local data
+                    ' first, then from RefPSMittel, then from the server. NeueDaten is cleared when
+                    ' the reference already exists, so its uses and ingredients are not loaded
+                    ' again.
+                    If SuchMittel.PSNummer.Length > 9 AndAlso DModell.PSServerDaten.ServerMittelListe.Any(Function(p As PSMittelServer) p.PSNummer = SuchMittel.PSNummer.Substring(0, 6) & "-00") Then
                         Dim psmraf As PSMittelServer = DModell.PSServerDaten.ServerMittelListe.Where(Function(p As PSMittelServer) p.PSNummer = SuchMittel.PSNummer.Substring(0, 6) & "-00").FirstOrDefault
                         Dim rf As Betriebsmittel.PsMittel = DModell.Betriebsmittel.Pflanzenschutzmittel.GetElement(psmraf.Id)
 
@@ -339,8 +340,8 @@ Public Class PSMimport
                                 ' reference.
                                 Me.PSMittel.DosierEH = refmittel.DosierEH
                                 Me.PSMittel.PreisEH = refmittel.PreisEH
-                                If DModell.KupferGehalte.KupferMittel.ContainsKey(PSMittel.Id) Then
-                                    PSMittel.CuGehalt = DModell.KupferGehalte.KupferMittel(PSMittel.Id).Reinkupfer
+                                If DModell.KupferGehalte.KupferMittel.ContainsKey(refmittel.Id) Then
+                                    refmittel.CuGehalt = DModell.KupferGehalte.KupferMittel(refmittel.Id).Reinkupfer
                                 End If
                                 refmittel.Insert = True
                                 RefPSMittel = refmittel
@@ -446,7 +447,7 @@ Public Class PSMimport
                             Dim wsg As Datenmodel.GrundDaten.PSWirkstoffGehalte.PSWirkstoffGehalt = DModell.Grunddaten.PSWirkstoffGehalte.createFromDataRow(New Datenmodel.GrundDaten.PSWirkstoffGehalte.PSWirkstoffGehalt(DModell.Grunddaten.PSWirkstoffGehalte), r)
                             wsg.Insert = True
                             wsg.Wirkstoff = Wirkstoffe(Guid.Parse(r("Wirkstoff")))
-                            wsg.PSMittel = PSMittel
+                            wsg.PSMittel = PSMittel.ReferenzMittel
 
                             PSMittel.ReferenzMittel.WirkstoffListe.Add(wsg)
                         Next
@@ -456,7 +457,7 @@ Public Class PSMimport
                         ' "PSIndikation='a' OR PSIndikation='b')". Restrictions are only loaded
                         ' when the product has ingredient rows.
                         Dim aufcm As String = "SELECT * FROM PSMittel.psauflagenzuordnung WHERE (PSMittel='{0}' OR "
-                        s = String.Concat(String.Format(aufcm, Me.PSMittel.ReferenzMittelId.ToString), strCheck.Replace("Indikation", "PSIndikation"))
+                        s = If(strCheck <> "", String.Concat(String.Format(aufcm, Me.PSMittel.ReferenzMittelId.ToString), strCheck.Replace("Indikation", "PSIndikation")), String.Format("SELECT * FROM PSMittel.psauflagenzuordnung WHERE (PSMittel='{0}')", Me.PSMittel.ReferenzMittelId.ToString))
                         Dt = DModell.Query(New Datenmodel.Datenbank.Query(s, Datenmodel.Datenbank.DatenbankArt.Server))
                         If Dt IsNot Nothing AndAlso Dt.Rows.Count > 0 Then
                             For Each r In Dt.Rows
@@ -572,7 +573,7 @@ Public Class PSMimport
                     Dim wsg As Datenmodel.GrundDaten.PSWirkstoffGehalte.PSWirkstoffGehalt = DModell.Grunddaten.PSWirkstoffGehalte.createFromDataRow(New Datenmodel.GrundDaten.PSWirkstoffGehalte.PSWirkstoffGehalt(DModell.Grunddaten.PSWirkstoffGehalte), r)
                     wsg.Insert = True
                     wsg.Wirkstoff = Wirkstoffe(Guid.Parse(r("Wirkstoff")))
-                    wsg.PSMittel = PSMittel
+                    wsg.PSMittel = PSMittel.ReferenzMittel
                     PSMittel.ReferenzMittel.WirkstoffListe.Add(wsg)
                     Nquerys.Add(wsg.InsertQuery)
                 End If
