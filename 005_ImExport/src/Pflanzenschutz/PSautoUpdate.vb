@@ -99,8 +99,7 @@ Namespace Pflanzenschutz
         End Function
 
         ''' <summary>
-        ''' The result is the number of queries queued during the run. Execution of those queries
-        ''' may still be in progress.
+        ''' The result is the number of queries queued during the run.
         ''' </summary>
         Public Async Function UpdateStartenAsync(Altdatenpflegen As Boolean) As Task(Of Integer)
             Await Task.Run(Function() UpdateStarten(Altdatenpflegen))
@@ -170,8 +169,12 @@ Namespace Pflanzenschutz
                 irst = True
             Next
 
-            ' Without ids there is nothing to load, and the WHERE clause would be empty.
-            If query.Length = 0 Then Return
+            ' Without ids there is nothing to load, and the WHERE clause would be empty. Queries
+            ' already queued by ErstesUpdate are still saved.
+            If query.Length = 0 Then
+                Speichern()
+                Return
+            End If
             ' This local list hides the IdListe field inside this method. It gathers the ids of
             ' the indications fetched below as strings, and they become the filter for crop
             ' assignments and indication-level conditions.
@@ -226,7 +229,7 @@ Namespace Pflanzenschutz
             ' contains a capital I.
             Dim sInWhere = query.ToString().Replace("Id", "PSmittel")
             dtPS = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.psindikation WHERE ({ sInWhere })", Datenbank.DatenbankArt.Server), False, False)
-            Debug.WriteLine($"Daten Abrufen für Mittel {i} Indikationnen: {dtPS.Rows.Count} -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
+            Debug.WriteLine($"Daten Abrufen für Mittel {i} Indikationnen: {dtPS?.Rows.Count} -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
 
             ZwischenZeit = Now
 
@@ -251,16 +254,16 @@ Namespace Pflanzenschutz
                 Next
 
             End If
-            Debug.WriteLine($"Daten aufberiten für {dtPS.Rows.Count} Indikationen -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
+            Debug.WriteLine($"Daten aufberiten für {dtPS?.Rows.Count} Indikationen -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
             ZwischenZeit = Now
 
-            Dim PSm1 = DModell.Betriebsmittel.Pflanzenschutzmittel.PSListe(Guid.Parse("aaaaaaaa-aaaa-aaaa-0003-006895b00aaa"))
+            Dim PSm1 = DModell.Betriebsmittel.Pflanzenschutzmittel.GetElement(Guid.Parse("aaaaaaaa-aaaa-aaaa-0003-006895b00aaa"))
 
             Dim Wirkstoffe As New List(Of String)
 
 
             dtPS = DModell.Query(New Datenbank.Query($"SELECT * FROM PSMittel.pswirkstoffgehalte WHERE ({ sInWhere })", Datenbank.DatenbankArt.Server), False, False)
-            Debug.WriteLine($"Daten Abrufen für Mittel {i} Wirkstoffgehalte: {dtPS.Rows.Count} -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
+            Debug.WriteLine($"Daten Abrufen für Mittel {i} Wirkstoffgehalte: {dtPS?.Rows.Count} -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
 
             ZwischenZeit = Now
 
@@ -286,7 +289,7 @@ Namespace Pflanzenschutz
                     querys.AddRange(Gehalt.Speichern(False, True))
                 Next
             End If
-            Debug.WriteLine($"Daten aufberiten für {dtPS.Rows.Count} Wirkstoffgehalte -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
+            Debug.WriteLine($"Daten aufberiten für {dtPS?.Rows.Count} Wirkstoffgehalte -> {( Now - ZwischenZeit).TotalMilliseconds / 1000} s Gesamt: {( Now - Start).TotalMilliseconds / 1000} s")
             ZwischenZeit = Now
 
             'hier Auflagen und Kulturzuordnungen einlesen
@@ -302,9 +305,8 @@ Namespace Pflanzenschutz
 
             'zwischenspeichern
             Debug.WriteLine($"bis Update  { (Now - Start).TotalMilliseconds / 1000} s")
-            ' This is started without being awaited, so UpdateStarten stores the new data date
-            ' while these queries may still be running.
-            Task.Run(Sub() Speichern())
+            ' The queued queries run here, before UpdateStarten stores the new data date.
+            Speichern()
         End Sub
 
         Private Sub KulturZOnachpflegen(Indis As List(Of String))
@@ -376,23 +378,22 @@ Namespace Pflanzenschutz
                         Upd = True
                     End If
                 End If
-                If String.IsNullOrWhiteSpace(indi.Name) Then
+                If String.IsNullOrWhiteSpace(indi.Name) AndAlso Namen.ContainsKey(indi.Id) Then
                     indi.Name = Namen(indi.Id)
                     Upd = True
                 End If
 
 
                 If Upd Then
-                    querys.AddRange(indi.Speichern())
+                    querys.AddRange(indi.Speichern(False))
                 End If
 
             Next
 
             Debug.WriteLine($"Zuweisen  { (Now - Start).TotalMilliseconds / 1000} s")
 
-            ' Only filled ZeitpunktCODE values raise n. Changes to Aufwand or Name alone are
-            ' queued but do not start Speichern here.
-            If n > 0 Then
+            ' Only filled ZeitpunktCODE values raise n. Any queued change starts Speichern here.
+            If querys.Count > 0 Then
                 Speichern()
                 Debug.WriteLine($"speichern   { (Now - Start).TotalMilliseconds / 1000} s")
             End If
@@ -424,8 +425,10 @@ Namespace Pflanzenschutz
 
                     Next
                     For Each indi In NichtId
-                        indi.EPPOcode = Dict(indi.Id)
-                        querys.Add(indi.UpdateQuery)
+                        If Dict.ContainsKey(indi.Id) Then
+                            indi.EPPOcode = Dict(indi.Id)
+                            querys.Add(indi.UpdateQuery)
+                        End If
                     Next
 
                     Speichern()
@@ -672,11 +675,12 @@ Namespace Pflanzenschutz
 
             Dim ZulassungsListe As New List(Of String)
             For Each Indi In DModell.Betriebsmittel.PSIndikationen.IndikationsListe.Values
-                ZulassungsListe.Add(Indi.ZulassungNr)
+                ZulassungsListe.Add(Indi.Id.ToString)
             Next
-            ' The approval numbers are placed into the "Indikation = '...'" terms in batches of
+            ' The indication ids are placed into the "Indikation = '...'" terms in batches of
             ' 100.
             KulturZOnachpflegen(ZulassungsListe)
+            Speichern()
         End Sub
 
         Public Sub AbgelaufeneIndikationen()
