@@ -205,8 +205,8 @@ Public Class ZusatzstoffAnlegen
         End Set
     End Property
     ''' <summary>
-    ''' Fixed for this instance, so repeated manual saves in one dialog update the same item instead
-    ''' of adding new ones.
+    ''' Id for the next manual item; a new one is taken after each manual save, so the next entry
+    ''' in the same dialog becomes a new item.
     ''' </summary>
     Public HandID As Guid = Guid.NewGuid
 
@@ -254,6 +254,7 @@ Public Class ZusatzstoffAnlegen
         ' form is left as it was.
         If PsMittel IsNot Nothing Then
             PsMittel.Speichern(True, True, Nothing)
+            If Me.Hand Then HandID = Guid.NewGuid
             EinpflegenEnable = False
             OnPropertyChanged("EinpflegenEnable")
             ' Clearing the name runs its setter, which also resets AktuellerStoff and disables
