@@ -23,7 +23,7 @@ Public Class ProFluraWebClient
 
         Dim Token As String = ""
 
-        Dim encoding As ASCIIEncoding = New ASCIIEncoding()
+        Dim encoding As UTF8Encoding = New UTF8Encoding(False)
 
         Dim req As WebRequest = WebRequest.Create(target)
 
@@ -38,8 +38,8 @@ Public Class ProFluraWebClient
         Dim json As String = JsonConvert.SerializeObject(Login)
 
         Dim postData As String = json
-        ' ContentLength must equal the encoded byte count. ASCIIEncoding turns characters outside
-        ' ASCII into '?', which changes what is sent.
+        ' ContentLength must equal the encoded byte count. The body is sent as UTF-8 without a
+        ' byte order mark.
         Dim byteData As Byte() = encoding.GetBytes(postData)
 
         req.ContentLength = byteData.Length
@@ -49,7 +49,7 @@ Public Class ProFluraWebClient
 
         postStream.Close()
 
-        Dim response As HttpWebResponse = CType(req.GetResponse(), HttpWebResponse)
+        Using response As HttpWebResponse = CType(req.GetResponse(), HttpWebResponse)
         If response.StatusCode = HttpStatusCode.OK Then
 
             ' Get the response stream.  
@@ -66,6 +66,7 @@ Public Class ProFluraWebClient
         Else
             Token = "Nix"
         End If
+        End Using
 
         Return Token
 
@@ -101,7 +102,7 @@ Public Class ProFluraWebClient
                 req.Headers("Authorization") = "Bearer " & Token
 
 
-                Dim response As HttpWebResponse = CType(req.GetResponse(), HttpWebResponse)
+                Using response As HttpWebResponse = CType(req.GetResponse(), HttpWebResponse)
                 If response.StatusCode = HttpStatusCode.OK Then
 
                     ' Get the response stream.  
@@ -114,6 +115,7 @@ Public Class ProFluraWebClient
                 Else
                     Return "Kein Betrieb"
                 End If
+                End Using
 
             End If
 
