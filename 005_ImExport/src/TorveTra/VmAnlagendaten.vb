@@ -173,7 +173,7 @@ Namespace TorveTra
                     End If
 
                 Case "Ceresdaten löschen"
-                    If MsgBox("Alle Zuordnungen löschen" & vbCrLf & vbCrLf & "Sicher?", vbYesNo + MsgBoxStyle.Question, "ProFlura") = MsgBoxResult.Yes Then
+                    If AktuellerSchlagPF IsNot Nothing AndAlso MsgBox("Alle Zuordnungen löschen" & vbCrLf & vbCrLf & "Sicher?", vbYesNo + MsgBoxStyle.Question, "ProFlura") = MsgBoxResult.Yes Then
 
                         For Each s In AktuellerSchlagPF.SatzListe
                             If s.SmartKey IsNot Nothing Then
@@ -193,11 +193,13 @@ Namespace TorveTra
                 Case "Schlag komplett in Ceres anlegen"
                     ' Runs without a confirmation prompt, sending first and then saving the plot
                     ' and each planting.
-                    Parent.SSClient.SchlagToCeres(AktuellerSchlagPF)
-                    AktuellerSchlagPF.Daten.Speichern()
-                    For Each s In AktuellerSchlagPF.SatzListe
-                        s.Daten.Speichern()
-                    Next
+                    If AktuellerSchlagPF IsNot Nothing Then
+                        Parent.SSClient.SchlagToCeres(AktuellerSchlagPF)
+                        AktuellerSchlagPF.Daten.Speichern()
+                        For Each s In AktuellerSchlagPF.SatzListe
+                            s.Daten.Speichern()
+                        Next
+                    End If
             End Select
         End Sub
 
