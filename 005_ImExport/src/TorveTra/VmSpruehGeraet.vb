@@ -153,7 +153,7 @@ Public Class VmSpruehGeraet
                     If MaxDruck = 0 Then
                         bDruck = False
                         r = "Bitte maximalen Druck angeben!"
-                    ElseIf MaxDruck > 60 Then
+                    ElseIf MaxDruckBar > 60 Then
                         r = "Druck zu groß!"
                         bDruck = False
                     Else
