@@ -198,8 +198,8 @@ Public Class BOLAPerstellen
     End Class
 
     ''' <summary>
-    ''' Maps file name (ID plus ".json") to the JSON text that is sent. Storing an order under an
-    ''' existing key replaces the earlier entry.
+    ''' Maps file name (ID plus ".json") to the JSON text that is sent. ProbeJSONerstellen counts
+    ''' ProbeNr up until the key is new, so no order of the batch replaces another.
     ''' </summary>
     Private ProbenMap As New Dictionary(Of String, String)
     ''' <summary>
@@ -226,7 +226,8 @@ Public Class BOLAPerstellen
         End If
 
 
-        ' The QS number goes on the field when it has no plantings, and on the planting otherwise.
+        ' The QS number goes on the field when it has no plantings or no planting is ordered, and on
+        ' the planting otherwise.
         ' It is assigned only while it is 0 and is saved at once, so later orders reuse the same
         ' number.
         If probeSchlag.SatzListe Is Nothing Then
@@ -236,7 +237,7 @@ Public Class BOLAPerstellen
             End If
 
         Else
-            If probeSchlag.SatzListe.Count = 0 Then
+            If probeSchlag.SatzListe.Count = 0 OrElse probeSatz Is Nothing Then
                 If probeSchlag.QSNummer = 0 Then
                     probeSchlag.QSNummer = DModell.GetLastQSNummer + 1
                     probeSchlag.Speichern(True, True, Nothing)
@@ -256,14 +257,20 @@ Public Class BOLAPerstellen
         ' The order ID has the form yyyyMMdd-SchlagNr-NutzNummer-ProbeNr. For SchlagNr 12,
         ' NutzNummer 1 and ProbeNr 0 the parts after the date add "-12-1-0", giving 15 characters
         ' in all.
-        Dim IdString = $"{Now.Year}{Now.Month:00}{Now.Day:00}-{probeSchlag.SchlagNr}-{probeSchlag.NutzNummer}-{ProbeNr}"
+        ' ProbeNr counts up while the cut ID is already used by another order of this batch.
+        Dim IdString As String
+        Do
+            IdString = $"{Now.Year}{Now.Month:00}{Now.Day:00}-{probeSchlag.SchlagNr}-{probeSchlag.NutzNummer}-{ProbeNr}"
 
-        If Satz IsNot Nothing Then IdString = IdString & "-" & probeSatz.Name
+            If Satz IsNot Nothing Then IdString = IdString & "-" & probeSatz.Name
 
-        ' The cut to 20 characters can shorten or remove the planting name. For example, 15
-        ' characters plus "-Satz 10" gives 23, which keeps only "-Sat". The cut ID also becomes
-        ' the file name and the log's Datei.
-        If IdString.Length > 20 Then IdString = IdString.Substring(0, 20)
+            ' The cut to 20 characters can shorten or remove the planting name. For example, 15
+            ' characters plus "-Satz 10" gives 23, which keeps only "-Sat". The cut ID also becomes
+            ' the file name and the log's Datei.
+            If IdString.Length > 20 Then IdString = IdString.Substring(0, 20)
+            If Not ProbenMap.ContainsKey(IdString & ".json") Then Exit Do
+            ProbeNr += 1
+        Loop
         Auftrag.Betrieb = New Global.ImExport.Valnonia.Auftrag.Betrieb
         Auftrag.Betrieb.AuftragsNr = IdString
 
@@ -299,7 +306,7 @@ Public Class BOLAPerstellen
             Auftrag.Schlag.Satzgroesse = probeSatz.Flaeche
             Auftrag.Schlag.FreilandFolie = If(probeSatz.IstVerfrueht, "Ja", "Nein")
             Auftrag.Schlag.SatzNr = probeSatz.Name
-            Auftrag.Schlag.PlanNr &= "/" & probeSchlag.NutzNummer & " - " & probeSatz.Name
+            Auftrag.Schlag.PlanNr &= " - " & probeSatz.Name
             Auftrag.Schlag.QSNr = probeSatz.QSNummer
 
         End If
