@@ -26,7 +26,7 @@ Namespace Valnonia.Ergebnis
             Dim dialog As New System.Windows.Forms.OpenFileDialog
             dialog.Filter = "Probe|*.json;*.csv"
             If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                If dialog.FileName.EndsWith(".json") Then
+                If dialog.FileName.EndsWith(".json", StringComparison.OrdinalIgnoreCase) Then
                     ReadProbe(dialog.FileName)
                 Else
                     ' CSV files are passed on to the soil sample recogniser.
@@ -46,8 +46,10 @@ Namespace Valnonia.Ergebnis
         Public Function ReadProbe(ByVal Pfad As String) As List(Of String)
             ' Result files are read as ISO-8859-1.
             Dim e As System.Text.Encoding = System.Text.Encoding.GetEncoding("ISO-8859-1")
-            Dim f As New IO.StreamReader(Pfad, e)
-            Dim s As String = f.ReadToEnd
+            Dim s As String
+            Using f As New IO.StreamReader(Pfad, e)
+                s = f.ReadToEnd
+            End Using
             Dim datei = Path.GetFileName(Pfad)
             ' A result without Kopf is read again as a residue result. If that has no Betrieb
             ' either, the file is ignored.
@@ -224,7 +226,7 @@ Namespace Valnonia.Ergebnis
                 If Pro IsNot Nothing Then
 
 
-                    PFile = FileList.Where(Function(Fi) Fi.StartsWith(Name) AndAlso Fi.EndsWith(".pdf")).FirstOrDefault
+                    PFile = FileList.Where(Function(Fi) Fi.StartsWith(Name & "_PK") AndAlso Fi.EndsWith(".pdf")).FirstOrDefault
                     If Not String.IsNullOrWhiteSpace(PFile) AndAlso File.Exists(Path.Combine(FilePath, PFile)) Then
                         If Not String.IsNullOrWhiteSpace(PFile) Then
                             LogEintragen(slg, satz, Erg.PK.ProbeDatum, PFile, DModell.Stammdaten.DokumentTyp.GetElement(33))
@@ -260,8 +262,8 @@ Namespace Valnonia.Ergebnis
                     End If
                 End If
                 If Nmin IsNot Nothing Then
-                    ' PDF names containing "_PK" are skipped here. The PDF for the soil sample at
-                    ' 197 takes the first match and does not skip them.
+                    ' PDF names containing "_PK" are skipped here. The PDF for the soil sample
+                    ' must start with the base name followed by "_PK".
                     NFile = FileList.Where(Function(Fi) Fi.StartsWith(Name) AndAlso Fi.EndsWith(".pdf") AndAlso Not Fi.Contains("_PK")).FirstOrDefault
 
                     Nmin.FileName = NFile
@@ -373,7 +375,7 @@ Namespace Valnonia.Ergebnis
         Public Function RueckstandProbeAuswerten(ByVal erg As Global.ImExport.Valnonia.Ergebnis.Rueckstand.ErgebnisRueckstand, ByVal Datei As String) As List(Of String)
             Dim Slg As Schlag = Nothing
             Dim Satz As Datenmodel.GrundDaten.Saetze.Satz = Nothing
-            Dim PDF = Datei.Replace(".json", ".pdf")
+            Dim PDF = Path.ChangeExtension(Datei, ".pdf")
             Dim Datum = erg.Probenahme.Datum
             If File.Exists(Path.Combine(FilePath, PDF)) Then
                 If Not String.IsNullOrWhiteSpace(erg.Schlag.QSNr) Then
