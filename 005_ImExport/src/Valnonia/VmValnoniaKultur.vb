@@ -59,7 +59,7 @@ Public Class VmValnoniaKultur
             For Each D In Result
                 GruppenListe.Add(D.Gruppe)
             Next
-            FilterAnwenden(ValnoniaFilterModus.Gruppe, value)
+            FilterAnwenden(ValnoniaFilterModus.Bereich, value)
         End Set
     End Property
     Public Property Gruppe As String
