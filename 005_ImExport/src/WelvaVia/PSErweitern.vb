@@ -107,7 +107,7 @@ Public Class PSErweitern
                         Dim nId As Guid = KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Pflanzenschutzmittel, elem.PSErgä.DBNummer).Value
                         Dim MittelEint As DatenElemetMaster = DModell.Betriebsmittel.Pflanzenschutzmittel.GetElement(nId)
                         Dim dtMittel As Datenmodel.Betriebsmittel.PsMittel = MittelEint
-                        If dtMittel IsNot Nothing Then
+                        If dtMittel IsNot Nothing AndAlso elem.PSErgä.Indikationen IsNot Nothing Then
                             For Each zInd In elem.PSErgä.Indikationen
                                 IndikationsdatenEintragen(zInd, dtMittel)
                             Next
@@ -138,9 +138,11 @@ Public Class PSErweitern
                         MittelEint.ReferenzMittel = MittelEint
                         MittelEint.WirkbereichsWert = elem.PSErgä.WirkGruppe
                         MittelEint.Speichern(True, True)
-                        For Each zInd As ListenPSIndikation In elem.PSErgä.Indikationen
-                            IndikationsdatenEintragen(zInd, MittelEint)
-                        Next
+                        If elem.PSErgä.Indikationen IsNot Nothing Then
+                            For Each zInd As ListenPSIndikation In elem.PSErgä.Indikationen
+                                IndikationsdatenEintragen(zInd, MittelEint)
+                            Next
+                        End If
                     ElseIf elem.Gruppe = "DEL" Then
                     Else
                         If elem.Gruppe = "PH" Then
@@ -233,7 +235,7 @@ Public Class PSErweitern
             End If
 
             Dim ZeitMitel As KulturZuOrdnungen.KulturZuOrdnung = (From Z In DModell.Betriebsmittel.KulturZuodrdnungen.ZuordnungsListe.Values Where Z.PSKultur.Id = Kult AndAlso Z.Indikation Is PSIndke).FirstOrDefault
-            If ZeitMitel Is Nothing Then
+            If ZeitMitel Is Nothing AndAlso DModell.Stammdaten.PSKultur.MapObject.ContainsKey(Kult) Then
                 'Kultur Eintragen
 
                 ZeitMitel = New KulturZuOrdnungen.KulturZuOrdnung(DModell.Betriebsmittel.KulturZuodrdnungen)
@@ -242,8 +244,8 @@ Public Class PSErweitern
                 ' assignment.
                 ZeitMitel.Id = KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturZuordnung, PSIndke, Kult)
                 ZeitMitel.Indikation = PSIndke
-                ' Unlike the restriction lookup there is no ContainsKey check, and any exception
-                ' here ends the whole import.
+                ' Like the restriction lookup, unknown culture codes are skipped by the ContainsKey
+                ' check above.
                 ZeitMitel.PSKultur = DModell.Stammdaten.PSKultur.MapObject(Kult)
                 ZeitMitel.Speichern(True, True)
             End If
