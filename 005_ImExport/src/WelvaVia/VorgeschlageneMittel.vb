@@ -129,12 +129,12 @@ Public Class VorgeschlageneMittel
     ''' </summary>
     Public Sub Verarbeiten()
 
-        If PSanlegen Is Nothing Then
-            PSanlegen = New Pflanzenschutz.PSMimport
-        End If
-        PSanlegen.DatenLaden()
-
         Try
+            If PSanlegen Is Nothing Then
+                PSanlegen = New Pflanzenschutz.PSMimport
+            End If
+            PSanlegen.DatenLaden()
+
             Dim ZUanlegen As New Pflanzenschutz.ZusatzstoffAnlegen(True)
 
             For Each Mittel In MittelListe
