@@ -151,6 +151,7 @@ Public Class PinMaker
 				g.DrawString(Label1, f, FarbeSchrift(Label1), New PointF(1, 3))
 				g.DrawString(Label2, f, FarbeSchrift(Label2), New PointF(13, 3))
 				g.DrawString(Label3, f2, FarbeSchrift(Label3), New PointF(9, 16))
+				f2.Dispose()
 				f.Dispose()
 				g.Dispose()
 				Return bmp
@@ -173,7 +174,9 @@ Public Class PinMaker
 
 			g.SmoothingMode = SmoothingMode.AntiAlias
 			g.Clear(Color.Transparent)
-			g.FillRectangle(New SolidBrush(Color.FromArgb(12, 255, 128, 255)), 0, 0, 25, 18)
+			Using bg As New SolidBrush(Color.FromArgb(12, 255, 128, 255))
+				g.FillRectangle(bg, 0, 0, 25, 18)
+			End Using
 
 
 			Dim pts As Point()
@@ -227,6 +230,7 @@ Public Class PinMaker
 
 		g.FillEllipse(Farbe, 0, 0, 28, 28)
 		g.DrawEllipse(Pens.Black, 0, 0, 28, 28)
+		Farbe.Dispose()
 		f.Dispose()
 		g.Dispose()
 		Return bmp
