@@ -35,6 +35,7 @@ Public Class ucMapView
         ' sized.
         AktuellerMarker.Offset = New Point(-15, -15)
         AktuellerMarker.ZIndex = Integer.MaxValue
+        mapControl.Markers.Add(AktuellerMarker)
 
         AddPoly()
         AddAlleSchläge(2021)
@@ -55,6 +56,8 @@ Public Class ucMapView
         AddHandler poly.Shape.MouseEnter, AddressOf ShapMousEnter
         AddHandler poly.Shape.MouseLeave, AddressOf ShapeMouseLeave
         AddHandler poly.Shape.MouseLeftButtonDown, AddressOf ShapMouseDown
+
+        mapControl.Markers.Add(poly)
     End Sub
 
     Sub ShapMouseDown(sender As Object, e As MouseButtonEventArgs)
