@@ -583,10 +583,9 @@ Namespace ISOXML.Lesen
                                 Case "B"
                                     VPN.Offset = pnt.Value
                                 Case "C"
-                                    ' The file uses a point as decimal separator, which is turned
-                                    ' into a comma here. This is the reverse of the swap in
-                                    ' SkizzenEinlesen.
-                                    VPN.Scale = pnt.Value.Replace(".", ",")
+                                    ' The file uses a point as decimal separator, so the value
+                                    ' is read with the invariant culture.
+                                    VPN.Scale = Double.Parse(pnt.Value, System.Globalization.CultureInfo.InvariantCulture)
                                 Case "D"
                                     VPN.Digits = pnt.Value
                                 Case "E"
