@@ -1008,11 +1008,10 @@ Public Class MassnahmenBuchen
                                 Case "C" : Y = attr.Value
                             End Select
                         Next
-                        ' Only points with A = 2 are kept, with X taken from D and Y from C. CDbl
-                        ' parses with the current culture, so swapping '.' for ',' needs a culture
-                        ' that uses a comma as decimal separator.
+                        ' Only points with A = 2 are kept, with X taken from D and Y from C. The
+                        ' XML decimals use a point and are parsed with the invariant culture.
                         If xP = 2 Then
-                            Schlag.Punkte.Add(New System.Windows.Point(CDbl(X.Replace(".", ",")), CDbl(Y.Replace(".", ","))))
+                            Schlag.Punkte.Add(New System.Windows.Point(Double.Parse(X, Globalization.CultureInfo.InvariantCulture), Double.Parse(Y, Globalization.CultureInfo.InvariantCulture)))
                         End If
                     Case "WKR"
                         Auftrag.Worker = New XmlAuftrag.NodeAttribut(Node)
