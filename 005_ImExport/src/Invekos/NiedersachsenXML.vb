@@ -172,14 +172,14 @@ Namespace Invekos
                                                     ' Only a positive size replaces an area that is
                                                     ' already set. Zero keeps the earlier value.
                                                     If Double.Parse(xmlReader.Value) > 0 Then
-                                                        Schlag.Flaeche = CDbl(xmlReader.Value.Replace(".", ","))
+                                                        Schlag.Flaeche = Double.Parse(xmlReader.Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                                                     End If
 
                                                 End If
                                             Case "beantragte_flaeche"
 
                                                 If Schlag.Flaeche = 0 Then
-                                                    Schlag.Flaeche = CDbl(xmlReader.Value.Replace(".", ","))
+                                                    Schlag.Flaeche = Double.Parse(xmlReader.Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                                                 End If
 
                                             Case "flik"
@@ -232,9 +232,9 @@ Namespace Invekos
                                         Select Case xmlReader.Name
                                             Case "geometrie_groesse"
                                                 If Schlag.Flaeche = 0 Then
-                                                    Schlag.Flaeche = CDbl(xmlReader.Value.Replace(".", ","))
+                                                    Schlag.Flaeche = Double.Parse(xmlReader.Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                                                 Else
-                                                    Schlag.Flaeche += CDbl(xmlReader.Value.Replace(".", ","))
+                                                    Schlag.Flaeche += Double.Parse(xmlReader.Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                                                 End If
                                             ' With several partial fields, the last object id wins
                                             ' and is the only one used for the geometry lookup.
