@@ -73,6 +73,48 @@ Public Class DatenbankFixture
         Return dt.Rows(0)(0)
     End Function
 
+    ''' <summary>A field of this year with its outline, saved; tracking reads the fields anew.</summary>
+    Public Function SchlagMitUmriss(name As String, nr As Integer, umriss As String) As GrundDaten.Schlaege.Schlag
+        Dim schlag = NeuerSchlag(name, nr)
+        schlag.GeoDaten = New GrundDaten.GeoDaten.GeoData(Daten.Grunddaten.GeoDaten) With {.GData = umriss}
+        schlag.GeoDaten.CreateNewId()
+        Daten.Query(schlag.GeoDaten.Speichern(False, True), True)
+        Daten.Grunddaten.Schlaege.TrackingSchlaege = Nothing
+        Return schlag
+    End Function
+
+    ''' <summary>A known ISOXML machine used alone in the combination, saved with it.</summary>
+    Public Sub BekannteMaschine(clientName As String, name As String, kombi As GrundDaten.MaschinenKombinationen.MaschinenKombi)
+        Dim iso As New GrundDaten.MaschinenISOxml.MaschineISOxml(Daten.Grunddaten.MaschinenISOxml) With {.ClientName = clientName, .Name = name}
+        iso.CreateNewId()
+        kombi.CreateNewId()
+        Dim solo As New GrundDaten.MaschinenISOsolo.MaschineISOsolo(Daten.Grunddaten.MaschinenISOsolo) With {.ISOMaschine = iso, .MaschinenKombiation = kombi}
+        solo.CreateNewId()
+        For Each r In New DatenElemetMaster() {iso, kombi, solo}
+            Daten.Query(r.Speichern(False, True), True)
+        Next
+    End Sub
+
+    ''' <summary>Orders the field's sample from the lab through the order's own sample choice (Valnonia.ValnoniaFtpClient set to a port on this machine that takes the connection and hangs up), with the handler on RaisError; True once the lab was called.</summary>
+    Public Function ProbeBeimLaborBestellen(bestellung As Valnonia.BOLAPerstellen, schlag As GrundDaten.Schlaege.Schlag, h As Daten.RaisErrorEventHandler) As Boolean
+        AddHandler Daten.RaisError, h
+        Dim server As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        server.Start()
+        Dim verbunden = server.AcceptTcpClientAsync().ContinueWith(Sub(t) t.Result.Close())
+        Dim vorher = (Valnonia.ValnoniaFtpClient.Host, Valnonia.ValnoniaFtpClient.Port)
+        Try
+            Valnonia.ValnoniaFtpClient.Host = "localhost"
+            Valnonia.ValnoniaFtpClient.Port = CType(server.LocalEndpoint, Net.IPEndPoint).Port
+            bestellung.ProbeBestellen(schlag)
+        Finally
+            RemoveHandler Daten.RaisError, h
+            server.Stop()
+            Valnonia.ValnoniaFtpClient.Host = vorher.Host
+            Valnonia.ValnoniaFtpClient.Port = vorher.Port
+        End Try
+        Return verbunden.Wait(5000)
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         ProgrammServer.Dispose()
     End Sub

@@ -30,27 +30,9 @@ Public Class IsoXmlUndExcelMendTests
         Return sb
     End Function
 
-    ''' <summary>A field of this year with its outline ("x,y,0 ..."), saved; tracking reads the fields anew.</summary>
-    Private Function SchlagMitUmriss(name As String, nr As Integer, umriss As String) As GrundDaten.Schlaege.Schlag
-        Dim schlag = f.NeuerSchlag(name, nr)
-        schlag.GeoDaten = New GrundDaten.GeoDaten.GeoData(f.Daten.Grunddaten.GeoDaten) With {.GData = umriss}
-        schlag.GeoDaten.CreateNewId()
-        f.Daten.Query(schlag.GeoDaten.Speichern(False, True), True)
-        f.Daten.Grunddaten.Schlaege.TrackingSchlaege = Nothing
-        Return schlag
-    End Function
-
     ''' <summary>A spreader (device class 5) known as ISOXML machine, used alone for mineral fertilising.</summary>
     Private Sub Streuer(clientName As String)
-        Dim kombi As New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = clientName, .Einsatzbereich = f.Daten.Stammdaten.Einsatzbereich.GetElement(4)}
-        Dim iso As New GrundDaten.MaschinenISOxml.MaschineISOxml(f.Daten.Grunddaten.MaschinenISOxml) With {.ClientName = clientName, .Name = clientName}
-        iso.CreateNewId()
-        kombi.CreateNewId()
-        Dim solo As New GrundDaten.MaschinenISOsolo.MaschineISOsolo(f.Daten.Grunddaten.MaschinenISOsolo) With {.ISOMaschine = iso, .MaschinenKombiation = kombi}
-        solo.CreateNewId()
-        For Each r In New DatenElemetMaster() {iso, kombi, solo}
-            f.Daten.Query(r.Speichern(False, True), True)
-        Next
+        f.BekannteMaschine(clientName, clientName, New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = clientName, .Einsatzbereich = f.Daten.Stammdaten.Einsatzbereich.GetElement(4)})
     End Sub
 
     ''' <summary>
@@ -142,7 +124,7 @@ Public Class IsoXmlUndExcelMendTests
 
     <Fact>
     Public Sub Feldgrenze_westlich_von_Greenwich_findet_ihren_Schlag_ueber_den_Schwerpunkt()
-        Dim s = SchlagMitUmriss("Westfeld", 64, "-1.2,52.1,0 -1.1,52.1,0 -1.1,52.2,0 -1.2,52.2,0")
+        Dim s = f.SchlagMitUmriss("Westfeld", 64, "-1.2,52.1,0 -1.1,52.1,0 -1.1,52.2,0 -1.2,52.2,0")
         ' The same outline from another corner, so only its centroid (-1.15, 52.15) can match it.
         Dim pfd As New PFDinfo With {.SchlagKontur = New List(Of Punkt) From {New Punkt(-1.1, 52.1), New Punkt(-1.1, 52.2), New Punkt(-1.2, 52.2), New Punkt(-1.2, 52.1)}}
 
@@ -153,7 +135,7 @@ Public Class IsoXmlUndExcelMendTests
 
     <Fact>
     Public Sub Feldgrenze_mit_Dezimalpunkt_unter_englischer_Kultur()
-        Dim s = SchlagMitUmriss("Hangfeld", 65, "7.1,48.1,0 7.2,48.1,0 7.2,48.2,0 7.1,48.2,0")
+        Dim s = f.SchlagMitUmriss("Hangfeld", 65, "7.1,48.1,0 7.2,48.1,0 7.2,48.2,0 7.1,48.2,0")
         Dim doc As New Xml.XmlDocument
         doc.LoadXml("<PFD A=""PFD9"" C=""Hangfeld""><PLN A=""1""><LSG A=""1"">" &
             "<PNT A=""2"" C=""48.1"" D=""7.1""/><PNT A=""2"" C=""48.1"" D=""7.2""/><PNT A=""2"" C=""48.2"" D=""7.2""/><PNT A=""2"" C=""48.2"" D=""7.1""/></LSG></PLN></PFD>")
@@ -171,7 +153,7 @@ Public Class IsoXmlUndExcelMendTests
 
     <Fact>
     Public Sub Task_ohne_Flaechenzaehler_bezieht_die_Menge_auf_die_Schlagflaeche()
-        Dim s = SchlagMitUmriss("Kiesgrube", 66, "10.1,51.1,0 10.2,51.1,0 10.2,51.2,0 10.1,51.2,0")
+        Dim s = f.SchlagMitUmriss("Kiesgrube", 66, "10.1,51.1,0 10.2,51.1,0 10.2,51.2,0 10.1,51.2,0")
         Streuer("A00A000000000066")
 
         ' 500 kg on the field of 2.5 ha; the spreader logs no worked area.
@@ -182,8 +164,8 @@ Public Class IsoXmlUndExcelMendTests
 
     <Fact>
     Public Sub Jede_Buchung_erhaelt_die_Menge_ihrer_eigenen_Tasks()
-        Dim a = SchlagMitUmriss("Rübenacker", 67, "11.1,51.1,0 11.2,51.1,0 11.2,51.2,0 11.1,51.2,0")
-        Dim b = SchlagMitUmriss("Rapsacker", 68, "12.1,51.1,0 12.2,51.1,0 12.2,51.2,0 12.1,51.2,0")
+        Dim a = f.SchlagMitUmriss("Rübenacker", 67, "11.1,51.1,0 11.2,51.1,0 11.2,51.2,0 11.1,51.2,0")
+        Dim b = f.SchlagMitUmriss("Rapsacker", 68, "12.1,51.1,0 12.2,51.1,0 12.2,51.2,0 12.1,51.2,0")
         Streuer("A00A000000000067")
         Streuer("A00A000000000068")
         Dim ddis = {"008D", "0074", "0051"}

@@ -23,28 +23,6 @@ Public Class TaskDataTests
     ' ISO 11783 ClientNAME of a fertiliser spreader (device class 5).
     Private Const Streuer As String = "A00A000000000001"
 
-    ''' <summary>A field of this year with its outline, saved; tracking reads the fields anew.</summary>
-    Private Function SchlagMitUmriss(name As String, nr As Integer, umriss As String) As GrundDaten.Schlaege.Schlag
-        Dim schlag = f.NeuerSchlag(name, nr)
-        schlag.GeoDaten = New GrundDaten.GeoDaten.GeoData(f.Daten.Grunddaten.GeoDaten) With {.GData = umriss}
-        schlag.GeoDaten.CreateNewId()
-        f.Daten.Query(schlag.GeoDaten.Speichern(False, True), True)
-        f.Daten.Grunddaten.Schlaege.TrackingSchlaege = Nothing
-        Return schlag
-    End Function
-
-    ''' <summary>A known ISOXML machine used alone in the combination, saved with it.</summary>
-    Private Sub BekannteMaschine(clientName As String, name As String, kombi As GrundDaten.MaschinenKombinationen.MaschinenKombi)
-        Dim iso As New GrundDaten.MaschinenISOxml.MaschineISOxml(f.Daten.Grunddaten.MaschinenISOxml) With {.ClientName = clientName, .Name = name}
-        iso.CreateNewId()
-        kombi.CreateNewId()
-        Dim solo As New GrundDaten.MaschinenISOsolo.MaschineISOsolo(f.Daten.Grunddaten.MaschinenISOsolo) With {.ISOMaschine = iso, .MaschinenKombiation = kombi}
-        solo.CreateNewId()
-        For Each r In New DatenElemetMaster() {iso, kombi, solo}
-            f.Daten.Query(r.Speichern(False, True), True)
-        Next
-    End Sub
-
     ''' <summary>Binary log at one position (degrees × 10⁷): per record the time, operating state, worked area (m²) and applied weight (kg).</summary>
     Private Shared Sub Binaerlog(datei As String, beginn As Date, breite As Integer, laenge As Integer, ParamArray werte()() As Integer)
         Using w As New IO.BinaryWriter(IO.File.Create(datei))
@@ -65,7 +43,7 @@ Public Class TaskDataTests
 
     <Fact>
     Public Sub Terminalordner_wird_in_die_Buchung_des_Auftrags_gebucht()
-        Dim schlag = SchlagMitUmriss("Lindenacker", 81, "8.1,49.1,0 8.2,49.1,0 8.2,49.2,0 8.1,49.2,0")
+        Dim schlag = f.SchlagMitUmriss("Lindenacker", 81, "8.1,49.1,0 8.2,49.1,0 8.2,49.2,0 8.1,49.2,0")
         ' The order sent to the terminal.
         Dim auftrag As New Buchen.Sammelbuchung(f.Daten.Buchungen.Sammelbuchungen) With {.Bereich = Buchen.BuchungsBereich.Mineraldüngung, .Status = Buchen.BuchungsStatus.Auftrag}
         auftrag.CreateNewId()
@@ -74,7 +52,7 @@ Public Class TaskDataTests
         auftrag.Zuordnungen.Add(zuordnung)
         f.Daten.Query(auftrag.Speichern(False, True), True)
         ' The spreader is known as an ISOXML machine, used alone in a machine combination.
-        BekannteMaschine(Streuer, "Streuer", New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = "Schlepper + Streuer"})
+        f.BekannteMaschine(Streuer, "Streuer", New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = "Schlepper + Streuer"})
 
         Dim ordner = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "terminal_" & Guid.NewGuid.ToString("N"))).FullName
         Dim taskdata = IO.Path.Combine(ordner, "TASKDATA.XML")
@@ -132,9 +110,9 @@ Public Class TaskDataTests
     ''' <summary>Task data without a link list, read in the background a second time, is not booked again.</summary>
     <Fact>
     Public Sub Dieselben_Auftragsdaten_werden_einmal_gebucht()
-        Dim schlag = SchlagMitUmriss("Bachwiese", 82, "9.1,50.1,0 9.2,50.1,0 9.2,50.2,0 9.1,50.2,0")
+        Dim schlag = f.SchlagMitUmriss("Bachwiese", 82, "9.1,50.1,0 9.2,50.1,0 9.2,50.2,0 9.1,50.2,0")
         ' A known spreader (device class 5), used alone for mineral fertilising.
-        BekannteMaschine("A00A000000000002", "Streuer 2", New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = "Streuer 2 solo", .Einsatzbereich = f.Daten.Stammdaten.Einsatzbereich.GetElement(4)})
+        f.BekannteMaschine("A00A000000000002", "Streuer 2", New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = "Streuer 2 solo", .Einsatzbereich = f.Daten.Stammdaten.Einsatzbereich.GetElement(4)})
 
         Dim ordner = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "terminal_" & Guid.NewGuid.ToString("N"))).FullName
         Dim taskdata = IO.Path.Combine(ordner, "TASKDATA.XML")

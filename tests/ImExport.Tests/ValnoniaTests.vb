@@ -42,24 +42,7 @@ Public Class ValnoniaTests
         f.Daten.Query(schlag.Speichern(False, True), True)
         Dim fehler As Exception = Nothing
         Dim h As Daten.RaisErrorEventHandler = Sub(ex, wo, r) fehler = ex
-        AddHandler f.Daten.RaisError, h
-        ' The lab's SFTP server, set to a port on this machine: it takes the connection and hangs up.
-        Dim server As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        server.Start()
-        Dim verbunden = server.AcceptTcpClientAsync().ContinueWith(Sub(t) t.Result.Close())
-        Dim vorher = (ValnoniaFtpClient.Host, ValnoniaFtpClient.Port)
-        Try
-            ValnoniaFtpClient.Host = "localhost"
-            ValnoniaFtpClient.Port = CType(server.LocalEndpoint, Net.IPEndPoint).Port
-            Call New Bestellung().ProbeBestellen(schlag)
-        Finally
-            RemoveHandler f.Daten.RaisError, h
-            server.Stop()
-            ValnoniaFtpClient.Host = vorher.Host
-            ValnoniaFtpClient.Port = vorher.Port
-        End Try
-
-        Assert.True(verbunden.Wait(5000))
+        Assert.True(f.ProbeBeimLaborBestellen(New Bestellung(), schlag, h))
         Assert.NotNull(fehler)
         Dim nr = $"{Now:yyyyMMdd}-53-0-0"
         Dim auftrag = JObject.Parse(CStr(f.Wert($"SELECT Data FROM kommunikationslog WHERE Datei='{nr}'")))
