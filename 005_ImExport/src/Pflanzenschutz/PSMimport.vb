@@ -320,8 +320,8 @@ Public Class PSMimport
                     ' first, then from RefPSMittel, then from the server. NeueDaten is cleared when
                     ' the reference already exists, so its uses and ingredients are not loaded
                     ' again.
-                    If SuchMittel.PSNummer.Length > 9 AndAlso DModell.PSServerDaten.ServerMittelListe.Any(Function(p As PSMittelServer) p.PSNummer = SuchMittel.PSNummer.Substring(0, 6) & "-00") Then
-                        Dim psmraf As PSMittelServer = DModell.PSServerDaten.ServerMittelListe.Where(Function(p As PSMittelServer) p.PSNummer = SuchMittel.PSNummer.Substring(0, 6) & "-00").FirstOrDefault
+                    Dim psmraf As PSMittelServer = If(SuchMittel.PSNummer.Length > 9, DModell.PSServerDaten.ServerMittelListe.Where(Function(p As PSMittelServer) p.PSNummer = SuchMittel.PSNummer.Substring(0, 6) & "-00").FirstOrDefault, Nothing)
+                    If psmraf IsNot Nothing Then
                         Dim rf As Betriebsmittel.PsMittel = DModell.Betriebsmittel.Pflanzenschutzmittel.GetElement(psmraf.Id)
 
                         If rf Is Nothing AndAlso RefPSMittel IsNot Nothing AndAlso RefPSMittel.Id = psmraf.Id Then
