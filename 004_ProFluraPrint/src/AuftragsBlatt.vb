@@ -15,7 +15,7 @@ Public Class AuftragsBlatt
 		betrieb = ersteZuordnung?.Schlag?.Betrieb
 		' Without a farm on the first field, only the empty page is saved.
 		If betrieb Is Nothing Then Return Me.speichern()
-		Me.x = 45
+		Me.x = xStart
 		Me.y += 20
 
 		Me.drawString("Arbeitsauftrag:", H1)
@@ -230,7 +230,7 @@ Public Class AuftragsBlatt
 			Next
 
 			'GefahrenKlassen
-			Me.x = 45
+			Me.x = xStart
 			Me.y += 14
 			Me.gfx.DrawRoundedRectangle(Me.penBlack, New PdfSharp.Drawing.XRect(Me.x, Me.y - 5, Me.page.Width.Point - 20 - Me.x, 42), New PdfSharp.Drawing.XSize(5, 5))
 			Me.x += 7
@@ -277,7 +277,7 @@ Public Class AuftragsBlatt
 
 		End If
 
-		Me.x = 45
+		Me.x = xStart
 		Me.y += 30
 		' With differing matching rates, the field list shows 0 with no unit instead of a
 		' misleading value.

@@ -200,7 +200,7 @@ Public Class Kontenblatt
 
     End Sub
     Private Sub createHeader(name As String, lieferant As Boolean)
-        x = 45
+        x = xStart
         drawStringPushY(name, H2)
         drawPosition("Datum", 1)
         drawPosition("Menge", 2)
@@ -239,7 +239,7 @@ Public Class Kontenblatt
     ''' counted back from 20 points before the right edge. Any other position stays at 45.
     ''' </summary>
     Private Sub setPosition(position As Integer)
-        x = 45
+        x = xStart
         Select Case position
             Case 1
             Case 2

@@ -53,7 +53,7 @@ Public Class Lagerung
     Private Sub createHeader(nutzung As LagerNutzung)
 
 
-        x = 45
+        x = xStart
         ' Centers the title. On a 595-point page with a 200-point wide title it starts at 197.5.
         drawString("Lagerdokumentation", (page.Width.Point - getTextlaenge("Lagerdokumentation", H1)) / 2, y, H1)
         y += H1.Height + 10
@@ -73,7 +73,7 @@ Public Class Lagerung
     Private Sub createBuchungen(LagerAktionsListe As ObservableCollection(Of LagerAktionMaster))
 
 
-        x = 45
+        x = xStart
 
         ' With no list or no undeleted action, neither the table nor its frame is drawn.
         If LagerAktionsListe Is Nothing Then

@@ -52,7 +52,7 @@ Public Class Lieferschein
     End Function
 
     Private Sub createHead()
-        x = 45
+        x = xStart
         drawStringPushY("Aufzeichnung über Wirtschaftsdüngerlieferung", x + 130, y, H1)
         drawStringPushY("nach §3 der Verbringungsverordnung", x + 190, y, H2)
         y += 10
@@ -61,7 +61,7 @@ Public Class Lieferschein
     End Sub
 
     Private Sub createAdressinfos(betrieb As GrundDaten.Betriebe.Betrieb, befoerderer As Boolean)
-        x = 45
+        x = xStart
         ' Kennung is drawn without advancing y, so it shares the row with the role heading.
         drawString(betrieb?.Kennung, x + 200, y, F1)
         drawStringPushY(If(befoerderer, "Beförderer", If(zugang, "Lieferant", "Empfänger")), x, y, H2)
@@ -72,7 +72,7 @@ Public Class Lieferschein
     End Sub
 
     Private Sub createTabelle()
-        x = 45
+        x = xStart
         ' Headers sit at y and values one row lower at tempY. Each column is a fixed x step.
         Dim tempY As Integer = y + F1.Height + 5
         gfx.DrawLine(penBlack, x, tempY - 2, page.Width.Point - 20, tempY - 2)
@@ -141,7 +141,7 @@ Public Class Lieferschein
 
 
     Private Sub createKommentar()
-        x = 45
+        x = xStart
         drawString("Ergänzende Angaben:")
         drawStringPushY(If(String.IsNullOrWhiteSpace(buchung.Kommentar), "keine", buchung.Kommentar), x + 75, y)
         ' The sustainability block only prints for this BetriebsId, when the supplier isn't the
@@ -156,7 +156,7 @@ Public Class Lieferschein
     End Sub
 
     Private Sub createHinweise()
-        x = 45
+        x = xStart
         Dim u As Integer = x + 10
         drawStringPushY("Hinweise zur sachgerechten Anwendung", H3)
         drawStringPushY("Vom Gesamtstickstoff sind 60 % sofort pflanzenverfügbar. 40 % des Stickstoffs liegen in organischer Bindung vor und werden erst durch mikrobielle Umsetzung pflanzenverfügbar. Phosphat und Kalium können in der Fruchtfolge zu 100 % angesetzt werden.", x, y, page.Width.Point - x - 20, False)
@@ -168,7 +168,7 @@ Public Class Lieferschein
         drawStringPushX("21", H3)
         drawStringPushX(" Tagen einzuhalten.", Nothing)
 
-        x = 45
+        x = xStart
         ' Signature lines are anchored to the page bottom, independent of where the text above
         ' ended.
         y = page.Height.Point - 80
@@ -185,7 +185,7 @@ Public Class Lieferschein
         gfx.DrawLine(penBlack, x, y, x + w, y)
         drawString("Unterschrift Lieferant", x, y + 3)
 
-        x = 45
+        x = xStart
         y = page.Height.Point - 50
         drawString("Die Aufzeichnungen sind nach der Verbringungsverordnung für drei Jahre ab dem Datum der Abgabe bzw. Aufnahme aufzubewahren.", x, y, page.Width.Point - x * 2, False, H3)
     End Sub

@@ -26,7 +26,7 @@ Public Class OrgDungJahr
 
     Public Sub DungFlaeche(JDung As Datenmodel.SharedTypes.DungJahr.VmJahresDungMengen)
         ' Column positions are offsets from x, so x is reset before each block is laid out.
-        x = 45
+        x = xStart
         ' Centers the title by halving the space left beside its measured width.
         drawString("N-Organisch " & JDung.Jahr, (page.Width.Point - getTextlaenge("N-Organisch " & JDung.Jahr, H1)) / 2, y, H1)
         y += H1.Height + 10
@@ -194,7 +194,7 @@ Public Class OrgDungJahr
 
     Private Sub createHeader(Jahr As Integer)
 
-        x = 45
+        x = xStart
         drawString("Jahressaldo Wirtschaftsdünger " & Jahr, (page.Width.Point - getTextlaenge("Jahressaldo Wirtschaftsdünger " & Jahr, H1)) / 2, y, H1)
         y += H1.Height + 10
 

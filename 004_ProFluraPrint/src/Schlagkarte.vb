@@ -223,7 +223,7 @@ Public Class Schlagkarte
             Me.createSatz(Schlag, Satz)
         End If
 
-        x = 45
+        x = xStart
         drawString("Düngesaldierung", x, y, H3)
         y += 18
 
@@ -980,7 +980,7 @@ Public Class Schlagkarte
     ''' </summary>
     Private Sub createSatz(schlag As Datenmodel.GrundDaten.Schlaege.Schlag, Satz As Datenmodel.GrundDaten.Saetze.Satz)
 
-        x = 45
+        x = xStart
 
         Dim txtKW As String = ""
 

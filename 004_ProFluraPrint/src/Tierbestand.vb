@@ -32,7 +32,7 @@ Public Class Tierbestand
 
     Private Sub createHeader(ByVal Jahr As Integer)
 
-        x = 45
+        x = xStart
 
         ' Centres the title: with a page width of 600 and a text width of 200, it starts at (600 -
         ' 200) / 2 = 200.

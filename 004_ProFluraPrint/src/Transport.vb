@@ -24,7 +24,7 @@ Public Class Transport
     ''' </summary>
     Private Sub createHeader(ByVal value As Datenmodel.Lagerung.Auslagerungen.Auslagerung)
 
-        x = 45
+        x = xStart
 
         y += 20
 
@@ -106,7 +106,7 @@ Public Class Transport
         End If
 
 
-        x = 45
+        x = xStart
 
         drawString(nummer, Font, Nothing)
 
