@@ -411,8 +411,8 @@ Public Class Schlagkarte
             If Z.Sammelbuchung.geloescht Then _
                 Continue For
 
-            ' Only collective bookings with Status 0 are printed.
-            If Z.Sammelbuchung.Status <> 0 Then _
+            ' Only booked collective bookings are printed.
+            If Z.Sammelbuchung.Status <> Datenmodel.Buchen.BuchungsStatus.Gebucht Then _
                 Continue For
 
             Zuordnungen.Add(Z)
