@@ -775,10 +775,10 @@ Public Class Schlagkarte
 
     End Sub
 
-    Shared Sub createBuchungsDetailHeader(zuordnung As Datenmodel.Buchen.BuchungsZuordnung, parser As MasterPDF)
+    Shared Sub createBuchungsDetailHeader(zuordnung As Datenmodel.Buchen.BuchungsZuordnung, pdf As MasterPDF)
 
-        Dim x As Integer = parser.x
-        Dim y As Integer = parser.y
+        Dim x As Integer = pdf.x
+        Dim y As Integer = pdf.y
 
         Dim wasser = False
         For Each de In zuordnung.Sammelbuchung.Details
@@ -788,17 +788,17 @@ Public Class Schlagkarte
         Next
 
 
-        parser.drawString("Menge", x + 200, y, True, parser.H3)
-        parser.drawString("Gesamtmenge", x + 255, y, True, parser.H3)
+        pdf.drawString("Menge", x + 200, y, True, pdf.H3)
+        pdf.drawString("Gesamtmenge", x + 255, y, True, pdf.H3)
 
         If wasser Then
-            parser.drawString("Wartezeit", x + 295, y, True, parser.H3)
-            parser.drawString("Auflagen", x + 330, y, True, parser.H3)
-            parser.drawString("Wirkstoffe", x + 390, y, True, parser.H3)
-            parser.drawString("Indikationen", x + 505, y, True, parser.H3)
+            pdf.drawString("Wartezeit", x + 295, y, True, pdf.H3)
+            pdf.drawString("Auflagen", x + 330, y, True, pdf.H3)
+            pdf.drawString("Wirkstoffe", x + 390, y, True, pdf.H3)
+            pdf.drawString("Indikationen", x + 505, y, True, pdf.H3)
         End If
 
-        parser.y += parser.H3.Height + 2
+        pdf.y += pdf.H3.Height + 2
 
     End Sub
 
@@ -1166,70 +1166,70 @@ Public Class Schlagkarte
         Private PSGrund As String = ""
         Private RestBrühe As String = ""
 
-        Private parser As MasterPDF
-        Private parserSchlagkarte As Schlagkarte
+        Private pdf As MasterPDF
+        Private schlagkartePdf As Schlagkarte
 
-        Sub New(zuordnung As Datenmodel.Buchen.BuchungsZuordnung, detail As Datenmodel.Buchen.BuchungsDetailElementMaster, parser As MasterPDF)
+        Sub New(zuordnung As Datenmodel.Buchen.BuchungsZuordnung, detail As Datenmodel.Buchen.BuchungsDetailElementMaster, pdf As MasterPDF)
 
             Me.zuordnung = zuordnung
             Me.detail = detail
 
-            Me.parser = parser
+            Me.pdf = pdf
 
-            ' Nutrient totals are collected only when the parser is a Schlagkarte.
-            If TypeOf parser Is Schlagkarte Then parserSchlagkarte = DirectCast(parser, Schlagkarte)
+            ' Nutrient totals are collected only when the pdf is a Schlagkarte.
+            If TypeOf pdf Is Schlagkarte Then schlagkartePdf = DirectCast(pdf, Schlagkarte)
 
             Select Case detail.Bereich
 
                 Case Datenmodel.Buchen.BuchungsBereich.Bestellung
 
                     bereich = "Bestellung:"
-                    brush = parser.BrushBE
+                    brush = pdf.BrushBE
 
                 Case Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz
 
                     bereich = "Pflanzenschutzmittel:"
-                    brush = parser.BrushPS
+                    brush = pdf.BrushPS
 
                 Case Datenmodel.Buchen.BuchungsBereich.PSRahmen
 
                     bereich = "Brühmenge:"
-                    brush = parser.BrushWA
+                    brush = pdf.BrushWA
 
                 Case Datenmodel.Buchen.BuchungsBereich.Mineraldüngung
 
                     bereich = "Mineraldünger:"
-                    brush = parser.BrushMD
+                    brush = pdf.BrushMD
 
                 Case Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger
 
                     bereich = "Wirtschaftsdünger:"
-                    brush = parser.BrushWD
+                    brush = pdf.BrushWD
 
                 Case Datenmodel.Buchen.BuchungsBereich.Wassergabe
 
                     bereich = "Quelle:"
-                    brush = parser.BrushWA
+                    brush = pdf.BrushWA
 
                 Case Datenmodel.Buchen.BuchungsBereich.Kontrolle
 
                     bereich = "Kontrolle:"
-                    brush = parser.BrushKO
+                    brush = pdf.BrushKO
 
                 Case Datenmodel.Buchen.BuchungsBereich.Weide
 
                     bereich = "Beweiung:"
-                    brush = parser.BrushWD
+                    brush = pdf.BrushWD
 
                 ' Every area not listed above, including harvest, is labelled as harvest.
                 Case Else
 
                     bereich = "Ernte"
-                    brush = parser.BrushER
+                    brush = pdf.BrushER
 
             End Select
 
-            If parser.BlackWhite Then brush = parser.BrushBlack
+            If pdf.BlackWhite Then brush = pdf.BrushBlack
 
             Dim psrd = TryCast(detail, Datenmodel.Buchen.PSRahmenDetail)
 
@@ -1382,13 +1382,13 @@ Public Class Schlagkarte
             ' At least one F1 line, raised to the tallest wrapped column. The widths here must
             ' match those used in draw. PS adds 7 points for the registration number printed below
             ' the product name, and the residue note adds its own height.
-            texthoehe = parser.F1.Height
+            texthoehe = pdf.F1.Height
 
             Dim h As Integer
 
             If Not detail.Mittel Is Nothing Then
 
-                h = parser.getTextHoehe(detail.Mittel.Name, parser.F1, 80)
+                h = pdf.getTextHoehe(detail.Mittel.Name, pdf.F1, 80)
 
                 If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz Then h += 7
 
@@ -1396,16 +1396,16 @@ Public Class Schlagkarte
 
             If h > texthoehe Then texthoehe = h
 
-            h = parser.getTextHoehe(gefahren, parser.F1, 35)
+            h = pdf.getTextHoehe(gefahren, pdf.F1, 35)
             If h > texthoehe Then texthoehe = h
 
-            h = parser.getTextHoehe(wirkstoffe, parser.F1, xStart2)
+            h = pdf.getTextHoehe(wirkstoffe, pdf.F1, xStart2)
             If h > texthoehe Then texthoehe = h
 
-            h = parser.getTextHoehe(Indikationen, parser.F1, 100)
+            h = pdf.getTextHoehe(Indikationen, pdf.F1, 100)
             If h > texthoehe Then texthoehe = h
 
-            If RestBrühe <> "" Then texthoehe += parser.getTextHoehe(RestBrühe, parser.F1, 400)
+            If RestBrühe <> "" Then texthoehe += pdf.getTextHoehe(RestBrühe, pdf.F1, 400)
 
         End Sub
 
@@ -1415,29 +1415,29 @@ Public Class Schlagkarte
 
         Public Sub draw(KulturBereich As String, Jahr As Integer)
 
-            Dim xStart = parser.x
-            Dim yStart = parser.y
+            Dim xStart = pdf.x
+            Dim yStart = pdf.y
 
             If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Weide Then
 
                 Dim BeweidungsDetail = CType(detail, Datenmodel.Buchen.WeideDetail)
 
                 Dim tage As String = String.Format("{0} Tage, ({1} h)", BeweidungsDetail.Tage, BeweidungsDetail.Stunden)
-                parser.drawString(tage, xStart + 70, yStart)
+                pdf.drawString(tage, xStart + 70, yStart)
 
-                parser.drawString(BeweidungsDetail.Tierart.Name, xStart + 130, yStart)
+                pdf.drawString(BeweidungsDetail.Tierart.Name, xStart + 130, yStart)
 
-                parser.drawString(BeweidungsDetail.Tierzahl.ToString(), xStart + 380, yStart, True)
+                pdf.drawString(BeweidungsDetail.Tierzahl.ToString(), xStart + 380, yStart, True)
 
-                parser.drawString(If(BeweidungsDetail.Tierzahl = 1, "Tier", "Tiere"), xStart + 383, yStart)
+                pdf.drawString(If(BeweidungsDetail.Tierzahl = 1, "Tier", "Tiere"), xStart + 383, yStart)
 
-                parser.y += texthoehe
+                pdf.y += texthoehe
 
                 Exit Sub
 
             End If
 
-            ' Without a product nothing is drawn and parser.y is not advanced.
+            ' Without a product nothing is drawn and pdf.y is not advanced.
             If detail.Mittel Is Nothing Then Return
 
             ' Number of decimals for the amounts: 3 by default, 0 for percent and piece units.
@@ -1446,14 +1446,14 @@ Public Class Schlagkarte
 
             If Not detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Ernte Then
 
-                parser.drawString(bereich, parser.F1, brush)
-                parser.drawString(detail.Mittel.Name, xStart + 75, yStart, 80)
+                pdf.drawString(bereich, pdf.F1, brush)
+                pdf.drawString(detail.Mittel.Name, xStart + 75, yStart, 80)
 
                 Dim psm = TryCast(detail.Mittel, Datenmodel.Betriebsmittel.PsMittel)
 
                 If Not psm Is Nothing Then
 
-                    parser.drawString(psm.PSNummer, xStart + 75, yStart + 8, 100, False, New XFont("Calibri", 7))
+                    pdf.drawString(psm.PSNummer, xStart + 75, yStart + 8, 100, False, New XFont("Calibri", 7))
 
                 End If
 
@@ -1473,7 +1473,7 @@ Public Class Schlagkarte
 
                 If ErDetail.Nebenprodukt Then
 
-                    parser.drawString("Nebenprodukt von " & kultur.Kulturgruppe.Name, xStart + 265, yStart)
+                    pdf.drawString("Nebenprodukt von " & kultur.Kulturgruppe.Name, xStart + 265, yStart)
 
                 Else
 
@@ -1487,7 +1487,7 @@ Public Class Schlagkarte
                         text &= " (" & ErDetail.NutzungsNr.Name & ")"
                     End If
 
-                    parser.drawString(text, xStart + 265, yStart)
+                    pdf.drawString(text, xStart + 265, yStart)
 
                 End If
 
@@ -1519,25 +1519,25 @@ Public Class Schlagkarte
 
             ' Control entries whose product name starts with "kc stadium" show no amount.
             If Not detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Kontrolle OrElse Not detail.Mittel.Name.ToLower.StartsWith("kc stadium") Then _
-                parser.drawString(round(detail.FaktorMenge(zuordnung.Faktor), mengenUmbruch) & " " & DosierEinheitHA, xStart + 200, yStart, True)
+                pdf.drawString(round(detail.FaktorMenge(zuordnung.Faktor), mengenUmbruch) & " " & DosierEinheitHA, xStart + 200, yStart, True)
 
             If Not detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Kontrolle AndAlso ProHektar = True Then
 
                 ' Total quantity = area × per-hectare amount × Anteil, using the same area rule as
                 ' the header row. Example: 2.5 ha × 40 kg/ha × 1 gives 100 kg.
-                parser.drawString(round((If(zuordnung.Satz Is Nothing AndAlso Not LocalSatz Is Nothing, LocalSatz.Flaeche, zuordnung.Einsatzflaeche) * detail.FaktorMenge(zuordnung.Faktor)) * detail.Anteil, mengenUmbruch) & " " & DosierEinheit, xStart + 255, yStart, True)
+                pdf.drawString(round((If(zuordnung.Satz Is Nothing AndAlso Not LocalSatz Is Nothing, LocalSatz.Flaeche, zuordnung.Einsatzflaeche) * detail.FaktorMenge(zuordnung.Faktor)) * detail.Anteil, mengenUmbruch) & " " & DosierEinheit, xStart + 255, yStart, True)
 
             End If
 
-            parser.drawString(wartezeit, xStart + 295, yStart, True)
-            parser.drawString(gefahren, xStart + 330, yStart, 35, True)
-            parser.drawString(wirkstoffe, xStart + 390, yStart, xStart2, True)
+            pdf.drawString(wartezeit, xStart + 295, yStart, True)
+            pdf.drawString(gefahren, xStart + 330, yStart, 35, True)
+            pdf.drawString(wirkstoffe, xStart + 390, yStart, xStart2, True)
 
-            parser.drawString(Indikationen, xStart + 505, yStart, 100, True)
+            pdf.drawString(Indikationen, xStart + 505, yStart, 100, True)
 
-            parser.drawString(PSGrund, xStart + 180, yStart + 9, 250, False, New XFont("Calibri", 6.5, XFontStyleEx.Italic))
+            pdf.drawString(PSGrund, xStart + 180, yStart + 9, 250, False, New XFont("Calibri", 6.5, XFontStyleEx.Italic))
 
-            If RestBrühe <> "" Then parser.drawString(RestBrühe, xStart + 75, yStart + texthoehe - parser.getTextHoehe(RestBrühe, parser.F1, 400) - 2, 400)
+            If RestBrühe <> "" Then pdf.drawString(RestBrühe, xStart + 75, yStart + texthoehe - pdf.getTextHoehe(RestBrühe, pdf.F1, 400) - 2, 400)
 
             If TypeOf detail Is Datenmodel.Buchen.KoDetail Then
 
@@ -1545,7 +1545,7 @@ Public Class Schlagkarte
 
                 If Not koDetail.Schadschwelle Is Nothing Then
 
-                    parser.drawString("Bonitur: " & koDetail.Schadschwelle.Name, xStart + 295, yStart, True)
+                    pdf.drawString("Bonitur: " & koDetail.Schadschwelle.Name, xStart + 295, yStart, True)
 
                 End If
 
@@ -1561,12 +1561,12 @@ Public Class Schlagkarte
                     P = Muduener.PGehalt
                     K = Muduener.KGehalt
 
-                    If Not parserSchlagkarte Is Nothing Then
+                    If Not schlagkartePdf Is Nothing Then
 
                         ' Example: 27 % N at 200 gives 54 kg/ha.
-                        parserSchlagkarte.NM += (N / 100) * detail.GrundMenge
-                        parserSchlagkarte.PM += (P / 100) * detail.GrundMenge
-                        parserSchlagkarte.KM += (K / 100) * detail.GrundMenge
+                        schlagkartePdf.NM += (N / 100) * detail.GrundMenge
+                        schlagkartePdf.PM += (P / 100) * detail.GrundMenge
+                        schlagkartePdf.KM += (K / 100) * detail.GrundMenge
 
                     End If
 
@@ -1579,44 +1579,44 @@ Public Class Schlagkarte
                     P = Wduener.PGehalt
                     K = Wduener.KGehalt
 
-                    If Not parserSchlagkarte Is Nothing Then
+                    If Not schlagkartePdf Is Nothing Then
 
                         ' Example: a content of 5 at 20000 gives 100 kg/ha.
-                        parserSchlagkarte.NW += (N / 1000) * detail.GrundMenge
-                        parserSchlagkarte.PW += (P / 1000) * detail.GrundMenge
-                        parserSchlagkarte.KW += (K / 1000) * detail.GrundMenge
+                        schlagkartePdf.NW += (N / 1000) * detail.GrundMenge
+                        schlagkartePdf.PW += (P / 1000) * detail.GrundMenge
+                        schlagkartePdf.KW += (K / 1000) * detail.GrundMenge
 
                     End If
 
                 End If
 
 
-                parser.drawString("N", xStart + 265, yStart, parser.H3)
-                parser.drawString("P", xStart + 345, yStart, parser.H3)
-                parser.drawString("K", xStart + 425, yStart, parser.H3)
+                pdf.drawString("N", xStart + 265, yStart, pdf.H3)
+                pdf.drawString("P", xStart + 345, yStart, pdf.H3)
+                pdf.drawString("K", xStart + 425, yStart, pdf.H3)
 
                 If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldüngung Then
                     ' A zero content shows only the figure, with no per-hectare value.
-                    parser.drawString(N.ToString & "%" & If(N = 0, "", (" = " & round((N / 100) * detail.GrundMenge, 2) & " kg/ha")), xStart + 271, yStart)
-                    parser.drawString(P.ToString & "%" & If(P = 0, "", (" = " & round((P / 100) * detail.GrundMenge, 2) & " kg/ha")), xStart + 351, yStart)
-                    parser.drawString(K.ToString & "%" & If(K = 0, "", (" = " & round((K / 100) * detail.GrundMenge, 2) & " kg/ha")), xStart + 431, yStart)
+                    pdf.drawString(N.ToString & "%" & If(N = 0, "", (" = " & round((N / 100) * detail.GrundMenge, 2) & " kg/ha")), xStart + 271, yStart)
+                    pdf.drawString(P.ToString & "%" & If(P = 0, "", (" = " & round((P / 100) * detail.GrundMenge, 2) & " kg/ha")), xStart + 351, yStart)
+                    pdf.drawString(K.ToString & "%" & If(K = 0, "", (" = " & round((K / 100) * detail.GrundMenge, 2) & " kg/ha")), xStart + 431, yStart)
                 Else
-                    parser.drawString(N.ToString & "kg" & If(N = 0, "", (" = " & round((N / 1000) * detail.GrundMenge, 2) & " kg/ha")), xStart + 271, yStart)
-                    parser.drawString(P.ToString & "kg" & If(P = 0, "", (" = " & round((P / 1000) * detail.GrundMenge, 2) & " kg/ha")), xStart + 351, yStart)
-                    parser.drawString(K.ToString & "kg" & If(K = 0, "", (" = " & round((K / 1000) * detail.GrundMenge, 2) & " kg/ha")), xStart + 431, yStart)
+                    pdf.drawString(N.ToString & "kg" & If(N = 0, "", (" = " & round((N / 1000) * detail.GrundMenge, 2) & " kg/ha")), xStart + 271, yStart)
+                    pdf.drawString(P.ToString & "kg" & If(P = 0, "", (" = " & round((P / 1000) * detail.GrundMenge, 2) & " kg/ha")), xStart + 351, yStart)
+                    pdf.drawString(K.ToString & "kg" & If(K = 0, "", (" = " & round((K / 1000) * detail.GrundMenge, 2) & " kg/ha")), xStart + 431, yStart)
                 End If
 
             End If
 
             ' y is advanced here; the seed and checklist parts below still draw relative to
             ' yStart.
-            parser.y += texthoehe
+            pdf.y += texthoehe
 
             If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Bestellung Then
 
                 Dim BEDetail = CType(detail, Datenmodel.Buchen.BeDetail)
 
-                parser.drawString(BEDetail.KennNr, xStart + 505, yStart, 100, True)
+                pdf.drawString(BEDetail.KennNr, xStart + 505, yStart, 100, True)
 
                 If BEDetail.Keimfaehigkeit IsNot Nothing AndAlso BEDetail.TKG IsNot Nothing AndAlso BEDetail.TKG > 0 AndAlso BEDetail.Keimfaehigkeit > 0 Then
 
@@ -1624,14 +1624,14 @@ Public Class Schlagkarte
                     Dim menge = detail.GrundMenge / BEDetail.TKG.Value
                     Dim kuerner = Math.Round(menge * BEDetail.Keimfaehigkeit.Value, 1)
 
-                    parser.drawString("KF: " & BEDetail.Keimfaehigkeit.Value.ToString & "%, TKG: " & BEDetail.TKG.ToString & " g, -> " & kuerner & " Kö/m²", xStart + 400, yStart, 120, True)
+                    pdf.drawString("KF: " & BEDetail.Keimfaehigkeit.Value.ToString & "%, TKG: " & BEDetail.TKG.ToString & " g, -> " & kuerner & " Kö/m²", xStart + 400, yStart, 120, True)
 
                 End If
 
             End If
 
-            ' parserSchlagkarte must be set here, so this path needs a Schlagkarte parser.
-            If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Ernte AndAlso parserSchlagkarte.Umfang.VorernteDokumentation Then
+            ' schlagkartePdf must be set here, so this path needs a Schlagkarte pdf.
+            If detail.Bereich = Datenmodel.Buchen.BuchungsBereich.Ernte AndAlso schlagkartePdf.Umfang.VorernteDokumentation Then
 
                 If zuordnung.Schlag.Hauptkultur?.Kulturgruppe?.KulturKategorie?.Key = "O" OrElse zuordnung.Schlag.Hauptkultur?.Kulturgruppe?.KulturKategorie?.Key = "G" OrElse zuordnung.Schlag.Hauptkultur?.Kulturgruppe?.Id = Guid.Parse("AAAAAAAA-AAAA-AAAA-0008-000000000035") Then
 
@@ -1639,15 +1639,15 @@ Public Class Schlagkarte
 
                     If Not ErDetail.Erntereife Is Nothing OrElse Not ErDetail.Befahrbar Is Nothing OrElse Not ErDetail.Unkraeuter Is Nothing OrElse Not ErDetail.Faekalien Is Nothing Then
 
-                        yStart = parser.y + 3
+                        yStart = pdf.y + 3
 
                         ' The four checkboxes sit at quarter-page intervals starting from xStart.
-                        parser.drawCheckbox(ErDetail.Erntereife, "Erntereife", xStart, yStart)
-                        parser.drawCheckbox(ErDetail.Befahrbar, "Befahrbar", CInt(xStart + parser.page.Width.Point / 4), yStart)
-                        parser.drawCheckbox(ErDetail.Unkraeuter, "Unkraeuter", CInt(xStart + (parser.page.Width.Point / 4 * 2)), yStart)
-                        parser.drawCheckbox(ErDetail.Faekalien, "Faekalien", CInt(xStart + (parser.page.Width.Point / 4 * 3)), yStart)
+                        pdf.drawCheckbox(ErDetail.Erntereife, "Erntereife", xStart, yStart)
+                        pdf.drawCheckbox(ErDetail.Befahrbar, "Befahrbar", CInt(xStart + pdf.page.Width.Point / 4), yStart)
+                        pdf.drawCheckbox(ErDetail.Unkraeuter, "Unkraeuter", CInt(xStart + (pdf.page.Width.Point / 4 * 2)), yStart)
+                        pdf.drawCheckbox(ErDetail.Faekalien, "Faekalien", CInt(xStart + (pdf.page.Width.Point / 4 * 3)), yStart)
 
-                        parser.y = yStart + texthoehe
+                        pdf.y = yStart + texthoehe
 
                     End If
 
