@@ -780,10 +780,10 @@ Public Class Schlagkarte
         Dim x As Integer = pdf.x
         Dim y As Integer = pdf.y
 
-        Dim wasser = False
+        Dim hatPflanzenschutz = False
         For Each de In zuordnung.Sammelbuchung.Details
             If de.Anzeigen AndAlso de.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz Then
-                wasser = True
+                hatPflanzenschutz = True
             End If
         Next
 
@@ -791,7 +791,7 @@ Public Class Schlagkarte
         pdf.drawString("Menge", x + 200, y, True, pdf.H3)
         pdf.drawString("Gesamtmenge", x + 255, y, True, pdf.H3)
 
-        If wasser Then
+        If hatPflanzenschutz Then
             pdf.drawString("Wartezeit", x + 295, y, True, pdf.H3)
             pdf.drawString("Auflagen", x + 330, y, True, pdf.H3)
             pdf.drawString("Wirkstoffe", x + 390, y, True, pdf.H3)
