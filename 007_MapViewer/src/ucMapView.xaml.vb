@@ -61,7 +61,7 @@ Public Class ucMapView
     End Sub
 
     Sub ShapMouseDown(sender As Object, e As MouseButtonEventArgs)
-        MsgBox(CType(e, MouseButtonEventArgs).OriginalSource.ToString)
+        MsgBox(e.OriginalSource.ToString)
     End Sub
 
     Sub ShapMousEnter(sender As Object, e As MouseEventArgs)
