@@ -675,10 +675,10 @@ Public Class ucMapForm
                             ' Splits the span into hours, minutes and seconds for the h:mm:ss
                             ' text; 4000 seconds give hours 1, remainder 400, then 6 minutes and
                             ' 40 seconds, shown as 1:06:40.
-                            Dim mins As Integer = seconds Mod 3600
+                            Dim remainder As Integer = seconds Mod 3600
                             Dim hours As Integer = seconds \ 3600
-                            Dim tage As Integer = mins \ 60
-                            Dim secon As Integer = mins Mod 60
+                            Dim minutes As Integer = remainder \ 60
+                            Dim secon As Integer = remainder Mod 60
 
                             If ShowView > 35 Then
                                 _Type = GMarkerGoogleType.red_big_stop
@@ -686,7 +686,7 @@ Public Class ucMapForm
                             Else
                                 _Type = GMarkerGoogleType.red_dot
                             End If
-                            Ankunft = New Date(1970, 1, 1, 0, 0, 0, 0).AddSeconds(LastView) & vbNewLine & " bis " & New Date(1970, 1, 1, 0, 0, 0, 0).AddSeconds(pair.Key) & vbNewLine & String.Format("{0}:{1:00}:{2:00}", hours, tage, secon)
+                            Ankunft = New Date(1970, 1, 1, 0, 0, 0, 0).AddSeconds(LastView) & vbNewLine & " bis " & New Date(1970, 1, 1, 0, 0, 0, 0).AddSeconds(pair.Key) & vbNewLine & String.Format("{0}:{1:00}:{2:00}", hours, minutes, secon)
 
                             ' Stops longer than 900 seconds become long-rest entries; a position
                             ' already listed is not added again, so only its first long rest is
@@ -694,17 +694,17 @@ Public Class ucMapForm
                             If seconds > 900 Then
                                 Dim Position As PositionZeitSpanne = LangZeitPositionen.FirstOrDefault(Function(p As PositionZeitSpanne) p.Point = New DM.Punkt(pair.Value.X, pair.Value.Y))
                                 If Position Is Nothing Then
-                                    Dim a As New PositionZeitSpanne
-                                    With a
+                                    Dim spanne As New PositionZeitSpanne
+                                    With spanne
                                         .Von = New Date(1970, 1, 1, 0, 0, 0, 0).AddSeconds(LastView).ToLocalTime
                                         .Bis = New Date(1970, 1, 1, 0, 0, 0, 0).AddSeconds(pair.Key).ToLocalTime
-                                        .Dauer = String.Format("{0}:{1:00}:{2:00}", hours, tage, secon)
+                                        .Dauer = String.Format("{0}:{1:00}:{2:00}", hours, minutes, secon)
                                         .MapPoint = New PointLatLng(pair.Value.Y, pair.Value.X)
                                         .Point = New DM.Punkt(pair.Value.X, pair.Value.Y)
                                         .Id = Guid.NewGuid
                                     End With
-                                    _UUId = a.Id
-                                    LangZeitPositionen.Add(a)
+                                    _UUId = spanne.Id
+                                    LangZeitPositionen.Add(spanne)
                                 End If
                             End If
 
