@@ -440,8 +440,8 @@ Public Class ucMapForm
 
 
     ''' <summary>
-    ''' Fahrtrichtung is green, Einfahrt yellow, anything else red; empty text falls back to the
-    ''' type name.
+    ''' GuidanceReferenceA is green, PointFieldEntryPoint yellow, anything else red; empty text
+    ''' falls back to the type name.
     ''' </summary>
     Public Sub DrawPin(p As Datenmodel.Punkt, PunktTyp As DM.GrundDaten.GeoDaten.GeoDetailTyp, Text As String)
         Dim gt As GMarkerGoogleType
@@ -497,8 +497,8 @@ Public Class ucMapForm
             SkizzenOverL = Layer
         End If
 
-        ' True for Einfahrt, Fahrtrichtung and Zentrum: these are single pins, dot variants while
-        ' editing.
+        ' True for PointFieldEntryPoint, GuidanceReferenceA and GuidanceReferenceCenter: these are
+        ' single pins, dot variants while editing.
         If Not (GData.LinienTyp <> DM.GrundDaten.GeoDaten.GeoDetailTyp.PointFieldEntryPoint AndAlso GData.LinienTyp <> DM.GrundDaten.GeoDaten.GeoDetailTyp.GuidanceReferenceA) OrElse GData.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.GuidanceReferenceCenter Then
             Dim Point As DM.Punkt = GData.Punkt
             Dim _Maker As GMarkerGoogle
@@ -1169,7 +1169,7 @@ Public Class ucMapForm
         If value.WSGZone <> 0 Then StrokeColor = System.Drawing.Color.Blue
 
 
-        ' Only GeoDaten with LinienTyp kein are drawn; others add nothing.
+        ' Only GeoDaten with LinienTyp Polygon are drawn; others add nothing.
         If value.GeoDaten.LinienTyp = DM.GrundDaten.GeoDaten.GeoDetailTyp.Polygon Then
             Dim ist_aussen As Boolean = True
             For Each sp As DM.Punkt In value.GeoDaten.Polygon
