@@ -104,11 +104,11 @@ Public Class ucSkizzenErstellen
             Mapview = New ucMapForm
             panView.Children.Add(Mapview)
             If (CType(Schlag, Datenmodel.GrundDaten.SchlagSatzMaster)?.GeoDaten IsNot Nothing) Then
-                Dim strId As Guid? = Nothing
+                Dim geoDatenId As Guid? = Nothing
                 If (_GeoDaten IsNot Nothing) Then
-                    strId = _GeoDaten.Id
+                    geoDatenId = _GeoDaten.Id
                 End If
-                Mapview.OnAktuellerSchlag(Schlag, False, strId)
+                Mapview.OnAktuellerSchlag(Schlag, False, geoDatenId)
                 If (_GeoDaten IsNot Nothing) Then
                     If (_GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Polygon) Then
                         ' A single point is not drawn.
