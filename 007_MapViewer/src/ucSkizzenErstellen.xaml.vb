@@ -75,10 +75,8 @@ Public Class ucSkizzenErstellen
                 IstInitailsiert = True
                 If (_GeoDaten IsNot Nothing) Then
                     If (_GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Polygon) Then
-                        Dim tmpPoint As ClickPos
                         For Each item As Datenmodel.Punkt In _GeoDaten.PolyLine
-                            tmpPoint = New ClickPos(item.Y, item.X)
-                            SkizzenPunktListe.Add(tmpPoint)
+                            SkizzenPunktListe.Add(New ClickPos(item.Y, item.X))
                             Points.Add(New Point(item.X, item.Y))
                         Next
                         lbFlaeche.Text = $"{_GeoDaten.Flaeche:0.0000} ha"
@@ -152,8 +150,7 @@ Public Class ucSkizzenErstellen
                 If (SkizzenAufzeichnen) Then
                     SkizzeChanged = True
                     _GeoDaten.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.Polygon
-                    Dim tmpPoint = New ClickPos(X, Y)
-                    SkizzenPunktListe.Add(tmpPoint)
+                    SkizzenPunktListe.Add(New ClickPos(X, Y))
                     Points.Add(New Point(Y, X))
                     Dim strData As New System.Text.StringBuilder
                     For Each item As ClickPos In SkizzenPunktListe
