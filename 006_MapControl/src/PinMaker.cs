@@ -104,7 +104,7 @@ namespace MapControl
 
             string Symbol = Text;
 
-            bool bermiten = false;
+            bool richtungsPin = false;
 
             // Text that counts as numeric never takes the class-letter layout.
             if (!Information.IsNumeric(Text))
@@ -125,11 +125,11 @@ namespace MapControl
                             if (Text.Length ==3)
                             {
                                 if (Klassen.Contains(Text.Substring(2, 1)))
-                                    bermiten = true;
+                                    richtungsPin = true;
                             }
                             else
                             {
-                                bermiten = true;
+                                richtungsPin = true;
                             }
 
                         }
@@ -139,7 +139,7 @@ namespace MapControl
 
             }
 
-            if (bermiten)
+            if (richtungsPin)
             {
                 if (Symbol.Length ==2)
                 {
