@@ -497,12 +497,12 @@ namespace MapControl
                         RoutenOverlay.Markers.Add(Marker);
                     }
                         
-                    List<PointLatLng> SchlagLine = new List<PointLatLng>()
+                    List<PointLatLng> SegmentPunkte = new List<PointLatLng>()
                     {
                         Altpunkt,
                         Neupunkt
                     };
-                    GMapRoute Posline = new GMapRoute(SchlagLine, "");
+                    GMapRoute Posline = new GMapRoute(SegmentPunkte, "");
                     Posline.Stroke = new Pen(Ccolor, Width);
                     RoutenOverlayTOP.Routes.Add(Posline);
                     Width--;
@@ -730,7 +730,7 @@ namespace MapControl
             GMapRoute Gra;
             int Mark = 0;
             int LetzterZeitstempel = 0;
-            int OldTimeStamp = 0;
+            int TimeGap = 0;
             int NewTimeStamp = 0;
             Punkt oldP = default(Punkt);
             int Gleichpunkte = 0;
@@ -768,11 +768,11 @@ namespace MapControl
                     Guid? SpannenId = null;
                     PositionZeitSpanne NewSpanne = null;
 
-                    // OldTimeStamp is the gap in seconds between this entry and the previous one.
+                    // TimeGap is the gap in seconds between this entry and the previous one.
                     // It stays 0 for the first entry.
                     if (LetzterZeitstempel > 0)
                     {
-                        OldTimeStamp = TimePos.Key - LetzterZeitstempel;
+                        TimeGap = TimePos.Key - LetzterZeitstempel;
                     }
                     Route.Add(new PointLatLng(TimePos.Value.Y, TimePos.Value.X));
                     GMarkerGoogleType GType;
@@ -787,7 +787,7 @@ namespace MapControl
                         // more than 12 s passed since the previous entry, otherwise it is blue.
                         if (Gleichpunkte < 2)
                         {
-                            if (OldTimeStamp > 12)
+                            if (TimeGap > 12)
                             {
                                 GType = GMarkerGoogleType.yellow_dot;
                             }
@@ -810,15 +810,15 @@ namespace MapControl
                             object ToolTipText;
                             GMarkerGoogle marker;
                             // More than 5 repeats counts as a stop measured from NewTimeStamp, the
-                            // time the position last changed. For g = 4000 s: h = 1, min = 400, S
+                            // time the position last changed. For g = 4000 s: h = 1, rest = 400, mm
                             // = 6, ss = 40, shown as "1:06:40".
                             if (Gleichpunkte > 5)
                             {
                                 var g = TimePos.Key - NewTimeStamp;
-                                var min = g % 3600;
+                                var rest = g % 3600;
                                 var h = g / 3600;
-                                var S = min / 60;
-                                var ss = min % 60;
+                                var mm = rest / 60;
+                                var ss = rest % 60;
                                 // More than 35 repeats is a long stop. Its marker is always drawn,
                                 // even without ZeichneAlleMarker.
                                 if (Gleichpunkte > 35)
@@ -829,7 +829,7 @@ namespace MapControl
                                 else
                                     GType =GMarkerGoogleType.red_dot;
                                 ToolTipText = Conversions.ToString(new DateTime(1970, 1, 1, 0, 0, 0, 0).AddSeconds(NewTimeStamp)) + "\r\n bis " + Conversions.ToString(new DateTime(1970, 1, 1, 0, 0, 0, 0).AddSeconds(TimePos.Key)) + "\r\n" +
-                                    string.Format("{0}:{1:00}:{2:00}",h,S,ss);
+                                    string.Format("{0}:{1:00}:{2:00}",h,mm,ss);
                                 // Stops longer than 900 s (15 min) are reported through
                                 // LangZeitPunkte. Only the first stop at a given position is kept.
                                 if (g>900)
@@ -841,7 +841,7 @@ namespace MapControl
                                         
                                         NewSpanne.Von = new DateTime(1970, 1, 1, 0, 0, 0, 0).AddSeconds(NewTimeStamp);
                                         NewSpanne.Bis = new DateTime(1970, 1, 1, 0, 0, 0, 0).AddSeconds(TimePos.Key);
-                                        NewSpanne.Dauer = string.Format("{0}:{1:00}:{2:00}", h, S, ss);
+                                        NewSpanne.Dauer = string.Format("{0}:{1:00}:{2:00}", h, mm, ss);
                                         NewSpanne.MapPoint = new PointLatLng(TimePos.Value.Y, TimePos.Value.X);
                                         NewSpanne.Point = new Datenmodel.Punkt(TimePos.Value.X, TimePos.Value.Y);
                                         NewSpanne.Id = Guid.NewGuid();
@@ -1009,14 +1009,14 @@ namespace MapControl
         /// </summary>
         public void AddMarker(Punkt P, string Name, bool UpPfeil=false)
         {
-            GMapMarker SpielzeugMarker = new GMarkerGoogle(new PointLatLng(P.Y, P.X), (Bitmap)Markers.CreatPin(Name, UpPfeil));
+            GMapMarker marker = new GMarkerGoogle(new PointLatLng(P.Y, P.X), (Bitmap)Markers.CreatPin(Name, UpPfeil));
             if (UpPfeil)
             {
-                var T = SpielzeugMarker.Offset;
+                var T = marker.Offset;
                 T.Y = 0;
-                SpielzeugMarker.Offset = T;
+                marker.Offset = T;
             }
-            NummernOverlay.Markers.Add(SpielzeugMarker);
+            NummernOverlay.Markers.Add(marker);
         }
         public void RemoveSkizze(GeoData GData)
         {
@@ -1291,48 +1291,48 @@ namespace MapControl
         private void AddSchlagBU(Schlag value, bool ShowPin, bool HitTest, BUModi Modus)
         {
             var Punkte = new List<PointLatLng>();
-            var F = Color.White;
-            var l = Color.White;
-            string Such = "";
+            var FillColor = Color.White;
+            var StrokeColor = Color.White;
+            string PinText = "";
             switch (Modus)
             {
                 case BUModi.Nmin:
 
                     if (value.AktuellerNmin != null)
                     {
-                        Such = value.AktuellerNmin.NminWert.Value.ToString();
-                        F = Color.LightGreen;
+                        PinText = value.AktuellerNmin.NminWert.Value.ToString();
+                        FillColor = Color.LightGreen;
                     }
                     else
                     {
                         if (value.Hauptkultur.Kulturgruppe.KulturKategorie.Key == "F")
                         {
-                            F = Color.Yellow;
+                            FillColor = Color.Yellow;
                         }
                         ShowPin = false;
                     }
                     break;
                 default:
                     {
-                        var run = value.BUwerte;
-                        if (run != null)
+                        var bu = value.BUwerte;
+                        if (bu != null)
                         {
                             try
                             {
-                                Such = run.PKlasse.Name + run.KKlasse.Name;
-                                if (run.MgKlasse != null)
-                                    Such += run.MgKlasse.Name;
+                                PinText = bu.PKlasse.Name + bu.KKlasse.Name;
+                                if (bu.MgKlasse != null)
+                                    PinText += bu.MgKlasse.Name;
                                 if (Modus == BUModi.Pwerte)
                                 {
-                                    F = Color.FromName(run.PKlasse.Hintergrund);
+                                    FillColor = Color.FromName(bu.PKlasse.Hintergrund);
                                 }
                                 else if (Modus == BUModi.Kwerte)
                                 {
-                                    F = Color.FromName(run.KKlasse.Hintergrund);
+                                    FillColor = Color.FromName(bu.KKlasse.Hintergrund);
                                 }
-                                else if (Modus == BUModi.MGwerte && run.MgKlasse != null)
+                                else if (Modus == BUModi.MGwerte && bu.MgKlasse != null)
                                 {
-                                    F = Color.FromName(run.MgKlasse.Hintergrund);
+                                    FillColor = Color.FromName(bu.MgKlasse.Hintergrund);
                                 }
                             }
                             catch (Exception)
@@ -1350,7 +1350,7 @@ namespace MapControl
             }
             // Plots in a water protection zone get a blue outline.
             if (value.WSGZone != WSGZone.Keine)
-                l = Color.Blue;
+                StrokeColor = Color.Blue;
             // Only geometry of type Schlag is drawn. Other types add neither a polygon nor bounds.
             if (value.GeoDaten.LinienTyp == GeoDetailTyp.Schlag)
             {
@@ -1362,7 +1362,7 @@ namespace MapControl
                         if (ShowPin)
                         {
                             first = false;
-                            GMapMarker SchlagNummer = new GMarkerGoogle(new PointLatLng(p.Y, p.X), (Bitmap)Markers.CreatPin(Such));
+                            GMapMarker SchlagNummer = new GMarkerGoogle(new PointLatLng(p.Y, p.X), (Bitmap)Markers.CreatPin(PinText));
                             MarkerOverlay.Markers.Add(SchlagNummer);
                         }
                     }
@@ -1378,8 +1378,8 @@ namespace MapControl
                 }
 
                 var polygon = new GMapPolygon(Punkte, value.Name);
-                polygon.Fill = new SolidBrush(Color.FromArgb(120, F));
-                polygon.Stroke = new Pen(l, 2f);
+                polygon.Fill = new SolidBrush(Color.FromArgb(120, FillColor));
+                polygon.Stroke = new Pen(StrokeColor, 2f);
                 polygon.IsHitTestVisible = HitTest;
                 polygon.Tag = value.Id;
                 PolygonOverlay.Polygons.Add(polygon);
@@ -1415,32 +1415,32 @@ namespace MapControl
             {
                 if (value.GeoDaten.LinienTyp == GeoDetailTyp.Nullstelle)
                 {
-                    string Such= "";
+                    string PinText= "";
                     if(!string.IsNullOrWhiteSpace(value.KW))
                     {
-                        Such = value.KW;
+                        PinText = value.KW;
                     }else if (value.QSNummer > 0)
                     {
-                        Such = value.QSNummer.ToString();
+                        PinText = value.QSNummer.ToString();
                     }else if(!string.IsNullOrWhiteSpace(value.Name))
                     {
 
                         if (value.Name.Trim().Length < 7)
                         {
-                            Such = value.Name.Trim();
+                            PinText = value.Name.Trim();
                         }
                         else
                         {
-                            Such = value.Name.Trim().Substring(0, 6);
+                            PinText = value.Name.Trim().Substring(0, 6);
                         }
                     }
                     else
                     {
                         SatzCount += 1;
-                        Such = "S " + SatzCount;
+                        PinText = "S " + SatzCount;
                     }
 
-                    GMapMarker SchlagNummer = new GMarkerGoogle(new PointLatLng(value.GeoDaten.Punkt.Y, value.GeoDaten.Punkt.X), (Bitmap)Markers.CreatPin(Such));
+                    GMapMarker SchlagNummer = new GMarkerGoogle(new PointLatLng(value.GeoDaten.Punkt.Y, value.GeoDaten.Punkt.X), (Bitmap)Markers.CreatPin(PinText));
                     PolygonOverlay.Markers.Add(SchlagNummer);
                 }
                 else
