@@ -6,8 +6,7 @@ namespace PortalClient.DüngeportalV3
     /// Client of the state fertiliser portal's JSON web service. Each calculation posts its request
     /// as JSON to a path below BaseUrl; 200 returns the typed response, 400 (the portal's
     /// validation answer, a response body with ErrorDetails) throws SwaggerException&lt;T&gt;, any
-    /// other status throws SwaggerException with the body text. The paths are those of the
-    /// stand-in in stubs/PortalServer; check them against the portal's documentation.
+    /// other status throws SwaggerException with the body text.
     /// </summary>
     public class Client
     {
