@@ -7,7 +7,7 @@ Imports ImExport.TorveTra
 ''' The refreshes of the farm's plant-protection data from the shared product schema PSMittel, the
 ''' sprayer's pressure check, and lab orders and results of several plantings or PDFs.
 ''' </summary>
-Public Class PflanzenschutzUndValnoniaMendTests
+Public Class PflanzenschutzUndValnoniaTests
     Inherits DatenbankTest
 
     Public Sub New(fixture As DatenbankFixture)

@@ -6,7 +6,7 @@ Imports ImExport.ISOXML.Lesen
 ''' Reports (Ökonomik, Weidetagebuch) read back from the workbook shown, and task data and field
 ''' boundaries of a terminal read the way the program reads them.
 ''' </summary>
-Public Class IsoXmlUndExcelMendTests
+Public Class IsoXmlUndExcelTests
     Inherits ExcelTest
 
     Public Sub New(fixture As DatenbankFixture)

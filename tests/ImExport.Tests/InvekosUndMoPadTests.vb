@@ -5,7 +5,7 @@ Imports ImExport.LiviningLogic
 ''' Subsidy-application files read into fields and parcels (Sachsen shape header, KML outlines,
 ''' NRW field register, RLP parcel list), and field outlines sent to a MoPad.
 ''' </summary>
-Public Class InvekosMendTests
+Public Class InvekosUndMoPadTests
     Inherits DatenbankTest
 
     Public Sub New(fixture As DatenbankFixture)

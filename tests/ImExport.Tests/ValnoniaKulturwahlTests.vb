@@ -5,7 +5,7 @@ Imports Datenmodel.Stammdaten.BolpapKulturen
 ''' The crop choice of the lab order: picking a Bereich narrows the crop view to that Bereich's
 ''' entries. The view is a WPF ListCollectionView, so the test reads the view model's filter.
 ''' </summary>
-Public Class WelvaViaMendTests
+Public Class ValnoniaKulturwahlTests
     Inherits DatenbankTest
 
     Public Sub New(fixture As DatenbankFixture)
