@@ -125,7 +125,7 @@ namespace BraroRel.Ansichten.Schlag
                         view.Show();
                         // The view receives the year through ErnteJahr, so it does not depend on
                         // this assignment coming first.
-                        parent.AktuellesJahr = (int) neuesJahr.Value;
+                        parent.AktuellesJahr = neuesJahr.Value;
                         }
                     break;
                     }
