@@ -58,8 +58,8 @@ public class VmMultiwahl : ViewModelMaster {
             }
         }
         //dann einen negativen abgleich
-        var Tmp = Zuordnungen.ToList();
-        foreach (BuchungsZuordnung zuordnung in Tmp) {
+        var bisherige = Zuordnungen.ToList();
+        foreach (BuchungsZuordnung zuordnung in bisherige) {
             if (!schlagListe.Any(s => s.Id == zuordnung.Schlag.Id)) {
                 Zuordnungen.Remove(zuordnung);
 
