@@ -17,18 +17,18 @@ namespace BraroRel.Modelle
 
                 var berater = this.AktuellerBerater;
 
-                object a;
+                object frage;
 
                 if (value == false)
                 {
-                    a = "Berater " + berater.Name + " " + berater.Vorname + " Zugriff entziehen.";
+                    frage = "Berater " + berater.Name + " " + berater.Vorname + " Zugriff entziehen.";
                 }
                 else
                 {
-                    a = "Berater " + berater.Name + " " + berater.Vorname + " Zugriff wieder erlauben.";
+                    frage = "Berater " + berater.Name + " " + berater.Vorname + " Zugriff wieder erlauben.";
                 }
 
-                if (Interaction.MsgBox(a, MsgBoxStyle.YesNo | MsgBoxStyle.Question, "ProFlura") == MsgBoxResult.No) return;
+                if (Interaction.MsgBox(frage, MsgBoxStyle.YesNo | MsgBoxStyle.Question, "ProFlura") == MsgBoxResult.No) return;
 
                 DModell.Mandanten.OnBeraterVerknuepfung(value, AktuellerBerater);
                 // The list is re-read so the changed link state shows.
