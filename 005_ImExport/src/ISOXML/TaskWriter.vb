@@ -152,7 +152,7 @@ Namespace ISOXML
 
                         ' The "s" format contains colons, which Windows file names do not allow,
                         ' hence the replace. UTC keeps the name independent of the local zone.
-                        Dim FName = CDate(Now).ToUniversalTime.ToString("s") & "_TASKDATA.ZIP"
+                        Dim FName = Now.ToUniversalTime.ToString("s") & "_TASKDATA.ZIP"
                         FName = FName.Replace(":", "-")
 
                         ' Zipping the Files subfolder puts TASKDATA at the top of the archive. The
@@ -330,8 +330,8 @@ Namespace ISOXML
                     ASP.SetAttribute("D", "1")
                     ' A and B bracket a one-second span starting now, in the sortable "s" format
                     ' without a zone.
-                    ASP.SetAttribute("A", CDate(Now).ToLocalTime.ToString("s"))
-                    ASP.SetAttribute("B", CDate(DateAdd(DateInterval.Second, 1, Now)).ToLocalTime.ToString("s"))
+                    ASP.SetAttribute("A", Now.ToLocalTime.ToString("s"))
+                    ASP.SetAttribute("B", DateAdd(DateInterval.Second, 1, Now).ToLocalTime.ToString("s"))
                     PAN.AppendChild(ASP)
 
                     TZN.Add(PAN)
@@ -491,8 +491,8 @@ Namespace ISOXML
 
                         Dim ASP As Xml.XmlElement = XmlDoc.CreateElement("ASP")
                         ASP.SetAttribute("D", "1")
-                        ASP.SetAttribute("A", CDate(Now).ToLocalTime.ToString("s"))
-                        ASP.SetAttribute("B", CDate(DateAdd(DateInterval.Second, 1, Now)).ToLocalTime.ToString("s"))
+                        ASP.SetAttribute("A", Now.ToLocalTime.ToString("s"))
+                        ASP.SetAttribute("B", DateAdd(DateInterval.Second, 1, Now).ToLocalTime.ToString("s"))
                         PAN.AppendChild(ASP)
 
                         TZN.Add(PAN)
@@ -540,8 +540,8 @@ Namespace ISOXML
 
                     Dim ASP As Xml.XmlElement = XmlDoc.CreateElement("ASP")
                     ASP.SetAttribute("D", "1")
-                    ASP.SetAttribute("A", CDate(Now).ToString("s"))
-                    ASP.SetAttribute("B", CDate(DateAdd(DateInterval.Second, 1, Now)).ToLocalTime.ToString("s"))
+                    ASP.SetAttribute("A", Now.ToString("s"))
+                    ASP.SetAttribute("B", DateAdd(DateInterval.Second, 1, Now).ToLocalTime.ToString("s"))
                     PAN.AppendChild(ASP)
 
 
