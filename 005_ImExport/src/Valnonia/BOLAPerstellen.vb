@@ -495,7 +495,7 @@ Public Class BOLAPerstellen
                             ' The previous crop is the main culture of Vorschlag when that is set,
                             ' and Vorkultur otherwise. It must not be Nothing, because its
                             ' category is read next.
-                            Dim Kategorie = CType(If(probeSchlag.Vorschlag IsNot Nothing, probeSchlag.Vorschlag.Hauptkultur, probeSchlag.Vorkultur), Datenmodel.GrundDaten.Kulturen.Kultur)
+                            Dim Kategorie = If(probeSchlag.Vorschlag IsNot Nothing, probeSchlag.Vorschlag.Hauptkultur, probeSchlag.Vorkultur)
                             ' Category "A" is mapped by AltId, and any AltId not listed counts as
                             ' grain. A key not handled here sets no previous-crop flag.
                             Select Case Kategorie.Kulturgruppe.KulturKategorie.Key

@@ -86,9 +86,9 @@ Namespace Valnonia.Ergebnis
                 '' Schläg suchen
                 If Not String.IsNullOrWhiteSpace(Erg.Kopf.QSNr) Then
                     Dim qsnr = CInt(Erg.Kopf.QSNr)
-                    satz = DModell.Grunddaten.SatzDaten.SatzListe.Values.Where(Function(Sa) DirectCast(Sa, Satz).QSNummer = qsnr).FirstOrDefault
+                    satz = DModell.Grunddaten.SatzDaten.SatzListe.Values.Where(Function(Sa) Sa.QSNummer = qsnr).FirstOrDefault
                     If satz Is Nothing Then
-                        slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(Sl) DirectCast(Sl, Schlag).QSNummer = qsnr).FirstOrDefault
+                        slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(Sl) Sl.QSNummer = qsnr).FirstOrDefault
                     Else
                         slg = satz.Schlag
                     End If
@@ -103,14 +103,14 @@ Namespace Valnonia.Ergebnis
 
                     End If
                     If werte.Length > 2 Then
-                        slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(Sl) DirectCast(Sl, Schlag).Anzeigen AndAlso Sl.SchlagNr = CDbl(werte(1)) AndAlso Sl.NutzNummer = CDbl(werte(2)) AndAlso Sl.Erntejahr = jahr).FirstOrDefault
+                        slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(Sl) Sl.Anzeigen AndAlso Sl.SchlagNr = CDbl(werte(1)) AndAlso Sl.NutzNummer = CDbl(werte(2)) AndAlso Sl.Erntejahr = jahr).FirstOrDefault
                     End If
                     If slg IsNot Nothing Then
                         ' The fourth segment selects a plot only if none was found through the QS
                         ' number.
                         If satz Is Nothing AndAlso werte.Length = 4 Then
                             If slg.SatzListe IsNot Nothing Then
-                                satz = slg.SatzListe.Where(Function(Sa) DirectCast(Sa, Satz).Anzeigen AndAlso DirectCast(Sa, Satz).Name = werte(3)).FirstOrDefault
+                                satz = slg.SatzListe.Where(Function(Sa) Sa.Anzeigen AndAlso Sa.Name = werte(3)).FirstOrDefault
                             End If
 
                         End If
@@ -380,9 +380,9 @@ Namespace Valnonia.Ergebnis
             If File.Exists(Path.Combine(FilePath, PDF)) Then
                 If Not String.IsNullOrWhiteSpace(erg.Schlag.QSNr) Then
                     Dim qsnr = CInt(erg.Schlag.QSNr)
-                    Satz = DModell.Grunddaten.SatzDaten.SatzListe.Values.Where(Function(Sa) DirectCast(Sa, Satz).QSNummer = qsnr).FirstOrDefault
+                    Satz = DModell.Grunddaten.SatzDaten.SatzListe.Values.Where(Function(Sa) Sa.QSNummer = qsnr).FirstOrDefault
                     If Satz Is Nothing Then
-                        Slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(SL) DirectCast(SL, Schlag).QSNummer = qsnr).FirstOrDefault
+                        Slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(SL) SL.QSNummer = qsnr).FirstOrDefault
                     Else
                         Slg = Satz.Schlag
                     End If
