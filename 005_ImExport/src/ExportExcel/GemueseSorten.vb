@@ -75,7 +75,7 @@ Namespace ExportExcel
 
             For Each k In xDic
 
-                xWS.range($"B{zeile}").Value = CStr(k.Key.Name)
+                xWS.range($"B{zeile}").Value = k.Key.Name
                 zeile += 1
                 Dim e As Integer = zeile
                 Dim xFl As Double = 0.0

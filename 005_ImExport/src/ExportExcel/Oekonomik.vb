@@ -84,12 +84,12 @@ Namespace ExportExcel
                                     ' other mode adds no machine cost.
                                     Select Case [ME].Maschine.Abrechnungsmodus.Id
                                         Case 0
-                                            Kosten += CDbl([ME].Maschine.GetEinsatzkosten(Jahr) * BS.RealDauer * BS.Einsatzflaeche)
+                                            Kosten += [ME].Maschine.GetEinsatzkosten(Jahr) * BS.RealDauer * BS.Einsatzflaeche
                                         Case 1
-                                            Kosten += CDbl([ME].Maschine.GetEinsatzkosten(Jahr) * BS.Einsatzflaeche)
+                                            Kosten += [ME].Maschine.GetEinsatzkosten(Jahr) * BS.Einsatzflaeche
                                         Case 2, 3
                                             If SB.Details.Count > 0 Then
-                                                Kosten += CDbl([ME].Maschine.GetEinsatzkosten(Jahr) * SB.Details(0).Menge * BS.Einsatzflaeche)
+                                                Kosten += [ME].Maschine.GetEinsatzkosten(Jahr) * SB.Details(0).Menge * BS.Einsatzflaeche
                                             End If
                                     End Select
                                 Next

@@ -17,13 +17,13 @@ Namespace ExportExcel
 
       ' Parcels that are hidden, have no owner, or belong to either of the two owner IDs built
       ' from UUIDArt.Adresse are left out.
-      Dim SortListe = CType((New ListCollectionView(
+      Dim SortListe = New ListCollectionView(
                             (From F As Flurstueck In DModell.Grunddaten.Flurstuecke.FlurstuecksListe.Values
                              Where F.Anzeigen _
                              AndAlso F.Eigentuemer IsNot Nothing _
                              AndAlso (F.Eigentuemer.Id <> GetUUIDfromValue(UUIDArt.Adresse, 0, Nothing)) _
                              AndAlso (F.Eigentuemer.Id <> GetUUIDfromValue(UUIDArt.Adresse, 1, Nothing))).
-                             ToList)), ListCollectionView)
+                             ToList)
 
       ' Grouping below only starts a new block when the owner or district object changes, so it
       ' relies on this sort keeping each owner's parcels together.

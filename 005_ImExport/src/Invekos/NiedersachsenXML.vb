@@ -307,7 +307,7 @@ Namespace Invekos
                                             Case "geschlecht"
                                                 ' Values other than M and W leave the salutation
                                                 ' unchanged.
-                                                Select Case CStr(xmlReader.Value)
+                                                Select Case xmlReader.Value
                                                     Case "M"
                                                         Betrieb.Kontakt.Anrede = "Herr"
                                                     Case "W"

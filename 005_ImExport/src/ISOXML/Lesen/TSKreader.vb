@@ -202,7 +202,7 @@ Public Class TSKreader
                                 Case "D"
                                     ' The string is compared numerically with 4, so "4" gives True
                                     ' and a non-numeric value throws.
-                                    xASP.IsEffektiv = CBool(e.Value = 4)
+                                    xASP.IsEffektiv = (e.Value = 4)
                             End Select
                         Next
                         ' An ASP that appears outside a DAN is read but not stored.
