@@ -65,14 +65,14 @@ Public Class SmartSprayClient
                 If SmSpray Is Nothing Then
                     SmSpray = New Api.CustomersApi(URLInovel)
 
-                    Dim TestB = GetAccessToken()
+                    Dim AccessToken = GetAccessToken()
 
                     ' An empty token means the login was rejected with 401, and callers then get
                     ' Nothing.
-                    If TestB = "" Then
+                    If AccessToken = "" Then
                         Return Nothing
                     Else
-                        SmSpray.Configuration.DefaultHeader.Add("Authorization", Convert.ToString("Bearer ") & TestB)
+                        SmSpray.Configuration.DefaultHeader.Add("Authorization", Convert.ToString("Bearer ") & AccessToken)
                     End If
 
                 End If
@@ -187,17 +187,17 @@ Public Class SmartSprayClient
             SmSpray = Nothing
             Return Job.Id
         Else
-            Dim Testd = SmartSpray.AddJob(BetriebID, Job)
+            Dim NeuerJob = SmartSpray.AddJob(BetriebID, Job)
             SmSpray = Nothing
-            Return Testd.Id
+            Return NeuerJob.Id
         End If
 
     End Function
 
     Public Function GetFahrer(FahrerID As Guid) As ModelOperator
-        Dim TestE = SmartSpray.GetOperator(BetriebID, FahrerID)
+        Dim Fahrer = SmartSpray.GetOperator(BetriebID, FahrerID)
         SmSpray = Nothing
-        Return TestE
+        Return Fahrer
     End Function
 
     ''' <summary>
@@ -273,8 +273,8 @@ Public Class SmartSprayClient
         Dim Anfang = "{""type"":""Feature"",""geometry"":{""type"":""Polygon"",""coordinates"":[["
 
         SB.Append(Anfang)
-        Dim Tester = Daten.Split(CChar(" "))
-        For Each Item In Tester
+        Dim Punkte = Daten.Split(CChar(" "))
+        For Each Item In Punkte
             ' A comma goes before every point except the first.
             If first Then
                 SB.Append(",")
@@ -293,10 +293,10 @@ Public Class SmartSprayClient
 
     Public Function GetSprüher(ID As Guid)
 
-        Dim Test9 = SmartSpray.GetDevice(BetriebID, ID)
+        Dim Sprueher = SmartSpray.GetDevice(BetriebID, ID)
         SmSpray = Nothing
 
-        Return Test9
+        Return Sprueher
     End Function
 
     Public Sub DeleteProgramm(ID As String)
@@ -374,8 +374,8 @@ Public Class SmartSprayClient
                     If SprühModell.NozzleList.Count = 0 Then
                         SprühModell.NozzleList = SmartSpray.GetNozzlesByDeviceId(BetriebID, Gerät.Id)
                     Else
-                        Dim XTest = SmartSpray.GetNozzlesByDeviceId(BetriebID, Gerät.Id)
-                        SprühModell.NozzleList.AddRange(XTest.Where(Function(Noz) Noz.Custom = True))
+                        Dim Duesen = SmartSpray.GetNozzlesByDeviceId(BetriebID, Gerät.Id)
+                        SprühModell.NozzleList.AddRange(Duesen.Where(Function(Noz) Noz.Custom = True))
                     End If
 
                     NEwSprüher.GeraeteConfig = SmartSpray.GetDeviceConfig(BetriebID, Gerät.Id)
@@ -421,19 +421,19 @@ Public Class SmartSprayClient
     Private Function GetAccessToken() As String
         Try
 
-            Dim Stest As String
+            Dim TokenUrl As String
 
             If IstTestumgebung Then
-                Stest = "https://sso-demo.farmunited.com/auth/realms/smartspray/protocol/openid-connect/token"
+                TokenUrl = "https://sso-demo.farmunited.com/auth/realms/smartspray/protocol/openid-connect/token"
             Else
-                Stest = "https://sso.farmunited.com/auth/realms/smartspray/protocol/openid-connect/token"
+                TokenUrl = "https://sso.farmunited.com/auth/realms/smartspray/protocol/openid-connect/token"
             End If
             ' The app setting SmartSprayTokenUrl points the token request elsewhere (this machine).
-            Stest = If(System.Configuration.ConfigurationManager.AppSettings("SmartSprayTokenUrl"), Stest)
+            TokenUrl = If(System.Configuration.ConfigurationManager.AppSettings("SmartSprayTokenUrl"), TokenUrl)
 
 
             ' Autorisierung
-            Dim LoginKey As Net.HttpWebRequest = DirectCast(Net.WebRequest.Create(Stest), Net.HttpWebRequest)
+            Dim TokenAnfrage As Net.HttpWebRequest = DirectCast(Net.WebRequest.Create(TokenUrl), Net.HttpWebRequest)
             Dim postData As String = "grant_type=password"
             postData += "&client_id=server"
             If IstTestumgebung Then
@@ -447,15 +447,15 @@ Public Class SmartSprayClient
             ' ASCII is enough here because user name and password were URL-encoded above.
             Dim byteArray() As Byte = Text.Encoding.ASCII.GetBytes(postData)
 
-            LoginKey.Method = "POST"
-            LoginKey.ContentType = "application/x-www-form-urlencoded"
-            LoginKey.ContentLength = byteArray.Length
-            Using dataStream As IO.Stream = LoginKey.GetRequestStream()
+            TokenAnfrage.Method = "POST"
+            TokenAnfrage.ContentType = "application/x-www-form-urlencoded"
+            TokenAnfrage.ContentLength = byteArray.Length
+            Using dataStream As IO.Stream = TokenAnfrage.GetRequestStream()
                 dataStream.Write(byteArray, 0, byteArray.Length)
             End Using
 
-            LoginKey.Credentials = Net.CredentialCache.DefaultCredentials
-            Dim Antwort As Net.HttpWebResponse = DirectCast(LoginKey.GetResponse(), Net.HttpWebResponse)
+            TokenAnfrage.Credentials = Net.CredentialCache.DefaultCredentials
+            Dim Antwort As Net.HttpWebResponse = DirectCast(TokenAnfrage.GetResponse(), Net.HttpWebResponse)
 
             Dim rec As IO.Stream = Antwort.GetResponseStream
             Dim DStream As New IO.StreamReader(rec)
@@ -483,10 +483,10 @@ Public Class SmartSprayClient
                         LongTokend = LongTokend & "="
                 End Select
 
-                Dim Token01 = Convert.FromBase64String(LongTokend)
-                Dim Token03 = Text.Encoding.UTF8.GetString(Token01)
+                Dim PayloadBytes = Convert.FromBase64String(LongTokend)
+                Dim PayloadJson = Text.Encoding.UTF8.GetString(PayloadBytes)
 
-                Dim jObject = DirectCast(JsonConvert.DeserializeObject(Token03), Linq.JObject)
+                Dim jObject = DirectCast(JsonConvert.DeserializeObject(PayloadJson), Linq.JObject)
 
                 Dim TeilStringg As String = jObject("roleMappingId").Value(Of String)
 
