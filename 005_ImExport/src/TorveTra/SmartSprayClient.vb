@@ -126,13 +126,11 @@ Public Class SmartSprayClient
         ' The client is cleared before reading, so the job list is always fetched through a fresh
         ' login.
         SmSpray = Nothing
-        Dim Test = SmartSpray.GetJobs(BetriebID)
-        Return Test
+        Return SmartSpray.GetJobs(BetriebID)
     End Function
 
     Public Function GetJob(JobID As Guid) As Job
-        Dim Test = SmartSpray.GetJob(BetriebID, JobID)
-        Return Test
+        Return SmartSpray.GetJob(BetriebID, JobID)
     End Function
 
     Public Function GetFahrSpur()
@@ -168,9 +166,7 @@ Public Class SmartSprayClient
     Public Function GetJobSprays(JobID As Guid)
 
 
-        Dim TestW = SmartSpray.GetJobSprays(BetriebID, JobID)
-
-        Return TestW
+        Return SmartSpray.GetJobSprays(BetriebID, JobID)
 
     End Function
 
