@@ -104,23 +104,23 @@ Public Class LaborUniversal
     ''' digit gives 0.
     ''' </summary>
     Public Function ProbenNr(Text As String) As Integer
-        Dim temp1 As String = ""
-        Dim temp2 As Integer
+        Dim Ziffern As String = ""
+        Dim Nummer As Integer
         For i = 0 To Text.Length - 1
 
             If IsNumeric(Text.Substring(i, 1)) Then
-                temp1 += Text.Substring(i, 1)
+                Ziffern += Text.Substring(i, 1)
             Else
                 Exit For
             End If
         Next
 
         ' CInt throws an OverflowException when the leading digits exceed the Integer range.
-        If IsNumeric(temp1) Then
-            temp2 = CInt(temp1)
+        If IsNumeric(Ziffern) Then
+            Nummer = CInt(Ziffern)
         End If
 
-        Return temp2
+        Return Nummer
     End Function
 
 End Class

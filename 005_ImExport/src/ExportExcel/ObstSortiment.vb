@@ -63,11 +63,11 @@ Namespace ExportExcel
 																		S.Anzeigen AndAlso S.Hauptkultur.Dauerkultur _
 																		AndAlso S.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "O" AndAlso S.SatzListe IsNot Nothing Select S
 
-			Dim Qtrv1 As System.Windows.Data.ListCollectionView
-			Qtrv1 = New Windows.Data.ListCollectionView(statstischSchläge.ToList)
+			Dim SchlagView As System.Windows.Data.ListCollectionView
+			SchlagView = New Windows.Data.ListCollectionView(statstischSchläge.ToList)
 			' Sorting goes by the property name as a string, so renaming SchlagNr breaks the
 			' order.
-			Qtrv1.SortDescriptions.Add(New ComponentModel.SortDescription("SchlagNr", ComponentModel.ListSortDirection.Ascending))
+			SchlagView.SortDescriptions.Add(New ComponentModel.SortDescription("SchlagNr", ComponentModel.ListSortDirection.Ascending))
 
 			xWS.range("B4").Value = "Erntejahr " & DModell.AktuellesJahr
 			If Von.HasValue Then xWS.range("D4").Value = Von.Value.Date & " bis " & Bis.Value.Date
@@ -75,7 +75,7 @@ Namespace ExportExcel
 			' Field rows start at row 8, below the header rows.
 			Dim z = 7
 			Dim TotalsummeReinkupfer As Double
-			For Each s As Datenmodel.GrundDaten.Schlaege.Schlag In Qtrv1
+			For Each s As Datenmodel.GrundDaten.Schlaege.Schlag In SchlagView
 				Dim SummeReinkupferSchlag As Double = 0
 				' Sorten is rebuilt per field and keyed by set object, so each set gets its own
 				' block even when variety names match.

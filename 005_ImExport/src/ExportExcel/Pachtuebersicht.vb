@@ -58,12 +58,12 @@ Namespace ExportExcel
           xWS.range("C" & iZeile).Value = String.Format("{0}, {1} {2}", Fl.Eigentuemer.Kontakt.Strasse, Fl.Eigentuemer.Kontakt.PLZ, Fl.Eigentuemer.Kontakt.Ort)
           ' The address row takes B1's alignment and the two header rows take J3's fill, so the
           ' template's styling carries over.
-          Dim tmp = xWS.Range("B1").HorizontalAlignment
-          xWS.range("C" & iZeile & ":D" & iZeile).HorizontalAlignment = tmp
+          Dim Ausrichtung = xWS.Range("B1").HorizontalAlignment
+          xWS.range("C" & iZeile & ":D" & iZeile).HorizontalAlignment = Ausrichtung
           xWS.range("J" & iZeile).Value = Fl.Eigentuemer.BIC
 
-          Dim hi = xWS.Range("J3").Interior.Color
-          xWS.Range("B" & iZeile - 1 & ":M" & iZeile).Interior.Color = hi
+          Dim Fuellfarbe = xWS.Range("J3").Interior.Color
+          xWS.Range("B" & iZeile - 1 & ":M" & iZeile).Interior.Color = Fuellfarbe
           iZeile += 1
           iStartZeile = iZeile
           ' Reset so every owner block starts with its own district heading, even when the

@@ -11,15 +11,15 @@ Public Class TLGinfo
     ''' A and B add nothing. Example: with C and H set, the length is 4 + 4 = 8.
     ''' </summary>
     Friend Sub CalculateHeaderLength()
-        Dim tmp As Integer = 0
-        If GPSInfo.C Then tmp += 4
-        If GPSInfo.D Then tmp += 1
-        If GPSInfo.E Then tmp += 2
-        If GPSInfo.F Then tmp += 2
-        If GPSInfo.G Then tmp += 1
-        If GPSInfo.H Then tmp += 4
-        If GPSInfo.I Then tmp += 2
-        GPSoffset = tmp
+        Dim Laenge As Integer = 0
+        If GPSInfo.C Then Laenge += 4
+        If GPSInfo.D Then Laenge += 1
+        If GPSInfo.E Then Laenge += 2
+        If GPSInfo.F Then Laenge += 2
+        If GPSInfo.G Then Laenge += 1
+        If GPSInfo.H Then Laenge += 4
+        If GPSInfo.I Then Laenge += 2
+        GPSoffset = Laenge
     End Sub
 
     Friend Class GPSconfig

@@ -81,7 +81,7 @@ Namespace Valnonia.Ergebnis
             ' PDFs belong to this result when their name starts with the part before the first
             ' dot. For example, "12345.json" matches "12345_PK.pdf".
             Dim Name = Datei.Split(".")(0)
-            Dim Return2 As New List(Of String)
+            Dim Dateien As New List(Of String)
             Try
                 '' Schläg suchen
                 If Not String.IsNullOrWhiteSpace(Erg.Kopf.QSNr) Then
@@ -358,10 +358,10 @@ Namespace Valnonia.Ergebnis
                 End If
                 ' The list holds the JSON name first, then the soil PDF and then the Nmin PDF,
                 ' each only if it was kept.
-                Return2.Add(Datei)
-                If Pro IsNot Nothing Then Return2.Add(PFile)
-                If Nmin IsNot Nothing Then Return2.Add(NFile)
-                Return Return2
+                Dateien.Add(Datei)
+                If Pro IsNot Nothing Then Dateien.Add(PFile)
+                If Nmin IsNot Nothing Then Dateien.Add(NFile)
+                Return Dateien
             Catch ex As Exception
 
             End Try
