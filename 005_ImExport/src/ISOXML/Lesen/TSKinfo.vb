@@ -58,7 +58,7 @@ Namespace ISOXML.Lesen
             Dim C As Integer = 0
 
             For Each SP In Fahrspur
-                Parent.MapViewer.DrawRouteDispatcher(SP.Fahrspur, 0, If(SP.Status = 0, Colors.Navy, If(SP.Status = SpurStatus.Aktiv, Colors.Yellow, Colors.Red)),
+                Parent.MapViewer.DrawRouteDispatcher(SP.Fahrspur, 0, If(SP.Status = SpurStatus.Aus, Colors.Navy, If(SP.Status = SpurStatus.Aktiv, Colors.Yellow, Colors.Red)),
                                                      If(C = 0, True, False), If(SP.Status = SpurStatus.AktivNichtzugeordnet, 1, 0))
                 C += 1
             Next
@@ -77,7 +77,7 @@ Namespace ISOXML.Lesen
             Dim C As Integer = 0
             For Each SQ In AktivAufUnbekannterFlaeche
                 For Each SP In SQ.TeilFahrspur
-                    Parent.MapViewer.DrawRouteDispatcher(SP.Fahrspur, 0, If(SP.Status = 0, Colors.Navy, If(SP.Status = SpurStatus.Aktiv, Colors.Yellow, Colors.Red)),
+                    Parent.MapViewer.DrawRouteDispatcher(SP.Fahrspur, 0, If(SP.Status = SpurStatus.Aus, Colors.Navy, If(SP.Status = SpurStatus.Aktiv, Colors.Yellow, Colors.Red)),
                                                      If(C = 0, True, False), 1)
                     C += 1
                 Next
@@ -88,7 +88,7 @@ Namespace ISOXML.Lesen
             Parent.MapViewer.ClearRouten(True)
             Dim C As Integer = 0
             For Each SP In _AktuelleUnbekannteSequenz.TeilFahrspur
-                Parent.MapViewer.DrawRouteDispatcher(SP.Fahrspur, 0, If(SP.Status = 0, Colors.Navy, If(SP.Status = SpurStatus.Aktiv, Colors.Yellow, Colors.Red)),
+                Parent.MapViewer.DrawRouteDispatcher(SP.Fahrspur, 0, If(SP.Status = SpurStatus.Aus, Colors.Navy, If(SP.Status = SpurStatus.Aktiv, Colors.Yellow, Colors.Red)),
                                                      If(C = 0, True, False), 1)
                 C += 1
             Next
