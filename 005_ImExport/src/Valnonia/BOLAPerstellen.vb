@@ -277,7 +277,7 @@ Public Class BOLAPerstellen
         Auftrag.Betrieb.Name = DModell.AktuellerBetrieb.Name
         ' Only displayed farm numbers are used. Assigned number Id 4 fills KundenNr and Id 1 fills
         ' GGN, and each is left empty when no match exists.
-        Dim BNKunde = DModell.AktuellerBetrieb.Betriebsnummern.Values.FirstOrDefault(Function(N) N.Anzeigen AndAlso N.ZugeordneteNummer.Id = 4)
+        Dim BNKunde = DModell.AktuellerBetrieb.Betriebsnummern.Values.FirstOrDefault(Function(N) N.Anzeigen AndAlso N.ZugeordneteNummer.Id = Datenmodel.Stammdaten.NummernArt.Valnonia)
         If BNKunde IsNot Nothing Then Auftrag.Betrieb.KundenNr = BNKunde.Nummer
         Dim BNGGN = DModell.AktuellerBetrieb.Betriebsnummern.Values.FirstOrDefault(Function(N) N.Anzeigen AndAlso N.ZugeordneteNummer.Id = 1)
         If BNGGN IsNot Nothing Then Auftrag.Betrieb.GGN = BNGGN.Nummer

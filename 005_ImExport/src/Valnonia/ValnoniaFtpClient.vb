@@ -173,7 +173,7 @@ Namespace Valnonia
             If String.IsNullOrWhiteSpace(Folder) Then
                 ' First throws when the farm has no number with Id 4. It runs before the name is
                 ' built, so no folder is saved and the calling method's Catch receives the error.
-                Dim BetrieNummer = DModell.AktuellerBetrieb.Betriebsnummern.Values.Where(Function(Nr) Nr.ZugeordneteNummer.Id = 4).First.Nummer
+                Dim BetrieNummer = DModell.AktuellerBetrieb.Betriebsnummern.Values.Where(Function(Nr) Nr.ZugeordneteNummer.Id = Stammdaten.NummernArt.Valnonia).First.Nummer
 
                 Folder = DModell.AktuellerBetrieb.Kontakt.Name
                 Folder = Folder.Replace("ä", "ae")

@@ -48,7 +48,7 @@ Public Class WritePoseidonXML
         xBetrieb.Add(New XElement("Ort", DModell.AktuellerBetrieb.Kontakt.Ort))
         ' The first shown farm number whose assigned number has Id 2. If there is none, the
         ' BioNummer element is left out.
-        Dim Bionummer = (From N In DModell.AktuellerBetrieb.Betriebsnummern.Values Where N.Anzeigen AndAlso N.ZugeordneteNummer.Id = 2).FirstOrDefault
+        Dim Bionummer = (From N In DModell.AktuellerBetrieb.Betriebsnummern.Values Where N.Anzeigen AndAlso N.ZugeordneteNummer.Id = Stammdaten.NummernArt.BioNummer).FirstOrDefault
         If Bionummer IsNot Nothing Then xBetrieb.Add(New XElement("BioNummer", Bionummer.Nummer))
         If DModell.AktuellerBetrieb.Region IsNot Nothing Then xBetrieb.Add(New XElement("Region", DModell.AktuellerBetrieb.Region.Name))
         If DModell.AktuellerBetrieb.Verband IsNot Nothing Then xBetrieb.Add(New XElement("Verband", DModell.AktuellerBetrieb.Verband.Name))
