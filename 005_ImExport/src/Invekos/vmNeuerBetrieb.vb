@@ -19,9 +19,9 @@ Namespace Invekos
         ''' </summary>
         Private Function ImporterWaehlen(BLand As Integer) As IExtendedInvekosImort
             Select Case BLand
-                Case 3, 4 : Return New NiedersachsenXML
-                Case 8 : Return New vmFionaImport
-                Case 200, 201 : Return New VmAMAimport
+                Case OGRreader.Länder.NI, OGRreader.Länder.HB : Return New NiedersachsenXML
+                Case OGRreader.Länder.BW : Return New vmFionaImport
+                Case OGRreader.Länder.AT, OGRreader.Länder.AT2 : Return New VmAMAimport
             End Select
             Return Nothing
         End Function
@@ -36,8 +36,8 @@ Namespace Invekos
                 Reader.Importieren()
                 If Reader.Datei IsNot Nothing Then
                     Select Case BLand
-                        Case 5 : Dim NRW As New POST_NRWxml With {.Jahr = Reader.Jahr} : NRW.Datei = Reader.Datei
-                        Case 7 : Dim RLP As New POST_RLPcsv With {.Jahr = Reader.Jahr} : RLP.Datei = Reader.Datei
+                        Case OGRreader.Länder.NRW : Dim NRW As New POST_NRWxml With {.Jahr = Reader.Jahr} : NRW.Datei = Reader.Datei
+                        Case OGRreader.Länder.RLP : Dim RLP As New POST_RLPcsv With {.Jahr = Reader.Jahr} : RLP.Datei = Reader.Datei
                     End Select
                 End If
             Else
