@@ -246,7 +246,7 @@ Public Class InvekosReader
 
                         ' For Bundesland 8 the Id column is used as the Guid when it parses.
                         ' Otherwise the new id from CreateNewId is kept.
-                        If ZusatzImport AndAlso Bundesland = 8 Then
+                        If ZusatzImport AndAlso Bundesland = OGRreader.Länder.BW Then
                             GeoD.CreateNewId()
 
                             Dim tg As Guid
@@ -254,10 +254,10 @@ Public Class InvekosReader
 
                             If tg <> Guid.Empty Then GeoD.Id = tg
 
-                        ElseIf ZusatzImport AndAlso Bundesland = 3 Then
+                        ElseIf ZusatzImport AndAlso Bundesland = OGRreader.Länder.NI Then
                             GeoD.CreateNewId()
                             GeoD.Id = KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Schlag, Werte(ImportFormat.Id), Nothing)
-                        ElseIf ZusatzImport AndAlso Bundesland = 1001 Then
+                        ElseIf ZusatzImport AndAlso Bundesland = OGRreader.Länder.JD Then
                             GeoD.CreateNewId()
                             GeoD.Id = KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Schlag, gid, Nothing)
                         End If
@@ -586,13 +586,13 @@ Public Class InvekosReader
 
 
         Select Case Bundesland
-            Case 1
+            Case OGRreader.Länder.SH
 
                 FD.Filter &= "|Anbau-Daten|*_parzellen.shp"
                 FD.Filter &= "|Anbau-Daten|SH*AGR_NTNW_.nn.xml"
                 FD.FilterIndex = 6
 
-            Case 4, 3
+            Case OGRreader.Länder.HB, OGRreader.Länder.NI
                 If Erstanlage Then
                     FD.Filter &= "|Anbau-Daten|*.xml"
                     FD.FilterIndex = 6
@@ -601,7 +601,7 @@ Public Class InvekosReader
                     FD.Filter &= "|Geodaten|gfn_schlaege.shp"
                     FD.FilterIndex = 6
                 End If
-            Case 8
+            Case OGRreader.Länder.BW
                 If Erstanlage Then
                     ' This setting is switched on when the dialog opens, even if it is then
                     ' cancelled.
@@ -612,50 +612,50 @@ Public Class InvekosReader
                     FD.Filter &= "|Geodaten|fiona_*_WGS84.shp"
                     FD.FilterIndex = 6
                 End If
-            Case 9
+            Case OGRreader.Länder.BY
                 FD.Filter &= "|Anbau-Daten|Nutzung*.shp"
                 FD.Filter &= "|Anbau-Daten|Feldstück*.shp"
                 FD.FilterIndex = 6
 
-            Case 5
+            Case OGRreader.Länder.NRW
                 FD.Filter &= "|Anbau-Daten|TS_*.shp|Anbau-Daten|Teilschlaggeometrien.gml"
 
                 FD.FilterIndex = 6
-            Case 6
+            Case OGRreader.Länder.HE
                 FD.Filter &= "|Anbaudaten |Schläg*.shp|Anbau-Daten|*schlag_pi*.shp"
                 FD.FilterIndex = 6
-            Case 7
+            Case OGRreader.Länder.RLP
                 FD.Filter &= "|Schlagdaten|SCHLAEGE_*.shp"
                 FD.Filter &= "|Schlagdaten|SchlaegeExport.shp"
                 FD.Filter &= "|Schlagdaten|Schlagdaten.shp"
                 FD.FilterIndex = 6
-            Case 14
+            Case OGRreader.Länder.Sachsen
                 FD.Filter &= "|Anbau-Daten|FAJ_*.shp"
                 FD.Filter &= "|Anbau-Daten|Schläge_*.shp; Schlaege_*.shp"
                 FD.FilterIndex = 6
 
-            Case 10
+            Case OGRreader.Länder.Saar
                 FD.Filter &= "|Anbau-Daten|Schlag_pi*.shp"
                 FD.FilterIndex = 6
-            Case 12
+            Case OGRreader.Länder.BrandB
                 FD.Filter &= "|Anbau-Daten|12*_parzellen.shp"
                 FD.FilterIndex = 6
-            Case 13
+            Case OGRreader.Länder.MVP
                 FD.Filter &= "|Anbau-Daten|13*_parzellen.shp"
                 FD.FilterIndex = 6
-            Case 15
+            Case OGRreader.Länder.SaAnhalt
                 FD.Filter &= "|Anbau-Daten|15*.nn.shp"
                 FD.FilterIndex = 6
-            Case 16
+            Case OGRreader.Länder.Thür
                 FD.Filter &= "|Anbau-Daten|FNNH_*.shp"
                 FD.FilterIndex = 6
-            Case 88
+            Case OGRreader.Länder.Helm
                 FD.Filter &= "|Anbau-Daten|*.shp"
                 FD.FilterIndex = 6
             Case -99
                 FD.Filter &= "|KMZ-Daten|*.kmz"
                 FD.FilterIndex = 6
-            Case 200
+            Case OGRreader.Länder.AT
                 FD.Filter &= "|Anbau-Daten|*MFA*ERFFL_FLSL_*.shp"
                 FD.Filter &= "|Anbau-Daten|FSTK_*.shp"
                 FD.FilterIndex = 6
@@ -717,7 +717,7 @@ Public Class InvekosReader
                 If Felder(0) = "OBJEKT_ID" AndAlso Felder(1) = "REG_NR" AndAlso Felder(2) = "FLIK" AndAlso Felder(3) = "JAHR" AndAlso Felder(4) = "SCHLAG_NR" Then Return ShapeTyps.Niedersachsen
 
                 If Felder(0) = "LFDNR" AndAlso Felder(1) = "BTNR" AndAlso Felder(2) = "ANTRAGSJAH" AndAlso Felder(3) = "ERZCODE" AndAlso Felder(4) = "PARZ_NR" AndAlso Not Felder.Length = 32 Then
-                    If Bundesland = 13 Then Return ShapeTyps.MecklenburgVorpommern
+                    If Bundesland = OGRreader.Länder.MVP Then Return ShapeTyps.MecklenburgVorpommern
                     Return ShapeTyps.Sachsenanhalt
 
                 End If
@@ -758,9 +758,9 @@ Public Class InvekosReader
                     If Bundesland = ShapeTyps.Unbekannt Then Bundesland = DModell.AktuellerBetrieb.BLand
                     ' Same column layout for several states. 1, 12 and 15 are mapped here, and
                     ' every other value becomes MecklenburgVorpommern.
-                    If Bundesland = 1 Then Return ShapeTyps.SchleswigHolstein
-                    If Bundesland = 12 Then Return ShapeTyps.Brandenburg
-                    If Bundesland = 15 Then Return ShapeTyps.Sachsenanhalt
+                    If Bundesland = OGRreader.Länder.SH Then Return ShapeTyps.SchleswigHolstein
+                    If Bundesland = OGRreader.Länder.BrandB Then Return ShapeTyps.Brandenburg
+                    If Bundesland = OGRreader.Länder.SaAnhalt Then Return ShapeTyps.Sachsenanhalt
                     Return ShapeTyps.MecklenburgVorpommern
                 End If
                 If Felder(0) = "HBNR" AndAlso Felder(1) = "TBNR" AndAlso Felder(2) = "BBK" AndAlso Felder(3) = "FART" Then Return ShapeTyps.Österreich

@@ -274,7 +274,7 @@ Namespace Invekos
                             ElseIf xmlReader.Name = "akteurAendern" Then
                                 If xmlReader.HasAttributes Then
                                     xmlReader.MoveToFirstAttribute()
-                                    Betrieb.BLand = 3 'NDS
+                                    Betrieb.BLand = OGRreader.Länder.NI 'NDS
                                     Betrieb.BetriebsTyp = DModell.Stammdaten.BetriebsTyp.GetElement(0)
                                     ' Every akteurAendern element gives the farm a new key.
                                     Betrieb.BetriebGuidKEY = Guid.NewGuid.ToString()

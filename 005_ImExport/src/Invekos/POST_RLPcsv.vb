@@ -380,7 +380,7 @@ Namespace Invekos
                             If gem Is Nothing Then
                                 gem = New Datenmodel.GrundDaten.Gemarkungen.Gemarkung(DModell.Grunddaten.Gemarkungen)
 
-                                gem.Bundesland = 7
+                                gem.Bundesland = OGRreader.Länder.RLP
                                 gem.Name = s(1)
                                 gem.GemarkungsNr = s(2)
                                 gem.Id = KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Gemarkung, s(2))

@@ -295,7 +295,7 @@ Public Class VmAMAimport
 
             Gem.GemarkungsNr = Nummer
             Gem.Name = "Gemeinde " & Nummer
-            Gem.Bundesland = 200 'Österreich
+            Gem.Bundesland = OGRreader.Länder.AT 'Österreich
 
             Gem.CreateNewId()
             Gem.Speichern()

@@ -340,13 +340,13 @@ Public Class vmFionaImport
                             If DPRohdaten0(4).Length > 6 Then
                                 Schlag.Schlag.FLIK = DPRohdaten0(4)
                                 If Schlag.Schlag.FLIK.Contains("BY") Then
-                                    Schlag.Schlag.Bundesland = 9 'Bayern
+                                    Schlag.Schlag.Bundesland = OGRreader.Länder.BY 'Bayern
                                 Else
                                     If Schlag.Schlag.FLIK.Contains("HE") Then
-                                        Schlag.Schlag.Bundesland = 6 'Hessen
+                                        Schlag.Schlag.Bundesland = OGRreader.Länder.HE 'Hessen
                                     Else
                                         If Schlag.Schlag.FLIK.Contains("RP") Then
-                                            Schlag.Schlag.Bundesland = 7 'Rheinland-Pfalz
+                                            Schlag.Schlag.Bundesland = OGRreader.Länder.RLP 'Rheinland-Pfalz
                                         End If
                                     End If
                                 End If
