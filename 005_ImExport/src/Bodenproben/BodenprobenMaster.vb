@@ -98,13 +98,13 @@ Namespace Bodenproben
         ''' The interface call is routed to the overridable Speichern so that a subclass override is
         ''' used.
         ''' </summary>
-        Private Sub Speichern_0() Implements IBodenProbenErgebnis.Speichern
+        Private Sub IBodenProbenErgebnis_Speichern() Implements IBodenProbenErgebnis.Speichern
             Speichern()
         End Sub
         ''' <summary>
         ''' Shows the recognised results for checking; True when the user takes them.
         ''' </summary>
-        Private Function Show_0() As Boolean Implements IBodenProbenErgebnis.Show
+        Private Function IBodenProbenErgebnis_Show() As Boolean Implements IBodenProbenErgebnis.Show
             Dim F As New fwpProbenImport With {.DataContext = Me}
             Return F.ShowDialog = True
         End Function
