@@ -87,8 +87,8 @@ Public Class ExportToExcel
 
     End Function
     Private Function _Exportieren(ByVal Modus As ExportModus, Optional ByVal Zeitraum As ExportUmfang = ExportUmfang.Undefiniert,
-                           Optional ByVal Datenobjekt As Object = Nothing, Optional ByVal Para1 As Object = Nothing,
-                                     Optional Para2 As Object = Nothing, Optional DataObjekt2 As Object = Nothing) As Integer
+                           Optional ByVal Datenobjekt As Object = Nothing, Optional ByVal Von As Object = Nothing,
+                                     Optional Bis As Object = Nothing, Optional DataObjekt2 As Object = Nothing) As Integer
 
         ' Progress -1/-1 marks the start of an export with no known total. 0/0 at the end marks
         ' completion.
@@ -104,7 +104,7 @@ Public Class ExportToExcel
                     Dim E As New MaschinenListe(OpenExcel("Maschinenliste.xls").Sheets("Maschinen"))
 
                 Case ExportModus.MaschinenEinsatz
-                    Dim E As New MaschinenEinsatz(OpenExcel("Einsatz.xls").Sheets("Maschinen"), Zeitraum, Para1, Para2)
+                    Dim E As New MaschinenEinsatz(OpenExcel("Einsatz.xls").Sheets("Maschinen"), Zeitraum, Von, Bis)
 
                 Case ExportModus.BetriebsmittelDetail
                     Dim e As New Betriebsmittel(OpenExcel("Betriebsmittel.xls").Sheets("Tabelle1"), Datenobjekt)
@@ -159,7 +159,7 @@ Public Class ExportToExcel
                 Case ExportModus.BetriebsmittelSummen
                     Dim E As New BetriebsmittelSummen(OpenExcel("Betriebsmittel.xls").Sheets("Tabelle1"),
                                                       Zeitraum,
-                                                      Para1, Para2, Datenobjekt)
+                                                      Von, Bis, Datenobjekt)
                 Case ExportModus.PachtVertrag
                     PachtvertragAusgeben(Datenobjekt)
 
@@ -170,7 +170,7 @@ Public Class ExportToExcel
                     Dim obst As New ObstSortiment(OpenExcel("Obstsortiment.xls").Sheets("Sortiment"))
 
                 Case ExportModus.ObstPSSorte
-                    Dim obst As New ObstSortenPS(OpenExcel("PS auf Sortenebene.xls").Sheets("Tabelle1"), Para1, Para2)
+                    Dim obst As New ObstSortenPS(OpenExcel("PS auf Sortenebene.xls").Sheets("Tabelle1"), Von, Bis)
 
                 Case ExportModus.GemueseAnbau
                     Dim aG As New GemueseAnbau(OpenExcel("GemüseAnbau.xls").Sheets("Anbau"))
