@@ -277,7 +277,7 @@ Public Class BOLAPerstellen
         Auftrag.Betrieb.Name = DModell.AktuellerBetrieb.Name
         ' Only displayed farm numbers are used. Assigned number Id 4 fills KundenNr and Id 1 fills
         ' GGN, and each is left empty when no match exists.
-        Dim BNKunde = DModell.AktuellerBetrieb.Betriebsnummern.Values.FirstOrDefault(Function(N) N.Anzeigen AndAlso N.ZugeordneteNummer.Id = 4)
+        Dim BNKunde = DModell.AktuellerBetrieb.Betriebsnummern.Values.FirstOrDefault(Function(N) N.Anzeigen AndAlso N.ZugeordneteNummer.Id = Datenmodel.Stammdaten.NummernArt.Valnonia)
         If BNKunde IsNot Nothing Then Auftrag.Betrieb.KundenNr = BNKunde.Nummer
         Dim BNGGN = DModell.AktuellerBetrieb.Betriebsnummern.Values.FirstOrDefault(Function(N) N.Anzeigen AndAlso N.ZugeordneteNummer.Id = 1)
         If BNGGN IsNot Nothing Then Auftrag.Betrieb.GGN = BNGGN.Nummer
@@ -495,7 +495,7 @@ Public Class BOLAPerstellen
                             ' The previous crop is the main culture of Vorschlag when that is set,
                             ' and Vorkultur otherwise. It must not be Nothing, because its
                             ' category is read next.
-                            Dim Kategorie = CType(If(probeSchlag.Vorschlag IsNot Nothing, probeSchlag.Vorschlag.Hauptkultur, probeSchlag.Vorkultur), Datenmodel.GrundDaten.Kulturen.Kultur)
+                            Dim Kategorie = If(probeSchlag.Vorschlag IsNot Nothing, probeSchlag.Vorschlag.Hauptkultur, probeSchlag.Vorkultur)
                             ' Category "A" is mapped by AltId, and any AltId not listed counts as
                             ' grain. A key not handled here sets no previous-crop flag.
                             Select Case Kategorie.Kulturgruppe.KulturKategorie.Key

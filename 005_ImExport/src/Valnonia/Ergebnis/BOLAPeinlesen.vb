@@ -81,14 +81,14 @@ Namespace Valnonia.Ergebnis
             ' PDFs belong to this result when their name starts with the part before the first
             ' dot. For example, "12345.json" matches "12345_PK.pdf".
             Dim Name = Datei.Split(".")(0)
-            Dim Return2 As New List(Of String)
+            Dim Dateien As New List(Of String)
             Try
                 '' Schläg suchen
                 If Not String.IsNullOrWhiteSpace(Erg.Kopf.QSNr) Then
                     Dim qsnr = CInt(Erg.Kopf.QSNr)
-                    satz = DModell.Grunddaten.SatzDaten.SatzListe.Values.Where(Function(Sa) DirectCast(Sa, Satz).QSNummer = qsnr).FirstOrDefault
+                    satz = DModell.Grunddaten.SatzDaten.SatzListe.Values.Where(Function(Sa) Sa.QSNummer = qsnr).FirstOrDefault
                     If satz Is Nothing Then
-                        slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(Sl) DirectCast(Sl, Schlag).QSNummer = qsnr).FirstOrDefault
+                        slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(Sl) Sl.QSNummer = qsnr).FirstOrDefault
                     Else
                         slg = satz.Schlag
                     End If
@@ -103,14 +103,14 @@ Namespace Valnonia.Ergebnis
 
                     End If
                     If werte.Length > 2 Then
-                        slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(Sl) DirectCast(Sl, Schlag).Anzeigen AndAlso Sl.SchlagNr = CDbl(werte(1)) AndAlso Sl.NutzNummer = CDbl(werte(2)) AndAlso Sl.Erntejahr = jahr).FirstOrDefault
+                        slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(Sl) Sl.Anzeigen AndAlso Sl.SchlagNr = CDbl(werte(1)) AndAlso Sl.NutzNummer = CDbl(werte(2)) AndAlso Sl.Erntejahr = jahr).FirstOrDefault
                     End If
                     If slg IsNot Nothing Then
                         ' The fourth segment selects a plot only if none was found through the QS
                         ' number.
                         If satz Is Nothing AndAlso werte.Length = 4 Then
                             If slg.SatzListe IsNot Nothing Then
-                                satz = slg.SatzListe.Where(Function(Sa) DirectCast(Sa, Satz).Anzeigen AndAlso DirectCast(Sa, Satz).Name = werte(3)).FirstOrDefault
+                                satz = slg.SatzListe.Where(Function(Sa) Sa.Anzeigen AndAlso Sa.Name = werte(3)).FirstOrDefault
                             End If
 
                         End If
@@ -358,10 +358,10 @@ Namespace Valnonia.Ergebnis
                 End If
                 ' The list holds the JSON name first, then the soil PDF and then the Nmin PDF,
                 ' each only if it was kept.
-                Return2.Add(Datei)
-                If Pro IsNot Nothing Then Return2.Add(PFile)
-                If Nmin IsNot Nothing Then Return2.Add(NFile)
-                Return Return2
+                Dateien.Add(Datei)
+                If Pro IsNot Nothing Then Dateien.Add(PFile)
+                If Nmin IsNot Nothing Then Dateien.Add(NFile)
+                Return Dateien
             Catch ex As Exception
 
             End Try
@@ -380,9 +380,9 @@ Namespace Valnonia.Ergebnis
             If File.Exists(Path.Combine(FilePath, PDF)) Then
                 If Not String.IsNullOrWhiteSpace(erg.Schlag.QSNr) Then
                     Dim qsnr = CInt(erg.Schlag.QSNr)
-                    Satz = DModell.Grunddaten.SatzDaten.SatzListe.Values.Where(Function(Sa) DirectCast(Sa, Satz).QSNummer = qsnr).FirstOrDefault
+                    Satz = DModell.Grunddaten.SatzDaten.SatzListe.Values.Where(Function(Sa) Sa.QSNummer = qsnr).FirstOrDefault
                     If Satz Is Nothing Then
-                        Slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(SL) DirectCast(SL, Schlag).QSNummer = qsnr).FirstOrDefault
+                        Slg = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(SL) SL.QSNummer = qsnr).FirstOrDefault
                     Else
                         Slg = Satz.Schlag
                     End If
