@@ -668,7 +668,7 @@ Partial Public NotInheritable Class Daten
             For Each S As UserSetting In Grunddaten.UserSettings.SettingsListe.Values
                 Dim Liste1 As String() = S.Zuordnungen.Split(CType("§", Char))
                 For Each Z In Liste1
-                    Dim Liste2 As String() = Z.Split(CType(Char.Parse(":"), Char))
+                    Dim Liste2 As String() = Z.Split(Char.Parse(":"))
                     If Liste2(0) = Environment.UserName AndAlso Liste2(1) = Environment.MachineName Then
                         Return S
                     End If

@@ -403,11 +403,11 @@ Public Class PreDatenUpdate
                     Continue For
                 End If
 
-                Dim _psmittel = CStr(item!PSmittel.ToString)
+                Dim _psmittel = item!PSmittel.ToString
                 ' Chars 32-35 are the last four of the Wirkstoff id. Example: Wirkstoff
                 ' "…-0065-000000001234" and PSmittel "aaaaaaaa-aaaa-aaaa-0003-000000000777" give
                 ' "1234aaaa-aaaa-aaaa-0003-000000000777".
-                Dim _Wirkstoffid = CStr(item!Wirkstoff.ToString.Substring(32, 4) & "aaaa")
+                Dim _Wirkstoffid = item!Wirkstoff.ToString.Substring(32, 4) & "aaaa"
                 _Ziel = _psmittel.ToLower.Replace("aaaaaaaa", _Wirkstoffid)
 
                 ' _IDGefunden only holds ids made in this pass. A second row mapping to the same

@@ -129,7 +129,7 @@ Public Class Mysql
 		Dim dt = Query(New List(Of Query) From {New Query("SHOW TABLES", DatenbankArt, Nothing, False)})
 		Dim liste As New List(Of Query)
 		If dt.Count <> 1 Then Exit Sub
-		For Each dr In CType(dt(0), DataTable).Rows
+		For Each dr In dt(0).Rows
 			liste.Add(New Query("DROP TABLE " & dr(0), DatenbankArt, Nothing, False))
 		Next
 		Query(liste, True)

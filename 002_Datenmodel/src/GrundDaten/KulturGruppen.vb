@@ -50,7 +50,7 @@ Namespace GrundDaten
                         Try
                             If _PSHierarchie Is Nothing Then
                                 _PSHierarchie = New Dictionary(Of String, PSKulturen.PSKultur)
-                                Dim PSKultur = CType(Me.Datenmodel.Stammdaten.PSKultur, PSKulturen)
+                                Dim PSKultur = Me.Datenmodel.Stammdaten.PSKultur
                                 Dim PSKulturgruppen = Me.Datenmodel.Stammdaten.PSKulturModell
                                 ' The group's own code comes first. The loop then adds each
                                 ' ancestor named by PSKulturModell until the lookup yields no

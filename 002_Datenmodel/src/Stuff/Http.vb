@@ -90,7 +90,7 @@ Public Module Http
             End If
 
             If result.status = HttpStatus.fehler Then
-                Print.Fehler($"Stuff -> Http -> parseServerData -> fehlerId: {result.fehlerId}, message: {If(result.message Is Nothing, "null", CStr(result.message))}")
+                Print.Fehler($"Stuff -> Http -> parseServerData -> fehlerId: {result.fehlerId}, message: {If(result.message Is Nothing, "null", result.message)}")
             End If
 
             Return result
