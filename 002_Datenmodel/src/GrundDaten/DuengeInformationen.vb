@@ -97,8 +97,7 @@ Namespace GrundDaten
                     ' The sign is flipped for display: a surplus of 30 shows as "-30", a shortfall
                     ' of 30 as "+30", and zero as "+0". Integer.Parse works because both numeric
                     ' branches of NVersorgung give whole numbers.
-                    Dim ret As String = $"{If(Wert > 0, "-", "+")}{Math.Abs(Wert)}"
-                    Return ret
+                    Return $"{If(Wert > 0, "-", "+")}{Math.Abs(Wert)}"
                 Else
                     Return n
                 End If
@@ -124,8 +123,7 @@ Namespace GrundDaten
                 Dim n = Me.SaldoP
                 If IsNumeric(n) Then
                     Dim Wert As Integer = Integer.Parse(n)
-                    Dim ret As String = $"{If(Wert > 0, "-", "+")}{Math.Abs(Wert)}"
-                    Return ret
+                    Return $"{If(Wert > 0, "-", "+")}{Math.Abs(Wert)}"
                 Else
                     Return n
                 End If
