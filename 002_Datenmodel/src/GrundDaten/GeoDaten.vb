@@ -258,17 +258,17 @@ Namespace GrundDaten
                     coordinates.Add(New Coordinate(coordinates.First.X, coordinates.First.Y))
                 End If
                 Dim poly As Polygon = gf.CreatePolygon(coordinates.ToArray())
-                Dim dxq As Double = 6378.137
+                Dim erdradius As Double = 6378.137
                 ' A negative buffer width shrinks the area. Distance 9 gives 9 / 6378.137 * -0.1,
                 ' about -0.000141 in coordinate units.
-                Dim dxw As Double = distance / dxq * -0.1
+                Dim pufferBreite As Double = distance / erdradius * -0.1
 
-                Dim dxwbuf As New BufferParameters()
-                dxwbuf.EndCapStyle = EndCapStyle.Flat
+                Dim pufferParameter As New BufferParameters()
+                pufferParameter.EndCapStyle = EndCapStyle.Flat
 
-                Dim dxxz As Geometry = BufferOp.Buffer(poly, dxw, dxwbuf)
+                Dim innenGeometrie As Geometry = BufferOp.Buffer(poly, pufferBreite, pufferParameter)
                 _InnerPolygon = New List(Of Punkt)
-                For Each c In dxxz.Coordinates
+                For Each c In innenGeometrie.Coordinates
                     result.Add(New Punkt(c.X, c.Y))
                 Next
                 Return result
@@ -287,11 +287,11 @@ Namespace GrundDaten
             End Property
 
             Private Function KalkuliereFäche(pliste As List(Of Punkt)) As Double
-                Dim xx As Double = PolygonFlaeche(pliste)
+                Dim vorzeichenFlaeche As Double = PolygonFlaeche(pliste)
                 ' A negative signed area means clockwise. The area is returned as an absolute
                 ' value rounded to 4 decimals.
-                _Drehrichtung = If(xx < 0, PolygonZeichenrichtung.Uhrzeiger, PolygonZeichenrichtung.GegenUhrzeiger)
-                Return Math.Round(Math.Abs(xx), 4)
+                _Drehrichtung = If(vorzeichenFlaeche < 0, PolygonZeichenrichtung.Uhrzeiger, PolygonZeichenrichtung.GegenUhrzeiger)
+                Return Math.Round(Math.Abs(vorzeichenFlaeche), 4)
             End Function
 
             Public Shared Function PolygonFlaeche(pliste As List(Of Punkt)) As Double
@@ -569,10 +569,10 @@ Namespace GrundDaten
             End Function
 
             Private Function calcAngel(vec1X As Double, vec1Y As Double, vec2X As Double, vec2Y As Double) As Double
-                Dim norm1 As Double = vec1X * vec2X + vec1Y * vec2Y
-                Dim norm2 As Double = Math.Sqrt(vec1X * vec1X + vec1Y * vec1Y) * Math.Sqrt(vec2X * vec2X + vec2Y * vec2Y)
-                Dim xx As Double = norm1 / norm2
-                Dim angel As Double = Math.Acos(xx)
+                Dim skalarProdukt As Double = vec1X * vec2X + vec1Y * vec2Y
+                Dim laengenProdukt As Double = Math.Sqrt(vec1X * vec1X + vec1Y * vec1Y) * Math.Sqrt(vec2X * vec2X + vec2Y * vec2Y)
+                Dim cosinus As Double = skalarProdukt / laengenProdukt
+                Dim angel As Double = Math.Acos(cosinus)
                 Return angel
             End Function
 
@@ -588,10 +588,10 @@ Namespace GrundDaten
             Public Property RefY As Double
             Public Function GetFaktorPolygon(F As Double, l As Double, b As Double, refY As Double) As List(Of Punkt)
                 Dim result As New List(Of Punkt)
-                Dim xx As Double = 1000
-                Dim yx As Double = 1000
-                Dim xy As Double = -1000
-                Dim yy As Double = -1000
+                Dim minX As Double = 1000
+                Dim minY As Double = 1000
+                Dim maxY As Double = -1000
+                Dim maxX As Double = -1000
                 Dim PunkteRechnen As New List(Of Punkt)
 
                 Dim refY1 As Double = refY
@@ -601,21 +601,21 @@ Namespace GrundDaten
                     If refY1 = 0 Then
                         refY1 = 1 / Math.Cos(yw * Math.PI / 180)
                     End If
-                    If xw / refY1 < xx Then xx = xw / refY1
-                    If xw / refY1 > yy Then yy = xw / refY1
-                    If yw < yx Then yx = yw
-                    If yw > xy Then xy = yw
+                    If xw / refY1 < minX Then minX = xw / refY1
+                    If xw / refY1 > maxX Then maxX = xw / refY1
+                    If yw < minY Then minY = yw
+                    If yw > maxY Then maxY = yw
                     PunkteRechnen.Add(New Punkt(xw / refY1, yw))
 
                 Next
-                Left = xx
-                Bottom = xy
+                Left = minX
+                Bottom = maxY
                 Me.RefY = refY1
                 If F = 0 Then
-                    If yy - xx > xy - yx Then
-                        Faktor = yy - xx
+                    If maxX - minX > maxY - minY Then
+                        Faktor = maxX - minX
                     Else
-                        Faktor = xy - yx
+                        Faktor = maxY - minY
                     End If
                     ' With F = 0 the larger extent is scaled to 250 units. A width of 0.01 gives
                     ' Faktor 25000.
@@ -624,13 +624,13 @@ Namespace GrundDaten
                     ' A given factor, left and bottom let other shapes reuse the transform stored
                     ' in Faktor, Left, Bottom and RefY, so they are drawn to the same scale.
                     Faktor = F
-                    xx = l : xy = b
+                    minX = l : maxY = b
                 End If
 
                 For Each p In PunkteRechnen
                     ' Y is negated so that larger Y values appear higher on a screen whose Y axis
                     ' points down.
-                    result.Add(New Punkt((p.X - xx) * Faktor, (p.Y - xy) * Faktor * -1))
+                    result.Add(New Punkt((p.X - minX) * Faktor, (p.Y - maxY) * Faktor * -1))
                 Next
                 Return result
             End Function
