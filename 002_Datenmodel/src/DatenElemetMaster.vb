@@ -171,8 +171,8 @@ Public Class DatenElemetMaster
                     End If
                 End If
             Next
-            Dim qq As List(Of Datenbank.Query) = speichernOverride()
-            If qq IsNot Nothing Then ret.AddRange(qq)
+            Dim zusatzQuerys As List(Of Datenbank.Query) = speichernOverride()
+            If zusatzQuerys IsNot Nothing Then ret.AddRange(zusatzQuerys)
         End If
 
         ret.Add(speichernQuery())
@@ -385,9 +385,9 @@ Public Class DatenElemetMaster
             If newNumber < 1001 Then
                 newNumber = 1001
             ElseIf newNumber >= 90000000 Then
-                Dim hh As Object = parent.MapObject
+                Dim map As Object = parent.MapObject
                 newNumber = 1001
-                While hh.ContainsKey(GetUUIDfromValue(parent._datenArt, newNumber, Nothing))
+                While map.ContainsKey(GetUUIDfromValue(parent._datenArt, newNumber, Nothing))
                     newNumber += 1
                 End While
             End If

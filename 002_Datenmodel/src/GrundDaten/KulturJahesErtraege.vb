@@ -44,8 +44,8 @@ Public Class KulturJahesErtraege
             ' A legacy row also holds yields for up to six earlier years in V1Hand…V6Hand. For
             ' example, a row for year N with V3Hand set yields a record for year N−3.
             For i = 1 To 6
-                Dim tmp As Double? = getDBItem(row, "V" & i & "Hand", DatenArt.DOUBLE_)
-                If tmp IsNot Nothing Then
+                Dim handErtrag As Double? = getDBItem(row, "V" & i & "Hand", DatenArt.DOUBLE_)
+                If handErtrag IsNot Nothing Then
                     Dim exist As Boolean = False
                     For Each elm In ErtragsListe.Values
 
@@ -57,13 +57,13 @@ Public Class KulturJahesErtraege
                         End If
                     Next
                     If Not exist Then
-                        Dim xxx = CType(neu.Clone(Nothing), KulturJahresErtrag)
-                        xxx.Jahr -= i
-                        xxx.Ertrag = tmp
+                        Dim vorjahresErtrag = CType(neu.Clone(Nothing), KulturJahresErtrag)
+                        vorjahresErtrag.Jahr -= i
+                        vorjahresErtrag.Ertrag = handErtrag
                         ' The clone needs its own Id so it doesn't collide with the source row's
                         ' record.
-                        xxx.CreateNewId()
-                        addToMap(xxx)
+                        vorjahresErtrag.CreateNewId()
+                        addToMap(vorjahresErtrag)
                     End If
                 End If
             Next
