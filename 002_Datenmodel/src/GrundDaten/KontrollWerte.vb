@@ -41,17 +41,17 @@ Namespace GrundDaten
 
         Protected Overrides Function ElementIsCreated(o As Object, row As DataRow) As Object
             Dim KT As Kontrolle = o
-            Dim Kex As Integer
-            Dim Kex2 As Integer
-            Dim Kex3 As String
-            Kex = o.ReferenzID
-            If Datenmodel.Stammdaten.Schadschwelle.GruppenListe.Contains(Kex) Then
+            Dim referenzId As Integer
+            Dim kontId As Integer
+            Dim einheitText As String
+            referenzId = o.ReferenzID
+            If Datenmodel.Stammdaten.Schadschwelle.GruppenListe.Contains(referenzId) Then
                 For Each SSW As Schadschwellen.Schadschwelle In Datenmodel.Stammdaten.Schadschwelle.MapObject.Values
                     ' The list is only created inside this branch, so checks outside GruppenListe
                     ' keep Nothing. It can also stay empty if no threshold has this KontrollId,
                     ' which is why HatBoniturliste checks both.
                     If KT.BoniturListe Is Nothing Then KT.BoniturListe = New List(Of Schadschwellen.Schadschwelle)
-                    If SSW.KontrollId = Kex Then KT.BoniturListe.Add(SSW)
+                    If SSW.KontrollId = referenzId Then KT.BoniturListe.Add(SSW)
                 Next
 
             End If
@@ -85,17 +85,17 @@ Namespace GrundDaten
                 End If
 
 
-                Kex2 = getDBItem(row, "KontID", Nothing)
+                kontId = getDBItem(row, "KontID", Nothing)
                 ' Legacy KontID values 991 to 1347 inclusive mark the check as locked; 990 and
                 ' 1348 stay unlocked.
-                If Kex2 > 990 AndAlso Kex2 < 1348 Then
+                If kontId > 990 AndAlso kontId < 1348 Then
 
                     KT.Gesperrt = True
                 End If
-                Kex3 = getDBItem(row, "Einheit", Nothing)
+                einheitText = getDBItem(row, "Einheit", Nothing)
                 ' An empty unit maps to element 29, and any unlisted text falls back to element
                 ' 30.
-                Select Case Kex3
+                Select Case einheitText
                     Case ""
                         KT.KontrollEH = Datenmodel.Stammdaten.KontrollEH.GetElement(29)
                     Case "% Befall"
