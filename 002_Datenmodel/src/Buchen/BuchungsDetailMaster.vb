@@ -19,9 +19,9 @@ Public MustInherit Class BuchungsDetailMaster
             ' On the server the Details list is changed directly, without going through a
             ' dispatcher.
             If Datenmodel.IstServer Then
-                Return addToMap3(o2)
+                Return addToDetails(o2)
             Else
-                Return addToMap2(o2)
+                Return addToMapDispatched(o2)
             End If
 
         Else
@@ -29,17 +29,17 @@ Public MustInherit Class BuchungsDetailMaster
         End If
 
     End Function
-    Private Function addToMap2(ByVal o As Object) As Object
+    Private Function addToMapDispatched(ByVal o As Object) As Object
         Dim disp As Dispatcher = Datenmodel.Dispatcher
         ' Without a dispatcher, or when already on its thread, the insert runs here. Otherwise the
         ' call is repeated on the dispatcher thread.
         If disp Is Nothing OrElse disp.CheckAccess Then
-            Return addToMap3(o)
+            Return addToDetails(o)
         Else
-            Return disp.Invoke(New Func(Of Object, Object)(AddressOf addToMap2), o)
+            Return disp.Invoke(New Func(Of Object, Object)(AddressOf addToMapDispatched), o)
         End If
     End Function
-    Private Function addToMap3(ByVal o As Object) As Object
+    Private Function addToDetails(ByVal o As Object) As Object
         Dim det As ObservableCollection(Of BuchungsDetailElementMaster) = o.Sammelbuchung.Details
         ' An entry with the same Id is removed first, so Details holds one element per Id. The new
         ' element goes to the end.
