@@ -409,7 +409,7 @@ Namespace GrundDaten
                 ' border counts as outside. With an empty polygon the box stays at its 500/-500
                 ' start values and every point is outside.
                 If PointInOuterRect(Position) Then ' Wenn außerhalb vom äußerene Renzrechteck muss es nicht weiter gerechnet werden
-                    Return PointInGenauemPolygon2(Position, innen) 'Munkt in Polygon  aber nur das um die Punkte erice reckteck um zeit zu sparen
+                    Return PointInGenauemPolygonBuckets(Position, innen) 'Munkt in Polygon  aber nur das um die Punkte erice reckteck um zeit zu sparen
                 End If
                 Return False
 
@@ -426,7 +426,7 @@ Namespace GrundDaten
                     Dim px2 As Double = listeP.Item(j).X
                     Dim py2 As Double = listeP.Item(j).Y
 
-                    ' Same even-odd rule as PointInGenauemPolygon2, but it tests every edge
+                    ' Same even-odd rule as PointInGenauemPolygonBuckets, but it tests every edge
                     ' instead of using the buckets.
                     Dim check As Boolean = (py1 > Position.Y) <> (py2 > Position.Y) AndAlso (Position.X < (((((px2 - px1) * (Position.Y - py1)) / ((py2 - py1) + 0.0)) + px1)))
                     If check Then
@@ -436,7 +436,7 @@ Namespace GrundDaten
                 Return result
             End Function
 
-            Private Function PointInGenauemPolygon2(Position As Punkt, innen As Boolean) As Boolean
+            Private Function PointInGenauemPolygonBuckets(Position As Punkt, innen As Boolean) As Boolean
                 Dim buckets = If(innen, bucketsInnen, bucketsAussen)
                 If buckets Is Nothing Then
                     If innen Then
@@ -494,7 +494,7 @@ Namespace GrundDaten
 
                     ' An edge goes into every bucket between its lowest and highest Y, so any
                     ' bucket holds every edge that a horizontal line at that Y can cross. The
-                    ' count in PointInGenauemPolygon2 is complete only because of this.
+                    ' count in PointInGenauemPolygonBuckets is complete only because of this.
                     For key As Integer = key_low To key_high
                         If buckets.ContainsKey(key) = False Then
                             buckets(key) = New List(Of Edge)
