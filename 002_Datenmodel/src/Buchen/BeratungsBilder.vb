@@ -237,14 +237,14 @@ Public Class BeratungsBilder
             ' A size of zero or less counts as not found on the server.
             If size > 0 Then
 
-                Dim GET1 As New System.Net.WebClient()
-                GET1.Credentials = FTPcredential
-                Dim _A As Byte() = GET1.DownloadData(Datei)
+                Dim webClient As New System.Net.WebClient()
+                webClient.Credentials = FTPcredential
+                Dim dateiInhalt As Byte() = webClient.DownloadData(Datei)
                 Try
                     Dim Pfad = IO.Path.Combine(Me.Pfad, DateiName)
                     Dim fs As IO.FileStream = IO.File.Create(Pfad)
 
-                    fs.Write(_A, 0, _A.Length)
+                    fs.Write(dateiInhalt, 0, dateiInhalt.Length)
                     fs.Close()
                 Catch ex As Exception
                     System.Windows.MessageBox.Show(ex.Message)

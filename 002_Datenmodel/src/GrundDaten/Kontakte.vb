@@ -67,9 +67,9 @@ Namespace GrundDaten
         ''' KontaktType are not touched and keep their stored values.
         ''' </summary>
         Friend Sub BetriebsdatenAbrufen(o As Kontakt)
-            Dim a1 = Http.getHttp("Service/GetBetriebsDaten", Nothing, True, Nothing)
+            Dim antwort = Http.getHttp("Service/GetBetriebsDaten", Nothing, True, Nothing)
             Dim m As New MandantenClient
-            m.fromJson(a1.data)
+            m.fromJson(antwort.data)
             If Not m Is Nothing AndAlso Not String.IsNullOrEmpty(m.Name) Then
                 With o
                     .Name = m.Name

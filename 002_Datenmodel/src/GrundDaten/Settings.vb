@@ -142,9 +142,9 @@ Public Class Settings
 
         Dim wert As Object = _readWert(_RestartId)
         If wert Is Nothing Then Return Nothing
-        Dim test As Integer
-        If (TypeOf (wert) Is Boolean AndAlso wert = False) OrElse Not Integer.TryParse(wert, test) Then Return False
-        If test = Me.Restart Then Return False
+        Dim restartZahl As Integer
+        If (TypeOf (wert) Is Boolean AndAlso wert = False) OrElse Not Integer.TryParse(wert, restartZahl) Then Return False
+        If restartZahl = Me.Restart Then Return False
 
         Restart = wert
         Return True
