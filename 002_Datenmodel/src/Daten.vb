@@ -900,8 +900,8 @@ Partial Public NotInheritable Class Daten
             AccessALT.setConnectionString("")
 
             If AccessALT.DbExist Then
-                Dim x As System.Data.DataTable = Query(New Query("SELECT Max(Version.VerID) AS Vers FROM Version;", DatenbankArt.AccessAlt, Nothing, False))
-                If x.Rows(0).Item("Vers") < 21 AndAlso Not IstMandantenVersion Then
+                Dim versionTabelle As System.Data.DataTable = Query(New Query("SELECT Max(Version.VerID) AS Vers FROM Version;", DatenbankArt.AccessAlt, Nothing, False))
+                If versionTabelle.Rows(0).Item("Vers") < 21 AndAlso Not IstMandantenVersion Then
                     closeAll()
                     Return False
                 End If

@@ -138,9 +138,9 @@ Public Class MandatenClient
             Dim msg = "Soll dem Partner:" & vbNewLine & vbNewLine & M.Name & vbNewLine & M.Firma & vbNewLine & M.PLZ & " " & M.Ort & vbNewLine & vbNewLine & "Zugriff auf meine Daten gewährt werden?"
             msg &= vbNewLine & vbNewLine & "Sie können diesen Zugriff jederzeit wiederrufen."
             If MsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "ProFlura") = MsgBoxResult.Yes Then
-                Dim Res2 = NeuenClientAnlagen(MandID)
-                If Res2 IsNot Nothing Then
-                    _BeraterListe?.Add(Res2)
+                Dim neuerClient = NeuenClientAnlagen(MandID)
+                If neuerClient IsNot Nothing Then
+                    _BeraterListe?.Add(neuerClient)
                 End If
             End If
         Else
