@@ -219,8 +219,7 @@ Public Class MandatenClient
             param("Password") = DModell.LoginDaten.Password
         End If
         param("betrieb") = Betrieb
-        Dim x = Stuff.Http.getAuthentication(param)
-        Return x.Item1
+        Return Stuff.Http.getAuthentication(param).Item1
     End Function
 
     Public Function NeuenClientAnlagen(MandatenId As Integer) As MandantenClient
