@@ -167,9 +167,9 @@ Public Class DatenMaster
                 Next
 
                 For Each m In masterToCreate
-                    For Each xx In rowMap(m).Values
+                    For Each row In rowMap(m).Values
                         Dim o = Activator.CreateInstance(m.MyType, m)
-                        m.createElement(o, xx)
+                        m.createElement(o, row)
                     Next
                 Next
             End If

@@ -75,31 +75,31 @@ Partial Public Class Tabelle
 			If DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt Then Threading.Thread.Sleep(100)
 		Else
 			For Each kvp In spalten
-				Dim mod1 = True
-				Dim mod2 = True
+				Dim spalteFehlt = True
+				Dim typGeaendert = True
 				If DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt Then
 					For Each col As DataColumn In dt.Columns
 						If kvp.Key = col.ColumnName Then
-							mod1 = False
-							mod2 = False
+							spalteFehlt = False
+							typGeaendert = False
 						End If
 					Next
 				Else
 					For Each dr As DataRow In dt.Rows
 						If kvp.Key = dr(0) Then
-							mod1 = False
+							spalteFehlt = False
 							If kvp.Value.type.getString(DatenbankArt).ToLower = dr(1).ToString.ToLower Then
-								mod2 = False
+								typGeaendert = False
 							End If
 							If kvp.Value.type Is DatenArt.INT AndAlso dr(1).ToString.ToLower = "int(11)" Then
-								mod2 = False
+								typGeaendert = False
 							End If
 						End If
 					Next
 				End If
-				If mod1 OrElse mod2 Then
+				If spalteFehlt OrElse typGeaendert Then
 					Dim arg = If(DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt, "ALTER COLUMN", "MODIFY COLUMN")
-					If mod1 Then arg = "ADD COLUMN"
+					If spalteFehlt Then arg = "ADD COLUMN"
 					Datenmodel.Query(New Query("ALTER TABLE " & Query.getTabellenname(DatenbankArt, Name) & " " & arg & " " & Query.getSpaltenname(DatenbankArt, kvp.Value.Name) & " " & kvp.Value.type.getString(DatenbankArt) & " " & If(kvp.Value.notNull, "NOT ", "") & "NULL" & If(kvp.Value.Default2 Is Nothing OrElse DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt, "", " DEFAULT " & kvp.Value.Default2), DatenbankArt, Nothing, False), True)
 				End If
 			Next
