@@ -309,11 +309,11 @@ Partial Public Class PostDatenUpdate
         Dim dt = Data.Query(query, False, False)
         If Not dt Is Nothing Then
             For Each d In dt.Rows
-                Dim i As Betriebsmittel.PsIndikation = Data.Betriebsmittel.PSIndikationen.IndikationsListe(Guid.Parse(d("Id").ToString))
+                Dim indikation As Betriebsmittel.PsIndikation = Data.Betriebsmittel.PSIndikationen.IndikationsListe(Guid.Parse(d("Id").ToString))
                 ' Only empty names are filled; a name that already exists is never overwritten.
-                If Not i Is Nothing AndAlso String.IsNullOrWhiteSpace(i.Name) AndAlso Not IsDBNull(d("Name")) Then
-                    i.Name = d("Name").ToString
-                    querys.AddRange(i.Speichern(False, False))
+                If Not indikation Is Nothing AndAlso String.IsNullOrWhiteSpace(indikation.Name) AndAlso Not IsDBNull(d("Name")) Then
+                    indikation.Name = d("Name").ToString
+                    querys.AddRange(indikation.Speichern(False, False))
                 End If
             Next
             ' All collected saves go out in one call. An empty list is still passed.
@@ -326,14 +326,14 @@ Partial Public Class PostDatenUpdate
         Dim dt = Data.Query(query, False, False)
         If Not dt Is Nothing Then
             For Each d In dt.Rows
-                Dim i As Betriebsmittel.PsMittel = Data.Betriebsmittel.Pflanzenschutzmittel.PSListe(Guid.Parse(d("Id").ToString))
-                If Not i Is Nothing AndAlso Not IsDBNull(d("Zulassungsende")) Then
+                Dim mittel As Betriebsmittel.PsMittel = Data.Betriebsmittel.Pflanzenschutzmittel.PSListe(Guid.Parse(d("Id").ToString))
+                If Not mittel Is Nothing AndAlso Not IsDBNull(d("Zulassungsende")) Then
                     Dim ze As Date = d("Zulassungsende")
                     ' Only products whose end date differs are saved. Rows with a null date leave
                     ' the local value as it is.
-                    If i.Zulassungsende <> ze Then
-                        i.Zulassungsende = ze
-                        querys.AddRange(i.Speichern(False, False))
+                    If mittel.Zulassungsende <> ze Then
+                        mittel.Zulassungsende = ze
+                        querys.AddRange(mittel.Speichern(False, False))
                     End If
 
                 End If

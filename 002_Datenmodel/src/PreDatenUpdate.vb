@@ -156,8 +156,8 @@ Public Class PreDatenUpdate
         ' These set single rows by the Id built from the number, not by their current ECGruppe
         ' value.
         For Each _paar In _PairsUUID
-            Dim bb = String.Format("UPDATE kulturgruppe SET ECGruppe = {0} WHERE Id='{1}'", _paar.Value, KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppe, _paar.Key))
-            Liste.Add(New Datenbank.Query(bb, Art))
+            Dim abfrage = String.Format("UPDATE kulturgruppe SET ECGruppe = {0} WHERE Id='{1}'", _paar.Value, KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppe, _paar.Key))
+            Liste.Add(New Datenbank.Query(abfrage, Art))
         Next
 
 
@@ -288,10 +288,10 @@ Public Class PreDatenUpdate
             Dim _tmp2 = Datenmodel.Query(New Datenbank.Query($"SELECT * FROM PSMittel.pswirkstoffe WHERE ({_SB})",
                                                    Datenmodel.Tabellen.getDatenbankArt("pswirkstoffe")), False)
             If Not IsNothing(_tmp2) Then
-                For Each ok In _tmp2.Rows
+                For Each wirkstoff In _tmp2.Rows
                     ' Quotes in Name are doubled for the SQL literal. Copied rows are inserted as
                     ' not deleted and not approved.
-                    _Ziel.Add(New Datenbank.Query($"INSERT INTO {getTabellenname(Art, "pswirkstoffe")} (Id, geloescht, Genemigt, Name) VALUES ('{ok!id}', '0', '0', '{ok!Name.ToString.Replace("'", "''")}');", Art))
+                    _Ziel.Add(New Datenbank.Query($"INSERT INTO {getTabellenname(Art, "pswirkstoffe")} (Id, geloescht, Genemigt, Name) VALUES ('{wirkstoff!id}', '0', '0', '{wirkstoff!Name.ToString.Replace("'", "''")}');", Art))
                 Next
             End If
             Datenmodel.Query(_Ziel, False)
