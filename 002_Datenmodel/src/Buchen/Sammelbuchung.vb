@@ -69,7 +69,7 @@ Namespace Buchen
         End Property
         Public ReadOnly Property BreichBekannt As Boolean
             Get
-                Return CInt(Bereich) <> 0
+                Return Bereich <> BuchungsBereich.Unbekannt
             End Get
         End Property
 
