@@ -150,7 +150,7 @@ Namespace Datenbank
                 If Not Connect() Then
                     Dim versuch As Integer = 1
                     Do While True
-                        Print.Fehler("Datenmodel -> " & DatenbankArt.ToString & " -> Query: connection.State = " & If(verbindung Is Nothing, "", CStr(verbindung.State)) & " | versuch = " & versuch.ToString & " | erste Query: " & abfragen.First.eb)
+                        Print.Fehler("Datenmodel -> " & DatenbankArt.ToString & " -> Query: connection.State = " & If(verbindung Is Nothing, "", CStr(verbindung.State)) & " | versuch = " & versuch.ToString & " | erste Query: " & abfragen.First.Befehlstext)
                         Threading.Thread.Sleep(10)
                         If Connect() Then
                             Exit Do
@@ -166,7 +166,7 @@ Namespace Datenbank
 
                 verbindung = Me.connection
                 For Each abfrage In abfragen
-                    If abfrage?.eb Is Nothing OrElse abfrage.eb = "" Then
+                    If abfrage?.Befehlstext Is Nothing OrElse abfrage.Befehlstext = "" Then
                         Continue For
                     End If
                     If abfrage.DatenbankArt <> Me.DatenbankArt Then
@@ -174,8 +174,8 @@ Namespace Datenbank
                     End If
 
                     Try
-                        Print.er(abfrage.eb)
-                        Using command As OleDbCommand = New OleDbCommand(abfrage.eb, verbindung)
+                        Print.er(abfrage.Befehlstext)
+                        Using command As OleDbCommand = New OleDbCommand(abfrage.Befehlstext, verbindung)
                             Dim dt As New DataTable
 
                             If nonQuery Then
@@ -189,7 +189,7 @@ Namespace Datenbank
                         End Using
                     Catch ex As Exception
                         If Not Quiet Then
-                            Print.Fehler($"Datenmodel -> {Me.DatenbankArt} -> Query: {abfrage.eb}{vbCrLf}{ex.Message}")
+                            Print.Fehler($"Datenmodel -> {Me.DatenbankArt} -> Query: {abfrage.Befehlstext}{vbCrLf}{ex.Message}")
                         End If
                     End Try
                 Next
@@ -279,31 +279,31 @@ Namespace Datenbank
     End Class
 
     Public Class Query
-        Public eb As String
+        Public Befehlstext As String
         Public DatenbankArt As DatenbankArt
         Public parent As DatenMaster
 
-        ''' <summary>Der Befehlstext, gleich eb</summary>
+        ''' <summary>Gleich Befehlstext</summary>
         Public Property Abfrage As String
             Get
-                Return eb
+                Return Befehlstext
             End Get
             Set(value As String)
-                eb = value
+                Befehlstext = value
             End Set
         End Property
-        ''' <summary>Der Befehlstext, gleich eb</summary>
+        ''' <summary>Gleich Befehlstext</summary>
         Public Property kommando As String
             Get
-                Return eb
+                Return Befehlstext
             End Get
             Set(value As String)
-                eb = value
+                Befehlstext = value
             End Set
         End Property
 
         Public Sub New(Query As String, Optional DatenbankArt As DatenbankArt = DatenbankArt.Mysql, Optional parent As DatenMaster = Nothing, Optional join As Boolean = False)
-            Me.eb = Query
+            Me.Befehlstext = Query
             Me.DatenbankArt = DatenbankArt
             Me.parent = parent
             Me._join = join

@@ -191,20 +191,20 @@ Public Class Mysql
 		If nonQuery Then
 			Dim sb As New Text.StringBuilder
 			For i = 0 To abfragen.Count - 1
-				If abfragen(i)?.DatenbankArt = DatenbankArt Then sb.Append(abfragen(i).eb & ";")
+				If abfragen(i)?.DatenbankArt = DatenbankArt Then sb.Append(abfragen(i).Befehlstext & ";")
 			Next
 			If Not ExecuteNonQuery(sb.ToString, Quiet) Then liste = Nothing
 			_isInUse = False
 			Return liste
 		End If
 		For Each abfrage In abfragen
-			If abfrage Is Nothing OrElse abfrage.eb = "" Then Continue For
+			If abfrage Is Nothing OrElse abfrage.Befehlstext = "" Then Continue For
 			If abfrage.DatenbankArt <> DatenbankArt Then Continue For
 			Dim cmdMysql As MySqlCommand = Nothing
 			Dim cMysql As MySqlDataReader = Nothing
 			Dim dt As DataTable = Nothing
 			Try
-				cmdMysql = New MySqlCommand(abfrage.eb, Conn)
+				cmdMysql = New MySqlCommand(abfrage.Befehlstext, Conn)
 				cMysql = cmdMysql.ExecuteReader
 				If abfrage.isUpdateInsert Then Continue For
 				Dim rd = cMysql.GetSchemaTable()
@@ -285,7 +285,7 @@ Public Class Mysql
 			Catch ex As Exception
 				If Not Quiet Then
 					Print.Fehler("Datenmodel -> " & DatenbankArt.ToString & " -> Query: " & ex.ToString)
-					Print.Fehler(abfrage.eb)
+					Print.Fehler(abfrage.Befehlstext)
 					Print.Fehler(ex.Message)
 					Print.Fehler(ex.StackTrace)
 					If ex.Message = "There is already an open DataReader associated with this Connection which must be closed first." Then

@@ -68,9 +68,9 @@ Partial Public Class Tabelle
 		If dt Is Nothing Then
 			Dim q As New Query(String.Format("CREATE TABLE {0} (", Query.getTabellenname(DatenbankArt, Name)), DatenbankArt, Nothing, False)
 			For Each kvp In spalten
-				q.eb &= String.Format("{0} {1} {2}NULL{3}{4}, ", Query.getSpaltenname(DatenbankArt, kvp.Value.Name), kvp.Value.type.getString(DatenbankArt), If(kvp.Value.notNull, "NOT ", ""), If(kvp.Value.Default2 Is Nothing OrElse DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt, "", String.Format(" DEFAULT {0}", kvp.Value.Default2)), If(kvp.Value.Name.ToLower = "id", " PRIMARY KEY", ""))
+				q.Befehlstext &= String.Format("{0} {1} {2}NULL{3}{4}, ", Query.getSpaltenname(DatenbankArt, kvp.Value.Name), kvp.Value.type.getString(DatenbankArt), If(kvp.Value.notNull, "NOT ", ""), If(kvp.Value.Default2 Is Nothing OrElse DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt, "", String.Format(" DEFAULT {0}", kvp.Value.Default2)), If(kvp.Value.Name.ToLower = "id", " PRIMARY KEY", ""))
 			Next
-			q.eb = q.eb.Substring(0, q.eb.Length - 2) & ")"
+			q.Befehlstext = q.Befehlstext.Substring(0, q.Befehlstext.Length - 2) & ")"
 			Datenmodel.Query(q, True)
 			If DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt Then Threading.Thread.Sleep(100)
 		Else
