@@ -8,7 +8,7 @@ Public Class Spalte
     Public ObjectParameter As String
     Public AccessHatUUID As Boolean
     Public NurSchreiben As Boolean
-    Public Default2 As String
+    Public StandardWert As String
 
     ''' <summary>
     ''' isMysql selects Name; any other backend gets AccessName.

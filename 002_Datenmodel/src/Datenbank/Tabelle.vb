@@ -27,7 +27,7 @@ Partial Public Class Tabelle
 			If spalten.ContainsKey("Version") Then Print.Fehler("DatenMaster -> Tabelle -> New(): Es Darf keine Spalte mit dem Namen 'Version' geben, da dieser bereits belegt ist")
 			If spalten.ContainsKey("geloescht") = False Then spalten.Add("geloescht", New Spalte("", DatenArt.BOOL))
 			spalten("Version") = New Spalte("", DatenArt.DATETIME)
-			spalten("Version").Default2 = "NOW()"
+			spalten("Version").StandardWert = "NOW()"
 		End If
 		For Each kvp In spalten
 			kvp.Value.Name = kvp.Key
@@ -68,7 +68,7 @@ Partial Public Class Tabelle
 		If dt Is Nothing Then
 			Dim q As New Query(String.Format("CREATE TABLE {0} (", Query.getTabellenname(DatenbankArt, Name)), DatenbankArt, Nothing, False)
 			For Each kvp In spalten
-				q.Befehlstext &= String.Format("{0} {1} {2}NULL{3}{4}, ", Query.getSpaltenname(DatenbankArt, kvp.Value.Name), kvp.Value.type.getString(DatenbankArt), If(kvp.Value.notNull, "NOT ", ""), If(kvp.Value.Default2 Is Nothing OrElse DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt, "", String.Format(" DEFAULT {0}", kvp.Value.Default2)), If(kvp.Value.Name.ToLower = "id", " PRIMARY KEY", ""))
+				q.Befehlstext &= String.Format("{0} {1} {2}NULL{3}{4}, ", Query.getSpaltenname(DatenbankArt, kvp.Value.Name), kvp.Value.type.getString(DatenbankArt), If(kvp.Value.notNull, "NOT ", ""), If(kvp.Value.StandardWert Is Nothing OrElse DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt, "", String.Format(" DEFAULT {0}", kvp.Value.StandardWert)), If(kvp.Value.Name.ToLower = "id", " PRIMARY KEY", ""))
 			Next
 			q.Befehlstext = q.Befehlstext.Substring(0, q.Befehlstext.Length - 2) & ")"
 			Datenmodel.Query(q, True)
@@ -100,7 +100,7 @@ Partial Public Class Tabelle
 				If spalteFehlt OrElse typGeaendert Then
 					Dim arg = If(DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt, "ALTER COLUMN", "MODIFY COLUMN")
 					If spalteFehlt Then arg = "ADD COLUMN"
-					Datenmodel.Query(New Query("ALTER TABLE " & Query.getTabellenname(DatenbankArt, Name) & " " & arg & " " & Query.getSpaltenname(DatenbankArt, kvp.Value.Name) & " " & kvp.Value.type.getString(DatenbankArt) & " " & If(kvp.Value.notNull, "NOT ", "") & "NULL" & If(kvp.Value.Default2 Is Nothing OrElse DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt, "", " DEFAULT " & kvp.Value.Default2), DatenbankArt, Nothing, False), True)
+					Datenmodel.Query(New Query("ALTER TABLE " & Query.getTabellenname(DatenbankArt, Name) & " " & arg & " " & Query.getSpaltenname(DatenbankArt, kvp.Value.Name) & " " & kvp.Value.type.getString(DatenbankArt) & " " & If(kvp.Value.notNull, "NOT ", "") & "NULL" & If(kvp.Value.StandardWert Is Nothing OrElse DatenbankArt = Datenbank.DatenbankArt.Access OrElse DatenbankArt = Datenbank.DatenbankArt.AccessAlt, "", " DEFAULT " & kvp.Value.StandardWert), DatenbankArt, Nothing, False), True)
 				End If
 			Next
 		End If
