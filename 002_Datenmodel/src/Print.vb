@@ -1,6 +1,6 @@
 Public Module Common
     ''' <summary>
-    ''' Because this defaults to True, er writes only to debug output until it is cleared.
+    ''' Because this defaults to True, DebugAusgabe writes only to debug output until it is cleared.
     ''' </summary>
     Public In_Debug As Boolean = True
 End Module
@@ -18,16 +18,16 @@ Public NotInheritable Class Print
     Dim ErrorMap As New Dictionary(Of String, Integer)
 
     Public Shared Sub LogLokal(s As String)
-        er(s)
+        DebugAusgabe(s)
         write(s)
     End Sub
     ''' <summary>
     ''' Writes to debug or console output, to the server unless running as server, and to the local
-    ''' file. The exception goes only to er.
+    ''' file. The exception goes only to DebugAusgabe.
     ''' </summary>
     Public Shared Sub Log(s As String, Optional ex As Exception = Nothing)
-        er(s)
-        If ex IsNot Nothing Then er(ex.ToString)
+        DebugAusgabe(s)
+        If ex IsNot Nothing Then DebugAusgabe(ex.ToString)
         If Not Daten.isServer Then sendToServer(s)
         write(s)
     End Sub
@@ -37,8 +37,8 @@ Public NotInheritable Class Print
     ''' </summary>
     Public Shared Sub FehlerWindow(ex As Exception, Aufrufhierachie As String, Relefanz As Integer, Optional NurLocal As Boolean = False, Optional Zusatzinfo As Object = Nothing)
         If Daten.isServer Then Exit Sub
-        er(Aufrufhierachie)
-        er(ex.ToString)
+        DebugAusgabe(Aufrufhierachie)
+        DebugAusgabe(ex.ToString)
 
         write(Aufrufhierachie & " " & ex.ToString)
         If Not NurLocal Then sendToServer(Aufrufhierachie & " " & ex.ToString)
@@ -51,7 +51,7 @@ Public NotInheritable Class Print
         If Not Daten.isServer AndAlso Daten.Instance.IstSupportConfig Then MsgBox(s)
     End Sub
     Public Shared Sub AccessAlt(s As String)
-        er(s)
+        DebugAusgabe(s)
     End Sub
     Private Shared Sub sendToServer(s As String)
         If Daten.isServer = False Then
@@ -113,7 +113,7 @@ Public NotInheritable Class Print
     End Function
     Public Shared Sub PrintDictionary(dictonary As Dictionary(Of String, Object))
         For Each kvp In dictonary
-            er($"{kvp.Key}: {If(kvp.Value Is Nothing, "null", kvp.Value)},")
+            DebugAusgabe($"{kvp.Key}: {If(kvp.Value Is Nothing, "null", kvp.Value)},")
 
         Next
     End Sub
@@ -121,7 +121,7 @@ Public NotInheritable Class Print
     ''' The parameter is untyped, and anything passed is written via ToString. Outside debug,
     ''' clients print nothing.
     ''' </summary>
-    Public Shared Sub er(s)
+    Public Shared Sub DebugAusgabe(s)
         If Common.In_Debug Then
             Debug.WriteLine(s)
         Else

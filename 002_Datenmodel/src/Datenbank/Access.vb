@@ -174,7 +174,7 @@ Namespace Datenbank
                     End If
 
                     Try
-                        Print.er(abfrage.Befehlstext)
+                        Print.DebugAusgabe(abfrage.Befehlstext)
                         Using command As OleDbCommand = New OleDbCommand(abfrage.Befehlstext, verbindung)
                             Dim dt As New DataTable
 

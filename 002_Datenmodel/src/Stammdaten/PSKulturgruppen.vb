@@ -639,9 +639,9 @@ Public Class PSKulturgruppen
 		Add("ONBVI", "NNNLF")
 		Add("TROPS", "NNNVW")
 
-		Print.er("")
-		Print.er("!!!! - PSKulturgruppe umbauen - !!!!")
-		Print.er("")
+		Print.DebugAusgabe("")
+		Print.DebugAusgabe("!!!! - PSKulturgruppe umbauen - !!!!")
+		Print.DebugAusgabe("")
 	End Sub
 
 	''' <summary>
