@@ -36,10 +36,10 @@ Public Class ObservableDictionary(Of TKey, TValue)
 
     Overloads Sub Add(key As TKey, value As TValue)
         If Daten.isServer Then
-            Dim ii As New List(Of Object)
-            ii.Add(key)
-            ii.Add(value)
-            _AddItem(ii)
+            Dim paar As New List(Of Object)
+            paar.Add(key)
+            paar.Add(value)
+            _AddItem(paar)
         Else
             _Add(key, value)
         End If
@@ -47,20 +47,20 @@ Public Class ObservableDictionary(Of TKey, TValue)
 
     Private Sub _Add(key As TKey, value As TValue)
         Dim shell = Daten.Instance(0).Dispatcher
-        Dim ii As New List(Of Object)
-        ii.Add(key)
-        ii.Add(value)
+        Dim paar As New List(Of Object)
+        paar.Add(key)
+        paar.Add(value)
         If shell Is Nothing OrElse shell.CheckAccess() Then
-            _AddItem(ii)
+            _AddItem(paar)
         Else
             ' Invoke blocks until the UI thread has applied the change. The priority overload (Send,
             ' as Invoke(Action) uses) is the one Mono's WindowsBase also has.
-            shell.Invoke(System.Windows.Threading.DispatcherPriority.Send, New Action(Sub() _AddItem(ii)))
+            shell.Invoke(System.Windows.Threading.DispatcherPriority.Send, New Action(Sub() _AddItem(paar)))
         End If
     End Sub
-    Private Sub _AddItem(i As List(Of Object))
-        Dim key = CType(i(0), TKey)
-        Dim value = CType(i(1), TValue)
+    Private Sub _AddItem(paar As List(Of Object))
+        Dim key = CType(paar(0), TKey)
+        Dim value = CType(paar(1), TValue)
         If MyBase.ContainsKey(key) Then
             ' An overwritten key first drops its old value from the list, so each key keeps at
             ' most one entry there.
@@ -115,14 +115,14 @@ Public Class ObservableDictionary(Of TKey, TValue)
             If MyBase.ContainsKey(Key) Then
                 Dim ding = CType(MyBase.Item(Key), Object)
                 ' Automatische Benachrichtigung durch neuen Wert
-                Dim Befehle() As Reflection.PropertyInfo
-                Befehle = ding.GetType.GetProperties()
-                For Each i In Befehle
-                    If i.Name = "Item" Or i.Name = "Error" Or i.Name = "Tabelle" Then Continue For
+                Dim Eigenschaften() As Reflection.PropertyInfo
+                Eigenschaften = ding.GetType.GetProperties()
+                For Each eigenschaft In Eigenschaften
+                    If eigenschaft.Name = "Item" Or eigenschaft.Name = "Error" Or eigenschaft.Name = "Tabelle" Then Continue For
                     ' Late-bound call: every value type must offer OnPropertyChanged taking a
                     ' property name, raised here for all public properties except Item, Error and
                     ' Tabelle.
-                    ding.OnPropertyChanged(i.Name)
+                    ding.OnPropertyChanged(eigenschaft.Name)
                 Next
 
             End If
