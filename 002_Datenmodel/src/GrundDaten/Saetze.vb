@@ -115,11 +115,11 @@ Namespace GrundDaten
 					sc.SatzListe = New ObservableCollection(Of Satz)
 					sc.Satzanbau = True
 				End If
-				Dim temps As Satz = sc.SatzListe.FirstOrDefault(Function(s1) s1.Id = s.Id)
+				Dim vorhandenerSatz As Satz = sc.SatzListe.FirstOrDefault(Function(s1) s1.Id = s.Id)
 
 				' A block with the same Id is removed before adding, so loading it again replaces
 				' it instead of duplicating it.
-				If temps IsNot Nothing Then sc.SatzListe.Remove(temps)
+				If vorhandenerSatz IsNot Nothing Then sc.SatzListe.Remove(vorhandenerSatz)
 				sc.SatzListe.Add(s)
 				' Missing slope and water-distance values fall back to element 0 of the master
 				' data.
@@ -479,13 +479,13 @@ Namespace GrundDaten
 					' With no calculation for this block, the newest displayed calculation of the
 					' field is used, whichever block it belongs to.
 					If aktuelle Is Nothing Then aktuelle = Schlag.Duegebedarfsrechnugen.Where(Function(R) R.Anzeigen).OrderByDescending(Function(R) R.Datum).FirstOrDefault
-					Dim rc As Boolean
+					Dim aktuelleEnthalten As Boolean
 					Dim erg As New DungBedarfswerte.DuengeBedarf(Nothing) With {.Schlag = Schlag, .Satz = Me, .PBedarf = 0, .KBedarf = 0, .MgBedarf = 0, .AbfuhrK = 0, .AbfuhrP = 0, .AbfuhrMg = 0}
 					With erg
 
 						For Each R In Schlag.Duegebedarfsrechnugen.Where(Function(B) B.Satz IsNot Nothing AndAlso B.Satz.Id = Id AndAlso B.Anzeigen AndAlso B.BedarfsArt IsNot Nothing AndAlso B.BedarfsArt.Id > 0)
 							If R Is aktuelle Then
-								rc = True
+								aktuelleEnthalten = True
 							End If
 							.NBedarf100 += R.NBedarf100
 							If R.PBedarf.HasValue Then .PBedarf += R.PBedarf
@@ -506,7 +506,7 @@ Namespace GrundDaten
 
 
 						Next
-						If Not rc AndAlso aktuelle IsNot Nothing Then
+						If Not aktuelleEnthalten AndAlso aktuelle IsNot Nothing Then
 							.NBedarf100 += aktuelle.NBedarf100
 							If aktuelle.PBedarf.HasValue Then .PBedarf += aktuelle.PBedarf
 							If aktuelle.KBedarf.HasValue Then .KBedarf += aktuelle.KBedarf
@@ -601,16 +601,16 @@ Namespace GrundDaten
 			''' status 2. Any other value behaves like 0.
 			''' </summary>
 			Public Function GetDungInfos(Ebene As Integer) As DuengeInformationen
-				Dim de1, de2 As Integer
+				Dim ersterStatus, zweiterStatus As Integer
 				If Ebene = 0 Then
-					de1 = 0
-					de2 = 0
+					ersterStatus = 0
+					zweiterStatus = 0
 				ElseIf Ebene = 1 Then
-					de1 = 0
-					de2 = 1
+					ersterStatus = 0
+					zweiterStatus = 1
 				ElseIf Ebene = 2 Then
-					de1 = 2
-					de2 = 2
+					ersterStatus = 2
+					zweiterStatus = 2
 				End If
 				Dim erg As New DuengeInformationen
 				erg.BedarfsWert = AktuelleRechnung
@@ -622,7 +622,7 @@ Namespace GrundDaten
 				' WZ ends up holding the date of the last matching booking in collection order,
 				' not the latest date.
 				For Each Z In Schlag.BuchungsZuordnungen.DataCollection
-					If Z.Anzeigen AndAlso Z.Sammelbuchung.Anzeigen AndAlso (Z.Sammelbuchung.Status = de1 Or Z.Sammelbuchung.Status = de2) AndAlso (Z.Satz Is Me Or Z.Satz Is Nothing) Then
+					If Z.Anzeigen AndAlso Z.Sammelbuchung.Anzeigen AndAlso (Z.Sammelbuchung.Status = ersterStatus Or Z.Sammelbuchung.Status = zweiterStatus) AndAlso (Z.Satz Is Me Or Z.Satz Is Nothing) Then
 						For Each D In Z.Sammelbuchung.Details
 							Dim BeDetail As Buchen.BeDetail = TryCast(D, Buchen.BeDetail)
 							If BeDetail IsNot Nothing AndAlso BeDetail.Anzeigen Then
@@ -633,7 +633,7 @@ Namespace GrundDaten
 				Next
 
 				For Each Z In Schlag.BuchungsZuordnungen.DataCollection
-					If Z.Anzeigen AndAlso Z.Sammelbuchung.Anzeigen AndAlso (Z.Sammelbuchung.Status = de1 Or Z.Sammelbuchung.Status = de2) AndAlso (Z.Satz Is Me Or Z.Satz Is Nothing) Then
+					If Z.Anzeigen AndAlso Z.Sammelbuchung.Anzeigen AndAlso (Z.Sammelbuchung.Status = ersterStatus Or Z.Sammelbuchung.Status = zweiterStatus) AndAlso (Z.Satz Is Me Or Z.Satz Is Nothing) Then
 						For Each D In Z.Sammelbuchung.Details
 							' Quantities are spread over the target of the booking: the field area
 							' for field-wide bookings, this block's area otherwise.
