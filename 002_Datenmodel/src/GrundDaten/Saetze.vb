@@ -603,14 +603,14 @@ Namespace GrundDaten
 			Public Function GetDungInfos(Ebene As Integer) As DuengeInformationen
 				Dim ersterStatus, zweiterStatus As Integer
 				If Ebene = 0 Then
-					ersterStatus = 0
-					zweiterStatus = 0
+					ersterStatus = Buchen.BuchungsStatus.Gebucht
+					zweiterStatus = Buchen.BuchungsStatus.Gebucht
 				ElseIf Ebene = 1 Then
-					ersterStatus = 0
-					zweiterStatus = 1
+					ersterStatus = Buchen.BuchungsStatus.Gebucht
+					zweiterStatus = Buchen.BuchungsStatus.Auftrag
 				ElseIf Ebene = 2 Then
-					ersterStatus = 2
-					zweiterStatus = 2
+					ersterStatus = Buchen.BuchungsStatus.Planung
+					zweiterStatus = Buchen.BuchungsStatus.Planung
 				End If
 				Dim erg As New DuengeInformationen
 				erg.BedarfsWert = AktuelleRechnung
