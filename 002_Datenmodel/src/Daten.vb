@@ -969,22 +969,22 @@ Partial Public NotInheritable Class Daten
         ' The load order is Grunddaten part 1, Betriebsmittel, Grunddaten part 2, Buchungen,
         ' then Lagerung. AndAlso stops at the first failure, so the later parts are never
         ' initialised after one fails.
-        Dim w As Boolean = Grunddaten.init(Me)
+        Dim erfolgreich As Boolean = Grunddaten.init(Me)
         ' The settings list exists only after Grunddaten.init. Hooking it here makes every
         ' later change to it reload the current profile.
         _UserSettingsDatacollection = Grunddaten.UserSettings?.SettingsListe.DataCollection
         OnRaiseDatenEvent(DatenEventTyp.Ladefortschritt, $"{Vork}Betriebsmittel")
-        w = w AndAlso Betriebsmittel.Init(Me)
+        erfolgreich = erfolgreich AndAlso Betriebsmittel.Init(Me)
         OnRaiseDatenEvent(DatenEventTyp.Ladefortschritt, $"{Vork}Grunddaten Teil 2")
-        w = w AndAlso Grunddaten.init2(Me)
+        erfolgreich = erfolgreich AndAlso Grunddaten.init2(Me)
         OnRaiseDatenEvent(DatenEventTyp.Ladefortschritt, $"{Vork}Buchungen")
-        w = w AndAlso Buchungen.Init(Me)
+        erfolgreich = erfolgreich AndAlso Buchungen.Init(Me)
         OnRaiseDatenEvent(DatenEventTyp.Ladefortschritt, $"{Vork}Lagerung")
-        w = w AndAlso Lagerung.Init(Me)
+        erfolgreich = erfolgreich AndAlso Lagerung.Init(Me)
 
         ' A failed load raises the error event and CloseError, but execution continues with
         ' the steps below.
-        If Not w Then
+        If Not erfolgreich Then
             OnRaiseDatenEvent(DatenEventTyp.Fehler, "ERROR")
             OnClose()
         End If
