@@ -668,7 +668,7 @@ Partial Public NotInheritable Class Daten
             For Each S As UserSetting In Grunddaten.UserSettings.SettingsListe.Values
                 Dim Liste1 As String() = S.Zuordnungen.Split(CType("§", Char))
                 For Each Z In Liste1
-                    Dim Liste2 As String() = Z.Split(CType(Char.Parse(":"), Char))
+                    Dim Liste2 As String() = Z.Split(Char.Parse(":"))
                     If Liste2(0) = Environment.UserName AndAlso Liste2(1) = Environment.MachineName Then
                         Return S
                     End If
@@ -900,8 +900,8 @@ Partial Public NotInheritable Class Daten
             AccessALT.setConnectionString("")
 
             If AccessALT.DbExist Then
-                Dim x As System.Data.DataTable = Query(New Query("SELECT Max(Version.VerID) AS Vers FROM Version;", DatenbankArt.AccessAlt, Nothing, False))
-                If x.Rows(0).Item("Vers") < 21 AndAlso Not IstMandantenVersion Then
+                Dim versionTabelle As System.Data.DataTable = Query(New Query("SELECT Max(Version.VerID) AS Vers FROM Version;", DatenbankArt.AccessAlt, Nothing, False))
+                If versionTabelle.Rows(0).Item("Vers") < 21 AndAlso Not IstMandantenVersion Then
                     closeAll()
                     Return False
                 End If
@@ -969,22 +969,22 @@ Partial Public NotInheritable Class Daten
         ' The load order is Grunddaten part 1, Betriebsmittel, Grunddaten part 2, Buchungen,
         ' then Lagerung. AndAlso stops at the first failure, so the later parts are never
         ' initialised after one fails.
-        Dim w As Boolean = Grunddaten.init(Me)
+        Dim erfolgreich As Boolean = Grunddaten.init(Me)
         ' The settings list exists only after Grunddaten.init. Hooking it here makes every
         ' later change to it reload the current profile.
         _UserSettingsDatacollection = Grunddaten.UserSettings?.SettingsListe.DataCollection
         OnRaiseDatenEvent(DatenEventTyp.Ladefortschritt, $"{Vork}Betriebsmittel")
-        w = w AndAlso Betriebsmittel.Init(Me)
+        erfolgreich = erfolgreich AndAlso Betriebsmittel.Init(Me)
         OnRaiseDatenEvent(DatenEventTyp.Ladefortschritt, $"{Vork}Grunddaten Teil 2")
-        w = w AndAlso Grunddaten.init2(Me)
+        erfolgreich = erfolgreich AndAlso Grunddaten.init2(Me)
         OnRaiseDatenEvent(DatenEventTyp.Ladefortschritt, $"{Vork}Buchungen")
-        w = w AndAlso Buchungen.Init(Me)
+        erfolgreich = erfolgreich AndAlso Buchungen.Init(Me)
         OnRaiseDatenEvent(DatenEventTyp.Ladefortschritt, $"{Vork}Lagerung")
-        w = w AndAlso Lagerung.Init(Me)
+        erfolgreich = erfolgreich AndAlso Lagerung.Init(Me)
 
         ' A failed load raises the error event and CloseError, but execution continues with
         ' the steps below.
-        If Not w Then
+        If Not erfolgreich Then
             OnRaiseDatenEvent(DatenEventTyp.Fehler, "ERROR")
             OnClose()
         End If

@@ -138,9 +138,9 @@ Public Class MandatenClient
             Dim msg = "Soll dem Partner:" & vbNewLine & vbNewLine & M.Name & vbNewLine & M.Firma & vbNewLine & M.PLZ & " " & M.Ort & vbNewLine & vbNewLine & "Zugriff auf meine Daten gewährt werden?"
             msg &= vbNewLine & vbNewLine & "Sie können diesen Zugriff jederzeit wiederrufen."
             If MsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "ProFlura") = MsgBoxResult.Yes Then
-                Dim Res2 = NeuenClientAnlagen(MandID)
-                If Res2 IsNot Nothing Then
-                    _BeraterListe?.Add(Res2)
+                Dim neuerClient = NeuenClientAnlagen(MandID)
+                If neuerClient IsNot Nothing Then
+                    _BeraterListe?.Add(neuerClient)
                 End If
             End If
         Else
@@ -219,8 +219,7 @@ Public Class MandatenClient
             param("Password") = DModell.LoginDaten.Password
         End If
         param("betrieb") = Betrieb
-        Dim x = Stuff.Http.getAuthentication(param)
-        Return x.Item1
+        Return Stuff.Http.getAuthentication(param).Item1
     End Function
 
     Public Function NeuenClientAnlagen(MandatenId As Integer) As MandantenClient

@@ -156,8 +156,8 @@ Public Class PreDatenUpdate
         ' These set single rows by the Id built from the number, not by their current ECGruppe
         ' value.
         For Each _paar In _PairsUUID
-            Dim bb = String.Format("UPDATE kulturgruppe SET ECGruppe = {0} WHERE Id='{1}'", _paar.Value, KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppe, _paar.Key))
-            Liste.Add(New Datenbank.Query(bb, Art))
+            Dim abfrage = String.Format("UPDATE kulturgruppe SET ECGruppe = {0} WHERE Id='{1}'", _paar.Value, KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.KulturGruppe, _paar.Key))
+            Liste.Add(New Datenbank.Query(abfrage, Art))
         Next
 
 
@@ -288,10 +288,10 @@ Public Class PreDatenUpdate
             Dim _tmp2 = Datenmodel.Query(New Datenbank.Query($"SELECT * FROM PSMittel.pswirkstoffe WHERE ({_SB})",
                                                    Datenmodel.Tabellen.getDatenbankArt("pswirkstoffe")), False)
             If Not IsNothing(_tmp2) Then
-                For Each ok In _tmp2.Rows
+                For Each wirkstoff In _tmp2.Rows
                     ' Quotes in Name are doubled for the SQL literal. Copied rows are inserted as
                     ' not deleted and not approved.
-                    _Ziel.Add(New Datenbank.Query($"INSERT INTO {getTabellenname(Art, "pswirkstoffe")} (Id, geloescht, Genemigt, Name) VALUES ('{ok!id}', '0', '0', '{ok!Name.ToString.Replace("'", "''")}');", Art))
+                    _Ziel.Add(New Datenbank.Query($"INSERT INTO {getTabellenname(Art, "pswirkstoffe")} (Id, geloescht, Genemigt, Name) VALUES ('{wirkstoff!id}', '0', '0', '{wirkstoff!Name.ToString.Replace("'", "''")}');", Art))
                 Next
             End If
             Datenmodel.Query(_Ziel, False)
@@ -403,11 +403,11 @@ Public Class PreDatenUpdate
                     Continue For
                 End If
 
-                Dim _psmittel = CStr(item!PSmittel.ToString)
+                Dim _psmittel = item!PSmittel.ToString
                 ' Chars 32-35 are the last four of the Wirkstoff id. Example: Wirkstoff
                 ' "…-0065-000000001234" and PSmittel "aaaaaaaa-aaaa-aaaa-0003-000000000777" give
                 ' "1234aaaa-aaaa-aaaa-0003-000000000777".
-                Dim _Wirkstoffid = CStr(item!Wirkstoff.ToString.Substring(32, 4) & "aaaa")
+                Dim _Wirkstoffid = item!Wirkstoff.ToString.Substring(32, 4) & "aaaa"
                 _Ziel = _psmittel.ToLower.Replace("aaaaaaaa", _Wirkstoffid)
 
                 ' _IDGefunden only holds ids made in this pass. A second row mapping to the same
