@@ -100,7 +100,7 @@ Public Class MassnahmenBuchen
             ' Auftrag is set only while OnBuchungEditTaskData runs. In every other call it is
             ' Nothing.
             xBuchung = New VMBuchen(Auftrag) With {.IstMultibetieb = DModell.ProgrammConfig.Mutibetrieb, .Bereich = Bereich, .BuchungBereich = Bereich, .Jahr = Jahr}
-            ' For harvest with ShowLetztmals, fields with the latest BestellBeginn come first,
+            ' For Wassergabe with ShowLetztmals, fields with the latest BestellBeginn come first,
             ' then they are ordered by field number.
             If Bereich = BuchungsBereich.Wassergabe AndAlso DModell.AktuelleSettings.ShowLetztmals = True Then
                 xBuchung.SchlagView.SortDescriptions.Clear()
@@ -422,7 +422,7 @@ Public Class MassnahmenBuchen
                 Case BuchungsBereich.Wassergabe : xUC = New ucWA
                 Case BuchungsBereich.Kontrolle : xUC = New ucKO
                 Case BuchungsBereich.Ernte : xUC = New ucERcontainer
-                ' NMin and Sonstiges use the short base-data header.
+                ' NminWert and SonstigeKosten use the short base-data header.
                 Case BuchungsBereich.NminWert : xUC = New ucNmin() : Kopf = True
                 Case BuchungsBereich.SonstigeKosten : xUC = New ucSonstige() : Kopf = True
             End Select
@@ -1087,7 +1087,7 @@ Public Class MassnahmenBuchen
                             If attr.Name = "E" Then E = attr.Value
                         Next
                         ' A unit containing "m³" marks the product as GülleEH, which turns a
-                        ' mineral fertiliser area into WDmulti. This node converts only Bereich1,
+                        ' mineral fertiliser area into Wirtschaftsdünger. This node converts only Bereich1,
                         ' while PGP nodes read later convert either area themselves.
                         If E.Contains("m³") Then Auftrag.GülleEH = True
                         If Auftrag.GülleEH Then

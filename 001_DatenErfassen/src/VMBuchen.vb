@@ -18,7 +18,7 @@ Partial Public Class VMBuchen
     Public Sub New(Auftrag As XmlAuftrag.AuftragsContainer)
         SchlagbereichEinrichten()
         BasisbereichEinrichten()
-        ' With an XML order, terminals of type Nichts are hidden from the device list.
+        ' With an XML order, terminals of type Keine are hidden from the device list.
         DeviceEinrichten(Auftrag IsNot Nothing)
         XMLAuftrag = Auftrag
     End Sub
@@ -69,7 +69,7 @@ Partial Public Class VMBuchen
                     AddHandler NeuerSchlag.SchlagGewählt, AddressOf SchlagWahl
                     SchlagListe.Add(NeuerSchlag)
 
-                    ' Nmin1 bookings get plots without variety rows.
+                    ' NminWert bookings get plots without variety rows.
                     If Bereich <> Datenmodel.Buchen.BuchungsBereich.NminWert Then
                         If Sch.SatzListe IsNot Nothing Then
 
@@ -193,7 +193,7 @@ Partial Public Class VMBuchen
                 Case Datenmodel.Buchen.BuchungsBereich.Kontrolle
                     Detail = New vmKO(Me)
 
-                ' Sonstiges creates no detail model, so Detail keeps its previous value, which is
+                ' Weide creates no detail model, so Detail keeps its previous value, which is
                 ' Nothing on first assignment.
                 Case Datenmodel.Buchen.BuchungsBereich.Weide
                 Case Datenmodel.Buchen.BuchungsBereich.NminWert
@@ -233,8 +233,8 @@ Partial Public Class VMBuchen
                     AddHandler .KulturGewählt, AddressOf KulturwahlGeändert
                 End With
 
-                ' New bookings list container groups only for Maschinenarbeiten, Düngung and
-                ' Wiegen_Düngung. Edits list containers too; category "X" is always left out.
+                ' New bookings list container groups only for Mechanisch, Mineraldüngung and
+                ' Wirtschaftsdünger. Edits list containers too; category "X" is always left out.
                 If IstNeuBuchung Then
                     If (LVM.KulturGruppe.KulturKategorie.Key <> "X" AndAlso Not GR.Kulturgruppe.IstContainer) Then
                         KulturListe.Add(LVM)
@@ -1079,7 +1079,7 @@ Partial Public Class VMBuchen
 
     Public ReadOnly Property DatenOK As Boolean
         Get
-            ' This branch is reached only for Nmin1 and Andere, which always create a Detail
+            ' This branch is reached only for NminWert and SonstigeKosten, which always create a Detail
             ' before setting ReduzierteBasisdaten.
             If ReduzierteBasisdaten Then
                 Return bFläche And Detail.DatenOK()
@@ -1413,7 +1413,7 @@ Partial Public Class VMBuchen
 
     Public Property Zeitzuteilung As Datenmodel.Buchen.ZeitZuteilungAutodokumentation
         Get
-            ' Without a TrackingSequenz, reads fall back to Prozentual, but the setter and
+            ' Without a TrackingSequenz, reads fall back to GesamtzeitAnteilig, but the setter and
             ' AutoDokDauer both need one.
             If Daten.TrackingSequenz IsNot Nothing Then
                 Return Daten.TrackingSequenz.ZeitZuteilung
@@ -1683,7 +1683,7 @@ Partial Public Class VMBuchen
         Public Function Filter(Item As Object) As Boolean
             Dim T = TryCast(Item, Datenmodel.GrundDaten.Terminals.Terminal)
             If T IsNot Nothing Then
-                ' Receivers and Web4Tim terminals are never offered, and WebClient terminals
+                ' Trackingbox and TeltonikaBox terminals are never offered, and AppTracking terminals
                 ' always are. Other types follow Anzeigen.
                 If T.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.Trackingbox Then
                     Return False

@@ -112,7 +112,7 @@ Public Class VmTagebuchansicht
     End Property
     Public Sub OnBuchungEdit()
         If _AktuelleSammelBuchung IsNot Nothing Then
-            ' Boxenruhe bookings have no editor here and are left unchanged.
+            ' ArtenReichtum bookings have no editor here and are left unchanged.
             If AktuelleSammelBuchung.Bereich = BuchungsBereich.ArtenReichtum Then
 
             ElseIf AktuelleSammelBuchung.Bereich = BuchungsBereich.Weide Then

@@ -43,7 +43,7 @@ Public Class vmAuftrag
             ' Only released orders marked Anzeigen are shown at all.
             If Auftr IsNot Nothing AndAlso Auftr.Anzeigen AndAlso Auftr.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag Then
                 Dim Anzeigen = True
-                ' Undefiniert means no area filter, so every area passes.
+                ' Unbekannt means no area filter, so every area passes.
                 If Bereich <> Datenmodel.Buchen.BuchungsBereich.Unbekannt Then
                     Anzeigen = (Auftr.Bereich = Bereich)
                 End If

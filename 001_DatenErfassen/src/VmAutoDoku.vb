@@ -27,8 +27,8 @@ Public Class VmAutoDoku
                 If Alle Then
                     Return True
                 Else
-                    ' Without Alle, only sequences with a booking in status Verarbeitet,
-                    ' Georeferenziert, AltdatenÜbernommen or Vorbereitet are listed.
+                    ' Without Alle, only sequences with a booking in status VorschlagAutodoku,
+                    ' VorschlagAutodouUnberechnet or ZeigerAufAltauftragsdaten are listed.
                     Return Item_.Sammelbuchung IsNot Nothing AndAlso (Not (Item_.Sammelbuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku AndAlso Item_.Sammelbuchung.Status <> Datenmodel.Buchen.BuchungsStatus.VorschlagAutodouUnberechnet AndAlso Item_.Sammelbuchung.Status <> Datenmodel.Buchen.BuchungsStatus.ZeigerAufAltauftragsdaten) OrElse Item_.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku)
                 End If
             Else
@@ -239,7 +239,7 @@ Public Class VmAutoDoku
                 End If
             Case SchlagEventTyp.Delete
                 If Prüfen.Rückfrage(Nothing) = False Then Exit Sub
-                ' With a multi-selection, sequences whose booking is not Verarbeitet are
+                ' With a multi-selection, sequences whose booking is not VorschlagAutodoku are
                 ' skipped. Sequences without a booking are always deleted. A single delete has
                 ' no status check.
                 If MultiWahlListe IsNot Nothing Then

@@ -45,7 +45,7 @@ Partial Public Class ucAutoDoku
         Dim vm As VmAutoDoku = TryCast(Me.DataContext, VmAutoDoku)
         Dim sequenz = CType(vm.AktuelleSequenz, Datenmodel.Buchen.TrackingSequenzen.TrackingSequenz)
         If sequenz IsNot Nothing Then
-            ' Only bookings in status Vorbereitet are opened by double click; other states are
+            ' Only bookings in status VorschlagAutodoku are opened by double click; other states are
             ' ignored.
             If sequenz.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku Then
                 vm.OnBuchen(sequenz.Sammelbuchung?.Bereich)
