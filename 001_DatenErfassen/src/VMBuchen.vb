@@ -965,9 +965,9 @@ Partial Public Class VMBuchen
                         KW.IstWählbar = True
                     End If
                 Else
-                    ' With Bereich 6 every other crop group is preselected; otherwise they are
+                    ' With Wassergabe every other crop group is preselected; otherwise they are
                     ' cleared.
-                    If Me.Bereich = 6 Then
+                    If Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Wassergabe Then
                         KW.Gewählt = True
                     Else
                         KW.Gewählt = False
@@ -1028,9 +1028,9 @@ Partial Public Class VMBuchen
                         bDauer = True
                     End If
                 Case "EC"
-                    ' EC is validated for Bereich 3 even without ECPflicht, but DatenOK reads bEC
+                    ' EC is validated for Pflanzenschutz even without ECPflicht, but DatenOK reads bEC
                     ' only when ECPflicht and ZeigeEC are both set.
-                    If (DModell.AktuelleSettings.ECPflicht AndAlso ZeigeEC) OrElse Me.Bereich = 3 Then
+                    If (DModell.AktuelleSettings.ECPflicht AndAlso ZeigeEC) OrElse Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz Then
                         ' The allowed values come from ErlaubteECcodes, which FiltereEC fills from
                         ' the currently filtered catalogue.
                         bEC = Prüfen.WertCheck(EC, Fehler, 1, False, False, Nothing, ErlaubteECcodes)
@@ -1454,11 +1454,11 @@ Partial Public Class VMBuchen
         ' The status at edit start is kept before any mode change so the offered transitions stay
         ' based on it.
         StatusBeiEditBeginn = Daten.Status
-        If Me.Bereich = 21 Or Me.Bereich = 22 Then
+        If Me.Bereich = Datenmodel.Buchen.BuchungsBereich.SonstigeKosten Or Me.Bereich = Datenmodel.Buchen.BuchungsBereich.NminWert Then
             ZeigeKopf = False
         Else
 
-            ' Status above 2, and Bereich 21 or 22, show no mode header.
+            ' Status above 2, and SonstigeKosten or NminWert, show no mode header.
             If Daten.Status > 2 Then
                 ZeigeKopf = False
 
@@ -1468,7 +1468,7 @@ Partial Public Class VMBuchen
                 ' with the same keys would throw from Dictionary.Add.
                 ModusListe.Add(0, "Maßnahme dokumentieren")
                 ModusListe.Add(1, "Auftrag erteilen")
-                If Me.Bereich = 3 Or Me.Bereich = 4 Or Me.Bereich = 5 Then
+                If Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz Or Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldüngung Or Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger Then
                     ModusListe.Add(2, "Planung erstellen")
                 End If
                 Exit Sub

@@ -87,26 +87,26 @@ Public Class VMSchlag
 
     Public ReadOnly Property IstNmin As Boolean
         Get
-            Return Parent.Bereich = 22
+            Return Parent.Bereich = BuchungsBereich.NminWert
         End Get
     End Property
 
     Public ReadOnly Property IstBewaesserung As Boolean
         Get
-            Return Parent.Bereich = 6
+            Return Parent.Bereich = BuchungsBereich.Wassergabe
         End Get
     End Property
 
     Public ReadOnly Property ZusatzWertFarbe As SolidColorBrush
         Get
             Select Case Parent.Bereich
-                Case 6
+                Case BuchungsBereich.Wassergabe
                     Return New SolidColorBrush(Colors.LightBlue)
-                Case 22
+                Case BuchungsBereich.NminWert
                     Return New SolidColorBrush(Colors.LightGoldenrodYellow)
-                Case 1
+                Case BuchungsBereich.Mechanisch
                     Return New SolidColorBrush(Colors.NavajoWhite)
-                Case 5
+                Case BuchungsBereich.Wirtschaftsdünger
                     Return New SolidColorBrush(Colors.Orange)
                 Case Else
                     Return New SolidColorBrush(Colors.Transparent)
@@ -116,13 +116,13 @@ Public Class VMSchlag
     Public ReadOnly Property ZeigeZusatzwert As Boolean
         Get
             Select Case Parent.Bereich
-                Case 6
+                Case BuchungsBereich.Wassergabe
                     Return DModell.AktuelleSettings.ShowLetztmals AndAlso Daten.BewaesserungLetzmals.HasValue
-                Case 22
+                Case BuchungsBereich.NminWert
                     ' Nothing in a Boolean If becomes False, so a field without an Nmin record
                     ' shows no extra value.
                     Return If(Daten.AktuellerNmin Is Nothing, Nothing, Daten.AktuellerNmin.NminWert.HasValue)
-                Case 1
+                Case BuchungsBereich.Mechanisch
                     If DModell.AktuelleSettings.ShowLetztmals Then
                         ' The value shows if either kind of last mechanical booking exists. The
                         ' date uses the False variant and the order name uses the True variant.
@@ -130,7 +130,7 @@ Public Class VMSchlag
                         Dim lf As BuchungsZuordnung = Daten.LetzteMechanischeBuchung(True)
                         Return L IsNot Nothing OrElse lf IsNot Nothing
                     End If
-                Case 5
+                Case BuchungsBereich.Wirtschaftsdünger
                     ' Zones 1 to 3 count, matching the text built in ZusatzWert.
                     Return Daten.GuelleVerbot <> 0 OrElse (Daten.WSGZone > 0 AndAlso Daten.WSGZone < 4)
             End Select
@@ -142,13 +142,13 @@ Public Class VMSchlag
     Public ReadOnly Property ZusatzWertDatum As Date?
         Get
             Select Case Parent.Bereich
-                Case 6
+                Case BuchungsBereich.Wassergabe
                     Return Daten.BewaesserungLetzmals
-                Case 22
+                Case BuchungsBereich.NminWert
                     ' New Date? keeps the If typed as Date?. Otherwise Nothing would become
                     ' Date.MinValue instead of an empty date.
                     Return If(Daten.AktuellerNmin Is Nothing, Nothing, New Date?(Daten.AktuellerNmin.Datum))
-                Case 1
+                Case BuchungsBereich.Mechanisch
                     Dim L As BuchungsZuordnung = Daten.LetzteMechanischeBuchung(False)
                     Return If(L Is Nothing, Nothing, New Date?(L.Datum))
 
@@ -161,7 +161,7 @@ Public Class VMSchlag
 
     Public ReadOnly Property ZusatzWertAuftrag As String
         Get
-            If Parent.Bereich = 1 Then
+            If Parent.Bereich = BuchungsBereich.Mechanisch Then
                 Dim L As BuchungsZuordnung = Daten.LetzteMechanischeBuchung(True)
                 Return If(L Is Nothing, Nothing, L.Sammelbuchung.Taetigkeit?.Name)
 
@@ -173,15 +173,15 @@ Public Class VMSchlag
     Public ReadOnly Property ZusatzWert As String
         Get
             Select Case Parent.Bereich
-                Case 6
+                Case BuchungsBereich.Wassergabe
                     'Nicht mehr unterstützt
                     Return If(Daten.BewaseerungLetzteMenge, "") & "m³/ha"
-                Case 22
+                Case BuchungsBereich.NminWert
                     Return If(Daten.AktuellerNmin Is Nothing, Nothing, If(Daten.AktuellerNmin.NminWert, "") & "kg/ha")
-                Case 1
+                Case BuchungsBereich.Mechanisch
                     Dim L As BuchungsZuordnung = Daten.LetzteMechanischeBuchung(False)
                     Return If(L Is Nothing, Nothing, L.Sammelbuchung.Taetigkeit?.Name)
-                Case 5
+                Case BuchungsBereich.Wirtschaftsdünger
                     Dim F As String = Nothing
 
                     ' With both a WSG zone 1–3 and a ban the text is "Gülleverbot". A ban alone
@@ -199,13 +199,13 @@ Public Class VMSchlag
 
     Public ReadOnly Property ZusatzDung As Boolean
         Get
-            Return Parent.Bereich = 5 AndAlso Daten.GuelleVerbot <> 0
+            Return Parent.Bereich = BuchungsBereich.Wirtschaftsdünger AndAlso Daten.GuelleVerbot <> 0
         End Get
     End Property
 
     Public ReadOnly Property DungVerbot As Boolean
         Get
-            Return (Parent.Bereich = 4 Or Parent.Bereich = 5) And Daten.DuenegeVerbot
+            Return (Parent.Bereich = BuchungsBereich.Mineraldüngung Or Parent.Bereich = BuchungsBereich.Wirtschaftsdünger) And Daten.DuenegeVerbot
         End Get
     End Property
 
@@ -215,11 +215,11 @@ Public Class VMSchlag
 
     Friend Sub WZBewerten()
         If HatKeineSorten Then
-            ' The waiting period is only judged for Bereich 7, and only by the date part. It
+            ' The waiting period is only judged for Ernte, and only by the date part. It
             ' counts as pending only while it ends after the booking date. Example: ending on the
             ' 10th with a booking on the 10th gives False, and a booking on the 9th gives True.
             ' Nothing in this If becomes False.
-            WarteZeitAbwarten = If((Parent.Bereich = 7 AndAlso Daten.PSInfo.Wartezeit.HasValue AndAlso Parent.Datum.HasValue), Daten.PSInfo.Wartezeit.Value.Date > Parent.Datum.Value.Date, Nothing)
+            WarteZeitAbwarten = If((Parent.Bereich = BuchungsBereich.Ernte AndAlso Daten.PSInfo.Wartezeit.HasValue AndAlso Parent.Datum.HasValue), Daten.PSInfo.Wartezeit.Value.Date > Parent.Datum.Value.Date, Nothing)
             OnPropertyChanged("WarteZeitAbwarten")
         Else
             For Each S In Sorten

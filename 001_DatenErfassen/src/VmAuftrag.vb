@@ -155,7 +155,7 @@ Public Class vmAuftrag
             ' Enum.ToString gives the member name, or the number if the enum has no such member.
             BereichsListe.Add(New Item With {.Id = I, .Name = Bereich.ToString})
         Next
-        Dim Bereich2 = CType(99, Datenmodel.Buchen.BuchungsBereich)
+        Dim Bereich2 = Datenmodel.Buchen.BuchungsBereich.Kontrolle
         BereichsListe.Add(New Item With {.Id = 99, .Name = Bereich2.ToString})
         FiltereAurfträge()
         MitarbeiterView.Filter = AddressOf MAFilter.Filter

@@ -55,9 +55,9 @@ Public Class VmBestellungSorte
     Public Property WarteZeitAbwarten As Boolean
 
     Friend Sub WZBewerten()
-        ' The waiting-period flag is only set in Bereich 7, and only when the waiting period ends
+        ' The waiting-period flag is only set in Ernte, and only when the waiting period ends
         ' after the booking date.
-        If ParentSchlag.Parent.Bereich = 7 Then
+        If ParentSchlag.Parent.Bereich = BuchungsBereich.Ernte Then
             If Daten.PSInfo.Wartezeit.HasValue AndAlso ParentSchlag.Parent.Datum.HasValue _
                 AndAlso Daten.PSInfo.Wartezeit > ParentSchlag.Parent.Datum Then
                 WarteZeitAbwarten = True

@@ -343,8 +343,8 @@ Public Class vmErfassungsOptionen
 
     Private Sub FilterMaAnwenden()
 
-        ' For area Id 3, only employees with PSRecht are listed.
-        MAFilter.NurPS = If(ErfassungsBereich.Id = 3, True, False)
+        ' For the Pflanzenschutz area, only employees with PSRecht are listed.
+        MAFilter.NurPS = If(ErfassungsBereich.Id = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz, True, False)
 		MitarbeiterView.Filter = AddressOf MAFilter.Filter
 		' Makes the combination binding re-read its value from the newly loaded template.
 		OnPropertyChanged("MaschinenKombi")
