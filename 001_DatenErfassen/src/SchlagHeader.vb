@@ -198,7 +198,7 @@ Public Class SchlagHeader
         ''' -99 means no status filter. Values below 3 must match the collective booking's status
         ''' exactly, and any value of 3 or more matches every status above 2.
         ''' </summary>
-        Public Status As BuchungsStatus = -99
+        Public Status As BuchungsStatus = BuchungsStatus.Alles
         Public Function Filter(ByVal item As Object) As Boolean
             Dim B = TryCast(item, Buchen.BuchungsZuordnung)
             ' A VB function returns False unless Filter is set, so nothing is shown until a Schlag
@@ -220,7 +220,7 @@ Public Class SchlagHeader
                         End If
                     End If
                     If Filter Then
-                        If Status <> -99 Then
+                        If Status <> BuchungsStatus.Alles Then
                             If Status < 3 Then
                                 Filter = B.Sammelbuchung.Status = Status
 

@@ -17,7 +17,7 @@ Public Class vmErfassungsOptionen
 	''' Resolved once, when the view model is constructed; every template created by
 	''' VorlageEintragen is assigned to this Betrieb.
 	''' </summary>
-	Public Property Betrieb As Datenmodel.GrundDaten.Betriebe.Betrieb = CType(DModell.Grunddaten.Betriebe.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(CType(9, Datenmodel.Stuff.KeyFunktionen.UUIDArt), 1, Nothing).Value), Datenmodel.GrundDaten.Betriebe.Betrieb)
+	Public Property Betrieb As Datenmodel.GrundDaten.Betriebe.Betrieb = CType(DModell.Grunddaten.Betriebe.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(Datenmodel.Stuff.KeyFunktionen.UUIDArt.Betrieb, 1, Nothing).Value), Datenmodel.GrundDaten.Betriebe.Betrieb)
 	Private fLeer As fwpLeerContainer
 	Private IstGespeichert As Boolean = False
 	Private _KulturModell As KulturObjekt

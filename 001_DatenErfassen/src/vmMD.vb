@@ -106,7 +106,7 @@ Public Class vmMD
                     _AktBuchung = New MdDetail(MDDetails.Instance(Nothing))
                     Parent.Daten.Details.Add(_AktBuchung)
                     Parent.Daten.Bereich = BuchungsBereich.Mineraldüngung
-                    Parent.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, 35, Nothing))
+                    Parent.Taetigkeit = DModell.Grunddaten.Arbeitsgaenge.GetElement(KeyFunktionen.GetUUIDfromValue(KeyFunktionen.UUIDArt.Arbeitsgang, Arbeitstaetigkeit.DüngerStreuen, Nothing))
                 End If
                 ' The filter is applied after RefMD is set so that a hidden stored product stays
                 ' in the view.
