@@ -43,7 +43,7 @@ Partial Public Class ucAutoDoku
     ''' </summary>
     Public Sub DoppelClick()
         Dim vm As VmAutoDoku = TryCast(Me.DataContext, VmAutoDoku)
-        Dim sequenz = CType(vm.AktuelleSequenz, Datenmodel.Buchen.TrackingSequenzen.TrackingSequenz)
+        Dim sequenz = vm.AktuelleSequenz
         If sequenz IsNot Nothing Then
             ' Only bookings in status VorschlagAutodoku are opened by double click; other states are
             ' ignored.
