@@ -2014,11 +2014,10 @@ Public Class SchlagBuchungen
 			Case SchlagEventTyp.DüngebedarfAuswahl
 				OnSammelDungebedarf()
 			Case SchlagEventTyp.ClearList
-				Dim x = GereihteSchläge.Count - 1
 				' Runs from the end because each Remove on GewaehlteSchlaege also removes the
 				' entry from GereihteSchläge through the CollectionChanged handler, which
 				' shifts the later indexes.
-				For i = x To 0 Step -1
+				For i = GereihteSchläge.Count - 1 To 0 Step -1
 					SchlagMAP.AddRemoveSchlag(GereihteSchläge(i).Schlag, False, False)
 					GewaehlteSchlaege.Remove(GereihteSchläge(i).Schlag)
 				Next
