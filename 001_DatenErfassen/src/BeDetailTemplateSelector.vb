@@ -29,8 +29,7 @@ Public Class BeDetailTemplateSelector
                     CName = "BeizDetTemplate"
                 End If
             End If
-            Dim template As DataTemplate = TryCast(element.FindResource(CName), DataTemplate)
-            Return template
+            Return TryCast(element.FindResource(CName), DataTemplate)
         End If
         ' Items that are not a BuchungsDetailElementMaster get no template.
         Return Nothing
