@@ -9,47 +9,47 @@ Imports Datenmodel.Produktion
 Public Class ucBE
 
     Public Sub OnItemEdit(sender As Object, args As ExecutedRoutedEventArgs)
-        Dim tmp = TryCast(DataContext, vmBE)
+        Dim vm = TryCast(DataContext, vmBE)
         ' CType throws if the command parameter is not a PsDetail.
-        tmp.AktuelleBeize = CType(args.Parameter, PsDetail)
-        tmp.OnBeizeEdit(False)
+        vm.AktuelleBeize = CType(args.Parameter, PsDetail)
+        vm.OnBeizeEdit(False)
     End Sub
     Public Sub OnItemDelete(sender As Object, args As ExecutedRoutedEventArgs)
-        Dim tmp = TryCast(DataContext, vmBE)
-        tmp.AktuelleBeize = CType(args.Parameter, PsDetail)
-        tmp.OnBeizeDelete()
+        Dim vm = TryCast(DataContext, vmBE)
+        vm.AktuelleBeize = CType(args.Parameter, PsDetail)
+        vm.OnBeizeDelete()
     End Sub
     Public Sub DoppelClick()
 
         ' Unlike OnItemEdit, this does not set AktuelleBeize, so the edit acts on whatever it
         ' already holds.
-        Dim tmp = TryCast(DataContext, vmBE)
-        tmp.OnBeizeEdit(False)
+        Dim vm = TryCast(DataContext, vmBE)
+        vm.OnBeizeEdit(False)
     End Sub
 
     Private Sub btNewSorte_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btNewSorte.Click
-        Dim tmp = TryCast(DataContext, DetailMaster)
-        tmp.OnDatenVerwalten(BuchungsBereich.Bestellung)
+        Dim vm = TryCast(DataContext, DetailMaster)
+        vm.OnDatenVerwalten(BuchungsBereich.Bestellung)
     End Sub
 
     Private Sub btAddBeize_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btAddBeize.Click
-        Dim tmp = TryCast(DataContext, vmBE)
-        tmp.OnBeizeEdit(True)
+        Dim vm = TryCast(DataContext, vmBE)
+        vm.OnBeizeEdit(True)
     End Sub
 
     Private Sub btAddSorte_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btAddSorte.Click
-        Dim tmp = TryCast(DataContext, vmBE)
-        tmp.OnAddSorte()
+        Dim vm = TryCast(DataContext, vmBE)
+        vm.OnAddSorte()
     End Sub
 
     Public Sub OnItem2Delete(sender As Object, args As ExecutedRoutedEventArgs)
-        Dim tmp = TryCast(DataContext, vmBE)
-        tmp.AktuelleSortenDaten = CType(args.Parameter, VmSorteBestellung)
-        tmp.OnDelteSorte()
+        Dim vm = TryCast(DataContext, vmBE)
+        vm.AktuelleSortenDaten = CType(args.Parameter, VmSorteBestellung)
+        vm.OnDelteSorte()
     End Sub
 
     Private Sub btNewZF_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btNewZF.Click
-        Dim tmp = TryCast(DataContext, DetailMaster)
-        tmp.OnDatenVerwalten(BuchungsBereich.Zwischenfrucht)
+        Dim vm = TryCast(DataContext, DetailMaster)
+        vm.OnDatenVerwalten(BuchungsBereich.Zwischenfrucht)
     End Sub
 End Class

@@ -9,8 +9,8 @@ Public Class ucBestellSorte
     ''' Ignores the command parameter; the view model opens variety selection from its own state.
     ''' </summary>
     Public Sub OnItemEdit(sender As Object, args As ExecutedRoutedEventArgs)
-        Dim me1 = TryCast(Me.DataContext, VmSorteBestellung)
-        me1.OnSorten()
+        Dim vm = TryCast(Me.DataContext, VmSorteBestellung)
+        vm.OnSorten()
     End Sub
 
     Public Sub OnItemDelete(sender As Object, args As ExecutedRoutedEventArgs)

@@ -313,8 +313,8 @@ Public Class vmWeide
             ' All details, including flagged ones, get the same day count, and every detail must
             ' be a WeideDetail.
             For Each item As BuchungsDetailElementMaster In SBuchungsDaten.Details
-                Dim tmp = TryCast(item, WeideDetail)
-                tmp.Tage = WeideTage
+                Dim Detail = TryCast(item, WeideDetail)
+                Detail.Tage = WeideTage
             Next
 
             SBuchungsDaten.Speichern(True, True, Nothing)
