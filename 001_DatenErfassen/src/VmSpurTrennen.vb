@@ -67,10 +67,10 @@ Public Class VmSpurTrennen
 
 
     Public Sub ShowTrennen()
-        Dim vm As New fwpSpurTrennen
-        vm.DataContext = Me
+        Dim Win As New fwpSpurTrennen
+        Win.DataContext = Me
         MapView.CenterMap(True)
-        vm.panContent.Children.Add(MapView)
+        Win.panContent.Children.Add(MapView)
         Dim sListe As New List(Of Schlag)
         For Each HP In HitListe
             Dim HS As Schlag = TryCast(HP.Schlag, Schlag)
@@ -82,7 +82,7 @@ Public Class VmSpurTrennen
             MapView.DrawRoute(PunkteListe, HP.Sequenznummer, , , , False)
         Next
         MapView.AddAlleSchläge(sListe)
-        If vm.ShowDialog Then
+        If Win.ShowDialog Then
             ' The comparisons are strict and segment RPos values never equal the separator's, so
             ' the separator belongs to neither side.
             Dim ML1 = From H In HitListe Where H.RPos < HitTrenner.RPos Order By H.Sequenznummer
@@ -233,7 +233,7 @@ Public Class VmSpurTrennen
             If Not SchlagListe.Contains(BZ.Schlag) Then SchlagListe.Add(BZ.Schlag)
         Next
         Dim TP = From P In AktuelleSequenz.PunktListe Order By P.Zeitpunkt
-        Dim ht As Integer
+        Dim Position As Integer
         Dim pNr As Integer
         For Each HP In TP
             Dim AP As New Punkt(HP.Xpos, HP.YPos)
@@ -304,15 +304,15 @@ Public Class VmSpurTrennen
             End If
         Next
 
-        Dim akt1 As SequensDetail = Nothing
+        Dim Vorheriges As SequensDetail = Nothing
         ' RPos becomes 10, 20, 30 and so on. Each segment's first point is also appended to the
         ' previous segment, so the drawn routes join up. Only field segments are numbered 1, 2,
         ' and so on; the rest keep 0.
         For Each DT In HitListe
-            ht += 10
-            DT.RPos = ht
-            If akt1 IsNot Nothing Then akt1.Punkte.Add(DT.Punkte(0))
-            akt1 = DT
+            Position += 10
+            DT.RPos = Position
+            If Vorheriges IsNot Nothing Then Vorheriges.Punkte.Add(DT.Punkte(0))
+            Vorheriges = DT
             If DT.SequenArt = SequenzArten.Schlag Then
                 pNr += 1
                 DT.Sequenznummer = pNr
