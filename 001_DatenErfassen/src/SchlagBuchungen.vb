@@ -954,11 +954,11 @@ Public Class SchlagBuchungen
 	End Sub
 
 	Private Sub _DuengeBedarf_DuengerdatenUnvollstaendig(sender As Object, DML As List(Of Betriebsmittel.WirtschaftsDuenger)) Handles _DuengeBedarf.DuengerdatenUnvollstaendig
-		Dim x = DModell.Dispatcher
+		Dim UIDispatcher = DModell.Dispatcher
 		' The calculation may report from another thread, so the dialog is moved to the
 		' dispatcher. Invoke waits until the user has answered. Without a dispatcher it runs
 		' directly.
-		If x Is Nothing OrElse x.CheckAccess Then
+		If UIDispatcher Is Nothing OrElse UIDispatcher.CheckAccess Then
 
 
 			Dim Msg = New Text.StringBuilder
@@ -974,7 +974,7 @@ Public Class SchlagBuchungen
 				RaiseEvent DuengerdatenUnvollstaendig(DML)
 			End If
 		Else
-			x.Invoke(New Action(Of Object, List(Of Betriebsmittel.WirtschaftsDuenger))(AddressOf _DuengeBedarf_DuengerdatenUnvollstaendig), sender, DML)
+			UIDispatcher.Invoke(New Action(Of Object, List(Of Betriebsmittel.WirtschaftsDuenger))(AddressOf _DuengeBedarf_DuengerdatenUnvollstaendig), sender, DML)
 		End If
 	End Sub
 
@@ -1216,13 +1216,13 @@ Public Class SchlagBuchungen
 
 	End Sub
 	Private Sub _DuengeBedarf_Fertig(sender As Object, result As DatenVerwaltung.Duengebedarf.Ergebnis) Handles _DuengeBedarf.Fertig
-		Dim x = Datenmodel.Daten.Instance(0).Dispatcher
+		Dim UIDispatcher = Datenmodel.Daten.Instance(0).Dispatcher
 		' Same marshalling as for missing manure data. The summary window is shown without
 		' blocking.
-		If x Is Nothing OrElse x.CheckAccess Then
+		If UIDispatcher Is Nothing OrElse UIDispatcher.CheckAccess Then
 			ShowResultDungbedarf(result)
 		Else
-			x.Invoke(New Action(Of Object)(AddressOf ShowResultDungbedarf), result)
+			UIDispatcher.Invoke(New Action(Of Object)(AddressOf ShowResultDungbedarf), result)
 		End If
 	End Sub
 	Private Sub ShowResultDungbedarf(result As DatenVerwaltung.Duengebedarf.Ergebnis)
@@ -1474,12 +1474,12 @@ Public Class SchlagBuchungen
 	End Sub
 
 	Public Function ZuordnungsListe() As List(Of Datenmodel.Buchen.BuchungsZuordnung)
-		Dim r As New List(Of Datenmodel.Buchen.BuchungsZuordnung)
+		Dim Liste As New List(Of Datenmodel.Buchen.BuchungsZuordnung)
 		' The order follows ReihungsView, that is, the Reihung numbers.
 		For Each rz In ReihungsView
-			r.Add(rz.ZuOrdnung)
+			Liste.Add(rz.ZuOrdnung)
 		Next
-		Return r
+		Return Liste
 	End Function
 
 	''' <summary>
@@ -1532,19 +1532,19 @@ Public Class SchlagBuchungen
 	Public Sub OnUp()
 		' Swaps numbers with the next entry, for example 2 and 3 become 3 and 2. This needs an
 		' index below the last one.
-		Dim r As SchlagReihung = ReihungsView(AktuellerIndex)
-		Dim r1 As SchlagReihung = ReihungsView(AktuellerIndex + 1)
-		r1.Reihung -= 1
-		r.Reihung += 1
+		Dim Eintrag As SchlagReihung = ReihungsView(AktuellerIndex)
+		Dim Nächster As SchlagReihung = ReihungsView(AktuellerIndex + 1)
+		Nächster.Reihung -= 1
+		Eintrag.Reihung += 1
 		ReihungsNummerToMap()
 	End Sub
 
 	Public Sub OnDown()
 		' Swaps numbers with the previous entry. This needs an index above 0.
-		Dim r As SchlagReihung = ReihungsView(AktuellerIndex)
-		Dim r1 As SchlagReihung = ReihungsView(AktuellerIndex - 1)
-		r1.Reihung += 1
-		r.Reihung -= 1
+		Dim Eintrag As SchlagReihung = ReihungsView(AktuellerIndex)
+		Dim Vorheriger As SchlagReihung = ReihungsView(AktuellerIndex - 1)
+		Vorheriger.Reihung += 1
+		Eintrag.Reihung -= 1
 		ReihungsNummerToMap()
 	End Sub
 
@@ -1829,11 +1829,11 @@ Public Class SchlagBuchungen
 
 		' In map mode the map shows exactly the fields that pass the filter.
 		If AktuellerModus = SchlagAnzeige.Karte Then
-			Dim r As New List(Of Schlaege.Schlag)
+			Dim Sichtbare As New List(Of Schlaege.Schlag)
 			For Each S As Schlaege.Schlag In SchlagView
-				r.Add(S)
+				Sichtbare.Add(S)
 			Next
-			SchlagMAP.AddAlleSchläge(r, True, True)
+			SchlagMAP.AddAlleSchläge(Sichtbare, True, True)
 		End If
 
 	End Sub
@@ -1852,51 +1852,51 @@ Public Class SchlagBuchungen
 	''' </summary>
 	Private Sub SortiereSchläge()
 		SchlagView.SortDescriptions.Clear()
-		Dim d As ComponentModel.ListSortDirection
+		Dim Richtung As ComponentModel.ListSortDirection
 		' One direction applies to all sort keys. The keys are property paths of the field.
-		If SortiereAufAb = False Then d = ListSortDirection.Ascending Else d = ListSortDirection.Descending
-		Dim s = "", a = "", b = "", c = ""
+		If SortiereAufAb = False Then Richtung = ListSortDirection.Ascending Else Richtung = ListSortDirection.Descending
+		Dim Pfad1 = "", Pfad2 = "", Pfad3 = "", Pfad4 = ""
 		Select Case SortierModus
 
 			Case SchlagSortierung.Fläche
-				s = "Flaeche"
+				Pfad1 = "Flaeche"
 			Case SchlagSortierung.Nummer
-				s = "SchlagNr"
-				a = "NutzNummer"
+				Pfad1 = "SchlagNr"
+				Pfad2 = "NutzNummer"
 			Case SchlagSortierung.Name
-				s = "Name"
+				Pfad1 = "Name"
 			Case SchlagSortierung.Kultur
-				s = "Hauptkultur.Kulturgruppe.KulturKategorie.Key"
-				a = "Hauptkultur.Name"
-				b = "SchlagNr"
-				c = "NutzNummer"
+				Pfad1 = "Hauptkultur.Kulturgruppe.KulturKategorie.Key"
+				Pfad2 = "Hauptkultur.Name"
+				Pfad3 = "SchlagNr"
+				Pfad4 = "NutzNummer"
 			Case SchlagSortierung.Aussaat
-				s = "BestellBeginn"
-				a = "SchlagNr"
+				Pfad1 = "BestellBeginn"
+				Pfad2 = "SchlagNr"
 			Case SchlagSortierung.Erntebeginn
-				s = "ErnteBeginn"
-				a = "SchlagNr"
+				Pfad1 = "ErnteBeginn"
+				Pfad2 = "SchlagNr"
 			Case SchlagSortierung.Wartezeit
-				s = "PSInfo.Wartezeit"
-				a = "SchlagNr"
+				Pfad1 = "PSInfo.Wartezeit"
+				Pfad2 = "SchlagNr"
 			Case SchlagSortierung.Bemerkung
-				s = "LetzteBemerkung"
-				a = "SchlagNr"
+				Pfad1 = "LetzteBemerkung"
+				Pfad2 = "SchlagNr"
 			Case SchlagSortierung.Bewässerung
-				s = "BewaesserungLetzmals"
-				a = "SchlagNr"
+				Pfad1 = "BewaesserungLetzmals"
+				Pfad2 = "SchlagNr"
 			Case SchlagSortierung.Letzte
-				s = "LetzteAktivitaet"
-				a = "SchlagNr"
+				Pfad1 = "LetzteAktivitaet"
+				Pfad2 = "SchlagNr"
 			Case SchlagSortierung.Nmin
-				s = " LetzteNmin"
-				a = "SchlagNr"
+				Pfad1 = " LetzteNmin"
+				Pfad2 = "SchlagNr"
 		End Select
 
-		If s <> "" Then SchlagView.SortDescriptions.Add(New SortDescription(s, d))
-		If a <> "" Then SchlagView.SortDescriptions.Add(New SortDescription(a, d))
-		If b <> "" Then SchlagView.SortDescriptions.Add(New SortDescription(b, d))
-		If c <> "" Then SchlagView.SortDescriptions.Add(New SortDescription(c, d))
+		If Pfad1 <> "" Then SchlagView.SortDescriptions.Add(New SortDescription(Pfad1, Richtung))
+		If Pfad2 <> "" Then SchlagView.SortDescriptions.Add(New SortDescription(Pfad2, Richtung))
+		If Pfad3 <> "" Then SchlagView.SortDescriptions.Add(New SortDescription(Pfad3, Richtung))
+		If Pfad4 <> "" Then SchlagView.SortDescriptions.Add(New SortDescription(Pfad4, Richtung))
 	End Sub
 
 	''' <summary>
