@@ -9,7 +9,7 @@ Public Class AuswahlInfoS
     Inherits ViewModelMaster
 
     Public Sub Auswerten(Schläge As List(Of Schlag))
-        Dim z = From d In Schläge
+        Dim FlächenJeNutzung = From d In Schläge
                 Group By NutzNummer = d.NutzNummer Into Group
                 Select New With {Key .NutzNummer = NutzNummer, .GFläche = Group.Sum(Function(s) s.Flaeche)}
 
@@ -21,18 +21,18 @@ Public Class AuswahlInfoS
 
         ' Example: NutzNummer 0,0,1,2 with areas 2,3,1.5,0.5 gives FlächeErst 5, AnzahlErst 2,
         ' FlächeWeiter 2, AnzahlWeiter 2.
-        For Each g In z
+        For Each g In FlächenJeNutzung
             If g.NutzNummer = 0 Then
                 FlächeErst = g.GFläche
             Else
                 FlächeWeiter += g.GFläche
             End If
         Next
-        Dim z1 = From d In Schläge
+        Dim AnzahlJeNutzung = From d In Schläge
                  Group By NutzNummer = d.NutzNummer Into Group
                  Select New With {Key .NutzNummer = NutzNummer, .SchlagZahl = Group.Count}
 
-        For Each g In z1
+        For Each g In AnzahlJeNutzung
             If g.NutzNummer = 0 Then
                 AnzahlErst = g.SchlagZahl
             Else

@@ -39,15 +39,15 @@ Class SchlagFilter
                             ' if any of its Satz entries uses that variety. A missing SatzListe
                             ' hides the field.
                             If SFilter.AktuelleSorte IsNot Nothing Then
-                                Dim x As Boolean = False
+                                Dim SorteGefunden As Boolean = False
                                 If SChl.SatzListe IsNot Nothing Then
                                     For Each sz As Datenmodel.GrundDaten.Saetze.Satz In SChl.SatzListe
                                         If sz.Sorte Is SFilter.AktuelleSorte Then
-                                            x = True
+                                            SorteGefunden = True
                                         End If
                                     Next
                                 End If
-                                If Not x Then
+                                If Not SorteGefunden Then
                                     Return False
                                 End If
                             Else

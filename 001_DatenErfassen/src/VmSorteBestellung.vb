@@ -262,14 +262,14 @@ Public Class VmSorteBestellung
         End Set
     End Property
     Public Sub OnSorten()
-        Dim ng As Boolean
+        Dim GeoWahlOffen As Boolean
         ' Geo selection is closed while variety management is open, and reopened only if it was
         ' open before.
         If Not Parent.Parent.NeuerSatz Is Nothing Then
-            ng = Parent.Parent.NeuerSatz.IsOpenGeoselet
+            GeoWahlOffen = Parent.Parent.NeuerSatz.IsOpenGeoselet
             Parent.Parent.NeuerSatz.IsOpenGeoselet = False
         End If
         Me.Parent.OnDatenVerwalten(BuchungsBereich.Bestellung)
-        If ng Then Parent.Parent.NeuerSatz.IsOpenGeoselet = ng
+        If GeoWahlOffen Then Parent.Parent.NeuerSatz.IsOpenGeoselet = GeoWahlOffen
     End Sub
 End Class

@@ -106,11 +106,11 @@ Public Class VmWeidetier
                 ' Takes the first herd record of this animal type for the current year and farm
                 ' with grazing days above zero. If there is none, FirstOrDefault gives Nothing and
                 ' the values stay unchanged.
-                Dim ad = DModell.Grunddaten.Tierbestand.Tierbestandsliste.Values.Where(Function(T) T.Tierart Is value AndAlso T.Jahr = DModell.AktuellesJahr AndAlso T.Betrieb Is DModell.AktuellerBetrieb AndAlso T.Weidetage > 0).FirstOrDefault
+                Dim Bestand = DModell.Grunddaten.Tierbestand.Tierbestandsliste.Values.Where(Function(T) T.Tierart Is value AndAlso T.Jahr = DModell.AktuellesJahr AndAlso T.Betrieb Is DModell.AktuellerBetrieb AndAlso T.Weidetage > 0).FirstOrDefault
 
-                If Not IsNothing(ad) Then
-                    WeideDaten.Tierzahl = ad.Anzahl
-                    WeideDaten.Stunden = ad.Weidestunden
+                If Not IsNothing(Bestand) Then
+                    WeideDaten.Tierzahl = Bestand.Anzahl
+                    WeideDaten.Stunden = Bestand.Weidestunden
                     ' The values were written straight into WeideDaten, past the property setters,
                     ' so the bound fields must be notified here.
                     OnPropertyChanged("Tierzahl")
@@ -127,9 +127,9 @@ Public Class VmWeidetier
         TierView = New List(Of Datenmodel.Stammdaten.Tierarten.Tierart)
 
 
-        Dim bb As IEnumerable(Of Datenmodel.GrundDaten.Tierbestandsdaten.Tierbestand)
+        Dim Bestände As IEnumerable(Of Datenmodel.GrundDaten.Tierbestandsdaten.Tierbestand)
 
-        bb = (From T In DModell.Grunddaten.Tierbestand.Tierbestandsliste.Values _
+        Bestände = (From T In DModell.Grunddaten.Tierbestand.Tierbestandsliste.Values _
                Where T.Betrieb Is DModell.AktuellerBetrieb _
                And T.Jahr = p.AktuellesJahr _
                And T.Weidestunden > 0 _
@@ -137,9 +137,9 @@ Public Class VmWeidetier
 
         ' A farm can have several herd records of one animal type; grouping makes each type appear
         ' once in TierView.
-        Dim aa = bb.GroupBy(Function(T) T.Tierart, Function(Tierart, d) New With {Tierart, .Tiere = d})
+        Dim NachTierart = Bestände.GroupBy(Function(T) T.Tierart, Function(Tierart, d) New With {Tierart, .Tiere = d})
 
-        For Each Te In aa
+        For Each Te In NachTierart
 
             TierView.Add(Te.Tierart)
 

@@ -248,13 +248,13 @@ Public Class vmErfassungsOptionen
 				' KulturModell.Key is the category key, even for a group row, so crops are matched
 				' by category.
 				Dim kuListe = DModell.Grunddaten.Kulturen.KulturListe.Values.Where(Function(K) K.Anzeigen AndAlso K.Kulturgruppe?.KulturKategorie IsNot Nothing AndAlso K.Kulturgruppe.KulturKategorie.Key = KulturModell.Key)
-				Dim motl As New List(Of Datenmodel.GrundDaten.KulturGruppen.KulturGruppe)
+				Dim Gruppen As New List(Of Datenmodel.GrundDaten.KulturGruppen.KulturGruppe)
 				For Each kult In kuListe
-					If Not motl.Contains(kult.Kulturgruppe) Then
-						motl.Add(kult.Kulturgruppe)
+					If Not Gruppen.Contains(kult.Kulturgruppe) Then
+						Gruppen.Add(kult.Kulturgruppe)
 					End If
 				Next
-				KulturGruppenView = New ListCollectionView(motl)
+				KulturGruppenView = New ListCollectionView(Gruppen)
 
 				KulturGruppenView.SortDescriptions.Add(New SortDescription("Name", ListSortDirection.Ascending))
 				' The dialog only opens if at least one crop group is available; the first sorted

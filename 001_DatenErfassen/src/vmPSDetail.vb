@@ -224,8 +224,8 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
             End If
         End If
         For Each M As PsMittel In Liste
-            Dim x As Double = PSMVW.BestandsWert(M, False)
-            BestandsListe.Add(New MittelBestand With {.Mittel = M, .Menge = x})
+            Dim Bestand As Double = PSMVW.BestandsWert(M, False)
+            BestandsListe.Add(New MittelBestand With {.Mittel = M, .Menge = Bestand})
         Next
     End Sub
     Public Property BestandsListe As New ObjectModel.ObservableCollection(Of MittelBestand)
@@ -433,9 +433,9 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
     ''' nothing is divided by zero.
     ''' </summary>
     Private Function RFläche() As Double
-        Dim x As Double = Parent.GewichteteFläche(IstStreifenSpritzung)
-        If x = 0 Then x = 1
-        Return x
+        Dim Gewichtet As Double = Parent.GewichteteFläche(IstStreifenSpritzung)
+        If Gewichtet = 0 Then Gewichtet = 1
+        Return Gewichtet
     End Function
     Private Sub Mengerechnen()
         If AktuellesMittel IsNot Nothing Then
@@ -480,11 +480,11 @@ Dim PSMVW As New DatenVerwaltung.Betriebsmittel.PsmittelVW
                     ' The per-hectare amount is divided by the dosing unit factor, and limits in
                     ' GH or CH are divided by 1000. With Faktor 1, 1.5/ha against 1200 GH gives
                     ' 1.5 > 1.2, which warns.
-                    Dim x As Double = Aufwand / AktuellesMittel.DosierEH.Faktor / If(HaBezug, 1, RFläche)
-                    Dim m As Double = Max.MittelMenge
+                    Dim MengeJeHa As Double = Aufwand / AktuellesMittel.DosierEH.Faktor / If(HaBezug, 1, RFläche)
+                    Dim Grenze As Double = Max.MittelMenge
                     Dim kilo As Boolean = Max.MittelEinheit = "GH" OrElse Max.MittelEinheit = "CH"
-                    If kilo Then m /= 1000
-                    If x > m Then
+                    If kilo Then Grenze /= 1000
+                    If MengeJeHa > Grenze Then
                         AufwandHinweis = String.Format("Aufwandsmenge von {0} {1}/ha überschreitet die Maximalmenge {2} {3}", Math.Round(Aufwand / If(HaBezug, 1, RFläche), 3), AktuellesMittel.DosierEH.Name, Max.MittelMenge, Max.MittelEinheit)
                     End If
                 End If
