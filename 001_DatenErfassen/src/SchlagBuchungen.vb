@@ -356,7 +356,7 @@ Public Class SchlagBuchungen
 		End If
 	End Sub
 
-	Public Sub OnEdit2()
+	Public Sub OnNminDateiAnzeigen()
 		If AktuelleBuchung IsNot Nothing Then
 			If AktuelleBuchung.Sammelbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.NminWert Then
 				' Only Nmin bookings carry a file, and it is taken from the first detail, so

@@ -434,7 +434,7 @@ namespace BraroRel.Ansichten.Schlag
         internal void OnNminPdfShow(Sammelbuchung buchung)
         {
             sb.AktuelleBuchung = buchung.Zuordnungen.FirstOrDefault(b => !b.geloescht);
-            sb.OnEdit2();
+            sb.OnNminDateiAnzeigen();
         }
 
         public bool ZeigeGebucht { get => zeigeGebucht; set { zeigeGebucht = value; timeline?.FiltereBuchungen(); } }
