@@ -622,7 +622,7 @@ Public Class vmBE
     End If
     ' For new bookings the combination's standard activity is applied, except for the one fixed
     ' activity Id.
-    If IstNeubuchung AndAlso Kombi.Standardtaetigkeit IsNot Nothing AndAlso Not (Kombi.Standardtaetigkeit.Id = Guid.Parse("AAAAAAAA-AAAA-AAAA-0025-000000000000")) Then
+    If IstNeubuchung AndAlso Kombi.Standardtaetigkeit IsNot Nothing AndAlso Not (Kombi.Standardtaetigkeit.Id = Guid.Parse(Datenmodel.Stuff.KeyFunktionen.PS_Sonstige_ID)) Then
       Parent.Taetigkeit = Kombi.Standardtaetigkeit
     End If
   End Sub

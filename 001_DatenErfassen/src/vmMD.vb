@@ -57,7 +57,7 @@ Public Class vmMD
         If Kombi Is Nothing Then Exit Sub
         ' The combination's standard activity replaces the activity only on new bookings, and
         ' never for the one fixed activity id.
-        If Parent.IstNeuBuchung AndAlso Kombi.Standardtaetigkeit IsNot Nothing AndAlso (Kombi.Standardtaetigkeit.Id <> Guid.Parse("AAAAAAAA-AAAA-AAAA-0025-000000000000")) Then
+        If Parent.IstNeuBuchung AndAlso Kombi.Standardtaetigkeit IsNot Nothing AndAlso (Kombi.Standardtaetigkeit.Id <> Guid.Parse(KeyFunktionen.PS_Sonstige_ID)) Then
             Parent.Taetigkeit = Kombi.Standardtaetigkeit
         End If
     End Sub

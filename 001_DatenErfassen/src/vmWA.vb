@@ -41,7 +41,7 @@ Public Class vmWA
         ' Only new bookings adopt the combination's default activity, and never one with this
         ' fixed Id.
         If Parent.IstNeuBuchung AndAlso Not Kombi.Standardtaetigkeit Is Nothing AndAlso
-           Not Kombi.Standardtaetigkeit.Id = Guid.Parse("AAAAAAAA-AAAA-AAAA-0025-000000000000") Then
+           Not Kombi.Standardtaetigkeit.Id = Guid.Parse(KeyFunktionen.PS_Sonstige_ID) Then
             Parent.Taetigkeit = Kombi.Standardtaetigkeit
         End If
     End Sub

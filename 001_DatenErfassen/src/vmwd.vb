@@ -46,7 +46,7 @@ Public Class vmWD
         ' The machine combination's standard activity is taken over only on a new booking and
         ' never for this one fixed Id.
         If Parent.IstNeuBuchung AndAlso Not Kombi.Standardtaetigkeit Is Nothing AndAlso
-    Kombi.Standardtaetigkeit.Id <> Guid.Parse("AAAAAAAA-AAAA-AAAA-0025-000000000000") Then
+    Kombi.Standardtaetigkeit.Id <> Guid.Parse(KeyFunktionen.PS_Sonstige_ID) Then
             Parent.Taetigkeit = Kombi.Standardtaetigkeit
         End If
     End Sub
