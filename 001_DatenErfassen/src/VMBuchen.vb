@@ -1473,9 +1473,9 @@ Partial Public Class VMBuchen
                 End If
                 Exit Sub
             Else
-                If StatusBeiEditBeginn = 0 Then
+                If StatusBeiEditBeginn = Datenmodel.Buchen.BuchungsStatus.Gebucht Then
                     ZeigeKopf = False
-                ElseIf StatusBeiEditBeginn = 1 Then
+                ElseIf StatusBeiEditBeginn = Datenmodel.Buchen.BuchungsStatus.Auftrag Then
 
 
                     ' An order can be kept as an order or booked as a measure (10). A plan can be
@@ -1483,7 +1483,7 @@ Partial Public Class VMBuchen
                     ModusListe.Add(1, "Auftrag bearbeiten")
                     ModusListe.Add(10, "Auftrag als Maßnahme buchen")
 
-                ElseIf StatusBeiEditBeginn = 2 Then
+                ElseIf StatusBeiEditBeginn = Datenmodel.Buchen.BuchungsStatus.Planung Then
                     ModusListe.Add(2, "Planung bearbeiten")
                     ModusListe.Add(21, "Aus Planung Auftrag erstellen")
                     ModusListe.Add(20, "Planung als Maßnahme umsetzen")
