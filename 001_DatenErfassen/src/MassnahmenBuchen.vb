@@ -595,8 +595,8 @@ Public Class MassnahmenBuchen
                 ' StatusBeiEditBeginn 0 skips the split. The edited booking then gets Status 1 if
                 ' it became an order (mode 21), otherwise 0 with its Name cleared.
                 If xBuchung.StatusBeiEditBeginn > 0 AndAlso xBuchung.StatusBeiEditBeginn <> xBuchung.Daten.Status Then
-                    Dim ObStatus As Integer = 0
-                    If xBuchung.ZeigeAuftragName Then ObStatus = 1 Else xBuchung.Daten.Name = Nothing
+                    Dim ObStatus As Integer = Datenmodel.Buchen.BuchungsStatus.Gebucht
+                    If xBuchung.ZeigeAuftragName Then ObStatus = Datenmodel.Buchen.BuchungsStatus.Auftrag Else xBuchung.Daten.Name = Nothing
 
                     xBuchung.Daten.Status = ObStatus
                     Dim rest As New List(Of BuchungsZuordnung)
