@@ -18,7 +18,7 @@ Partial Public Class VMBuchen
     Public Sub New(Auftrag As XmlAuftrag.AuftragsContainer)
         SchlagbereichEinrichten()
         BasisbereichEinrichten()
-        ' With an XML order, terminals of type Nichts are hidden from the device list.
+        ' With an XML order, terminals of type Keine are hidden from the device list.
         DeviceEinrichten(Auftrag IsNot Nothing)
         XMLAuftrag = Auftrag
     End Sub
@@ -69,7 +69,7 @@ Partial Public Class VMBuchen
                     AddHandler NeuerSchlag.SchlagGewählt, AddressOf SchlagWahl
                     SchlagListe.Add(NeuerSchlag)
 
-                    ' Nmin1 bookings get plots without variety rows.
+                    ' NminWert bookings get plots without variety rows.
                     If Bereich <> Datenmodel.Buchen.BuchungsBereich.NminWert Then
                         If Sch.SatzListe IsNot Nothing Then
 
@@ -193,7 +193,7 @@ Partial Public Class VMBuchen
                 Case Datenmodel.Buchen.BuchungsBereich.Kontrolle
                     Detail = New vmKO(Me)
 
-                ' Sonstiges creates no detail model, so Detail keeps its previous value, which is
+                ' Weide creates no detail model, so Detail keeps its previous value, which is
                 ' Nothing on first assignment.
                 Case Datenmodel.Buchen.BuchungsBereich.Weide
                 Case Datenmodel.Buchen.BuchungsBereich.NminWert
@@ -233,8 +233,8 @@ Partial Public Class VMBuchen
                     AddHandler .KulturGewählt, AddressOf KulturwahlGeändert
                 End With
 
-                ' New bookings list container groups only for Maschinenarbeiten, Düngung and
-                ' Wiegen_Düngung. Edits list containers too; category "X" is always left out.
+                ' New bookings list container groups only for Mechanisch, Mineraldüngung and
+                ' Wirtschaftsdünger. Edits list containers too; category "X" is always left out.
                 If IstNeuBuchung Then
                     If (LVM.KulturGruppe.KulturKategorie.Key <> "X" AndAlso Not GR.Kulturgruppe.IstContainer) Then
                         KulturListe.Add(LVM)
@@ -965,9 +965,9 @@ Partial Public Class VMBuchen
                         KW.IstWählbar = True
                     End If
                 Else
-                    ' With Bereich 6 every other crop group is preselected; otherwise they are
+                    ' With Wassergabe every other crop group is preselected; otherwise they are
                     ' cleared.
-                    If Me.Bereich = 6 Then
+                    If Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Wassergabe Then
                         KW.Gewählt = True
                     Else
                         KW.Gewählt = False
@@ -1028,9 +1028,9 @@ Partial Public Class VMBuchen
                         bDauer = True
                     End If
                 Case "EC"
-                    ' EC is validated for Bereich 3 even without ECPflicht, but DatenOK reads bEC
+                    ' EC is validated for Pflanzenschutz even without ECPflicht, but DatenOK reads bEC
                     ' only when ECPflicht and ZeigeEC are both set.
-                    If (DModell.AktuelleSettings.ECPflicht AndAlso ZeigeEC) OrElse Me.Bereich = 3 Then
+                    If (DModell.AktuelleSettings.ECPflicht AndAlso ZeigeEC) OrElse Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz Then
                         ' The allowed values come from ErlaubteECcodes, which FiltereEC fills from
                         ' the currently filtered catalogue.
                         bEC = Prüfen.WertCheck(EC, Fehler, 1, False, False, Nothing, ErlaubteECcodes)
@@ -1079,7 +1079,7 @@ Partial Public Class VMBuchen
 
     Public ReadOnly Property DatenOK As Boolean
         Get
-            ' This branch is reached only for Nmin1 and Andere, which always create a Detail
+            ' This branch is reached only for NminWert and SonstigeKosten, which always create a Detail
             ' before setting ReduzierteBasisdaten.
             If ReduzierteBasisdaten Then
                 Return bFläche And Detail.DatenOK()
@@ -1413,7 +1413,7 @@ Partial Public Class VMBuchen
 
     Public Property Zeitzuteilung As Datenmodel.Buchen.ZeitZuteilungAutodokumentation
         Get
-            ' Without a TrackingSequenz, reads fall back to Prozentual, but the setter and
+            ' Without a TrackingSequenz, reads fall back to GesamtzeitAnteilig, but the setter and
             ' AutoDokDauer both need one.
             If Daten.TrackingSequenz IsNot Nothing Then
                 Return Daten.TrackingSequenz.ZeitZuteilung
@@ -1454,11 +1454,11 @@ Partial Public Class VMBuchen
         ' The status at edit start is kept before any mode change so the offered transitions stay
         ' based on it.
         StatusBeiEditBeginn = Daten.Status
-        If Me.Bereich = 21 Or Me.Bereich = 22 Then
+        If Me.Bereich = Datenmodel.Buchen.BuchungsBereich.SonstigeKosten Or Me.Bereich = Datenmodel.Buchen.BuchungsBereich.NminWert Then
             ZeigeKopf = False
         Else
 
-            ' Status above 2, and Bereich 21 or 22, show no mode header.
+            ' Status above 2, and SonstigeKosten or NminWert, show no mode header.
             If Daten.Status > 2 Then
                 ZeigeKopf = False
 
@@ -1468,14 +1468,14 @@ Partial Public Class VMBuchen
                 ' with the same keys would throw from Dictionary.Add.
                 ModusListe.Add(0, "Maßnahme dokumentieren")
                 ModusListe.Add(1, "Auftrag erteilen")
-                If Me.Bereich = 3 Or Me.Bereich = 4 Or Me.Bereich = 5 Then
+                If Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz Or Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Mineraldüngung Or Me.Bereich = Datenmodel.Buchen.BuchungsBereich.Wirtschaftsdünger Then
                     ModusListe.Add(2, "Planung erstellen")
                 End If
                 Exit Sub
             Else
-                If StatusBeiEditBeginn = 0 Then
+                If StatusBeiEditBeginn = Datenmodel.Buchen.BuchungsStatus.Gebucht Then
                     ZeigeKopf = False
-                ElseIf StatusBeiEditBeginn = 1 Then
+                ElseIf StatusBeiEditBeginn = Datenmodel.Buchen.BuchungsStatus.Auftrag Then
 
 
                     ' An order can be kept as an order or booked as a measure (10). A plan can be
@@ -1483,7 +1483,7 @@ Partial Public Class VMBuchen
                     ModusListe.Add(1, "Auftrag bearbeiten")
                     ModusListe.Add(10, "Auftrag als Maßnahme buchen")
 
-                ElseIf StatusBeiEditBeginn = 2 Then
+                ElseIf StatusBeiEditBeginn = Datenmodel.Buchen.BuchungsStatus.Planung Then
                     ModusListe.Add(2, "Planung bearbeiten")
                     ModusListe.Add(21, "Aus Planung Auftrag erstellen")
                     ModusListe.Add(20, "Planung als Maßnahme umsetzen")
@@ -1683,7 +1683,7 @@ Partial Public Class VMBuchen
         Public Function Filter(Item As Object) As Boolean
             Dim T = TryCast(Item, Datenmodel.GrundDaten.Terminals.Terminal)
             If T IsNot Nothing Then
-                ' Receivers and Web4Tim terminals are never offered, and WebClient terminals
+                ' Trackingbox and TeltonikaBox terminals are never offered, and AppTracking terminals
                 ' always are. Other types follow Anzeigen.
                 If T.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.Trackingbox Then
                     Return False

@@ -43,7 +43,7 @@ Public Class vmAuftrag
             ' Only released orders marked Anzeigen are shown at all.
             If Auftr IsNot Nothing AndAlso Auftr.Anzeigen AndAlso Auftr.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag Then
                 Dim Anzeigen = True
-                ' Undefiniert means no area filter, so every area passes.
+                ' Unbekannt means no area filter, so every area passes.
                 If Bereich <> Datenmodel.Buchen.BuchungsBereich.Unbekannt Then
                     Anzeigen = (Auftr.Bereich = Bereich)
                 End If
@@ -155,7 +155,7 @@ Public Class vmAuftrag
             ' Enum.ToString gives the member name, or the number if the enum has no such member.
             BereichsListe.Add(New Item With {.Id = I, .Name = Bereich.ToString})
         Next
-        Dim Bereich2 = CType(99, Datenmodel.Buchen.BuchungsBereich)
+        Dim Bereich2 = Datenmodel.Buchen.BuchungsBereich.Kontrolle
         BereichsListe.Add(New Item With {.Id = 99, .Name = Bereich2.ToString})
         FiltereAurfträge()
         MitarbeiterView.Filter = AddressOf MAFilter.Filter

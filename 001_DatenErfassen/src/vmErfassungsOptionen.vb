@@ -17,7 +17,7 @@ Public Class vmErfassungsOptionen
 	''' Resolved once, when the view model is constructed; every template created by
 	''' VorlageEintragen is assigned to this Betrieb.
 	''' </summary>
-	Public Property Betrieb As Datenmodel.GrundDaten.Betriebe.Betrieb = CType(DModell.Grunddaten.Betriebe.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(CType(9, Datenmodel.Stuff.KeyFunktionen.UUIDArt), 1, Nothing).Value), Datenmodel.GrundDaten.Betriebe.Betrieb)
+	Public Property Betrieb As Datenmodel.GrundDaten.Betriebe.Betrieb = CType(DModell.Grunddaten.Betriebe.GetElement(Datenmodel.Stuff.KeyFunktionen.GetUUIDfromValue(Datenmodel.Stuff.KeyFunktionen.UUIDArt.Betrieb, 1, Nothing).Value), Datenmodel.GrundDaten.Betriebe.Betrieb)
 	Private fLeer As fwpLeerContainer
 	Private IstGespeichert As Boolean = False
 	Private _KulturModell As KulturObjekt
@@ -248,13 +248,13 @@ Public Class vmErfassungsOptionen
 				' KulturModell.Key is the category key, even for a group row, so crops are matched
 				' by category.
 				Dim kuListe = DModell.Grunddaten.Kulturen.KulturListe.Values.Where(Function(K) K.Anzeigen AndAlso K.Kulturgruppe?.KulturKategorie IsNot Nothing AndAlso K.Kulturgruppe.KulturKategorie.Key = KulturModell.Key)
-				Dim motl As New List(Of Datenmodel.GrundDaten.KulturGruppen.KulturGruppe)
+				Dim Gruppen As New List(Of Datenmodel.GrundDaten.KulturGruppen.KulturGruppe)
 				For Each kult In kuListe
-					If Not motl.Contains(kult.Kulturgruppe) Then
-						motl.Add(kult.Kulturgruppe)
+					If Not Gruppen.Contains(kult.Kulturgruppe) Then
+						Gruppen.Add(kult.Kulturgruppe)
 					End If
 				Next
-				KulturGruppenView = New ListCollectionView(motl)
+				KulturGruppenView = New ListCollectionView(Gruppen)
 
 				KulturGruppenView.SortDescriptions.Add(New SortDescription("Name", ListSortDirection.Ascending))
 				' The dialog only opens if at least one crop group is available; the first sorted
@@ -343,8 +343,8 @@ Public Class vmErfassungsOptionen
 
     Private Sub FilterMaAnwenden()
 
-        ' For area Id 3, only employees with PSRecht are listed.
-        MAFilter.NurPS = If(ErfassungsBereich.Id = 3, True, False)
+        ' For the Pflanzenschutz area, only employees with PSRecht are listed.
+        MAFilter.NurPS = If(ErfassungsBereich.Id = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz, True, False)
 		MitarbeiterView.Filter = AddressOf MAFilter.Filter
 		' Makes the combination binding re-read its value from the newly loaded template.
 		OnPropertyChanged("MaschinenKombi")
