@@ -767,22 +767,22 @@ Namespace Duengebedarf
 
                         Dim istMessageStart = ex.Message.IndexOf("message")
                         Dim MessageEnd = ex.Message.IndexOf("additionalMessage")
-                        Dim st1Start = ex.Message.IndexOf(":", MessageEnd)
-                        Dim st1End = ex.Message.IndexOf("}", MessageEnd)
+                        Dim ZusatzStart = ex.Message.IndexOf(":", MessageEnd)
+                        Dim ZusatzEnde = ex.Message.IndexOf("}", MessageEnd)
 
-                        Dim st1 = ex.Message.Substring(istMessageStart, MessageEnd - istMessageStart)
-                        Dim st2 = ex.Message.Substring(st1Start, st1End - st1Start)
+                        Dim MessageTeil = ex.Message.Substring(istMessageStart, MessageEnd - istMessageStart)
+                        Dim ZusatzTeil = ex.Message.Substring(ZusatzStart, ZusatzEnde - ZusatzStart)
 
-                        Dim st3 = ""
-                        If Not st2.Contains("null") Then
-                            st3 = st2.Split(""""c)(1)
+                        Dim ZusatzText = ""
+                        If Not ZusatzTeil.Contains("null") Then
+                            ZusatzText = ZusatzTeil.Split(""""c)(1)
                         End If
-                        Dim S1 = st1.Split(""""c)
-                        Dim st4 = S1(2)
-                        If Not String.IsNullOrWhiteSpace(st3) Then st4 &= vbNewLine & st3
+                        Dim MessageTeile = MessageTeil.Split(""""c)
+                        Dim FehlerText = MessageTeile(2)
+                        If Not String.IsNullOrWhiteSpace(ZusatzText) Then FehlerText &= vbNewLine & ZusatzText
 
 
-                        BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.SystemFehler, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler, .Info = st4})
+                        BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.SystemFehler, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler, .Info = FehlerText})
                         BErg.OnNeuBewerten()
                     End If
 
@@ -841,22 +841,22 @@ Namespace Duengebedarf
                             Try
                                 Dim istMessageStart = ex.Message.IndexOf("message")
                                 Dim MessageEnd = ex.Message.IndexOf("additionalMessage")
-                                Dim st1Start = ex.Message.IndexOf(":", MessageEnd)
-                                Dim st1End = ex.Message.IndexOf("}", MessageEnd)
+                                Dim ZusatzStart = ex.Message.IndexOf(":", MessageEnd)
+                                Dim ZusatzEnde = ex.Message.IndexOf("}", MessageEnd)
 
-                                Dim st1 = ex.Message.Substring(istMessageStart, MessageEnd - istMessageStart)
-                                Dim st2 = ex.Message.Substring(st1Start, st1End - st1Start)
+                                Dim MessageTeil = ex.Message.Substring(istMessageStart, MessageEnd - istMessageStart)
+                                Dim ZusatzTeil = ex.Message.Substring(ZusatzStart, ZusatzEnde - ZusatzStart)
 
-                                Dim st3 = ""
-                                If Not st2.Contains("null") Then
-                                    st3 = st2.Split(""""c)(1)
+                                Dim ZusatzText = ""
+                                If Not ZusatzTeil.Contains("null") Then
+                                    ZusatzText = ZusatzTeil.Split(""""c)(1)
                                 End If
-                                Dim S1 = st1.Split(""""c)
-                                Dim st4 = S1(2)
-                                If Not String.IsNullOrWhiteSpace(st3) Then st4 &= vbNewLine & st3
+                                Dim MessageTeile = MessageTeil.Split(""""c)
+                                Dim FehlerText = MessageTeile(2)
+                                If Not String.IsNullOrWhiteSpace(ZusatzText) Then FehlerText &= vbNewLine & ZusatzText
 
 
-                                BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.SystemFehler, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler, .Info = st4})
+                                BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.SystemFehler, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler, .Info = FehlerText})
                                 BErg.OnNeuBewerten()
                             Catch exx As Exception
                                 If ex.ToString.Contains("504") Then
