@@ -564,7 +564,7 @@ Namespace Duengebedarf
         ''' field area is at least 1, which skips that calculation.
         ''' </summary>
         Public Function PKLesen(Schlag As Datenmodel.GrundDaten.Schlaege.Schlag, BErg As BerechnungErgebnis) As PortalClient.DüngeportalV3.GnsBerechnungWsRequest
-            Dim Zeugs = Schlag.BUwerte
+            Dim BUWerte = Schlag.BUwerte
             Dim PKRequest As New GnsBerechnungWsRequest
             'Bodenart
             If Schlag.Bodenart IsNot Nothing Then
@@ -630,20 +630,20 @@ Namespace Duengebedarf
             End If
 
             PKRequest.VorfruchtKulturCode = Schlag.Vorkultur.BWCode
-            If Zeugs IsNot Nothing Then
-                PKRequest.Beprobungsdatum = Zeugs.Datum
-                PKRequest.PhWert = Math.Round(Zeugs.phWert, 1)
+            If BUWerte IsNot Nothing Then
+                PKRequest.Beprobungsdatum = BUWerte.Datum
+                PKRequest.PhWert = Math.Round(BUWerte.phWert, 1)
                 ' BLand 8 sends measured contents. Other states send classes and switch the form
                 ' to class input.
                 If DModell.AktuellerBetrieb.BLand = 8 Then
-                    PKRequest.KGehalt = Zeugs.KGehalt
-                    PKRequest.PGehalt = Zeugs.PGehalt
-                    PKRequest.MgGehalt = Zeugs.MgGehalt
+                    PKRequest.KGehalt = BUWerte.KGehalt
+                    PKRequest.PGehalt = BUWerte.PGehalt
+                    PKRequest.MgGehalt = BUWerte.MgGehalt
                 Else
                     PK_mit_Klasen = True
-                    PKRequest.KGehaltsklasse = DirectCast(Zeugs.KKlasseAusgabe, StammdatenElementString).Id
-                    PKRequest.PGehaltsklasse = DirectCast(Zeugs.PKlasseAusgabe, StammdatenElementString).Id
-                    PKRequest.MgGehaltsklasse = DirectCast(Zeugs.MgKlasseAusgabe, StammdatenElementString)?.Id
+                    PKRequest.KGehaltsklasse = DirectCast(BUWerte.KKlasseAusgabe, StammdatenElementString).Id
+                    PKRequest.PGehaltsklasse = DirectCast(BUWerte.PKlasseAusgabe, StammdatenElementString).Id
+                    PKRequest.MgGehaltsklasse = DirectCast(BUWerte.MgKlasseAusgabe, StammdatenElementString)?.Id
                     ' For category O, classes B and D are moved to A and E, so only A, C and E are
                     ' sent.
                     If Schlag.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "O" Then
