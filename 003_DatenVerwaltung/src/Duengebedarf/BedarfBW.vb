@@ -63,7 +63,6 @@ Namespace Duengebedarf
             detailwert = New BerechnungErgebnis.Detailwert With {.Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler,
                                                                 .DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.SystemFehler,
                                                                 .Info = Errorteile, .Hinweis = e.Message}
-            Dim Test = New List(Of Object) From {BErg, detailwert}
             BErg.Details.Add(detailwert)
         End Sub
         ''' <summary>
