@@ -292,7 +292,7 @@ Namespace Duengebedarf
                 ' Real district numbers are sent only for BLand 8, taken from the first parcel and
                 ' then from the field. Everywhere else, or when neither has a number above 0, 9999
                 ' is sent. The missing-district note is added only for BLand 8.
-                If DModell.AktuellerBetrieb.BLand = 8 Then
+                If DModell.AktuellerBetrieb.BLand = LaenderEnum.DE_BadenWürttemberg Then
                     'Gemarkung aus dem Flurstück
                     If Schlag.FlurstueckZuordnungen(0).Flurstueck?.Gemarkung IsNot Nothing AndAlso Schlag.FlurstueckZuordnungen(0).Flurstueck.Gemarkung.GemarkungsNr > 0 Then
                         NRequest.Gemarkungsnummer = Schlag.FlurstueckZuordnungen(0).Flurstueck.Gemarkung.GemarkungsNr
@@ -308,11 +308,11 @@ Namespace Duengebedarf
                 End If
             ElseIf Schlag.Gemarkung Is Nothing Then
                 NRequest.Gemarkungsnummer = 9999
-                If DModell.AktuellerBetrieb.BLand = 8 Then
+                If DModell.AktuellerBetrieb.BLand = LaenderEnum.DE_BadenWürttemberg Then
                     BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.Hinweis, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Gemarkung, .Info = "Keine Gemarkung vorhanden."})
                 End If
             Else
-                If DModell.AktuellerBetrieb.BLand = 8 Then
+                If DModell.AktuellerBetrieb.BLand = LaenderEnum.DE_BadenWürttemberg Then
                     If Schlag.Gemarkung.GemarkungsNr > 0 Then
                         NRequest.Gemarkungsnummer = Schlag.Gemarkung.GemarkungsNr
                     Else
@@ -634,7 +634,7 @@ Namespace Duengebedarf
                 PKRequest.PhWert = Math.Round(BUWerte.phWert, 1)
                 ' BLand 8 sends measured contents. Other states send classes and switch the form
                 ' to class input.
-                If DModell.AktuellerBetrieb.BLand = 8 Then
+                If DModell.AktuellerBetrieb.BLand = LaenderEnum.DE_BadenWürttemberg Then
                     PKRequest.KGehalt = BUWerte.KGehalt
                     PKRequest.PGehalt = BUWerte.PGehalt
                     PKRequest.MgGehalt = BUWerte.MgGehalt
@@ -683,7 +683,7 @@ Namespace Duengebedarf
         ''' </summary>
         Protected Friend Overrides Async Sub Rechnen(Schlag As Schlag, Optional Satz As Saetze.Satz = Nothing)
             Dim BErg As New BerechnungErgebnis(Ergebnis, Schlag)
-            BErg.Modell = 108
+            BErg.Modell = DuengungsModelle.BWonline
             Dim NRequest = NLesen(Schlag, BErg, Satz)
             If NRequest Is Nothing Then
                 Abgebrochen = True

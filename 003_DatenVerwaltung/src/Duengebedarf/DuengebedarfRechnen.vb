@@ -39,7 +39,7 @@ Public Class DuengebedarfRechnen : Inherits ViewModellMaster
             OnPropertyChanged("AktuellesModell")
             ' The save option is offered only for model Id 9 (BedarfBY). The setter reads
             ' value.Id, so value must not be Nothing.
-            ZeigeSpeichern = _AktuellesModell.Id = 9
+            ZeigeSpeichern = _AktuellesModell.Id = DuengungsModelle.BY
             OnPropertyChanged("ZeigeSpeichern")
         End Set
     End Property
@@ -63,15 +63,15 @@ Public Class DuengebedarfRechnen : Inherits ViewModellMaster
         If ModellErmitteln() Then
             BedarfRechner = Nothing
             Select Case AktuellesModell.Id
-                Case 108
+                Case DuengungsModelle.BWonline
                     BedarfRechner = New BedarfBW()
-                Case 9
+                Case DuengungsModelle.BY
                     BedarfRechner = New BedarfBY()
-                Case 6
+                Case DuengungsModelle.HE
                     BedarfRechner = New BedarfHE()
-                Case 7
+                Case DuengungsModelle.RLP
                     BedarfRechner = New BedarfRLP()
-                Case 8
+                Case DuengungsModelle.BW
 
             End Select
             If BedarfRechner Is Nothing Then Return Nothing
@@ -322,15 +322,15 @@ Public Class DuengebedarfRechnen : Inherits ViewModellMaster
         If ModellErmitteln(True) Then
             BedarfRechner = Nothing
             Select Case AktuellesModell.Id
-                Case 108
+                Case DuengungsModelle.BWonline
                     BedarfRechner = New BedarfBW()
-                Case 9
+                Case DuengungsModelle.BY
                     BedarfRechner = New BedarfBY()
-                Case 6
+                Case DuengungsModelle.HE
                     BedarfRechner = New BedarfHE()
-                Case 7
+                Case DuengungsModelle.RLP
                     BedarfRechner = New BedarfRLP()
-                Case 8
+                Case DuengungsModelle.BW
 
 
             End Select
