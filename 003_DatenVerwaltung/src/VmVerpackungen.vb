@@ -121,7 +121,7 @@ Public Class VmVerpackungen
 
                 If Sichtbar Then
                     If EinheitenTyp IsNot Nothing Then
-                        If EinheitenTyp.EHTyp <> 0 Then
+                        If EinheitenTyp.EHTyp <> Datenmodel.Stammdaten.Einheiten.Einheit.EinheitTyp.Unbekannt Then
                             Sichtbar = Verpackung.DosierEH Is EinheitenTyp
                         End If
                     End If

@@ -68,13 +68,13 @@ Namespace AutoDoku
         End Property
         Public ReadOnly Property IstLBox() As Boolean
             Get
-                Return Daten.GeraeteTyp = 3
+                Return Daten.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.Trackingbox
             End Get
         End Property
 
         Public ReadOnly Property IstApp() As Boolean
             Get
-                Return Daten.GeraeteTyp = 4
+                Return Daten.GeraeteTyp = Datenmodel.GrundDaten.GeraeteTypen.AppTracking
             End Get
         End Property
         Dim bName As Boolean

@@ -26,7 +26,7 @@ Namespace Betriebsmittel
         Private Class ReferenzFilter
             Public Function Filter(item As Object) As Boolean
                 Dim Refe As ReferenzTypen.ReferenzTyp = TryCast(item, ReferenzTypen.ReferenzTyp)
-                Return Refe IsNot Nothing AndAlso Refe.Gruppe = 2
+                Return Refe IsNot Nothing AndAlso Refe.Gruppe = ReferenzTypen.ReferenzGruppe.WirtschaftsDünger
 
             End Function
 

@@ -127,7 +127,7 @@ Public Class vmZuAbgang
         Public Function Filter(item As Object) As Boolean
             Dim tmp = TryCast(item, Datenmodel.Stammdaten.ReferenzTypen.ReferenzTyp)
 
-            Filter = (tmp IsNot Nothing) AndAlso tmp.Gruppe = 2
+            Filter = (tmp IsNot Nothing) AndAlso tmp.Gruppe = Datenmodel.Stammdaten.ReferenzTypen.ReferenzGruppe.WirtschaftsDünger
         End Function
     End Class
 

@@ -85,11 +85,11 @@ Public Class vmKontrolle
     Public Property AktuelleArt As KontrollArten
         Get
             If Daten.KulturGruppe IsNot Nothing Then
-                _AktuelleArt = 1
+                _AktuelleArt = KontrollArten.Kulturgruppe
             ElseIf Daten.KulturKategorie IsNot Nothing AndAlso Daten.KulturKategorie.Id > 0 Then
-                _AktuelleArt = 2
+                _AktuelleArt = KontrollArten.Kategorie
             Else
-                If IstNeubuchung = False Then _AktuelleArt = 3
+                If IstNeubuchung = False Then _AktuelleArt = KontrollArten.Allgemein
             End If
             Return _AktuelleArt
         End Get

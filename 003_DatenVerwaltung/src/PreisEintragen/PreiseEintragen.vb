@@ -220,7 +220,7 @@ Public Class PreiseEintragen
         MittelListe.Clear()
         For Each MZ In Zurodnung.Values
             ' Inputs named "[entfällt]" or with MittelTyp 0 are never offered for pricing.
-            If MZ.Mittel.Name <> "[entfällt]" AndAlso MZ.Mittel.MittelTyp <> 0 Then MittelListe.Add(New vmBetriebsmittelPreis With {.Mittel = MZ.Mittel, .Buchungen = MZ.Buchungen})
+            If MZ.Mittel.Name <> "[entfällt]" AndAlso MZ.Mittel.MittelTyp <> Datenmodel.MittelTypen.Undefiniert Then MittelListe.Add(New vmBetriebsmittelPreis With {.Mittel = MZ.Mittel, .Buchungen = MZ.Buchungen})
         Next
 
 
