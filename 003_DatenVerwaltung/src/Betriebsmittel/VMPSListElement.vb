@@ -90,15 +90,15 @@ Namespace Betriebsmittel
         ''' combined state. Unknown columns return an empty message and change no flag.
         ''' </summary>
         Public Function ItemCheck(columnName As String) As String
-            Dim uaa As String
-            uaa = ""
+            Dim Meldung As String
+            Meldung = ""
             Select Case columnName
                 Case "Name"
-                    bName = Prüfen.WertCheck(Daten.Name, uaa, 3, False, False, Nothing, 0, False)
+                    bName = Prüfen.WertCheck(Daten.Name, Meldung, 3, False, False, Nothing, 0, False)
                 Case "Wartezeit"
                     If Not AusListe AndAlso String.IsNullOrWhiteSpace(Daten.Wartezeit) Then
                         bWZ = False
-                        uaa = "Eingabe erforderlich"
+                        Meldung = "Eingabe erforderlich"
                     Else
                         bWZ = True
                     End If
@@ -106,14 +106,14 @@ Namespace Betriebsmittel
                     ' Zero means no approval type has been chosen.
                     If Daten.Zulassungsart = 0 Then
                         bArt = False
-                        uaa = "festlegn"
+                        Meldung = "festlegn"
                     Else
                         bArt = True
                     End If
                 Case "MaxAnwendung"
-                    bAnz = Prüfen.WertCheck(Daten.MaxAnwendung, uaa, 0, True, False, Nothing, 0, False)
+                    bAnz = Prüfen.WertCheck(Daten.MaxAnwendung, Meldung, 0, True, False, Nothing, 0, False)
                 Case "MaxKultur"
-                    bJahr = Prüfen.WertCheck(Daten.MaxKultur, uaa, 0, True, False, Nothing, 0, False)
+                    bJahr = Prüfen.WertCheck(Daten.MaxKultur, Meldung, 0, True, False, Nothing, 0, False)
                 Case "Regelmenge"
                     ' The rate must start with a digit and contain "/", e.g. "1,5 l/ha" passes
                     ' while "l/ha" or "1,5 l" fail. Empty or blank input fails before Substring
@@ -122,11 +122,11 @@ Namespace Betriebsmittel
                         bRegel = True
                     Else
                         bRegel = False
-                        uaa = "Eingabe fehlerhaft"
+                        Meldung = "Eingabe fehlerhaft"
                     End If
             End Select
             OnPropertyChanged("DatenOK")
-            Return uaa
+            Return Meldung
         End Function
 
 #Region "allgmein verfügbar"
@@ -146,20 +146,20 @@ Namespace Betriebsmittel
 #Region "bearbeiten"
         Default Public ReadOnly Property Item(columnName As String) As String Implements IDataErrorInfo.Item
             Get
-                Dim uaa As String
-                uaa = ""
+                Dim Meldung As String
+                Meldung = ""
                 ' Only "Kultur" is validated here; the other columns go through ItemCheck.
                 Select Case columnName
                     Case "Kultur"
                         If Not AusListe AndAlso String.IsNullOrWhiteSpace(Kultur) Then
                             bKultur = False
-                            uaa = "Kultur wählen"
+                            Meldung = "Kultur wählen"
                         Else
                             bKultur = True
                         End If
                 End Select
                 OnPropertyChanged("DatenOK")
-                Return uaa
+                Return Meldung
             End Get
 
         End Property

@@ -80,28 +80,28 @@ Namespace Betriebsmittel
         Private bName, bN, bP, bK, bMg, bNH4, bKat, bNak, bNTier, bNgr, bPreis, bTs, bDosierEH, bPreisEH As Boolean
 
         Public Function ItemCheck(columName As String) As String
-            Dim Test As String = ""
+            Dim Meldung As String = ""
             Select Case columName
                 Case "Name"
-                    bName = Prüfen.WertCheck(Daten.Name, Test, 3, False, False, Nothing, 0, False)
+                    bName = Prüfen.WertCheck(Daten.Name, Meldung, 3, False, False, Nothing, 0, False)
                 Case "Preis"
                 Case "NGehalt"
-                    bN = Prüfen.WertCheck(Daten.NGehalt, Test, -1, True, False, Nothing, 0, False)
+                    bN = Prüfen.WertCheck(Daten.NGehalt, Meldung, -1, True, False, Nothing, 0, False)
                 Case "PGehalt"
-                    bP = Prüfen.WertCheck(Daten.PGehalt, Test, -1, True, False, Nothing, 0, False)
+                    bP = Prüfen.WertCheck(Daten.PGehalt, Meldung, -1, True, False, Nothing, 0, False)
                 Case "KGehalt"
-                    bK = Prüfen.WertCheck(Daten.KGehalt, Test, -1, True, False, Nothing, 0, False)
+                    bK = Prüfen.WertCheck(Daten.KGehalt, Meldung, -1, True, False, Nothing, 0, False)
                 Case "MgGehalt"
-                    bMg = Prüfen.WertCheck(Daten.MgGehalt, Test, -1, True, False, Nothing, 0, False)
+                    bMg = Prüfen.WertCheck(Daten.MgGehalt, Meldung, -1, True, False, Nothing, 0, False)
                 Case "NH4Gehalt"
-                    bNH4 = Prüfen.WertCheck(Daten.NH4Gehalt, Test, -1, True, False, Nothing, 0, False)
+                    bNH4 = Prüfen.WertCheck(Daten.NH4Gehalt, Meldung, -1, True, False, Nothing, 0, False)
                 Case "NTier"
-                    bNTier = Prüfen.WertCheck(Daten.NTier, Test, -1, True, False, Nothing, 0, False)
+                    bNTier = Prüfen.WertCheck(Daten.NTier, Meldung, -1, True, False, Nothing, 0, False)
                 Case "TS"
-                    bTs = Prüfen.WertCheck(Daten.TS, Test, -1, True, False, Nothing, 0, False)
+                    bTs = Prüfen.WertCheck(Daten.TS, Meldung, -1, True, False, Nothing, 0, False)
             End Select
             OnPropertyChanged("DatenOK")
-            Return Test
+            Return Meldung
         End Function
 
         Public Property WirkAcker As Double
@@ -125,26 +125,26 @@ Namespace Betriebsmittel
         Public Property IsNotAllowd As Boolean = False
         Default Public ReadOnly Property Item(columnName As String) As String Implements IDataErrorInfo.Item
             Get
-                Dim Test As String = ""
+                Dim Meldung As String = ""
                 Select Case columnName
                     Case "WirkAcker"
-                        bNak = Prüfen.WertCheck(WirkAcker, Test, -1, False, False, Nothing, 0, False)
+                        bNak = Prüfen.WertCheck(WirkAcker, Meldung, -1, False, False, Nothing, 0, False)
                         ' A value that passes the basic check is still rejected if it is below the
                         ' reference type's field effectiveness. Without a reference, only the
                         ' basic check applies.
                         If ReferenzDünger IsNot Nothing And bNak Then
                             If WirkAcker < ReferenzDünger.WirksamkeitAcker Then
                                 bNak = False
-                                Test = "Wirksamkeit prüfen"
+                                Meldung = "Wirksamkeit prüfen"
                             End If
                         End If
                     Case "WirkGrün"
-                        bNgr = Prüfen.WertCheck(WirkGrün, Test, -1, False, False, Nothing, 0, False)
+                        bNgr = Prüfen.WertCheck(WirkGrün, Meldung, -1, False, False, Nothing, 0, False)
                         ' Same rule as WirkAcker, against the reference type's grassland minimum.
                         If ReferenzDünger IsNot Nothing And bNgr Then
                             If WirkGrün < ReferenzDünger.WirksamkeitGruen Then
                                 bNgr = False
-                                Test = "Wirksamkeit prüfen"
+                                Meldung = "Wirksamkeit prüfen"
                             End If
                         End If
                     Case "ReferenzDünger"
@@ -152,7 +152,7 @@ Namespace Betriebsmittel
                             bKat = True
                         Else
                             bKat = False
-                            Test = "Eintrag wählen"
+                            Meldung = "Eintrag wählen"
                         End If
 
                     Case "DosierEH"
@@ -160,12 +160,12 @@ Namespace Betriebsmittel
                         ' unit passes while the price unit is still flagged, raising PreisEH makes
                         ' the binding re-check it so its error can clear. The Not bPreisEH guard
                         ' stops the two properties from re-raising each other endlessly.
-                        bDosierEH = Prüfen.WertCheck(DosierEH, Test, 0, False, False, PreisEH, 0, False)
+                        bDosierEH = Prüfen.WertCheck(DosierEH, Meldung, 0, False, False, PreisEH, 0, False)
                         If bDosierEH AndAlso Not bPreisEH Then
                             OnPropertyChanged("PreisEH")
                         End If
                     Case "PreisEH"
-                        bPreisEH = Prüfen.WertCheck(PreisEH, Test, 0, False, False, DosierEH, 0, False)
+                        bPreisEH = Prüfen.WertCheck(PreisEH, Meldung, 0, False, False, DosierEH, 0, False)
                         If bPreisEH AndAlso Not bDosierEH Then
                             OnPropertyChanged("DosierEH")
                         End If
@@ -175,7 +175,7 @@ Namespace Betriebsmittel
 
 
                 OnPropertyChanged("DatenOK")
-                Return Test
+                Return Meldung
             End Get
         End Property
 
@@ -477,10 +477,10 @@ Namespace Betriebsmittel
         Private bName, bDosierEH, bPreisEH, bLegu As Boolean
 
         Public Function ItemCheck(columName As String) As String
-            Dim Test As String = ""
+            Dim Meldung As String = ""
             Select Case columName
                 Case "Name"
-                    bName = Prüfen.WertCheck(Daten.Name, Test, 3, False, False, Nothing, 0, False)
+                    bName = Prüfen.WertCheck(Daten.Name, Meldung, 3, False, False, Nothing, 0, False)
                 Case "Preis"
 
                 Case "Leguminosenanteil"
@@ -493,12 +493,12 @@ Namespace Betriebsmittel
                             bLegu = True
                         Else
                             bLegu = False
-                            Test = "Wert eingeben"
+                            Meldung = "Wert eingeben"
                         End If
                     End If
             End Select
             OnPropertyChanged("DatenOK")
-            Return Test
+            Return Meldung
         End Function
 
         Public ReadOnly Property IstStandard As Boolean
@@ -526,17 +526,17 @@ Namespace Betriebsmittel
 
         Public Default ReadOnly Property Item(columnName As String) As String Implements IDataErrorInfo.Item
             Get
-                Dim Test As String = ""
+                Dim Meldung As String = ""
                 Select Case columnName
                     Case "DosierEH"
                         ' Same pairing as in vmWDünger: each unit re-raises the other once it
                         ' passes, so a stale error on the partner clears.
-                        bDosierEH = Prüfen.WertCheck(DosierEH, Test, 0, False, False, PreisEH, 0, False)
+                        bDosierEH = Prüfen.WertCheck(DosierEH, Meldung, 0, False, False, PreisEH, 0, False)
                         If bDosierEH AndAlso Not bPreisEH Then
                             OnPropertyChanged("PreisEH")
                         End If
                     Case "PreisEH"
-                        bPreisEH = Prüfen.WertCheck(PreisEH, Test, 0, False, False, DosierEH, 0, False)
+                        bPreisEH = Prüfen.WertCheck(PreisEH, Meldung, 0, False, False, DosierEH, 0, False)
                         If bPreisEH AndAlso Not bDosierEH Then
                             OnPropertyChanged("DosierEH")
                         End If
@@ -546,7 +546,7 @@ Namespace Betriebsmittel
 
 
                 OnPropertyChanged("DatenOK")
-                Return Test
+                Return Meldung
             End Get
         End Property
 

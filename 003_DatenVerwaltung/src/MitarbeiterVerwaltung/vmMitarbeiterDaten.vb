@@ -60,15 +60,15 @@ Public Class vmMitarbeiter : Inherits ViewModellMaster : Implements System.Compo
     ''' but DatenOK is still raised.
     ''' </summary>
     Public Function ItemCheck(ByVal columName As String) As String
-        Dim Temp As String = ""
+        Dim Meldung As String = ""
         Select Case columName
             Case "Name"
-                bName = Prüfen.WertCheck(Daten.Kontakt.Name, Temp, 3, False, False, Nothing, 0, False)
+                bName = Prüfen.WertCheck(Daten.Kontakt.Name, Meldung, 3, False, False, Nothing, 0, False)
             Case "Vorname"
-                bVorname = Prüfen.WertCheck(Daten.Kontakt.Vorname, Temp, 3, False, False, Nothing, 0, False)
+                bVorname = Prüfen.WertCheck(Daten.Kontakt.Vorname, Meldung, 3, False, False, Nothing, 0, False)
         End Select
         OnPropertyChanged("DatenOK")
-        Return Temp
+        Return Meldung
     End Function
 
 
@@ -302,7 +302,7 @@ Public Class vmMitarbeiter : Inherits ViewModellMaster : Implements System.Compo
     ''' </summary>
     Default Public ReadOnly Property Item(ByVal columnName As String) As String Implements System.ComponentModel.IDataErrorInfo.Item
         Get
-            Dim Temp As String = ""
+            Dim Meldung As String = ""
 
             Select Case columnName
                 Case "UserName"
@@ -314,7 +314,7 @@ Public Class vmMitarbeiter : Inherits ViewModellMaster : Implements System.Compo
                                 If NameOnlinePrüfung Then
                                     NameOnlinePrüfung = False
                                     bUser = Not OnlineNameGesperrt
-                                    If bUser = False Then Temp = "Loginname bereits vergeben"
+                                    If bUser = False Then Meldung = "Loginname bereits vergeben"
                                     OnPropertyChanged("OnlineNameGesperrt")
                                 Else
                                     ' An unchanged name sends no request and keeps the previous
@@ -330,11 +330,11 @@ Public Class vmMitarbeiter : Inherits ViewModellMaster : Implements System.Compo
                                 End If
                             Else
                                 bUser = False
-                                Temp = "Loginname eintragen / zu kurz"
+                                Meldung = "Loginname eintragen / zu kurz"
                             End If
                         Else
                             bUser = False
-                            Temp = "Loginname eintragen / zu kurz"
+                            Meldung = "Loginname eintragen / zu kurz"
                         End If
                     Else
                         bUser = True
@@ -346,13 +346,13 @@ Public Class vmMitarbeiter : Inherits ViewModellMaster : Implements System.Compo
                     Else
                         bPWD = False
                         PWDOK = False
-                        Temp = "Passwort eintragen / zu kurz"
+                        Meldung = "Passwort eintragen / zu kurz"
                     End If
             End Select
             ' Raised on every query, so each validation refreshes the save state.
             OnPropertyChanged("DatenOK")
             OnPropertyChanged("PWDOK")
-            Return Temp
+            Return Meldung
         End Get
     End Property
 
