@@ -185,29 +185,29 @@ Namespace AutoDoku
         Public Sub PunkteEintragen()
             ' The bounds start inverted, so the first matching point sets all four. For X 10 and
             ' 12 and Y 50 and 52, the map centres at 11, 51.
-            Dim bx1 As Double = 180
-            Dim bx2 As Double = -180
-            Dim by1 As Double = 180
-            Dim by2 As Double = -180
+            Dim MinX As Double = 180
+            Dim MaxX As Double = -180
+            Dim MinY As Double = 180
+            Dim MaxY As Double = -180
             For Each p As Datenmodel.GrundDaten.GeoDaten.GeoData In PunktView
                 If p.Anzeigen AndAlso p.LinienTyp = Datenmodel.GrundDaten.GeoDaten.GeoDetailTyp.TrackingZiel Then
                     ' The clone is what the list and the editor hold, so edits change the clone
                     ' while the original in the geometry list stays as it was.
                     Dim pk = p.Clone(Nothing)
-                    If p.Punkt.X < bx1 Then
-                        bx1 = p.Punkt.X
+                    If p.Punkt.X < MinX Then
+                        MinX = p.Punkt.X
 
                     End If
-                    If p.Punkt.X > bx2 Then
-                        bx2 = p.Punkt.X
+                    If p.Punkt.X > MaxX Then
+                        MaxX = p.Punkt.X
 
                     End If
-                    If p.Punkt.Y < by1 Then
-                        by1 = p.Punkt.Y
+                    If p.Punkt.Y < MinY Then
+                        MinY = p.Punkt.Y
 
                     End If
-                    If p.Punkt.Y > by2 Then
-                        by2 = p.Punkt.Y
+                    If p.Punkt.Y > MaxY Then
+                        MaxY = p.Punkt.Y
 
                     End If
                     GeoPListe.Add(pk)
@@ -219,10 +219,10 @@ Namespace AutoDoku
             ' expects.
             PunktView = New ListCollectionView(PunktListe)
             mapView.Punktliste = GeoPListe
-            ' If bx1 is still 180, no shown circle point was found, so the map falls back to its
+            ' If MinX is still 180, no shown circle point was found, so the map falls back to its
             ' default centring.
-            If bx1 <> 180 Then
-                mapView.MapCenterAt((bx1 + bx2) / 2, (by1 + by2) / 2)
+            If MinX <> 180 Then
+                mapView.MapCenterAt((MinX + MaxX) / 2, (MinY + MaxY) / 2)
             Else
                 mapView.CenterMap(True)
 
