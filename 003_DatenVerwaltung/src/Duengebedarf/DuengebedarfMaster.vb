@@ -171,16 +171,16 @@ Public MustInherit Class DuengebedarfMaster
         ' Sorts the caller's list in place, by name.
         Liste.Sort(Function(a, b) a.Name.CompareTo(b.Name))
         Dim SLAnz As Integer = Liste.Count
-        Dim mmm As Integer = 0
+        Dim Aktuell As Integer = 0
         Try
         For Each aSchlag In Liste
             ' Counted before the skips, so progress keeps each field's position even when skipped
             ' fields raise no progress.
-            mmm += 1
+            Aktuell += 1
             ' Fields whose main crop is in category "X" or is set aside are not calculated.
             If aSchlag.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "X" Then Continue For
             If aSchlag.Hauptkultur.IstStillLegung Then Continue For
-            OnFortschritt(aSchlag.Name, mmm, SLAnz)
+            OnFortschritt(aSchlag.Name, Aktuell, SLAnz)
             ' Sub-plots are calculated one by one only when the field uses them and sub-plot mode
             ' is on.
             If aSchlag.Satzanbau AndAlso AufSatzEbeneRechnen Then
