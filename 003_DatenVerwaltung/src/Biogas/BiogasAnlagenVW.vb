@@ -150,8 +150,8 @@ Public Class BiogasAnlagenVW
         PartnerView = New ListCollectionView(DModell.Grunddaten.Betriebe.BetriebsListe.DataCollection)
         PartnerView.SortDescriptions.Add(New SortDescription("Name", ListSortDirection.Ascending))
 
-        Dim Jahresdings = DModell.Betriebsmittel.ZuAbGaenge.BewegungsListe.Values.Where(Function(Z) TypeOf Z Is WDZuAbgangMenge AndAlso Z.Anzeigen).OrderByDescending(Function(Z) Z.Datum).GroupBy(Function(Z) Z.Datum.Year, Function(Year, a) New With {Key .Year = Year, Key .Jahr = a})
-        For Each D In Jahresdings
+        Dim JahresGruppen = DModell.Betriebsmittel.ZuAbGaenge.BewegungsListe.Values.Where(Function(Z) TypeOf Z Is WDZuAbgangMenge AndAlso Z.Anzeigen).OrderByDescending(Function(Z) Z.Datum).GroupBy(Function(Z) Z.Datum.Year, Function(Year, a) New With {Key .Year = Year, Key .Jahr = a})
+        For Each D In JahresGruppen
             ' Only years after 2010 are offered from the stored entries.
             If D.Year > 2010 Then JahresListe.Add(D.Year)
         Next
@@ -258,9 +258,9 @@ Public Class BiogasAnlagenVW
         End If
         Dim VM As New vmZuAbgang(AktuellerModus, AktuellerZeitraum.Id, ReferenzBetrieb)
         If Neu Then
-            Dim Dings As New WDZuAbgaengeMengen(Datenmodel.Daten.Instance(0))
-            Dings.MapObject = DModell.Betriebsmittel.ZuAbGaenge.MapObject
-            VM.Daten = New WDZuAbgaengeMengen.WdZuAbgangMenge(Dings)
+            Dim EditBewegung As New WDZuAbgaengeMengen(Datenmodel.Daten.Instance(0))
+            EditBewegung.MapObject = DModell.Betriebsmittel.ZuAbGaenge.MapObject
+            VM.Daten = New WDZuAbgaengeMengen.WdZuAbgangMenge(EditBewegung)
             VM.Daten.Datum = Now
             If AktuellerModus = ErfassungsModi.Abgabe Then
                 VM.Daten.Lieferant = ReferenzBetrieb
