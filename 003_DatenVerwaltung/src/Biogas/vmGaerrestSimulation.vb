@@ -144,46 +144,46 @@ Public Class vmGaerrestsimulation
     Sub OnItemEdit(Neu As Boolean)
 
 
-        Dim abd As New vmMaterialWahl
+        Dim MaterialWahl As New vmMaterialWahl
         If Neu Then
             Dim EditBewegung = New Datenmodel.Betriebsmittel.WDZuAbgaengeMengen(Datenmodel.Daten.Instance(0)) With {.MapObject = DModell.Betriebsmittel.ZuAbGaenge.MapObject}
-            abd.EditedBewegung = New WDZuAbgaengeMengen.WdZuAbgangMenge(EditBewegung)
+            MaterialWahl.EditedBewegung = New WDZuAbgaengeMengen.WdZuAbgangMenge(EditBewegung)
             ' The date lies in the simulated year, so the new movement passes the year filter.
-            abd.EditedBewegung.Datum = "01.01." & Jahr
-            abd.EditedBewegung.Aufnehmer = Betrieb
-            abd.EditedBewegung.Simuliert = True
-            abd.EditedBewegung.CreateNewId()
+            MaterialWahl.EditedBewegung.Datum = "01.01." & Jahr
+            MaterialWahl.EditedBewegung.Aufnehmer = Betrieb
+            MaterialWahl.EditedBewegung.Simuliert = True
+            MaterialWahl.EditedBewegung.CreateNewId()
         Else
             ' Wenn es kein NaWa-Rohstoff ist muss das Mat neu gewählt werden 
             If CType(AktuelleBewegung.Mittel, WirtschaftsDuenger).WirtschaftsduengerTyp.Id = -999 Then
-                abd.ZeigeNaWaRo = True
+                MaterialWahl.ZeigeNaWaRo = True
             End If
             ' The dialog edits a clone; the shown movement is replaced only when the dialog is
             ' confirmed.
-            abd.EditedBewegung = CType(AktuelleBewegung.Clone, Datenmodel.Betriebsmittel.WDZuAbgaengeMengen.WdZuAbgangMenge)
+            MaterialWahl.EditedBewegung = CType(AktuelleBewegung.Clone, Datenmodel.Betriebsmittel.WDZuAbgaengeMengen.WdZuAbgangMenge)
 
 
-            abd.OrginalTS = abd.EditedBewegung.TS
+            MaterialWahl.OrginalTS = MaterialWahl.EditedBewegung.TS
         End If
 
 
-        abd.FiltereMaterial()
+        MaterialWahl.FiltereMaterial()
 
-        abd.EditedBewegung.ViewModell = abd
+        MaterialWahl.EditedBewegung.ViewModell = MaterialWahl
         Dim GD As New fwpMaterialWahl
-        GD.DataContext = abd
+        GD.DataContext = MaterialWahl
 
 
         If GD.ShowDialog Then
 
             If Not Neu Then LokaleBewegungsListe.Remove(AktuelleBewegung)
 
-            LokaleBewegungsListe.Add(abd.EditedBewegung)
+            LokaleBewegungsListe.Add(MaterialWahl.EditedBewegung)
 
             ' Any earlier log entry with the same Id is dropped first, so each movement is saved
             ' at most once, in its latest state.
-            ChangeLog.Remove(ChangeLog.FirstOrDefault(Function(B) B.Id = abd.EditedBewegung.Id))
-            ChangeLog.Add(abd.EditedBewegung)
+            ChangeLog.Remove(ChangeLog.FirstOrDefault(Function(B) B.Id = MaterialWahl.EditedBewegung.Id))
+            ChangeLog.Add(MaterialWahl.EditedBewegung)
         End If
 
 
