@@ -16,11 +16,11 @@ Public Class PSMittelVW
             ' The map object is refreshed first so that GetElement below returns the changed
             ' product.
             DModell.Betriebsmittel.Pflanzenschutzmittel.MapObject.Update(ID)
-            Dim xx = PSMliste.FirstOrDefault(Function(p) p.Daten.Id = ID)
+            Dim AlterEintrag = PSMliste.FirstOrDefault(Function(p) p.Daten.Id = ID)
 
             ' The entry is removed and re-added, so the list keeps one entry per Id. A product not
             ' yet listed is simply added.
-            If xx IsNot Nothing Then PSMliste.Remove(xx)
+            If AlterEintrag IsNot Nothing Then PSMliste.Remove(AlterEintrag)
             Dim PSmittel = CType(DModell.Betriebsmittel.Pflanzenschutzmittel.GetElement(ID), Datenmodel.Betriebsmittel.PsMittel)
             ' A product whose ReferenzMittelId differs from its own Id gets its referenced product
             ' resolved. A product that is its own reference keeps ReferenzMittel unset.
