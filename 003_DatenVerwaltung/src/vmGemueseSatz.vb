@@ -142,8 +142,7 @@ Public Class vmGemueseSatz
         Get
             ' Only sets on a field with a container main crop or NutzNummer > 0 count as follow-up
             ' crops, and only these make the Vorkultur check demand a previous crop.
-            Dim RetVal As Boolean = (Daten.Schlag.Hauptkultur.IstContainer OrElse Daten.Schlag.NutzNummer > 0) AndAlso (Daten.Vorkultur IsNot ErsteKultur)
-            Return RetVal
+            Return (Daten.Schlag.Hauptkultur.IstContainer OrElse Daten.Schlag.NutzNummer > 0) AndAlso (Daten.Vorkultur IsNot ErsteKultur)
         End Get
     End Property
 
@@ -219,8 +218,7 @@ Public Class vmGemueseSatz
     Public Class KulturPausenFilter
         Public Function Filter(item As Object) As Boolean
             Dim AktPause As Stammdaten.KulturPause.KulturPauseItem = TryCast(item, Stammdaten.KulturPause.KulturPauseItem)
-            Dim RetVal As Boolean = (AktPause IsNot Nothing AndAlso AktPause.Gruppe <> 1)
-            Return RetVal
+            Return (AktPause IsNot Nothing AndAlso AktPause.Gruppe <> 1)
         End Function
     End Class
 

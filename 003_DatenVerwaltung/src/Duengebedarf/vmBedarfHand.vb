@@ -52,8 +52,7 @@ Public Class vmBedarfHand
         Next
 
 
-        Dim BedarfWindow = New ucHanderfassung With {.DataContext = Me}
-        Return BedarfWindow
+        Return New ucHanderfassung With {.DataContext = Me}
     End Function
 
     Public Overrides Sub Show()
