@@ -284,7 +284,7 @@ Namespace Betriebsmittel
                 If WD?.WirtschaftsduengerTyp?.Id > 100 Then Return False
                 If WD?.WirtschaftsduengerTyp?.Id = 4 Then Return False
 
-                If WD?.WirtschaftsduengerTyp?.Id = -998 Then Return False
+                If WD?.WirtschaftsduengerTyp?.Id = WirtschaftsDuengerAnalyse Then Return False
                 If WD?.WirtschaftsduengerTyp?.Id = -999 Then Return False
 
                 Dim Anzeig As Boolean
