@@ -34,10 +34,10 @@ Public Class VmProbenViewer
         Next
         ' The keys 0 to 3 are the values AktuellerModus takes and are passed on to the map as the
         ' mode.
-        ModusListe(0) = "P-Versorgung"
-        ModusListe(1) = "K-Versorgung"
-        ModusListe(2) = "Mg-Versorgung"
-        ModusListe(3) = "Nmin-Werte"
+        ModusListe(BUModi.Pwerte) = "P-Versorgung"
+        ModusListe(BUModi.Kwerte) = "K-Versorgung"
+        ModusListe(BUModi.MGwerte) = "Mg-Versorgung"
+        ModusListe(BUModi.Nmin) = "Nmin-Werte"
     End Sub
 
     Property ModusListe As New Dictionary(Of Integer, String)
@@ -81,7 +81,7 @@ Public Class VmProbenViewer
     ''' <summary>
     ''' Stored as BUModi but exposed as Integer so it can bind to the ModusListe keys.
     ''' </summary>
-    Private _AktuellerModus As BUModi = 0
+    Private _AktuellerModus As BUModi = BUModi.Pwerte
     Property AktuellerModus As Integer
         Get
             Return _AktuellerModus
