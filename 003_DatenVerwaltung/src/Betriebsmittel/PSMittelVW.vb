@@ -259,7 +259,6 @@ Public Class PSMittelVW
         ' of this year's main crops and sets. Crops without a PSCode are skipped and duplicates
         ' are not added.
         If Not xvmIndikation.Daten.AusPSMliste Then
-            Dim Now = DateAndTime.Now
             For Each Schlag In (From S In DModell.Grunddaten.Schlaege.SchlagListe.Values Where S.Erntejahr = AktuellesJahr)
                 If Schlag.Hauptkultur.Kulturgruppe.PSCode IsNot Nothing AndAlso Not xvmIndikation.KulturListe.Contains(DModell.Stammdaten.PSKultur.GetElement(Schlag.Hauptkultur.Kulturgruppe.PSCode)) Then
                     xvmIndikation.KulturListe.Add(DModell.Stammdaten.PSKultur.GetElement(Schlag.Hauptkultur.Kulturgruppe.PSCode))

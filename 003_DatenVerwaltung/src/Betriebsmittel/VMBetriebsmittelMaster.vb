@@ -301,7 +301,6 @@ Namespace Betriebsmittel
         ''' </summary>
         Protected Sub AusbringwerteLaden()
 
-            Dim Zeitpunkt As Date = Now
 
             For Each BMittel In MittelListe
 

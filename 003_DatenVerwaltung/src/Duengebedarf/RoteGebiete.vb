@@ -8,7 +8,6 @@ Public Class RoteGebieteVerwalten : Inherits Datenmodel.DatenViewMaster
     ''' </summary>
     Dim fLeer As fwpContainerWindow = New fwpContainerWindow
     Public Overrides Function GetControl() As System.Windows.Controls.UserControl
-        Dim Rechnungen As Dictionary(Of Integer, Integer) = New Dictionary(Of Integer, Integer)
         ' Laden must run first, because Rechnen sums over RoteSchläge.
         Laden()
         Rechnen()

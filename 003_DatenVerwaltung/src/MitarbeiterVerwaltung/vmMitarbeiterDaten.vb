@@ -357,7 +357,6 @@ Public Class vmMitarbeiter : Inherits ViewModellMaster : Implements System.Compo
     End Property
 
     Private Sub OnCheckLoginVergeben()
-        Dim Tempdic As New Dictionary(Of String, String)
         Dim Result = Http.getHttp("User/ExistLogin?Loginname=" & Uri.EscapeDataString(UserName), Nothing, True, Nothing)
         If Result.status = HttpStatus.OK Then
             OnlineNameGesperrt = CBool(Result.data)
