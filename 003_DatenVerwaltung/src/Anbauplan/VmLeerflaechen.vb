@@ -26,7 +26,7 @@ Namespace Anbauplan
       Dim stmp = From S In DModell.Grunddaten.Schlaege.SchlagListe.Values
                  Where S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Aktiv AndAlso
                        S.Erntejahr = DModell.AktuellesJahr AndAlso
-                       CType(S, DatenElemetMaster).Anzeigen AndAlso
+                       S.Anzeigen AndAlso
                        S.Satzanbau AndAlso
                        S.SatzListe IsNot Nothing AndAlso
                        S.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "G" AndAlso
@@ -36,7 +36,7 @@ Namespace Anbauplan
       For Each Schlag In stmp
         ' Only shown, active sets count. An empty list sums to 0, so the whole field is free.
         Dim Groesse = Aggregate S In Schlag.SatzListe
-                          Where CType(S, DatenElemetMaster).Anzeigen AndAlso S.Aktiv
+                          Where S.Anzeigen AndAlso S.Aktiv
                           Into Sum(S.Flaeche)
 
         Dim lFlaeche As New LeerFlaeche(Schlag, Groesse)
