@@ -36,8 +36,8 @@ Public Class VmSchlagSammelEdit
             Where S.Erntejahr = DModell.AktuellesJahr AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Anzeigen AndAlso S.NutzNummer = 0
 
         Dim kt = DModell.Grunddaten.Kulturen.KulturListe.Values
-        Dim t2 = From Ku In kt Where Ku.Anzeigen
-        Dim KView As New ListCollectionView(t2.ToList)
+        Dim AngezeigteKulturen = From Ku In kt Where Ku.Anzeigen
+        Dim KView As New ListCollectionView(AngezeigteKulturen.ToList)
         KView.SortDescriptions.Add(New SortDescription("Gruppe.KulturKategorie.Key", ListSortDirection.Ascending))
         KView.SortDescriptions.Add(New SortDescription(NameOf(Datenmodel.GrundDaten.Kulturen.Kultur.Name), ListSortDirection.Ascending))
 

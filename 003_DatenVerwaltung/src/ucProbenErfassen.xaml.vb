@@ -58,13 +58,13 @@ Public Class ucProbenErfassen
     ''' throws.
     ''' </summary>
     Private Sub cmuAusblenden_Click(sender As Object, e As Windows.RoutedEventArgs) Handles cmuAusblenden.Click
-        Dim lstTmp As New List(Of BUWert)
+        Dim Proben As New List(Of BUWert)
         For Each itm In Me.lstProben.SelectedItems
-            lstTmp.Add(CType(itm, BUWert))
+            Proben.Add(CType(itm, BUWert))
         Next
 
         Dim viewmodel = TryCast(Me.DataContext, Boden.vmProbenErfassen)
-        viewmodel.OnProbeSammelDelete(lstTmp)
+        viewmodel.OnProbeSammelDelete(Proben)
 
     End Sub
 End Class

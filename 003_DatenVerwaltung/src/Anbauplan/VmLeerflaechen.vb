@@ -23,7 +23,7 @@ Namespace Anbauplan
 
     Public Sub ShowOverview()
 
-      Dim stmp = From S In DModell.Grunddaten.Schlaege.SchlagListe.Values
+      Dim GemueseSchlaege = From S In DModell.Grunddaten.Schlaege.SchlagListe.Values
                  Where S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Aktiv AndAlso
                        S.Erntejahr = DModell.AktuellesJahr AndAlso
                        S.Anzeigen AndAlso
@@ -33,7 +33,7 @@ Namespace Anbauplan
                        S.Hauptkultur.Dauerkultur = False
 
 
-      For Each Schlag In stmp
+      For Each Schlag In GemueseSchlaege
         ' Only shown, active sets count. An empty list sums to 0, so the whole field is free.
         Dim Groesse = Aggregate S In Schlag.SatzListe
                           Where S.Anzeigen AndAlso S.Aktiv
