@@ -7,12 +7,12 @@ Public Class fwpDiensstleisterImport
     ''' DataContext must be an ImportDienstleister; the command parameter is converted with CInt.
     ''' </summary>
     Public Sub OnBeraterAnlegen(sender As Object, args As ExecutedRoutedEventArgs)
-        Dim Temp = TryCast(DataContext, MitarbeiterVerwaltung.ImportDienstleister)
-        Temp.OnBeraterÜbernehmen(CInt(args.Parameter))
+        Dim VM = TryCast(DataContext, MitarbeiterVerwaltung.ImportDienstleister)
+        VM.OnBeraterÜbernehmen(CInt(args.Parameter))
     End Sub
 
     Private Sub btNeu_Click(sender As Object, e As RoutedEventArgs) Handles btNeu.Click
-        Dim Temp = TryCast(DataContext, MitarbeiterVerwaltung.ImportDienstleister)
-        Temp.OnNeuvorschlag()
+        Dim VM = TryCast(DataContext, MitarbeiterVerwaltung.ImportDienstleister)
+        VM.OnNeuvorschlag()
     End Sub
 End Class
