@@ -63,7 +63,6 @@ Namespace Duengebedarf
             detailwert = New BerechnungErgebnis.Detailwert With {.Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler,
                                                                 .DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.SystemFehler,
                                                                 .Info = Errorteile, .Hinweis = e.Message}
-            Dim Test = New List(Of Object) From {BErg, detailwert}
             BErg.Details.Add(detailwert)
         End Sub
         ''' <summary>
@@ -293,7 +292,7 @@ Namespace Duengebedarf
                 ' Real district numbers are sent only for BLand 8, taken from the first parcel and
                 ' then from the field. Everywhere else, or when neither has a number above 0, 9999
                 ' is sent. The missing-district note is added only for BLand 8.
-                If DModell.AktuellerBetrieb.BLand = 8 Then
+                If DModell.AktuellerBetrieb.BLand = LaenderEnum.DE_BadenWürttemberg Then
                     'Gemarkung aus dem Flurstück
                     If Schlag.FlurstueckZuordnungen(0).Flurstueck?.Gemarkung IsNot Nothing AndAlso Schlag.FlurstueckZuordnungen(0).Flurstueck.Gemarkung.GemarkungsNr > 0 Then
                         NRequest.Gemarkungsnummer = Schlag.FlurstueckZuordnungen(0).Flurstueck.Gemarkung.GemarkungsNr
@@ -309,11 +308,11 @@ Namespace Duengebedarf
                 End If
             ElseIf Schlag.Gemarkung Is Nothing Then
                 NRequest.Gemarkungsnummer = 9999
-                If DModell.AktuellerBetrieb.BLand = 8 Then
+                If DModell.AktuellerBetrieb.BLand = LaenderEnum.DE_BadenWürttemberg Then
                     BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.Hinweis, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Gemarkung, .Info = "Keine Gemarkung vorhanden."})
                 End If
             Else
-                If DModell.AktuellerBetrieb.BLand = 8 Then
+                If DModell.AktuellerBetrieb.BLand = LaenderEnum.DE_BadenWürttemberg Then
                     If Schlag.Gemarkung.GemarkungsNr > 0 Then
                         NRequest.Gemarkungsnummer = Schlag.Gemarkung.GemarkungsNr
                     Else
@@ -564,7 +563,7 @@ Namespace Duengebedarf
         ''' field area is at least 1, which skips that calculation.
         ''' </summary>
         Public Function PKLesen(Schlag As Datenmodel.GrundDaten.Schlaege.Schlag, BErg As BerechnungErgebnis) As PortalClient.DüngeportalV3.GnsBerechnungWsRequest
-            Dim Zeugs = Schlag.BUwerte
+            Dim BUWerte = Schlag.BUwerte
             Dim PKRequest As New GnsBerechnungWsRequest
             'Bodenart
             If Schlag.Bodenart IsNot Nothing Then
@@ -630,20 +629,20 @@ Namespace Duengebedarf
             End If
 
             PKRequest.VorfruchtKulturCode = Schlag.Vorkultur.BWCode
-            If Zeugs IsNot Nothing Then
-                PKRequest.Beprobungsdatum = Zeugs.Datum
-                PKRequest.PhWert = Math.Round(Zeugs.phWert, 1)
+            If BUWerte IsNot Nothing Then
+                PKRequest.Beprobungsdatum = BUWerte.Datum
+                PKRequest.PhWert = Math.Round(BUWerte.phWert, 1)
                 ' BLand 8 sends measured contents. Other states send classes and switch the form
                 ' to class input.
-                If DModell.AktuellerBetrieb.BLand = 8 Then
-                    PKRequest.KGehalt = Zeugs.KGehalt
-                    PKRequest.PGehalt = Zeugs.PGehalt
-                    PKRequest.MgGehalt = Zeugs.MgGehalt
+                If DModell.AktuellerBetrieb.BLand = LaenderEnum.DE_BadenWürttemberg Then
+                    PKRequest.KGehalt = BUWerte.KGehalt
+                    PKRequest.PGehalt = BUWerte.PGehalt
+                    PKRequest.MgGehalt = BUWerte.MgGehalt
                 Else
                     PK_mit_Klasen = True
-                    PKRequest.KGehaltsklasse = DirectCast(Zeugs.KKlasseAusgabe, StammdatenElementString).Id
-                    PKRequest.PGehaltsklasse = DirectCast(Zeugs.PKlasseAusgabe, StammdatenElementString).Id
-                    PKRequest.MgGehaltsklasse = DirectCast(Zeugs.MgKlasseAusgabe, StammdatenElementString)?.Id
+                    PKRequest.KGehaltsklasse = DirectCast(BUWerte.KKlasseAusgabe, StammdatenElementString).Id
+                    PKRequest.PGehaltsklasse = DirectCast(BUWerte.PKlasseAusgabe, StammdatenElementString).Id
+                    PKRequest.MgGehaltsklasse = DirectCast(BUWerte.MgKlasseAusgabe, StammdatenElementString)?.Id
                     ' For category O, classes B and D are moved to A and E, so only A, C and E are
                     ' sent.
                     If Schlag.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "O" Then
@@ -684,7 +683,7 @@ Namespace Duengebedarf
         ''' </summary>
         Protected Friend Overrides Async Sub Rechnen(Schlag As Schlag, Optional Satz As Saetze.Satz = Nothing)
             Dim BErg As New BerechnungErgebnis(Ergebnis, Schlag)
-            BErg.Modell = 108
+            BErg.Modell = DuengungsModelle.BWonline
             Dim NRequest = NLesen(Schlag, BErg, Satz)
             If NRequest Is Nothing Then
                 Abgebrochen = True
@@ -767,22 +766,22 @@ Namespace Duengebedarf
 
                         Dim istMessageStart = ex.Message.IndexOf("message")
                         Dim MessageEnd = ex.Message.IndexOf("additionalMessage")
-                        Dim st1Start = ex.Message.IndexOf(":", MessageEnd)
-                        Dim st1End = ex.Message.IndexOf("}", MessageEnd)
+                        Dim ZusatzStart = ex.Message.IndexOf(":", MessageEnd)
+                        Dim ZusatzEnde = ex.Message.IndexOf("}", MessageEnd)
 
-                        Dim st1 = ex.Message.Substring(istMessageStart, MessageEnd - istMessageStart)
-                        Dim st2 = ex.Message.Substring(st1Start, st1End - st1Start)
+                        Dim MessageTeil = ex.Message.Substring(istMessageStart, MessageEnd - istMessageStart)
+                        Dim ZusatzTeil = ex.Message.Substring(ZusatzStart, ZusatzEnde - ZusatzStart)
 
-                        Dim st3 = ""
-                        If Not st2.Contains("null") Then
-                            st3 = st2.Split(""""c)(1)
+                        Dim ZusatzText = ""
+                        If Not ZusatzTeil.Contains("null") Then
+                            ZusatzText = ZusatzTeil.Split(""""c)(1)
                         End If
-                        Dim S1 = st1.Split(""""c)
-                        Dim st4 = S1(2)
-                        If Not String.IsNullOrWhiteSpace(st3) Then st4 &= vbNewLine & st3
+                        Dim MessageTeile = MessageTeil.Split(""""c)
+                        Dim FehlerText = MessageTeile(2)
+                        If Not String.IsNullOrWhiteSpace(ZusatzText) Then FehlerText &= vbNewLine & ZusatzText
 
 
-                        BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.SystemFehler, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler, .Info = st4})
+                        BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.SystemFehler, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler, .Info = FehlerText})
                         BErg.OnNeuBewerten()
                     End If
 
@@ -841,22 +840,22 @@ Namespace Duengebedarf
                             Try
                                 Dim istMessageStart = ex.Message.IndexOf("message")
                                 Dim MessageEnd = ex.Message.IndexOf("additionalMessage")
-                                Dim st1Start = ex.Message.IndexOf(":", MessageEnd)
-                                Dim st1End = ex.Message.IndexOf("}", MessageEnd)
+                                Dim ZusatzStart = ex.Message.IndexOf(":", MessageEnd)
+                                Dim ZusatzEnde = ex.Message.IndexOf("}", MessageEnd)
 
-                                Dim st1 = ex.Message.Substring(istMessageStart, MessageEnd - istMessageStart)
-                                Dim st2 = ex.Message.Substring(st1Start, st1End - st1Start)
+                                Dim MessageTeil = ex.Message.Substring(istMessageStart, MessageEnd - istMessageStart)
+                                Dim ZusatzTeil = ex.Message.Substring(ZusatzStart, ZusatzEnde - ZusatzStart)
 
-                                Dim st3 = ""
-                                If Not st2.Contains("null") Then
-                                    st3 = st2.Split(""""c)(1)
+                                Dim ZusatzText = ""
+                                If Not ZusatzTeil.Contains("null") Then
+                                    ZusatzText = ZusatzTeil.Split(""""c)(1)
                                 End If
-                                Dim S1 = st1.Split(""""c)
-                                Dim st4 = S1(2)
-                                If Not String.IsNullOrWhiteSpace(st3) Then st4 &= vbNewLine & st3
+                                Dim MessageTeile = MessageTeil.Split(""""c)
+                                Dim FehlerText = MessageTeile(2)
+                                If Not String.IsNullOrWhiteSpace(ZusatzText) Then FehlerText &= vbNewLine & ZusatzText
 
 
-                                BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.SystemFehler, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler, .Info = st4})
+                                BErg.Details.Add(New BerechnungErgebnis.Detailwert(BErg) With {.DetailTyp = BerechnungErgebnis.Detailwert.DetailTypen.SystemFehler, .Kategorie = BerechnungErgebnis.Detailwert.Kategorien.Systemfehler, .Info = FehlerText})
                                 BErg.OnNeuBewerten()
                             Catch exx As Exception
                                 If ex.ToString.Contains("504") Then
