@@ -719,9 +719,6 @@ Public Class MassnahmenBuchen
                                 File.Copy(d, Path.Combine(diaFol.SelectedPath, New FileInfo(d).Name))
                             Next
                         End If
-                    ElseIf xBuchung.AktuellesDevice.GeraeteTyp = GeraeteTypen.AgriRouter Then
-                        RaiseEvent SendToAgriRouter(xBuchung.AktuellesDevice.Id.ToString, Path.Combine(Path.GetTempPath(), "Auftrag", ZipName))
-
                     End If
                 End If
                 ' The spray job gets one entry for each ticked set on each field, together with
@@ -963,6 +960,10 @@ Public Class MassnahmenBuchen
             ZipName = $"{Now.ToUniversalTime.ToString("s")}_TASKDATA.ZIP"
             ZipName = ZipName.Replace(":", "-")
             ZipFile.CreateFromDirectory(Path.Combine(Path.GetTempPath(), "Auftrag", "TASKDATA"), Path.Combine(Path.GetTempPath(), "Auftrag", ZipName))
+            ' An order for a data router is sent once its archive is written.
+            If xBuchung.Daten.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag AndAlso xBuchung.AktuellesDevice.GeraeteTyp = GeraeteTypen.AgriRouter Then
+                RaiseEvent SendToAgriRouter(xBuchung.AktuellesDevice.Id.ToString, Path.Combine(Path.GetTempPath(), "Auftrag", ZipName))
+            End If
         End If
 
         Auftrag = Nothing
