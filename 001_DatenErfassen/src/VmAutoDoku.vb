@@ -182,7 +182,7 @@ Public Class VmAutoDoku
             OnBereichFestlegen()
             Exit Sub
         End If
-        If AktuelleSequenz IsNot Nothing Then
+        If AktuelleSequenz?.Sammelbuchung IsNot Nothing Then
             Dim Buchung As Sammelbuchung = AktuelleSequenz.Sammelbuchung.Clone
             ' The booking passed on carries the chosen command as its Bereich.
             Buchung.Bereich = Befehl

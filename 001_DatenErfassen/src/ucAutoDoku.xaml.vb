@@ -47,7 +47,7 @@ Partial Public Class ucAutoDoku
         If sequenz IsNot Nothing Then
             ' Only bookings in status VorschlagAutodoku are opened by double click; other states are
             ' ignored.
-            If sequenz.Sammelbuchung.Status = Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku Then
+            If sequenz.Sammelbuchung?.Status = Datenmodel.Buchen.BuchungsStatus.VorschlagAutodoku Then
                 vm.OnBuchen(sequenz.Sammelbuchung?.Bereich)
             End If
         End If
