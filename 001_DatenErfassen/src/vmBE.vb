@@ -373,6 +373,7 @@ Public Class vmBE
             _MDdaten.geloescht = True
           Else
             Parent.Daten.Details.Remove(_MDdaten)
+            _MDdaten = Nothing
           End If
           DüngerGewählt = False
         Else
@@ -614,6 +615,7 @@ Public Class vmBE
           _MDdaten.geloescht = True
         Else
           Parent.Daten.Details.Remove(_MDdaten)
+          _MDdaten = Nothing
         End If
       End If
       AktuellerMD = Nothing
