@@ -198,7 +198,7 @@ Public Class vmMD
             ' factor is 1.
             d = If(AktuellerDünger.Fluessig AndAlso IsNumeric(AktuellerDünger.Dichte), AktuellerDünger.Dichte, 1)
             Ngesamt = AktuellerDünger.NGehalt * AktuelleBuchung.GrundMenge / 100 * d
-            Nwirksam = AktuellerDünger.NWirksamkeit * Ngesamt * AktuelleBuchung.GrundMenge / 100 + d
+            Nwirksam = AktuellerDünger.NWirksamkeit * Ngesamt
             Pgesamt = AktuellerDünger.PGehalt * AktuelleBuchung.GrundMenge / 100 * d
             Kgesamt = AktuellerDünger.KGehalt * AktuelleBuchung.GrundMenge / 100 * d
             Mggesamt = AktuellerDünger.MgGehalt * AktuelleBuchung.GrundMenge / 100 * d
