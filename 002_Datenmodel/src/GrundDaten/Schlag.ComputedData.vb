@@ -114,7 +114,7 @@ Namespace GrundDaten
                 Get
                     ' Cuts the area down to two decimals of a hectare, i.e. whole ar. Example:
                     ' 2.3456 ha gives 2.34.
-                    Return Math.Floor(Flaeche * 100) / 100
+                    Return Math.Floor(Math.Round(Flaeche * 100, 6)) / 100
                 End Get
             End Property
             ''' <summary>
