@@ -679,12 +679,12 @@ Partial Public NotInheritable Class Daten
         End Try
 
 
-        ' ProfilAbfragen must be set, and Init assigns it from its argument on every call. The
-        ' result is then read through the AktuelleSettings getter, which returns the cached
-        ' profile only if one was set meanwhile.
-        ProfilAbfragen.Invoke(True)
+        ' Init assigns ProfilAbfragen from its argument on every call; the nested Init passes
+        ' none, so then nobody is asked. The cached profile is returned only if one was set
+        ' meanwhile, otherwise Nothing.
+        ProfilAbfragen?.Invoke(True)
 
-        Return AktuelleSettings
+        Return _AktuelleSettings
     End Function
 
     Private Sub _UserSettingsDatacollection_CollectionChanged(sender As Object, e As Collections.Specialized.NotifyCollectionChangedEventArgs) Handles _UserSettingsDatacollection.CollectionChanged
@@ -1055,7 +1055,7 @@ Partial Public NotInheritable Class Daten
             Print.Log("Datenmodel -> Init: Umzug lesen fertig", Nothing)
             myTimer = Now
 
-            If AktuelleSettings.parent IsNot Nothing Then
+            If AktuelleSettings?.parent IsNot Nothing Then
                 AktuelleSettings.parent.writeAllToDatabase(DatenRestNeu)
             End If
 
