@@ -489,11 +489,11 @@ Public Class BiogasAnlagenVW
                 ' A custom range defaults, on first use only, to one year back from now up to now.
                 ' A range set earlier is kept.
                 If Not _DatumVon.HasValue Then
-                    _DatumVon = DateAdd(DateInterval.Year, -1, Now)
+                    DatumVon = DateAdd(DateInterval.Year, -1, Now)
                     OnPropertyChanged("DatumVon")
                 End If
                 If Not _DatumBis.HasValue Then
-                    _DatumBis = Now
+                    DatumBis = Now
                     OnPropertyChanged("DatumBis")
                 End If
             Else
