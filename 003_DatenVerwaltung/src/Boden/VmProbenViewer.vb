@@ -69,7 +69,7 @@ Public Class VmProbenViewer
         ' Only shown fields of the current farm with NutzNummer 0 and a crop category other than
         ' "X" are included. Fields without GeoDaten are left out because they cannot be drawn.
         Dim SchlaegeList = DModell.Grunddaten.Schlaege.SchlagListe.Values.Where(Function(S) S.Betrieb Is DModell.AktuellerBetrieb AndAlso
-                                                                                     S.Anzeigen AndAlso
+                                                                                     S.Anzeigen AndAlso (Not NurWSGSchlaege OrElse S.IstWSG) AndAlso
                                                                                      S.Erntejahr = AktuellesJahr AndAlso
                                                                                      S.NutzNummer = 0 AndAlso S.Hauptkultur.Kulturgruppe.KulturKategorie.Key <> "X" AndAlso
                                                                                      Not S.GeoDaten Is Nothing)
