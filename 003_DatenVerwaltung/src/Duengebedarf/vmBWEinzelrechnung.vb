@@ -230,10 +230,9 @@ Public Class vmBWEinzelrechnung
     ''' </summary>
     Public Property Beprobungsdatum As Date
         Get
-            ' The getter returns the UTC form of the stored offset value. A Date written in the
-            ' setter is converted using the local offset, so on a machine at UTC+1 a value of
-            ' 00:00 reads back as 23:00 of the previous day.
-            Return PKBedarf.Beprobungsdatum.UtcDateTime
+            ' The getter returns the clock time of the stored offset value, so a Date written in
+            ' the setter with the local offset reads back unchanged.
+            Return PKBedarf.Beprobungsdatum.DateTime
         End Get
         Set(value As Date)
             PKBedarf.Beprobungsdatum = value
