@@ -29,6 +29,7 @@ Public Class vmSkizzenZuordnen
             End If
         End Get
         Set(value As Boolean)
+            If value Then IstGespeichert = False
             MyBase.SpeichernAbfragen = value
         End Set
     End Property
