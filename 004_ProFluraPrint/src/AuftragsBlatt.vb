@@ -291,7 +291,7 @@ Public Class AuftragsBlatt
 			Dim yA As Integer = Me.y
 			Me.drawString("Nr.", Me.x + 7, Me.y, H2)
 			Me.drawString("Schlag", Me.x + 30, Me.y, H2)
-			If satz Then Me.drawString("Satz", Me.x + 30 + 400 / 1.5, Me.y, H2)
+			If satz Then Me.drawString("Satz", Me.x + 30 + 400 / 3, Me.y, H2)
 			Me.drawString("Betrieb", Me.x + 30 + 400 / If(satz, 1.5, 2), Me.y, H2)
 			Me.drawString("Fläche", Me.x + 480, Me.y, True, H2)
 			Me.drawString("Menge", Me.x + 520, Me.y, True, H2)
@@ -319,7 +319,7 @@ Public Class AuftragsBlatt
 				' drawString returns the height used after wrapping, so the row advances by its
 				' tallest cell.
 				maxSchlag = Me.drawString(cb.Schlag?.Name, Me.x + 30, Me.y, 400 / If(satz, 3, 2), False, H2)
-				If satz Then maxSatz = Me.drawString(cb.Satz?.Name & If(cb.Faktor = 1, "", " (" & cb.Faktor * 100 & " %)"), Me.x + 30 + 400 / 1.5, Me.y, 133, False, H2)
+				If satz Then maxSatz = Me.drawString(cb.Satz?.Name & If(cb.Faktor = 1, "", " (" & cb.Faktor * 100 & " %)"), Me.x + 30 + 400 / 3, Me.y, 133, False, H2)
 				maxBetrieb = Me.drawString(cb.Schlag?.Betrieb?.Name, Me.x + 30 + 400 / If(satz, 1.5, 2), Me.y, 400 / If(satz, 3, 2), False, H2)
 				Me.drawString(cb.Einsatzflaeche & " ha", Me.x + 480, Me.y, True, H2)
 

@@ -48,4 +48,30 @@ Public Class AuftragsBlattTests
         Assert.Contains("11,5 ha 3450 l", text)
     End Sub
 
+    ''' <summary>
+    ''' With a Satz on a field, the field table has the columns Schlag, Satz and Betrieb side by
+    ''' side, a third of the width each.
+    ''' </summary>
+    <Fact>
+    Public Sub SchlagTabelleMitSatzSetztDieSpaltenNebeneinander()
+        Dim breite = NeuerSchlag(NeuerBetrieb("Hofmann"), "Breite", 2024, 2, NeueKultur("Porree", "G"))
+        Dim buchung As New Sammelbuchung(Nothing, BuchungsBereich.Mechanisch) With {
+            .Mitarbeiter = New GrundDaten.Mitarbeitende.Mitarbeiter(Nothing) With {.Name = "Bauer"},
+            .Taetigkeit = New GrundDaten.Arbeitsgaenge.Arbeitsgang(Nothing) With {.Name = "Hacken", .Bereich = "M"},
+            .MaschinenKombi = New GrundDaten.MaschinenKombinationen.MaschinenKombi(Nothing) With {.Name = "Hacke"}}
+        buchung.Zuordnungen.Add(New BuchungsZuordnung(Nothing) With {.Schlag = breite, .Satz = New GrundDaten.Saetze.Satz(Nothing) With {.Name = "Frühsatz"},
+            .Datum = #5/6/2024#, .Sammelbuchung = buchung, .Reihung = 1})
+
+        Dim pfad = New ProFluraPrint.AuftragsBlatt("Arbeitsauftrag.pdf").create(buchung)
+
+        Dim links As New Dictionary(Of String, Double)
+        Using doc = UglyToad.PdfPig.PdfDocument.Open(pfad)
+            For Each w In doc.GetPage(1).GetWords()
+                links(w.Text) = w.BoundingBox.Left
+            Next
+        End Using
+        IO.File.Delete(pfad)
+        Assert.InRange(links("Frühsatz"), links("Breite") + 100, links("Hofmann") - 100)
+    End Sub
+
 End Class
