@@ -728,7 +728,7 @@ Public Class BilanzRechner
             System.Windows.Clipboard.SetText(ex.Response)
 
             RaiseEvent UnbehandelterFehler()
-            ErrPage.wBrowser.Source = New Uri(ex.Response)
+            ErrPage.wBrowser.Source = New Uri("data:text/html;charset=utf-8;base64," & Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(ex.Response)))
             ErrPage.ShowDialog()
 
         Catch ex As Exception
