@@ -91,16 +91,16 @@ Public Class VmAnlageEdit
     End Sub
 
     Public Sub OnSmartSprayAttach()
-        ' Only the local variety is checked. A portal variety and a portal field must also be
-        ' selected, because both are read below.
+        ' Only the local variety is checked. A portal variety must also be selected, because it
+        ' is read below.
         If AktuellePFSorte Is Nothing Then
             MsgBox("Gewünschte Sorte wählen!", MsgBoxStyle.Information, "ProFlura")
         Else
             Dim result As MsgBoxResult = MsgBox("Daten der Portalsorte '" & AktuelleCeresSoerte.Daten.Name & "'" &
                                       vbNewLine & vbNewLine &
                                       "der lokalen Sorte '" & AktuellePFSorte.Daten.Name & "' zuordnen?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
-            ' The local variety's SmartKey receives the selected portal field's Id.
-            If result = MsgBoxResult.Yes Then AktuellePFSorte.SmartKey = AktuellerCeresSchlag.Daten.Id
+            ' The local variety's SmartKey receives the selected portal variety's Id.
+            If result = MsgBoxResult.Yes Then AktuellePFSorte.SmartKey = AktuelleCeresSoerte.Daten.Id
         End If
 
     End Sub
