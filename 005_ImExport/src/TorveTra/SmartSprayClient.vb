@@ -53,7 +53,7 @@ Public Class SmartSprayClient
     Private WithEvents SmSpray As Api.CustomersApi
 
     ''' <summary>
-    ''' The client is built on the first read only. Building it also requests a token, which fills
+    ''' The client is kept once its login succeeds. Building it also requests a token, which fills
     ''' BetriebID, so BetriebID is Guid.Empty until this property has run once. Calls written as
     ''' SmartSpray.X(BetriebID) still get the right id, because VB evaluates the call target before
     ''' its arguments.
@@ -70,6 +70,7 @@ Public Class SmartSprayClient
                     ' An empty token means the login was rejected with 401, and callers then get
                     ' Nothing.
                     If AccessToken = "" Then
+                        SmSpray = Nothing
                         Return Nothing
                     Else
                         SmSpray.Configuration.DefaultHeader.Add("Authorization", Convert.ToString("Bearer ") & AccessToken)
