@@ -79,6 +79,7 @@ Public Class VmRaufutter
         If Not AktuellesFutter Is Nothing Then
             If MsgBox("Sicher?", vbQuestion Or vbYesNo, "ProFlura") = vbYes Then
                 RauFutterListe.Remove(AktuellesFutter)
+                RFPrüfung()
             End If
         End If
     End Sub
