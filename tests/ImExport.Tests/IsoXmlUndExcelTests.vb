@@ -178,6 +178,17 @@ Public Class IsoXmlUndExcelTests
     End Sub
 
     <Fact>
+    Public Sub Zaehler_die_nicht_bei_null_beginnen_buchen_nur_ihren_Zuwachs()
+        Dim s = f.SchlagMitUmriss("Wiesengrund", 73, "13.1,50.1,0 13.2,50.1,0 13.2,50.2,0 13.1,50.2,0")
+        Streuer("A00A000000000073")
+
+        ' The spreader's counters go on from earlier work (1 ha, 400 kg): 2.5 ha and 600 kg on this field.
+        Terminal(("A00A000000000073", {"008D", "0074", "0051"}, New Date(Now.Year, 4, 6, 8, 0, 0), 501500000, 131500000, {New Integer() {0, 1, 10000, 400}, New Integer() {20, 1, 35000, 1000}, New Integer() {30, 0, 35000, 1000}}))
+
+        Assert.Equal(240.0, Menge(s))
+    End Sub
+
+    <Fact>
     Public Sub Task_auf_einem_gebuchten_und_einem_neuen_Schlag_bucht_beide()
         Dim a = f.NeuerSchlag("Vorderfeld", 69)
         Dim b = f.NeuerSchlag("Hinterfeld", 70)

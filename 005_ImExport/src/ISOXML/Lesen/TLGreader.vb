@@ -206,6 +206,7 @@ Namespace ISOXML.Lesen
 				Dim SpaltenCount As Byte = FileDaten(t)
 				t += 1
 				Dim WertCount As Integer = 0
+				Dim NeueBasis As Boolean = False
 
 				' Each entry is 1 index byte plus a 4-byte value. An index past the known DLVs
 				' ends the whole file scan.
@@ -243,9 +244,11 @@ Namespace ISOXML.Lesen
 										PunktPrüfen(BinV)
 									End If
 									' The baseline is reset to the current reading when the field
-									' has no totals yet or a new file starts, so that first
-									' reading adds nothing to the field's total.
-									If Not (BinV Is Nothing OrElse ParentTSK.MengenMAP.ContainsKey(BinV.Schlag)) OrElse OldDatei <> Datei Then
+									' has no totals yet or a new file starts, for every counter of
+									' that record, so that first reading adds nothing to the
+									' field's total.
+									If NeueBasis OrElse Not (BinV Is Nothing OrElse ParentTSK.MengenMAP.ContainsKey(BinV.Schlag)) OrElse OldDatei <> Datei Then
+										NeueBasis = True
 										OldDatei = Datei
 										If ParentTSK.MengenMAP.ContainsKey(BinV.Schlag) = False Then
 											ParentTSK.MengenMAP(BinV.Schlag) = CreateLastValuesList()
