@@ -110,6 +110,7 @@ Namespace Invekos
                 Dim LetzerElementName As String = ""
                 Dim Schlag As Datenmodel.GrundDaten.Schlaege.Schlag = Nothing
                 Dim SI As SchlagImport = Nothing
+                Dim TeilGroessen As Boolean = False
 
                 ' Only attributes are read, never element text. Each field-level element is
                 ' handled as it streams past.
@@ -188,6 +189,9 @@ Namespace Invekos
                                         End Select
 
                                     Loop While xmlReader.MoveToNextAttribute()
+                                    ' Partial-field sizes only count for a field that set no size
+                                    ' of its own.
+                                    TeilGroessen = (Schlag.Flaeche = 0)
                                     ' The field is added even if none of the known attributes were
                                     ' present.
                                     SchlagListe.Add(SI)
@@ -225,15 +229,16 @@ Namespace Invekos
                                 If xmlReader.HasAttributes Then
                                     xmlReader.MoveToFirstAttribute()
 
-                                    ' Partial-field sizes add up, including onto a size set by the
-                                    ' schlag itself. A schlag_groesse of 2,0 plus a teilschlag of
-                                    ' 1,5 gives 3,5.
+                                    ' Partial-field sizes add up when the schlag set no size
+                                    ' itself. A schlag_groesse of 2,0 stays 2,0 whatever its
+                                    ' partial fields carry; without it, teilschlag sizes of 1,5 and
+                                    ' 2,0 give 3,5.
                                     Do
                                         Select Case xmlReader.Name
                                             Case "geometrie_groesse"
                                                 If Schlag.Flaeche = 0 Then
                                                     Schlag.Flaeche = Double.Parse(xmlReader.Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
-                                                Else
+                                                ElseIf TeilGroessen Then
                                                     Schlag.Flaeche += Double.Parse(xmlReader.Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                                                 End If
                                             ' With several partial fields, the last object id wins
