@@ -72,6 +72,7 @@ namespace BraroRel.Ansichten.Biogas
         public void AktuellerBetrieb(Betrieb betrieb)
         {
             FiltereBewegung();
+            GärrestErmitteln();
             biogasAnlagenVW = null;
             // BetriebeFilter drops the current farm from the partner list. So if the new farm is
             // the selected partner, the selection falls back to the " Alle " placeholder.
