@@ -27,7 +27,7 @@ Public Class ObstPrognoseModelle
         sp.Add("ObstPrognoseSchorf", New Spalte("Schorf", Datenbank.DatenArt.INT, KeyFunktionen.UUIDArt.Stammdaten, Nothing, False, False))
         sp.Add("ObstPrognoseApfelwickler", New Spalte("Apfelwickler", Datenbank.DatenArt.INT, KeyFunktionen.UUIDArt.Stammdaten, Nothing, False, False))
         sp.Add("ObstPrognoseRegenflecken", New Spalte("Regenflecken", Datenbank.DatenArt.INT, KeyFunktionen.UUIDArt.Stammdaten, Nothing, False, False))
-        sp.Add("ObstOptimierungSpritzung", New Spalte("Spritzmenge", Datenbank.DatenArt.INT, KeyFunktionen.UUIDArt.Stammdaten, Nothing, False, False))
+        sp.Add("ObstOptimierungSpritzung", New Spalte("Spritzung", Datenbank.DatenArt.INT, KeyFunktionen.UUIDArt.Stammdaten, Nothing, False, False))
 
         sp.Add("Spritzmenge", New Spalte("Spritzmenge", Datenbank.DatenArt.DOUBLE_))
         sp.Add("GesamtStunden", New Spalte("GesamtStunden", Datenbank.DatenArt.DOUBLE_))
