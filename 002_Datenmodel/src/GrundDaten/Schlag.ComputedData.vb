@@ -57,19 +57,18 @@ Namespace GrundDaten
             Public ReadOnly Property BewaesserungLetzmals As DateTime?
                 Get
                     ' Returns Nothing unless at least one displayed irrigation booking has status
-                    ' Erfasst; the date below is then taken over all displayed irrigation
-                    ' bookings.
+                    ' Erfasst; the date below is then taken over those bookings only.
                     If (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Status = BuchungsStatus.Gebucht AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe).Count = 0 Then Return Nothing
-                    Return (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe Select W.Datum).Max
+                    Return (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Status = BuchungsStatus.Gebucht AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe Select W.Datum).Max
                 End Get
             End Property
 
             Public ReadOnly Property BewaseerungLetzteMenge As Double?
                 Get
                     If (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Status = BuchungsStatus.Gebucht AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe).Count = 0 Then Return Nothing
-                    ' Takes the newest irrigation booking by Datum and reports only the quantity
-                    ' of its first detail. Returns Nothing if that booking has no details.
-                    Dim schl = (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe Order By W.Datum Descending).FirstOrDefault
+                    ' Takes the newest recorded irrigation booking by Datum and reports only the
+                    ' quantity of its first detail. Returns Nothing if that booking has no details.
+                    Dim schl = (From W In BuchungsZuordnungen.Values Where W.Anzeigen AndAlso W.Sammelbuchung.Status = BuchungsStatus.Gebucht AndAlso W.Sammelbuchung.Bereich = BuchungsBereich.Wassergabe Order By W.Datum Descending).FirstOrDefault
                     If schl IsNot Nothing Then
                         If schl.Sammelbuchung.Details IsNot Nothing AndAlso schl.Sammelbuchung.Details.Count > 0 Then
                             Return schl.Sammelbuchung.Details(0).Menge
