@@ -191,6 +191,7 @@ Namespace Datenbank
                         If Not Quiet Then
                             Print.Fehler($"Datenmodel -> {Me.DatenbankArt} -> Query: {abfrage.Befehlstext}{vbCrLf}{ex.Message}")
                         End If
+                        ret.Add(Nothing)
                     End Try
                 Next
                 Return ret
