@@ -348,7 +348,7 @@ Public Class vmBE
   Public Property DüngerGewählt As Boolean
   Public Property AktuellerMD As MineralDuenger
     Get
-      Return MDdaten?.Mittel
+      Return If(MDdaten Is Nothing OrElse MDdaten.geloescht, Nothing, MDdaten.Mittel)
     End Get
     Set(value As MineralDuenger)
       ' Nothing only raises the notifications. MaschinenKombi relies on this when it clears the
@@ -377,6 +377,8 @@ Public Class vmBE
           End If
           DüngerGewählt = False
         Else
+          ' A booked fertilizer detail flagged deleted is taken up again for the new fertilizer.
+          MDdaten.geloescht = False
           MDdaten.Mittel = value
           DüngerGewählt = True
           If IstNeubuchung Then
