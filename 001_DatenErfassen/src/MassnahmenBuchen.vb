@@ -708,19 +708,6 @@ Public Class MassnahmenBuchen
                     _Taskwriter = New TaskWriter
                     _Taskwriter.AuftragToTask(xBuchung.Daten, xBuchung.AktuellesDevice, DModell.AktuelleSettings.ISOXMLVersion, False)
                 End If
-                If Auftrag IsNot Nothing AndAlso xBuchung.Daten.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag Then
-                    ' This only applies to orders built from imported task data.
-                    If xBuchung.AktuellesDevice.GeraeteTyp = GeraeteTypen.USBstick Then
-
-                        Dim diaFol As New FolderBrowserDialog
-                        If diaFol.ShowDialog = DialogResult.OK Then
-                            Dim files = Directory.GetFiles(System.IO.Path.Combine(Path.GetTempPath(), "Auftrag", "TASKDATA"))
-                            For Each d As String In files
-                                File.Copy(d, Path.Combine(diaFol.SelectedPath, New FileInfo(d).Name))
-                            Next
-                        End If
-                    End If
-                End If
                 ' The spray job gets one entry for each ticked set on each field, together with
                 ' its spray programme. An empty job is not sent.
                 If DModell.ProgrammConfig.SmartSpray AndAlso xBuchung.Daten.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag AndAlso xBuchung.Bereich = BuchungsBereich.Pflanzenschutz Then
@@ -960,9 +947,18 @@ Public Class MassnahmenBuchen
             ZipName = $"{Now.ToUniversalTime.ToString("s")}_TASKDATA.ZIP"
             ZipName = ZipName.Replace(":", "-")
             ZipFile.CreateFromDirectory(Path.Combine(Path.GetTempPath(), "Auftrag", "TASKDATA"), Path.Combine(Path.GetTempPath(), "Auftrag", ZipName))
-            ' An order for a data router is sent once its archive is written.
+            ' An order for a data router is sent once its archive is written; for a USB stick the
+            ' saved task files are copied to the chosen folder.
             If xBuchung.Daten.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag AndAlso xBuchung.AktuellesDevice.GeraeteTyp = GeraeteTypen.AgriRouter Then
                 RaiseEvent SendToAgriRouter(xBuchung.AktuellesDevice.Id.ToString, Path.Combine(Path.GetTempPath(), "Auftrag", ZipName))
+            ElseIf xBuchung.Daten.Status = Datenmodel.Buchen.BuchungsStatus.Auftrag AndAlso xBuchung.AktuellesDevice.GeraeteTyp = GeraeteTypen.USBstick Then
+                Dim diaFol As New FolderBrowserDialog
+                If diaFol.ShowDialog = DialogResult.OK Then
+                    Dim files = Directory.GetFiles(System.IO.Path.Combine(Path.GetTempPath(), "Auftrag", "TASKDATA"))
+                    For Each d As String In files
+                        File.Copy(d, Path.Combine(diaFol.SelectedPath, New FileInfo(d).Name))
+                    Next
+                End If
             End If
         End If
 
