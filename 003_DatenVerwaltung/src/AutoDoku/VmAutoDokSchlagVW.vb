@@ -115,7 +115,7 @@ Namespace AutoDoku
                 Dim F1 As Boolean = False
                 For Each SF In SchlagFolgeListe
                     ' A second use joins the group whose first field is its predecessor.
-                    If SF.ErsterSchlag.Id = e.Vorschlag?.Id Then
+                    If SF.ErsterSchlag?.Id = e.Vorschlag?.Id Then
                         SF.ZweiteNutzung = e
                         F1 = True
                         Exit For
