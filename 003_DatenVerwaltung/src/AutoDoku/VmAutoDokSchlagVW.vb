@@ -148,7 +148,7 @@ Namespace AutoDoku
             Next
             ' Next year's fields are linked through Vornummer to a group's LastSchlag. Fields
             ' without a link get their own group.
-            Dim folgeSchlage = From S In DModell.Grunddaten.Schlaege.SchlagListe.Values Where S.Anzeigen AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Erntejahr = Now.Year + 1 AndAlso S.NutzNummer = 0 AndAlso S.Hauptkultur.Dauerkultur = False
+            Dim folgeSchlage = From S In DModell.Grunddaten.Schlaege.SchlagListe.Values Where S.Anzeigen AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Erntejahr = Now.Year + 1 AndAlso S.NutzNummer = 0 AndAlso S.Hauptkultur?.Dauerkultur = False
 
             For Each Fs In folgeSchlage
                 Dim F1 As Boolean = False
