@@ -161,11 +161,11 @@ Public Class vmBWEinzelrechnung
     Dim fBWEinzel As fwpBedarfBWeinzel
     Public Function ShowAbfrage() As Boolean
         fBWEinzel = New fwpBedarfBWeinzel
-        ' If the reference data is already loaded, the controls are built now. Otherwise the
-        ' DatenGeladen handler builds them. fBWEinzel is created first because both event handlers
+        ' If the reference data is already loaded, the DatenGeladen handler runs now. Otherwise it
+        ' runs when the data has loaded. fBWEinzel is created first because both event handlers
         ' use it.
         If RefData.DatenSindGeladen Then
-            ControlLaden()
+            _RefData_DatenGeladen()
         End If
         fBWEinzel.DataContext = Me
         Return fBWEinzel.ShowDialog().Value
