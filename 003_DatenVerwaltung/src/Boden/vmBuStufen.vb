@@ -32,13 +32,18 @@ Public Class vmBuStufen
         ' Matches by reference (Is), so the group must be the same StammdatenElement instance that
         ' the master data holds.
         Dim X = DModell.Grunddaten.BUSufen.StufenListe.Values.Where(Function(B) B.BodenartGruppe Is _AktuelleBodenart)
-        ' With no stored classes for this group, four empty ones are created and queued, so
+        ' With no stored classes for this group, the copies shown so far are queued, and four
+        ' empty ones are created and queued unless earlier ones for this group are queued, so
         ' confirming the dialog saves them.
         If X.Count = 0 Then
-            AWerte = New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "A", .BodenartGruppe = _AktuelleBodenart}
-            BWerte = New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "B", .BodenartGruppe = _AktuelleBodenart}
-            CWerte = New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "C", .BodenartGruppe = _AktuelleBodenart}
-            DWerte = New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "D", .BodenartGruppe = _AktuelleBodenart}
+            If AWerte IsNot Nothing Then ChangeList.Add(AWerte)
+            If BWerte IsNot Nothing Then ChangeList.Add(BWerte)
+            If CWerte IsNot Nothing Then ChangeList.Add(CWerte)
+            If DWerte IsNot Nothing Then ChangeList.Add(DWerte)
+            AWerte = If(ChangeList.FirstOrDefault(Function(Bu) Bu.Stufe = "A" AndAlso Bu.BodenartGruppe Is _AktuelleBodenart), New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "A", .BodenartGruppe = _AktuelleBodenart})
+            BWerte = If(ChangeList.FirstOrDefault(Function(Bu) Bu.Stufe = "B" AndAlso Bu.BodenartGruppe Is _AktuelleBodenart), New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "B", .BodenartGruppe = _AktuelleBodenart})
+            CWerte = If(ChangeList.FirstOrDefault(Function(Bu) Bu.Stufe = "C" AndAlso Bu.BodenartGruppe Is _AktuelleBodenart), New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "C", .BodenartGruppe = _AktuelleBodenart})
+            DWerte = If(ChangeList.FirstOrDefault(Function(Bu) Bu.Stufe = "D" AndAlso Bu.BodenartGruppe Is _AktuelleBodenart), New Datenmodel.GrundDaten.BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {.Stufe = "D", .BodenartGruppe = _AktuelleBodenart})
             ChangeList.Add(AWerte)
             ChangeList.Add(BWerte)
             ChangeList.Add(CWerte)
