@@ -260,9 +260,10 @@ Namespace Planung
 
                 ' Fields without any booking (GesamtAnzahl 0) are hidden unless AlleZeigen is set.
                 If VSchlag Is Nothing = False AndAlso (VSchlag.GesamtAnzahl > 0 OrElse AlleZeigen) Then
-                    ' A crop without an Id stands for all crops. Otherwise the main crop must be
-                    ' this very Kultur instance; an equal Id on another instance does not match.
-                    If Kultur.Id.HasValue = True Then
+                    ' No crop, or a crop without an Id, stands for all crops. Otherwise the main
+                    ' crop must be this very Kultur instance; an equal Id on another instance does
+                    ' not match.
+                    If Kultur?.Id.HasValue = True Then
                         Return VSchlag.Schlag.Hauptkultur Is Kultur
                     Else
                         Return True
