@@ -267,7 +267,13 @@ Namespace LagerVerwaltung
                         bWert = False
                         sTxt = "Eintrag wählen"
                     End If
-                    Mittel = Behandlung.Mittel
+                    ' Raising Mittel makes its validating binding query this check again;
+                    ' Gegenprüfung stops that re-query from raising it once more.
+                    If Not Gegenprüfung Then
+                        Gegenprüfung = True
+                        Mittel = Behandlung.Mittel
+                        Gegenprüfung = False
+                    End If
                 Case "Bemerkung"
                     ' For a check, one filled field is enough (DatenOK uses bMenge Or bWert). Once
                     ' any field has passed, the others skip their own test and show no error.
