@@ -101,6 +101,14 @@ Public Class Lagerung
             If Aktion.geloescht Then
                 Continue For
             End If
+            ' Near the page bottom, the frame for the rows so far is closed, a new page is
+            ' started and a new frame begins there.
+            If y > page.Height.Point - 50 Then
+                gfx.DrawRoundedRectangle(penBlack, New PdfSharp.Drawing.XRect(x, ypos - 15, page.Width.Point - 20 - x, y - ypos + 20), New PdfSharp.Drawing.XSize(5, 5))
+                createPage()
+                y += 15
+                ypos = y
+            End If
             drawString(Aktion.Datum, x + 7, y)
             drawString(getLagerAktionsTypName(Aktion.AktionsTyp), x + 60, y)
             ' Only the description wraps and advances y. It is limited to the width from x + 120

@@ -43,6 +43,18 @@ Public Class LagerTests
     End Sub
 
     <Fact>
+    Public Sub LagerdokumentationBeginntBeiVielenAktionenNeueSeite()
+        For tag = 0 To 89
+            nutzung.LagerAktionsListe.Add(New LagerKontrollen.LagerKontrolle(Nothing) With {.Datum = #9/1/2024#.AddDays(tag), .LagerNutzung = nutzung, .Temperatur = tag})
+        Next
+
+        Dim seiten = PdfLesen.Seiten(New ProFluraPrint.Lagerung("Lagerdokumentation.pdf").Create(nutzung))
+
+        Assert.Equal(2, seiten.Count)
+        Assert.Contains("29.11.2024 Kontrolle Temperatur: 89°C", seiten(1))
+    End Sub
+
+    <Fact>
     Public Sub TransportdokumentNenntEmpfaengerWareUndVorladungen()
         Dim aus As New Auslagerungen.Auslagerung(Nothing) With {
             .Datum = #11/4/2024#, .LagerNutzung = nutzung, .Menge = 24, .Empfaenger = NeuerBetrieb("Knollen GmbH"),
