@@ -190,6 +190,8 @@ Public Class ucSkizzenErstellen
         SkizzenPunktListe.Clear()
         Points.Clear()
         SkizzeChanged = True
+        lbFlaeche.Text = ""
+        Fläche = Nothing
         If (GeoDaten IsNot Nothing) Then
             GeoDaten.GData = Nothing
         End If
