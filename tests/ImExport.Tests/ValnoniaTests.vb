@@ -84,4 +84,25 @@ Public Class ValnoniaTests
         Assert.Equal(2L, CLng(f.Wert("SELECT COUNT(*) FROM kommunikationslog WHERE Datei LIKE 'A51%'")))
         Assert.Null(f.Wert("SELECT Id FROM bodenproben WHERE ProbenNr='PK52'"))
     End Sub
+
+    <Fact>
+    Public Sub Ergebnis_ohne_Analysedatum_speichert_nichts_davon()
+        Dim j = Now.Year
+        f.NeuerSchlag("Mühlacker", 57)
+        Dim ordner = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "valnonia_" & Guid.NewGuid.ToString("N"))).FullName
+        Dim leser As New BOLAPeinlesen With {.FilePath = ordner}
+        For Each dname In {"A57.json", "A57_PK.pdf", "A57_Nmin.pdf"}
+            Dim inhalt = If(dname.EndsWith(".json"), Ergebnis($"{j}0314-57-0-0", "57", $"14.03.{j}").Replace($"""AnalyseDatumNmin"":""14.03.{j}""", """AnalyseDatumNmin"":"""""), "%PDF")
+            IO.File.WriteAllText(IO.Path.Combine(ordner, dname), inhalt, Text.Encoding.GetEncoding("ISO-8859-1"))
+            leser.FileList.Add(dname)
+        Next
+
+        ' The Nmin log entry needs the analysis date, so the result is not handled at all.
+        Assert.Null(leser.ReadProbe(IO.Path.Combine(ordner, "A57.json")))
+        leser.Speichern()
+
+        Assert.Null(f.Wert("SELECT Id FROM bodenproben WHERE ProbenNr='PK57'"))
+        Assert.Null(f.Wert("SELECT Id FROM nmindetail WHERE FileName='A57_Nmin.pdf'"))
+        Assert.Null(f.Wert("SELECT Id FROM kommunikationslog WHERE Datei='A57_PK.pdf'"))
+    End Sub
 End Class

@@ -65,7 +65,7 @@ Namespace Valnonia.Ergebnis
         End Function
         ''' <summary>
         ''' Returns the names of the files that were handled, or Nothing on any exception. Queries
-        ''' added before the exception stay in querys.
+        ''' added before the exception are taken out of querys again.
         ''' </summary>
         Public Function BodenProbeAuswerten(ByVal Erg As Ergbenis, ByVal Datei As String) As List(Of String)
             Dim Nmin As NminDetail = Nothing
@@ -82,6 +82,7 @@ Namespace Valnonia.Ergebnis
             ' dot. For example, "12345.json" matches "12345_PK.pdf".
             Dim Name = Datei.Split(".")(0)
             Dim Dateien As New List(Of String)
+            Dim Anzahl = querys.Count
             Try
                 '' Schläg suchen
                 If Not String.IsNullOrWhiteSpace(Erg.Kopf.QSNr) Then
@@ -363,7 +364,7 @@ Namespace Valnonia.Ergebnis
                 If Nmin IsNot Nothing Then Dateien.Add(NFile)
                 Return Dateien
             Catch ex As Exception
-
+                querys.RemoveRange(Anzahl, querys.Count - Anzahl)
             End Try
 
             Return Nothing
