@@ -117,7 +117,7 @@ Public Class BilanzRechner
                 xBilz.NLieferung.FlaecheLegumGt20 = Math.Round(Bilanzwerte.Dauergruenland.LeguGt20.Value, 4)
             End If
         End If
-        AnbauEintragen()
+        If AnbauEintragen() = False Then Return False
         Tierbestand()
         MDEintragen()
         ' A False result aborts the run before crops of organic fertilizer and roughage are added.
@@ -340,7 +340,7 @@ Public Class BilanzRechner
         Debug.WriteLine(String.Format("Zu: {0}, Ab: {1}", ZuZähler, AbZähler))
 
     End Sub
-    Private Sub AnbauEintragen()
+    Private Function AnbauEintragen() As Boolean
         ' Main-crop vegetables in area "G" get UnvermeidlicherNUeberschuss unless their key is in
         ' this list.
         Dim ohneGemuese As New List(Of String)(New String() {"chir", "kürb", "möhb", "möhw", "past", "schw", "mair", "terü", "stbo", "pewu", "zwtr"})
@@ -376,8 +376,8 @@ Public Class BilanzRechner
             End If
 
 
-            ' Before 2020 these keys stop the crop entry with a message. Exit Sub leaves only this
-            ' method: crops already added stay in the request and the caller continues.
+            ' Before 2020 these keys stop the crop entry with a message. The False result stops the
+            ' run before anything is sent, and BilanzErstellen returns Nothing.
             If Bilanzwerte.AktuellesJahr.Jahr < 2020 Then
                 Select Case V.KulturKey
                     Case "rlre", "klg3", "klg5", "klg7", "lug3", "lug5", "lug7"
@@ -402,7 +402,7 @@ Public Class BilanzRechner
 
                         MsgBox(Str.ToString, MsgBoxStyle.Critical, "ProFlura")
 
-                        Exit Sub
+                        Return False
                 End Select
             End If
 
@@ -439,7 +439,8 @@ Public Class BilanzRechner
 
             End Select
         Next
-    End Sub
+        Return True
+    End Function
     Private Sub MDEintragen()
         For Each MDjahr In Bilanzwerte.MDWerte.VerwendeteMineralduengeListe
             Dim MD As Datenmodel.Betriebsmittel.MineralDuenger = MDjahr.Duenger
