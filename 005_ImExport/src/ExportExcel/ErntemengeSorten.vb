@@ -185,7 +185,7 @@ Friend Class ErntemengeSorten
         Dim Kulturen As New ListCollectionView(KulturSortenListe.Values.ToList)
         Kulturen.SortDescriptions.Add(New ComponentModel.SortDescription("Kultur.Name", ComponentModel.ListSortDirection.Ascending))
 
-        Dim LN As Integer = 4
+        Dim LN As Integer = 6
 
         Dim TotalFormelPos As Integer = 0
 
