@@ -157,4 +157,32 @@ Public Class ExcelBerichteTests
         Dim ws = Ergebnis()
         Assert.Equal(10000.0, ws.Cell(Zeile(ws, "Kistenbeet") + 1, "G").GetDouble())
     End Sub
+
+    <Fact>
+    Public Sub Anlage5_mit_dem_Weidegang_des_Jahres()
+        ' A year of its own, so no other test's bookings count.
+        Const j = 2012
+        Dim s = f.NeuerSchlag("Weidekamp", 58, j)
+        Dim kuh As New Stammdaten.Tierarten.Tierart(998, "R", 0, 0, 1, "Weidekuh", "wk", Nothing) With {
+            .DungInfo = New Stammdaten.Tierarten.Tierart.WDTier With {.N = 100, .P = 40, .Gruppe = "RINDER"}}
+        Buchung(s, BuchungsBereich.Weide, New WeideDetail(WeideDetails.Instance(Nothing)) With {.Tierart = kuh, .Tierzahl = 10, .Tage = 73, .Stunden = 12})
+        ' The farm's own manure as a year value, with no quantity at the start of the year.
+        Dim wd As New Datenmodel.Betriebsmittel.WirtschaftsDuenger(f.Daten.Betriebsmittel.Wirtschftsduenger) With {
+            .Name = "Jahreswert 2012", .Betrieb = f.Daten.AktuellerBetrieb, .Jahr = j, .NGehalt = 5, .NwirkGruenland = 50,
+            .WirtschaftsduengerTyp = f.Daten.Stammdaten.WirtschaftsduengerTyp.GetElement(4), .DosierEH = f.Daten.Stammdaten.DosierEH.getEinheit("m³")}
+        wd.CreateNewId()
+        f.Daten.Query(wd.Speichern(False, True), True)
+        Dim start As New Datenmodel.Betriebsmittel.BetriebsmittelJahresStartMengen.BetriebsmittelJahresStartMenge(f.Daten.Betriebsmittel.JahresStartMengen) With {
+            .Jahr = j, .Betrieb = f.Daten.AktuellerBetrieb, .Mittel = wd, .Menge = 0}
+        start.CreateNewId()
+        f.Daten.Query(start.Speichern(False, True), True)
+
+        Call New ExportToExcel().ExportierenSync(ExportModus.FoerderProtokoll, ExportUmfang.keiner, j)
+
+        Dim ws = Mappe().Worksheet("Anlage 5 DueV")
+        ' 10 animals for 12 hours a day over 73 days make one animal-year: N 100 × 0.7 (cattle)
+        ' and P 40.
+        Assert.Equal(70.0, ws.Cell("I21").GetDouble(), 9)
+        Assert.Equal(40.0, ws.Cell("L21").GetDouble(), 9)
+    End Sub
 End Class

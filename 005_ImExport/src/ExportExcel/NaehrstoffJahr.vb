@@ -224,9 +224,16 @@ Class NaehrstoffJahr
                         ' value.
                         Tiere.Add(WDetail.Tierart.BwCode, WDetail.Stunden * WDetail.Tage)
                         Dim Dünger As New Datenmodel.SharedTypes.WDünger
+                        ' The contents come from the animal's manure data, as for the field's
+                        ' grazing values: the yearly N weighted by the grazing efficiency, and P,
+                        ' for the share of the year's 8760 hours. The event is raised inside the
+                        ' constructor, before any handler can subscribe, so they stay as they are.
+                        ' The result is per animal and is multiplied by Tierzahl below.
+                        If WDetail.Tierart.DungInfo IsNot Nothing Then
+                            Dünger.NwirkGrün = WDetail.Tierart.DungInfo.N * WDetail.Tierart.DungInfo.WeideWirksamkeit * WDetail.Stunden * WDetail.Tage / 8760
+                            Dünger.P = WDetail.Tierart.DungInfo.P * WDetail.Stunden * WDetail.Tage / 8760
+                        End If
 
-                        ' Dünger is passed ByRef so a handler can fill or replace it. The result
-                        ' is per animal and is multiplied by Tierzahl below.
                         RaiseEvent BraucheDungInhalt(Tiere, Dünger)
                         Dim ss As Double = Dünger.NwirkGrün
                         Dim ppp As Double = Dünger.P
