@@ -91,9 +91,8 @@ Public Class VmAnlageEdit
     End Sub
 
     Public Sub OnSmartSprayAttach()
-        ' Only the local variety is checked. A portal variety must also be selected, because it
-        ' is read below.
-        If AktuellePFSorte Is Nothing Then
+        ' Both the local and the portal variety must be selected, because both are read below.
+        If AktuellePFSorte Is Nothing OrElse AktuelleCeresSoerte Is Nothing Then
             MsgBox("Gewünschte Sorte wählen!", MsgBoxStyle.Information, "ProFlura")
         Else
             Dim result As MsgBoxResult = MsgBox("Daten der Portalsorte '" & AktuelleCeresSoerte.Daten.Name & "'" &
