@@ -150,9 +150,10 @@ Public Class WritePoseidonXML
                                     Case Kopfdaten
 
                                     Case Buchen.BuchungsBereich.Mineraldüngung
-                                        ' Details are not filtered by Anzeigen here. The CType
-                                        ' throws if a Mittel is not a MineralDuenger.
+                                        ' Hidden details are skipped. The CType throws if a
+                                        ' Mittel is not a MineralDuenger.
                                         For Each Detail As BuchungsDetailElementMaster In Zuordnung.Sammelbuchung.Details
+                                            If Not Detail.Anzeigen Then Continue For
                                             Dim xDg = New XElement("Handelsdünger")
                                             xDg.Add(New XElement("Düngemittel", Detail.Mittel.Name))
                                             ' Rounded to three decimals, so 1.23456 becomes 1.235.
@@ -237,6 +238,7 @@ Public Class WritePoseidonXML
                                         xBasis.Add(xPs)
                                     Case Buchen.BuchungsBereich.Wirtschaftsdünger
                                         For Each Detail As BuchungsDetailElementMaster In Zuordnung.Sammelbuchung.Details
+                                            If Not Detail.Anzeigen Then Continue For
                                             Dim xDg = New XElement("Wirtschaftsdünger")
                                             xDg.Add(New XElement("WDünger", Detail.Mittel.Name))
                                             ' The Mittel must be a WirtschaftsDuenger, or the
