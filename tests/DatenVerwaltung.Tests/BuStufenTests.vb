@@ -9,19 +9,27 @@ Public Class BuStufenTests
     Inherits DeutscheKultur
 
     ''' <summary>
+    ''' Stores the four classes A to D of a group, each with the P threshold 7.
+    ''' </summary>
+    Private Function StufenAnlegen(DModell As Daten, Gruppe As Stammdaten.StammdatenMaster.StammdatenElement) As List(Of BUStufenDaten.BUStufe)
+        If DModell.Grunddaten.BUSufen Is Nothing Then DModell.Grunddaten.BUSufen = New BUStufenDaten(DModell)
+        Dim Stufen = {"A", "B", "C", "D"}.Select(Function(s) New BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {
+                                                      .Id = Guid.NewGuid, .Stufe = s, .PSchwelle = 7, .BodenartGruppe = Gruppe}).ToList
+        For Each s In Stufen
+            DModell.Grunddaten.BUSufen.StufenListe.Add(s.Id.Value, s)
+        Next
+        Return Stufen
+    End Function
+
+    ''' <summary>
     ''' A group's classes edited in the dialog but not saved are dropped by the reset, so confirming
     ''' afterwards cannot write the old edit over the stored values.
     ''' </summary>
     <Fact>
     Public Sub ZuruecksetzenVerwirftUngespeicherteAenderung()
         Dim DModell = Daten.createInstance(False)
-        If DModell.Grunddaten.BUSufen Is Nothing Then DModell.Grunddaten.BUSufen = New BUStufenDaten(DModell)
         Dim Gruppe = DModell.Stammdaten.BodenartGruppe.GetElement(2)
-        Dim Stufen = {"A", "B", "C", "D"}.Select(Function(s) New BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {
-                                                      .Id = Guid.NewGuid, .Stufe = s, .PSchwelle = 7, .BodenartGruppe = Gruppe}).ToList
-        For Each s In Stufen
-            DModell.Grunddaten.BUSufen.StufenListe.Add(s.Id.Value, s)
-        Next
+        Dim Stufen = StufenAnlegen(DModell, Gruppe)
         Try
             Dim vm As New vmBuStufen
             vm.AWerte.PSchwelle = 99
@@ -41,14 +49,9 @@ Public Class BuStufenTests
     <Fact>
     Public Sub GruppeOhneStufenBehaeltAenderungen()
         Dim DModell = Daten.createInstance(False)
-        If DModell.Grunddaten.BUSufen Is Nothing Then DModell.Grunddaten.BUSufen = New BUStufenDaten(DModell)
         Dim Gruppe = DModell.Stammdaten.BodenartGruppe.GetElement(2)
         Dim Moor = DModell.Stammdaten.BodenartGruppe.GetElement(10)
-        Dim Stufen = {"A", "B", "C", "D"}.Select(Function(s) New BUStufenDaten.BUStufe(DModell.Grunddaten.BUSufen) With {
-                                                      .Id = Guid.NewGuid, .Stufe = s, .PSchwelle = 7, .BodenartGruppe = Gruppe}).ToList
-        For Each s In Stufen
-            DModell.Grunddaten.BUSufen.StufenListe.Add(s.Id.Value, s)
-        Next
+        Dim Stufen = StufenAnlegen(DModell, Gruppe)
         Try
             Dim vm As New vmBuStufen
             vm.AWerte.PSchwelle = 99
