@@ -956,7 +956,7 @@ Public Class MassnahmenBuchen
                 If diaFol.ShowDialog = DialogResult.OK Then
                     Dim files = Directory.GetFiles(System.IO.Path.Combine(Path.GetTempPath(), "Auftrag", "TASKDATA"))
                     For Each d As String In files
-                        File.Copy(d, Path.Combine(diaFol.SelectedPath, New FileInfo(d).Name))
+                        File.Copy(d, Path.Combine(diaFol.SelectedPath, New FileInfo(d).Name), True)
                     Next
                 End If
             End If
