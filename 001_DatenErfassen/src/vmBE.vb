@@ -190,7 +190,7 @@ Public Class vmBE
         ' rule as MaschinenKombi.
         If _MaKombi IsNot Nothing Then
           For Each Einsatz In _MaKombi.MaschinenEinsatzListe
-            If Einsatz.Maschine.MaschinenTyp.Id = 7 Then DüngerVerbund = True
+            If Einsatz.Maschine?.MaschinenTyp.Id = 7 Then DüngerVerbund = True
           Next
           If _MaKombi.Dienstleister Then
             DüngerVerbund = True
