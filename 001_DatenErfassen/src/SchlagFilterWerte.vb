@@ -235,7 +235,7 @@ Public Class SchlagFilterWerte
 			DetailAnlegen()
 		End Set
 	End Property
-	Private SelModus As SelectionMode
+	Public Property SelModus As SelectionMode
 	''' <summary>
 	''' Accepts only Kultur items. An item passes when its category key is 0, or when its key equals
 	''' Bereich and it is the selected Kultur.

@@ -186,7 +186,7 @@ namespace BraroRel.Modelle
         public ObservableCollection<DatenElemetMaster> KulturDetailListe { get; set; } = new ObservableCollection<DatenElemetMaster> { };
         public List<System.Windows.Documents.ListItem> KulturDetailModusListe { get; set; } = new List<ListItem> { };
 
-        private SelectionMode SelModus;
+        public SelectionMode SelModus { get; set; }
         public ListCollectionView KulturDetailView { get; set; }
         private DatenElemetMaster _KuDet;
         public DatenElemetMaster KulturDetailItem
