@@ -502,7 +502,7 @@ Public Class VmZeitStrahl
 			' Iterates the filtered view, so only varieties of visible fields are listed.
 			For Each ts As TimeLineSchlag In TLSchlagView
 				For Each vz As VmVirtualSatz In ts.SatzListe
-					If vz.Satz?.Sorte IsNot Nothing AndAlso vz.Satz.Kultur Is AktuelleFilterKultur.Kultur Then
+					If vz.Satz?.Sorte IsNot Nothing AndAlso vz.Satz.Kultur Is SchlagFilter.KulturListe(0) Then
 						If Not SorteListe.Contains(vz.Satz.Sorte) Then SorteListe.Add(vz.Satz.Sorte)
 					End If
 				Next
