@@ -626,7 +626,7 @@ Partial Public NotInheritable Class Daten
         Dim ret = (From S In Grunddaten.Schlaege.SchlagListe.Values Where S.Betrieb Is AktuellerBetrieb Select S.QSNummer).Max
         Dim Setze As Integer
         If Grunddaten.SatzDaten.SatzListe.Count > 0 Then
-            Setze = (From s In Grunddaten.SatzDaten.SatzListe.Values Where s.Schlag?.Betrieb IsNot Nothing AndAlso s.Schlag.Betrieb Is AktuellerBetrieb Select s.QSNummer).Max
+            Setze = (From s In Grunddaten.SatzDaten.SatzListe.Values Where s.Schlag?.Betrieb IsNot Nothing AndAlso s.Schlag.Betrieb Is AktuellerBetrieb Select s.QSNummer).DefaultIfEmpty.Max
         End If
         If Setze > ret Then ret = Setze
         If ret < 100 Then
