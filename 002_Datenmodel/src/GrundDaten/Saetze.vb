@@ -464,7 +464,7 @@ Namespace GrundDaten
 			End Property
 
 			''' <summary>
-			''' Kultur must be set, because it is read without a check. With several demand values,
+			''' Without Kultur, it counts as a single demand value. With several demand values,
 			''' every displayed calculation for this block with BedarfsArt Id above 0 is summed, and
 			''' the current calculation is added once more only if it was not already part of that
 			''' sum.
@@ -472,7 +472,7 @@ Namespace GrundDaten
 			Public Function GetAktuelleRechnung() As DungBedarfswerte.DuengeBedarf
 				If Schlag Is Nothing Then Return Nothing
 
-				If Kultur.MehrereBedarfswerte Then
+				If Kultur?.MehrereBedarfswerte Then
 
 					Dim Query = Schlag.Duegebedarfsrechnugen.Where(Function(R) R.Satz IsNot Nothing AndAlso R.Satz.Id = Id AndAlso R.Anzeigen).OrderByDescending(Function(R) R.Datum)
 					Dim aktuelle As DungBedarfswerte.DuengeBedarf = Query.FirstOrDefault
@@ -671,7 +671,7 @@ Namespace GrundDaten
 											' Organic contents are divided by 1000. For example, 5
 											' N at 20000 over the whole area gives 100.
 											erg.WdNges += WD.NGehalt * D.GrundMenge * Z.Einsatzflaeche / Flaeche * Z.Faktor / 1000
-											erg.WdNver += WD.Nwirksam(Kultur.Kulturgruppe.KulturKategorie.Key, Z.Datum.Year) * D.GrundMenge * Z.Einsatzflaeche / Flaeche * Z.Faktor / 1000
+											erg.WdNver += WD.Nwirksam(Kultur?.Kulturgruppe.KulturKategorie.Key, Z.Datum.Year) * D.GrundMenge * Z.Einsatzflaeche / Flaeche * Z.Faktor / 1000
 											erg.WdP += WD.PGehalt * D.GrundMenge * Z.Einsatzflaeche / Flaeche * Z.Faktor / 1000
 											erg.WdK += WD.KGehalt * D.GrundMenge * Z.Einsatzflaeche / Flaeche * Z.Faktor / 1000
 											erg.WdMg += WD.MgGehalt * D.GrundMenge * Z.Einsatzflaeche / Flaeche * Z.Faktor / 1000
