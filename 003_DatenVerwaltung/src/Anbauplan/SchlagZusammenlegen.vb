@@ -372,15 +372,16 @@ Namespace Anbauplan
                 ' after its last match round to its first match, then Kontur1 from after its last
                 ' match. Point numbers are 1-based but used as 0-based indices; e.g. Kontur1
                 ' matches 4..6 and Kontur2 matches 10..12 of 20 give Kontur1(0..3),
-                ' Kontur2(12..19), Kontur2(0..9), Kontur1(6..).
+                ' Kontur2(12..19), Kontur2(0..9), Kontur1(6..). A border across Kontur2's start
+                ' point gives a first RNummer below the last one, e.g. 2,1,20,19, and Kontur2(2..18).
                 Dim NeueKontur As New List(Of Punkt)
                 For i = 0 To MinPunkt1 - 1
                     NeueKontur.Add(Kontur1(i))
                 Next
 
                 Dim Ende2 = Kontur2.Count - 1
-                If ErsterTreffer = 0 AndAlso MinRNummer > 1 Then
-                    For i = 1 To MinRNummer
+                If PunktMatchtList.First.RNummer < PunktMatchtList.Last.RNummer Then
+                    For i = PunktMatchtList.First.RNummer To PunktMatchtList.Last.RNummer - 1
                         NeueKontur.Add(Kontur2(i))
                     Next
                 Else
