@@ -140,7 +140,7 @@ Namespace AutoDoku
             For Each D In dritteSchläge
                 For Each SF In SchlagFolgeListe
                     ' A third use with no matching group is not listed.
-                    If SF.LastSchlag.Id = D.Vorschlag.Id Then
+                    If SF.LastSchlag.Id = D.Vorschlag?.Id Then
                         SF.DritteNutzung = D
                         Exit For
                     End If
