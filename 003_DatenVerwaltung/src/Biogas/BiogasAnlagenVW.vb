@@ -130,8 +130,10 @@ Public Class BiogasAnlagenVW
         PartnerListe = DModell.Grunddaten.Betriebe
         BewegungListe = DModell.Betriebsmittel.ZuAbGaenge
         ' This is set before AktuellerZeitraum because Gaerrestsuchen reads ReferenzBetrieb. The
-        ' field is written directly, so the filters are not updated from it here.
+        ' field is written directly, so only the partner filter is given the farm here; it is
+        ' applied once PartnerView exists.
         _ReferenzBetrieb = RefBetrieb
+        PFilter.Referenzbetrieb = RefBetrieb
         Dim BF As New BetriebeFilter
         BetriebsView.Filter = AddressOf BF.Filter
         ' A farm with an empty Guid is added once to the shared farm list as the "no partner"
@@ -149,6 +151,7 @@ Public Class BiogasAnlagenVW
         End If
         PartnerView = New ListCollectionView(DModell.Grunddaten.Betriebe.BetriebsListe.DataCollection)
         PartnerView.SortDescriptions.Add(New SortDescription("Name", ListSortDirection.Ascending))
+        FilterePartner()
 
         Dim JahresGruppen = DModell.Betriebsmittel.ZuAbGaenge.BewegungsListe.Values.Where(Function(Z) TypeOf Z Is WDZuAbgangMenge AndAlso Z.Anzeigen).OrderByDescending(Function(Z) Z.Datum).GroupBy(Function(Z) Z.Datum.Year, Function(Year, a) New With {Key .Year = Year, Key .Jahr = a})
         For Each D In JahresGruppen
