@@ -207,7 +207,7 @@ Namespace LagerVerwaltung
                     ' converted to volume. Example: Kapazitaet 100, Bestand 40, VolumenGewicht 0.8
                     ' gives Maxm 100 - 40/0.8 = 50, and Menge 20 counts as 25.
                     If Daten.AktionsTyp = LagerAktionsTyp.Einlagerung Then
-                        If AktuelleLagernutzung.Lagerzelle.LagerEinheit.Name = "m³" AndAlso LagerProdukt.VolumenGewicht > 0 Then
+                        If AktuelleLagernutzung.Lagerzelle.LagerEinheit.Name = "m³" AndAlso LagerProdukt?.VolumenGewicht > 0 Then
                             Maxm = AktuelleLagernutzung.Lagerzelle.Kapazitaet - AktuelleLagernutzung.Bestand / LagerProdukt.VolumenGewicht
                             Menge = Einlagerung.Menge / LagerProdukt.VolumenGewicht
                         Else
@@ -363,7 +363,7 @@ Namespace LagerVerwaltung
         ''' </summary>
         Public ReadOnly Property MengeVolumen As String
             Get
-                If Einlagerung.Menge > 0 AndAlso LagerProdukt.VolumenGewicht > 0 AndAlso AktuelleLagernutzung.Lagerzelle.LagerEinheit.Name = "m³" Then
+                If Einlagerung.Menge > 0 AndAlso LagerProdukt?.VolumenGewicht > 0 AndAlso AktuelleLagernutzung.Lagerzelle.LagerEinheit.Name = "m³" Then
                     Return "(" & Math.Round(Einlagerung.Menge / LagerProdukt.VolumenGewicht, 2) & " m³)"
                 End If
                 Return ""
