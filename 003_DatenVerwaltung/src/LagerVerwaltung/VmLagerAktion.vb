@@ -231,7 +231,7 @@ Namespace LagerVerwaltung
                                     Dim z As Double
                                     ' The unit test uses the source cell's unit for the target
                                     ' cell as well.
-                                    If AktuelleLagernutzung.Lagerzelle.LagerEinheit.Name = "m³" AndAlso LagerProdukt.VolumenGewicht > 0 Then
+                                    If AktuelleLagernutzung.Lagerzelle.LagerEinheit.Name = "m³" AndAlso LagerProdukt?.VolumenGewicht > 0 Then
                                         z = itm.Nutzung.LagerZelle.Kapazitaet - itm.Bestand / LagerProdukt.VolumenGewicht
                                     Else
                                         z = itm.Nutzung.LagerZelle.Kapazitaet - itm.Bestand
