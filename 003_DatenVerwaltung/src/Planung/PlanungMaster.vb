@@ -195,7 +195,7 @@ Namespace Planung
 
                             If PSGeladen AndAlso Det.geloescht = False AndAlso TypeOf Det.Mittel Is Datenmodel.Betriebsmittel.PsMittel Then
                                 Dim VSchlag As VmSchlag = SchlagListe.Where(Function(Slg) Slg.Schlag.Id = Z.Schlag.Id).FirstOrDefault
-
+                                If VSchlag Is Nothing Then Continue For
                                 If VSchlag.Schlag.Satzanbau AndAlso VSchlag.Schlag.SatzListe Is Nothing = False AndAlso VSchlag.Schlag.SatzListe.Count > 0 Then
                                     ' A booking without its own sowing entry applies to every
                                     ' sowing entry of the field.
@@ -220,7 +220,7 @@ Namespace Planung
                                 End If
                             ElseIf DungGeladen AndAlso Det.geloescht = False AndAlso (TypeOf Det.Mittel Is Datenmodel.Betriebsmittel.MineralDuenger Or TypeOf Det.Mittel Is Datenmodel.Betriebsmittel.WirtschaftsDuenger) Then
                                 Dim VSchlag As VmSchlag = SchlagListe.Where(Function(Slg) Slg.Schlag.Id = Z.Schlag.Id).FirstOrDefault
-
+                                If VSchlag Is Nothing Then Continue For
                                 If VSchlag.Schlag.Satzanbau AndAlso VSchlag.Schlag.SatzListe Is Nothing = False AndAlso VSchlag.Schlag.SatzListe.Count > 0 Then
                                     If Z.Satz Is Nothing Then
                                         For Each S In VSchlag.SatzListe
