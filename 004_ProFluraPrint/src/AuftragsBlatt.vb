@@ -99,7 +99,7 @@ Public Class AuftragsBlatt
 		Dim psRahmen As Boolean = sammenbuchung.Bereich = Datenmodel.Buchen.BuchungsBereich.Pflanzenschutz
 		If psRahmen Then
 			Dim behaelterinhalt As Double
-			For Each cb As Datenmodel.GrundDaten.MaschinenEinsaetze.MaschinenEinsatz In sammenbuchung.MaschinenKombi.MaschinenEinsatzListe
+			For Each cb As Datenmodel.GrundDaten.MaschinenEinsaetze.MaschinenEinsatz In If(sammenbuchung.MaschinenKombi?.MaschinenEinsatzListe, New List(Of Datenmodel.GrundDaten.MaschinenEinsaetze.MaschinenEinsatz))
 				' The first machine of type 6 with a positive tank capacity is used; later
 				' machines are ignored.
 				If cb.Maschine IsNot Nothing AndAlso cb.Maschine?.MaschinenTyp.Id = 6 AndAlso cb.Maschine.Behaelterinhalt > 0 Then

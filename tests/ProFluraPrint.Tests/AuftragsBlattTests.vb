@@ -49,6 +49,24 @@ Public Class AuftragsBlattTests
     End Sub
 
     ''' <summary>
+    ''' A spraying order without a machine combination prints the products without tank columns.
+    ''' </summary>
+    <Fact>
+    Public Sub SpritzauftragOhneMaschinenKombiDrucktOhneTankspalten()
+        Dim buchung As New Sammelbuchung(Nothing, BuchungsBereich.Pflanzenschutz) With {
+            .Mitarbeiter = New GrundDaten.Mitarbeitende.Mitarbeiter(Nothing) With {.Name = "Bauer"},
+            .Taetigkeit = New GrundDaten.Arbeitsgaenge.Arbeitsgang(Nothing) With {.Name = "Pflanzenschutz", .Bereich = "P"}}
+        buchung.Zuordnungen.Add(New BuchungsZuordnung(Nothing) With {.Schlag = NeuerSchlag(NeuerBetrieb("Hofmann"), "Breite", 2024, 5, NeueKultur("Winterweizen", "A")),
+            .Datum = #4/22/2024#, .Sammelbuchung = buchung, .Reihung = 1})
+        buchung.Details.Add(New PsDetail(Nothing) With {.Mittel = New Betriebsmittel.PsMittel(Nothing) With {.Name = "Fungizid X", .DosierEH = Einheit(1)}, .Menge = 2})
+
+        Dim text = PdfLesen.Seiten(New ProFluraPrint.AuftragsBlatt("Arbeitsauftrag.pdf").create(buchung))(0)
+
+        Assert.Contains("Fungizid X 2 l/ha 10 l", text)
+        Assert.DoesNotContain("Letzte Spritze", text)
+    End Sub
+
+    ''' <summary>
     ''' With a Satz on a field, the field table has the columns Schlag, Satz and Betrieb side by
     ''' side, a third of the width each.
     ''' </summary>
