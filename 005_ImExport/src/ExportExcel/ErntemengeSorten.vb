@@ -138,7 +138,7 @@ Friend Class ErntemengeSorten
 
             For Each Zuordnung As BuchungsZuordnung In Sammelbuchungen
 
-                If Zuordnung.Sammelbuchung.Details.Count > 0 AndAlso Zuordnung.Satz?.Sorte IsNot Nothing Then
+                If Zuordnung.Sammelbuchung.Details.Count > 0 AndAlso Zuordnung.Satz?.Sorte IsNot Nothing AndAlso Zuordnung.Satz.Anzeigen Then
                     For Each D As BuchungsDetailElementMaster In Zuordnung.Sammelbuchung.Details
                         Dim ED As ErDetail = TryCast(D, ErDetail)
                         If ED IsNot Nothing Then
