@@ -149,4 +149,27 @@ Public Class TaskDataTests
         Assert.Equal(1L, anzahl())
         Assert.Equal(taskdata, f.Wert($"SELECT i.DateiPfad FROM isoxmlbuchungsinfo i JOIN sammelbuchung s ON s.IsoXmlBuchungsInfo=i.Id JOIN buchungszuordnung z ON z.Sammelbuchung=s.Id WHERE z.Schlag='{schlag.Id}'"))
     End Sub
+
+    ''' <summary>A task whose binary log holds no record yet is still read to the end.</summary>
+    <Fact>
+    Public Sub Task_mit_leerem_Binaerlog_wird_ausgewertet()
+        f.BekannteMaschine("A00A000000000003", "Streuer 3", New GrundDaten.MaschinenKombinationen.MaschinenKombi(f.Daten.Grunddaten.MaschinenKombinationen) With {.Name = "Streuer 3 solo", .Einsatzbereich = f.Daten.Stammdaten.Einsatzbereich.GetElement(4)})
+        Dim ordner = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "terminal_" & Guid.NewGuid.ToString("N"))).FullName
+        Dim taskdata = IO.Path.Combine(ordner, "TASKDATA.XML")
+        IO.File.WriteAllText(taskdata,
+            "<ISO11783_TaskData VersionMajor=""4"" VersionMinor=""2"" DataTransferOrigin=""2"">" &
+            "<DVC A=""DVC1"" B=""Streuer 3"" D=""A00A000000000003""><DET A=""DET1"" B=""1"" C=""1"" D=""Streuer"" E=""0"" F=""0""/><DPD A=""1"" B=""008D"" D=""1"" E=""Status""/></DVC>" &
+            "<TSK A=""TSK1"" B=""Leer"" G=""4""><DAN A=""A00A000000000003"" C=""DVC1""/><TLG A=""TLG00001""/></TSK></ISO11783_TaskData>")
+        IO.File.WriteAllText(IO.Path.Combine(ordner, "TLG00001.xml"), "<TIM A="""" D=""4""><PTN A="""" B=""""/><DLV A=""008D"" C=""DET1""/></TIM>")
+        IO.File.WriteAllBytes(IO.Path.Combine(ordner, "TLG00001.bin"), {})
+
+        Dim analyse As New Analyse With {.TaskDataPfad = taskdata}
+        analyse.StartBackGroundReader(taskdata)
+        Dim bis = Now.AddSeconds(10)
+        While Not analyse.AllesAusgewertet AndAlso Now < bis
+            Threading.Thread.Sleep(100)
+        End While
+
+        Assert.True(analyse.AllesAusgewertet)
+    End Sub
 End Class

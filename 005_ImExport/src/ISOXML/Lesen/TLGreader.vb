@@ -314,7 +314,7 @@ Namespace ISOXML.Lesen
 				End If
 				' The working time runs from the first record time to the last record that carried
 				' a status entry.
-				ParentTSK.Sekunden = CInt(DateDiff(DateInterval.Second, ParentTSK.ArbeitsBeginn.Value, ParentTSK.ArbeitsEnde.Value))
+				If ParentTSK.ArbeitsBeginn.HasValue AndAlso ParentTSK.ArbeitsEnde.HasValue Then ParentTSK.Sekunden = CInt(DateDiff(DateInterval.Second, ParentTSK.ArbeitsBeginn.Value, ParentTSK.ArbeitsEnde.Value))
 			End If
 
 			ParentTSK.BinValues.AddRange(xTLG.BinValues)
