@@ -172,4 +172,26 @@ Public Class TaskDataTests
 
         Assert.True(analyse.AllesAusgewertet)
     End Sub
+
+    ''' <summary>A task of an order that went on from the order's field to a second one.</summary>
+    <Fact>
+    Public Sub Auftrag_ueber_zwei_Schlaege_bucht_jeden_Schlag_mit_seiner_Zeit()
+        Dim a = f.NeuerSchlag("Oberfeld", 83)
+        Dim b = f.NeuerSchlag("Unterfeld", 84)
+        Dim beginn = New Date(Now.Year, 4, 7, 8, 0, 0)
+        Dim analyse As New TaskDataAnalyse
+        Dim auftrag As New Buchen.Sammelbuchung(f.Daten.Buchungen.Sammelbuchungen) With {.Status = Buchen.BuchungsStatus.Auftrag}
+        Dim zuordnung As New Buchen.BuchungsZuordnung(f.Daten.Buchungen.BuchungsZuordnungen) With {.Schlag = a, .Sammelbuchung = auftrag}
+        auftrag.Zuordnungen.Add(zuordnung)
+        analyse.TSKZuodrdnungMAP("TSK1") = zuordnung
+        ' Half an hour on a, then an hour on b.
+        Dim tsk As New TSKinfo(analyse) With {.Key = "TSK1", .ArbeitsEnde = beginn.AddMinutes(90), .Sekunden = 5400}
+        tsk.SchlagMAP(a) = New ISOxmlSchlag(a) With {.BeginnZeitpunkt = beginn, .Endzeitpunkt = beginn.AddMinutes(30)}
+        tsk.SchlagMAP(b) = New ISOxmlSchlag(b) With {.BeginnZeitpunkt = beginn.AddMinutes(30), .Endzeitpunkt = beginn.AddMinutes(90)}
+
+        Call New TaskdataBuchen(analyse).BuchungErstellen({tsk}, BuchungsModi.Direkt, "TASKDATA.XML")
+
+        Assert.Equal({a, b}, auftrag.Zuordnungen.Select(Function(z) z.Schlag))
+        Assert.Equal({0.2, 0.4}, auftrag.Zuordnungen.Select(Function(z) z.Dauer))
+    End Sub
 End Class

@@ -97,16 +97,22 @@ Namespace ISOXML.Lesen
                 DauerSekunden += TSKinfo.Sekunden
                 For Each Schlag As KeyValuePair(Of Schlag, ISOxmlSchlag) In TSKinfo.SchlagMAP
                     AngelegteBuchung = False
-                    ' An assignment already known for this task is reused and its date and
-                    ' duration are refreshed.
-                    If Parent.TSKZuodrdnungMAP.ContainsKey(TSKinfo.Key) Then
+                    ' An assignment already known for this task is reused for its own field (or
+                    ' the task's only field) and its date and duration are refreshed; other fields
+                    ' of the task are handled like those of an unknown task.
+                    If Parent.TSKZuodrdnungMAP.ContainsKey(TSKinfo.Key) AndAlso (TSKinfo.SchlagMAP.Count = 1 OrElse Parent.TSKZuodrdnungMAP(TSKinfo.Key).Schlag Is Schlag.Key) Then
                         AngelegteBuchung = True
                         ZOrdnung = Parent.TSKZuodrdnungMAP(TSKinfo.Key)
                         ZO2TSKmap(ZOrdnung) = TSKinfo
                         If TSKinfo.ArbeitsEnde.HasValue Then ZOrdnung.Datum = TSKinfo.ArbeitsEnde.Value
                         ' Hours per unit of field area, e.g. 7200 s on a 4.0 field gives 2 / 4 =
-                        ' 0.5.
-                        ZOrdnung.Dauer = Math.Round(((TSKinfo.Sekunden / 3600) / Schlag.Key.Flaeche), 4)
+                        ' 0.5; with several fields the field's own begin and end window counts.
+                        If TSKinfo.SchlagMAP.Count = 1 Then
+                            ZOrdnung.Dauer = Math.Round(((TSKinfo.Sekunden / 3600) / Schlag.Key.Flaeche), 4)
+                        ElseIf TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt.HasValue Then
+                            ZOrdnung.Datum = TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt.Value
+                            ZOrdnung.Dauer = Math.Round((DateDiff(DateInterval.Second, TSKinfo.SchlagMAP.Item(Schlag.Key).BeginnZeitpunkt, TSKinfo.SchlagMAP.Item(Schlag.Key).Endzeitpunkt.Value) / 3600) / Schlag.Key.Flaeche, 4)
+                        End If
                     Else
                         For Each SammelZuordnung As BuchungsZuordnung In SammelBuchung.Zuordnungen
                             ' Matched by reference, so the same field within one booking reuses
