@@ -91,6 +91,19 @@ Public Class TaskWriterTests
     End Sub
 
     <Fact>
+    Public Sub Zweiter_Auftrag_desselben_Writers_hat_den_Schlag_in_der_Linkliste()
+        Dim writer As New OrdnerWriter
+        Dim s = Schlag("Hohlweg", 65, "9.5,48.1,0 9.6,48.1,0 9.6,48.2,0 9.5,48.1,0")
+        writer.AuftragToTask(Buchung(s), Terminal(GrundDaten.GeraeteTypen.USBstick), "4.2")
+
+        writer.AuftragToTask(Buchung(s), Terminal(GrundDaten.GeraeteTypen.USBstick), "4.2")
+
+        Dim pfd = XDocument.Load(IO.Path.Combine(writer.Ordner, "TASKDATA", "TASKDATA.XML")).Root.Element("PFD").@A
+        Dim links = XDocument.Load(IO.Path.Combine(writer.Ordner, "TASKDATA", "LINKLIST.XML"))
+        Assert.Equal(s.Id.ToString, links.Descendants("LNK").Single(Function(l) l.@A = pfd).@B)
+    End Sub
+
+    <Fact>
     Public Sub MoPad_bekommt_die_Schlagumrisse_als_Einsatzplan()
         Using geraet As New Loopback("ok 1")
             MoPadFuehrung.BasisUrl = geraet.Url

@@ -915,9 +915,9 @@ Namespace ISOXML
 
         ''' <summary>
         ''' Gives each Guid a short id within its section. The first Guid seen under "PDT" becomes
-        ''' "PDT1" and the next "PDT2", and asking again for the first still returns "PDT1". Only a
-        ''' first sighting is added to LinkListe, so LinkListe must already exist (CreateNewTask
-        ''' creates it) or this throws.
+        ''' "PDT1" and the next "PDT2", and asking again for the first still returns "PDT1". Each
+        ''' id is entered in LinkListe, so LinkListe must already exist (CreateNewTask creates it)
+        ''' or this throws.
         ''' </summary>
         Public Function GetID(Section As String, Id As Guid) As String
 
@@ -939,9 +939,9 @@ Namespace ISOXML
                 Dim ID_TMP = New IDvalue(Id, Bereich.WertMAP.Count + 1)
                 Bereich.WertMAP.Add(ID_TMP.Id, ID_TMP)
 
-                LinkListe.Add(Section & BereichMAP.Item(Section).WertMAP.Item(Id).Wert, Id.ToString)
-
             End If
+
+            LinkListe(Section & BereichMAP.Item(Section).WertMAP.Item(Id).Wert) = Id.ToString
 
             Return Section & BereichMAP.Item(Section).WertMAP.Item(Id).Wert
 
