@@ -239,7 +239,7 @@ Public Class InvekosReader
                         End If
                         Dim gid As String
                         If ImportFormat.HatZweiAttributte Then
-                            gid = Werte(ImportFormat.Id).Trim * 10 + CInt(Werte(ImportFormat.ID2).Trim)
+                            gid = CInt(Werte(ImportFormat.Id).Trim) & "/" & CInt(Werte(ImportFormat.ID2).Trim)
                         Else
                             gid = Werte(ImportFormat.Id).Trim
                         End If
@@ -487,7 +487,7 @@ Public Class InvekosReader
 
                         Dim Sid As String
                         If ImportFormat.HatZweiAttributte Then
-                            Sid = Werte(ImportFormat.Id).Trim & Werte(ImportFormat.ID2).Trim
+                            Sid = Werte(ImportFormat.Id).Trim & "/" & Werte(ImportFormat.ID2).Trim
                         Else
                             Sid = Werte(ImportFormat.Id).Trim
                         End If

@@ -315,18 +315,17 @@ Public Class OGRreader
                             If ImportInfo.DateiTyp = ShapeTyps.Bayern Then
                                 If Not String.IsNullOrWhiteSpace(Feldname2) Then
                                     ' For Bayern the two IDs are joined as text after trimming,
-                                    ' e.g. "12 " and "3" give "123", with no number conversion.
-                                    Ergebniss.Add(Feldname.Trim & Feldname2.Trim, xmlR.ReadElementString)
+                                    ' e.g. "12 " and "3" give "12/3", with no number conversion.
+                                    Ergebniss.Add(Feldname.Trim & "/" & Feldname2.Trim, xmlR.ReadElementString)
                                 Else
                                     Ergebniss.Add(Feldname, xmlR.ReadElementString())
                                 End If
                             ElseIf String.IsNullOrWhiteSpace(Feldname2) Then
                                 Ergebniss.Add(Feldname, xmlR.ReadElementString())
                             Else
-                                ' Two numeric IDs form one key as Feldname*10+Feldname2, e.g. "12"
-                                ' and "3" give "123". The keys stay distinct only while Feldname2
-                                ' is 0 to 9, since 12/13 and 13/3 both give "133".
-                                Ergebniss.Add(CStr(CInt(Feldname.Replace(".", ",")) * 10 + CInt(Feldname2)), xmlR.ReadElementString())
+                                ' Two numeric IDs form one key as Feldname/Feldname2, e.g. "12"
+                                ' and "3" give "12/3".
+                                Ergebniss.Add(CInt(Feldname.Replace(".", ",")) & "/" & CInt(Feldname2), xmlR.ReadElementString())
                             End If
                         Catch ex As Exception
                             Datenmodel.Print.FehlerWindow(ex, "ImExport -> OGRreader -> KMLlesen", 203, False, Nothing)
