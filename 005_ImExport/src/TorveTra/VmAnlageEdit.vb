@@ -77,10 +77,12 @@ Public Class VmAnlageEdit
     End Sub
 
     Public Sub OnProFluraAttach()
-        ' Only the portal field selection is checked here; AktuellePFSorte is read without a
-        ' check.
+        ' Both the portal field and the local variety must be selected, because the variety is
+        ' read below.
         If AktuellerCeresSchlag Is Nothing Then
             MsgBox("Bitte gewünschtes Feld im Portal wählen!", MsgBoxStyle.Information, "ProFlura")
+        ElseIf AktuellePFSorte Is Nothing Then
+            MsgBox("Gewünschte Sorte wählen!", MsgBoxStyle.Information, "ProFlura")
         Else
             Dim result As MsgBoxResult = MsgBox("Daten der Sorte '" & AktuellePFSorte.Daten.Name & "' neu im Portal anlegen?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "ProFlura")
             If result = MsgBoxResult.Yes Then
