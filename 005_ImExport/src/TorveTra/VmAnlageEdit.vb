@@ -65,11 +65,19 @@ Public Class VmAnlageEdit
     ''' Asks before clearing the link. A local variety must be selected.
     ''' </summary>
     Public Sub OnProFluraDelete()
+        If AktuellePFSorte Is Nothing Then
+            MsgBox("Gewünschte Sorte wählen!", MsgBoxStyle.Information, "ProFlura")
+            Return
+        End If
         Dim result As MsgBoxResult = MsgBox("Zuordnung entfernen?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "ProFlura")
         If result = MsgBoxResult.Yes Then AktuellePFSorte.SmartKey = Nothing
     End Sub
 
     Public Sub OnSmartSprayDelete()
+        If AktuelleCeresSoerte Is Nothing Then
+            MsgBox("Gewünschte Sorte wählen!", MsgBoxStyle.Information, "ProFlura")
+            Return
+        End If
         Dim result As MsgBoxResult = MsgBox("Daten der Sorte '" & AktuelleCeresSoerte.Daten.Name & "' im Portal löschen?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, Nothing)
         If result = MsgBoxResult.Yes Then
 
