@@ -224,7 +224,7 @@ Partial Public Class Schlaege
             ' changes made elsewhere show up. On a client it is rebuilt only after being reset to
             ' Nothing.
             If (_TrackingSchlaege Is Nothing OrElse (Datenmodel.IstServer AndAlso DateDiff(DateInterval.Second, AlterTrackingSchlagListe, DateTime.Now) > 3)) Then
-                _TrackingSchlaege = New List(Of Schlag)
+                Dim Liste As New List(Of Schlag)
                 ' Only active fields with geodata are considered. The first matching rule adds the
                 ' field, so no field is added twice.
                 For Each S In SchlagListe.Values
@@ -235,7 +235,7 @@ Partial Public Class Schlaege
                     ' category is missing. Nothing does not pass AndAlso, so such fields fall
                     ' through to the later rules.
                     If (Dauerk AndAlso S.Hauptkultur?.Kulturgruppe?.KulturKategorie?.Key <> "X") Then
-                        _TrackingSchlaege.Add(S)
+                        Liste.Add(S)
                         Continue For
                     End If
                     'Nutzungsbeginn naher als 3 Monate
@@ -244,22 +244,23 @@ Partial Public Class Schlaege
                     ' year alone. With the current year 2024, a field with Erntejahr 2025
                     ' qualifies.
                     If DatumNaher3Monate AndAlso (If(S.AutoDokAktiv, False)) AndAlso S.NutzNummer = 0 Then
-                        _TrackingSchlaege.Add(S)
+                        Liste.Add(S)
                         Continue For
                     End If
                     ' For the current year with use number 0, an unset AutoDokAktiv counts as on.
                     ' Without a main crop the Dauerkultur test yields Nothing, and the field is
                     ' not added.
                     If (If(S.Erntejahr = DateTime.Now.Year, S.Hauptkultur?.Dauerkultur = False, False)) AndAlso (If(S.AutoDokAktiv Is Nothing, True, S.AutoDokAktiv)) AndAlso S.NutzNummer = 0 Then
-                        _TrackingSchlaege.Add(S)
+                        Liste.Add(S)
                         Continue For
                     End If
                     ' With a use number above 0, the field is tracked only when AutoDokAktiv is
                     ' explicitly True.
                     If (S.Erntejahr = DateTime.Now.Year AndAlso S.NutzNummer > 0 AndAlso (If(S.AutoDokAktiv, False))) Then
-                        _TrackingSchlaege.Add(S)
+                        Liste.Add(S)
                     End If
                 Next
+                _TrackingSchlaege = Liste
                 AlterTrackingSchlagListe = DateTime.Now
             End If
             Return _TrackingSchlaege
