@@ -289,7 +289,6 @@ Namespace Anbauplan
             PunktMatchMap.Clear()
             Dim Nr1 As Integer
             Dim Treffer As Integer
-            Dim ErsterTreffer As Integer = -1
             MapView.NummernClear()
 
             ' Points are numbered from 1; a Kontur1 point counts as shared when it lies within
@@ -303,7 +302,6 @@ Namespace Anbauplan
                     If Zeigen AndAlso Nr1 = 1 Then MapView.AddMarker(Pk2, "P" & Nr2, True)
                     Dim Umkreis = UmkreisErmitteln(Pk2.X, Pk2.Y, Radius)
                     If GeometryFunktionen.PointInPolygon(Umkreis, Pk1.X, Pk1.Y) Then
-                        If ErsterTreffer < 0 Then ErsterTreffer = Nr2
                         Treffer += 1
                         Dim Kennung = "T" & Treffer
                         If Zeigen Then MapView.AddMarker(Pk2, Kennung, False)
