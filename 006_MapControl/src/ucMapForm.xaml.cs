@@ -1224,7 +1224,7 @@ namespace MapControl
                 if (value.TeilschlagSkizzen && value.SatzListe != null)
                 {
                     polygon.Fill = Brushes.Transparent;
-                    polygon.Stroke = new Pen(ColorConvert(value.Hauptkultur.Farbe), 4f);
+                    polygon.Stroke = new Pen(value.Hauptkultur != null ? ColorConvert(value.Hauptkultur.Farbe) : Color.White, 4f);
                     foreach (var satz in value.SatzListe)
                     {
                         // Skips the sub-plot whose geometry Id equals OhneID.

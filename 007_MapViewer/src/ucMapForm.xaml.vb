@@ -1060,7 +1060,7 @@ Public Class ucMapForm
             ' is compared with Satz.GeoDaten.Id, not Satz.Id.
             If value.TeilschlagSkizzen AndAlso Not value.SatzListe Is Nothing Then
                 Polygon.Fill = System.Drawing.Brushes.Transparent
-                Polygon.Stroke = New System.Drawing.Pen(ColorConvert(value.Hauptkultur.Farbe), 4)
+                Polygon.Stroke = New System.Drawing.Pen(If(value.Hauptkultur IsNot Nothing, ColorConvert(value.Hauptkultur.Farbe), System.Drawing.Color.White), 4)
                 For Each Satz In value.SatzListe
                     Dim IsOHD As Boolean = False
                     If OhneID.HasValue Then
