@@ -1305,7 +1305,7 @@ namespace MapControl
                     }
                     else
                     {
-                        if (value.Hauptkultur.Kulturgruppe.KulturKategorie.Key == "F")
+                        if (value.Hauptkultur?.Kulturgruppe.KulturKategorie.Key == "F")
                         {
                             FillColor = Color.Yellow;
                         }
@@ -1580,8 +1580,8 @@ namespace MapControl
                 var polygon = new GMapPolygon(Punkte, value.Name);
 
 
-                polygon.Fill = new SolidBrush(Color.FromArgb(254, ColorConvert(value.Hauptkultur.Farbe)));
-                polygon.Stroke = new Pen(ColorConvert(value.Hauptkultur.Farbe), 2f);
+                polygon.Fill = new SolidBrush(Color.FromArgb(254, value.Hauptkultur != null ? ColorConvert(value.Hauptkultur.Farbe) : Color.White));
+                polygon.Stroke = new Pen(value.Hauptkultur != null ? ColorConvert(value.Hauptkultur.Farbe) : Color.White, 2f);
                 polygon.IsHitTestVisible = true;
                 polygon.Tag = value.Id;
                 RoutenOverlay.Polygons.Add(polygon);

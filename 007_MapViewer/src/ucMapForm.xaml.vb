@@ -1139,7 +1139,7 @@ Public Class ucMapForm
                     BodenText = value.AktuellerNmin.NminWert.Value
                     Color = System.Drawing.Color.LightGreen
                 Else
-                    If value.Hauptkultur.Kulturgruppe.KulturKategorie.Key = "F" Then
+                    If value.Hauptkultur?.Kulturgruppe.KulturKategorie.Key = "F" Then
                         Color = System.Drawing.Color.Yellow
                     End If
                     ShowPin = False
@@ -1371,8 +1371,8 @@ Public Class ucMapForm
                 Next
 
                 Dim Polygon As New GMapPolygon(gpunkte, value.Name)
-                Polygon.Fill = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(254, ColorConvert(value.Hauptkultur.Farbe)))
-                Polygon.Stroke = New System.Drawing.Pen(ColorConvert(value.Hauptkultur.Farbe), 2)
+                Polygon.Fill = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(254, If(value.Hauptkultur IsNot Nothing, ColorConvert(value.Hauptkultur.Farbe), System.Drawing.Color.White)))
+                Polygon.Stroke = New System.Drawing.Pen(If(value.Hauptkultur IsNot Nothing, ColorConvert(value.Hauptkultur.Farbe), System.Drawing.Color.White), 2)
                 Polygon.IsHitTestVisible = True
                 Polygon.Tag = value.Id
                 RoutenOverlay.Polygons.Add(Polygon)
