@@ -804,7 +804,7 @@ Public Class MassnahmenBuchen
 
         Dim Detail1 As BuchungsDetailElementMaster = Nothing
         ' Bereich1 holds the area set by ReadXML, and 2 to 5 select the detail type. Any other
-        ' value leaves Detail1 as Nothing, and the assignment of the amount below then throws.
+        ' value leaves Detail1 as Nothing, and the booking then gets no first detail.
         If Auftrag.Bereich1 = 2 Then
             Detail1 = New BEDetail(CType(BEDetails.Instance(DModell), DatenMaster))
         ElseIf Auftrag.Bereich1 = 3 Then
@@ -818,10 +818,10 @@ Public Class MassnahmenBuchen
         ' A seed target given per m² goes into KoeM2 instead of Menge.
         If Auftrag.Bereich1 = 2 AndAlso value.Ziel1KöM2 Then
             CType(Detail1, BEDetail).KoeM2 = value.ZielMenge1
-        Else
+        ElseIf Detail1 IsNot Nothing Then
             Detail1.Menge = value.ZielMenge1
         End If
-        S1.Details.Add(Detail1)
+        If Detail1 IsNot Nothing Then S1.Details.Add(Detail1)
         Dim Detail2 As BuchungsDetailElementMaster
         If Auftrag.Bereich2 > 0 Then
             Detail2 = Nothing
