@@ -867,9 +867,9 @@ Public Class MassnahmenBuchen
                 If Found = True Then Exit For
             Next
             ' The fallback compares the first polygon point, rounded to 6 decimals, with the first
-            ' imported point. This loop does not stop at a match, so every field sharing that
-            ' point gets an assignment.
-            If Found = False Then
+            ' imported point, so a field without imported points stays unassigned. This loop does
+            ' not stop at a match, so every field sharing that point gets an assignment.
+            If Found = False AndAlso MSchlag.Punkte.Count > 0 Then
                 'Prüfung ob es den Schlag bereits gibt, aber noch nicht verlinkt ist.
 
                 For Each trSchlag In DModell.Grunddaten.Schlaege.TrackingSchlaege
