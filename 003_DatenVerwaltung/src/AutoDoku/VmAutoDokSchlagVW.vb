@@ -122,10 +122,9 @@ Namespace AutoDoku
                     End If
                 Next
                 If F1 = False Then
-                    ' If there is no matching group, this takes the first use-0 field of the year.
-                    ' The permanent-crop filter is not applied, and the field is not checked to be
-                    ' the predecessor.
-                    Dim neueSchlage = From S In DModell.Grunddaten.Schlaege.SchlagListe.Values Where S.Anzeigen AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Erntejahr = Now.Year AndAlso S.NutzNummer = 0
+                    ' If there is no matching group, this takes the predecessor when it is a use-0
+                    ' field of the year. The permanent-crop filter is not applied.
+                    Dim neueSchlage = From S In DModell.Grunddaten.Schlaege.SchlagListe.Values Where S.Anzeigen AndAlso S.Betrieb Is DModell.AktuellerBetrieb AndAlso S.Erntejahr = Now.Year AndAlso S.NutzNummer = 0 AndAlso S Is e.Vorschlag
                     Dim neuerSchlag = neueSchlage.FirstOrDefault
                     If neuerSchlag IsNot Nothing Then
                         Grp += 1
