@@ -308,12 +308,12 @@ Namespace Duengebedarf.ENNI
                     XBodUntersuchung.gehaltp = Math.Round(Probe.Probe.PGehalt, 5)
                     XBodUntersuchung.gehaltp2o5 = Probe.Probe.P2O5Gehalt
                     XBodUntersuchung.gehaltp2o5Specified = True
-                    XBodUntersuchung.gehaltk = Math.Round(Probe.Probe.K2OGehalt, 5)
+                    XBodUntersuchung.gehaltk = Math.Round(Probe.Probe.KGehalt, 5)
                     XBodUntersuchung.gehaltkSpecified = True
                     XBodUntersuchung.gehaltk2o = Probe.Probe.K2OGehalt
                     XBodUntersuchung.gehaltk2oSpecified = True
                     If Probe.Probe.MgGehalt > 0 Then
-                        XBodUntersuchung.gehaltmgo = Probe.Probe.MgGehalt
+                        XBodUntersuchung.gehaltmgo = Probe.Probe.MgGehalt * 1.658
 
                         XBodUntersuchung.gehaltmgoSpecified = True
                     End If

@@ -337,7 +337,7 @@ Namespace Duengebedarf.EndoSH
                     Bodendaten.phwert = BU.Probe.pHWert
                     Bodendaten.gehaltp = Math.Round(BU.Probe.PGehalt, 5)
                     Bodendaten.gehaltp2o5 = BU.Probe.P2O5Gehalt
-                    Bodendaten.gehaltk = Math.Round(BU.Probe.K2OGehalt, 5)
+                    Bodendaten.gehaltk = Math.Round(BU.Probe.KGehalt, 5)
 
                     Bodendaten.gehaltkSpecified = True
 
