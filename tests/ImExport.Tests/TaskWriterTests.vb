@@ -104,6 +104,25 @@ Public Class TaskWriterTests
     End Sub
 
     <Fact>
+    Public Sub Zwei_Sorten_einer_Kulturgruppe_geben_eine_Produktgruppe()
+        Dim writer As New OrdnerWriter
+        Dim s = Schlag("Kirchacker", 66, "9.7,48.1,0 9.8,48.1,0 9.8,48.2,0 9.7,48.1,0")
+        Dim sb = Buchung(s)
+        sb.Bereich = Buchen.BuchungsBereich.Bestellung
+        For Each name In {"Sorte Anna", "Sorte Berta"}
+            Dim sorte As New Datenmodel.Betriebsmittel.Sorten.Sorte(f.Daten.Betriebsmittel.Saatgut) With {.Name = name, .KulturGruppe = s.Hauptkultur.Kulturgruppe}
+            sorte.CreateNewId()
+            sb.Details.Add(New Buchen.BeDetail(Buchen.BEDetails.Instance(Nothing)) With {.Mittel = sorte, .GrundMenge = 150})
+        Next
+
+        writer.AuftragToTask(sb, Terminal(GrundDaten.GeraeteTypen.USBstick), "4.2")
+
+        Dim xml = XDocument.Load(IO.Path.Combine(writer.Ordner, "TASKDATA", "TASKDATA.XML"))
+        Dim pgp = Assert.Single(xml.Root.Elements("PGP"))
+        Assert.Equal({pgp.@A, pgp.@A}, xml.Root.Elements("PDT").Select(Function(p) p.@C))
+    End Sub
+
+    <Fact>
     Public Sub MoPad_bekommt_die_Schlagumrisse_als_Einsatzplan()
         Using geraet As New Loopback("ok 1")
             MoPadFuehrung.BasisUrl = geraet.Url

@@ -239,6 +239,8 @@ Namespace ISOXML
             Dim TZN As List(Of Xml.XmlElement) = New List(Of Xml.XmlElement)
 
             Dim Wirkbereiche As List(Of String) = New List(Of String)
+            ' Ids of the crop group PGPs written so far, so each is written once.
+            Dim Produktgruppen As List(Of String) = New List(Of String)
 
 
             ' Four fixed value presentations, referenced by id from PDT, PAN and PDV: B is the
@@ -300,11 +302,17 @@ Namespace ISOXML
 
                     Dim Sorte As Betriebsmittel.Sorten.Sorte = TryCast(Detail.Mittel, Betriebsmittel.Sorten.Sorte)
 
-                    Dim PGP As Xml.XmlElement = XmlDoc.CreateElement("PGP")
-                    PGP.SetAttribute("A", GetID("PGP", Sorte.KulturGruppe.Id.Value))
-                    PGP.SetAttribute("B", Sorte.KulturGruppe.Name)
-                    PGP.SetAttribute("C", "2")
-                    XmlDoc.DocumentElement.AppendChild(PGP)
+                    If Not Produktgruppen.Contains(GetID("PGP", Sorte.KulturGruppe.Id.Value)) Then
+
+                        Produktgruppen.Add(GetID("PGP", Sorte.KulturGruppe.Id.Value))
+
+                        Dim PGP As Xml.XmlElement = XmlDoc.CreateElement("PGP")
+                        PGP.SetAttribute("A", GetID("PGP", Sorte.KulturGruppe.Id.Value))
+                        PGP.SetAttribute("B", Sorte.KulturGruppe.Name)
+                        PGP.SetAttribute("C", "2")
+                        XmlDoc.DocumentElement.AppendChild(PGP)
+
+                    End If
 
 
                     Dim PDT As Xml.XmlElement = XmlDoc.CreateElement("PDT")
