@@ -123,6 +123,25 @@ Public Class TaskWriterTests
     End Sub
 
     <Fact>
+    Public Sub Zwei_Mineralduenger_geben_eine_Produktgruppe()
+        Dim writer As New OrdnerWriter
+        Dim s = Schlag("Talwiese", 67, "9.9,48.1,0 10.0,48.1,0 10.0,48.2,0 9.9,48.1,0")
+        Dim sb = Buchung(s)
+        sb.Bereich = Buchen.BuchungsBereich.Mineraldüngung
+        For Each name In {"KAS 27", "Kornkali"}
+            Dim md As New Datenmodel.Betriebsmittel.MineralDuenger(f.Daten.Betriebsmittel.Mineralduenger) With {.Name = name, .DosierEH = f.Daten.Stammdaten.DosierEH.getEinheit("kg")}
+            md.CreateNewId()
+            sb.Details.Add(New Buchen.MdDetail(Buchen.MDDetails.Instance(Nothing)) With {.Mittel = md, .GrundMenge = 200})
+        Next
+
+        writer.AuftragToTask(sb, Terminal(GrundDaten.GeraeteTypen.USBstick), "4.2")
+
+        Dim xml = XDocument.Load(IO.Path.Combine(writer.Ordner, "TASKDATA", "TASKDATA.XML"))
+        Dim pgp = Assert.Single(xml.Root.Elements("PGP"))
+        Assert.Equal({pgp.@A, pgp.@A}, xml.Root.Elements("PDT").Select(Function(p) p.@C))
+    End Sub
+
+    <Fact>
     Public Sub MoPad_bekommt_die_Schlagumrisse_als_Einsatzplan()
         Using geraet As New Loopback("ok 1")
             MoPadFuehrung.BasisUrl = geraet.Url

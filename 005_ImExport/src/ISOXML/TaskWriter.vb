@@ -239,7 +239,7 @@ Namespace ISOXML
             Dim TZN As List(Of Xml.XmlElement) = New List(Of Xml.XmlElement)
 
             Dim Wirkbereiche As List(Of String) = New List(Of String)
-            ' Ids of the crop group PGPs written so far, so each is written once.
+            ' Ids of the crop group and fertiliser PGPs written so far, so each is written once.
             Dim Produktgruppen As List(Of String) = New List(Of String)
 
 
@@ -450,15 +450,21 @@ Namespace ISOXML
 
                     Dim MineralDuenger As Betriebsmittel.MineralDuenger = TryCast(Detail.Mittel, Betriebsmittel.MineralDuenger)
 
-                    Dim PGP As Xml.XmlElement = XmlDoc.CreateElement("PGP")
-                    ' Fixed id shared by all mineral fertilisers; it gets no link entry.
-                    PGP.SetAttribute("A", "PGP98")
-                    If SBuchung.Bereich = Buchen.BuchungsBereich.Ernte Then
-                        PGP.SetAttribute("B", "Blattdünger")
-                    Else
-                        PGP.SetAttribute("B", "Düngemittel")
+                    If Not Produktgruppen.Contains("PGP98") Then
+
+                        Produktgruppen.Add("PGP98")
+
+                        Dim PGP As Xml.XmlElement = XmlDoc.CreateElement("PGP")
+                        ' Fixed id shared by all mineral fertilisers, written once; it gets no link entry.
+                        PGP.SetAttribute("A", "PGP98")
+                        If SBuchung.Bereich = Buchen.BuchungsBereich.Ernte Then
+                            PGP.SetAttribute("B", "Blattdünger")
+                        Else
+                            PGP.SetAttribute("B", "Düngemittel")
+                        End If
+                        XmlDoc.DocumentElement.AppendChild(PGP)
+
                     End If
-                    XmlDoc.DocumentElement.AppendChild(PGP)
 
                     Dim PDT As Xml.XmlElement = XmlDoc.CreateElement("PDT")
                     PDT.SetAttribute("A", GetID("PDT", MineralDuenger.Id.Value))
