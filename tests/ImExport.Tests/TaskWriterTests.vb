@@ -142,6 +142,25 @@ Public Class TaskWriterTests
     End Sub
 
     <Fact>
+    Public Sub Pflanzenschutzauftrag_bekommt_die_Tankmischung()
+        Dim writer As New OrdnerWriter
+        Dim s = Schlag("Hanglage", 68, "10.1,48.1,0 10.2,48.1,0 10.2,48.2,0 10.1,48.1,0")
+        Dim sb = Buchung(s)
+        sb.Bereich = Buchen.BuchungsBereich.Pflanzenschutz
+        Dim l = f.Daten.Stammdaten.DosierEH.getEinheit("l")
+        sb.Details.Add(New Buchen.PSRahmenDetail(Nothing) With {.Mittel = New Datenmodel.Betriebsmittel.BetriebsmittelElementMaster With {.Name = "Spritzbrühe", .DosierEH = l}, .GrundMenge = 300})
+        Dim fungizid As New Datenmodel.Betriebsmittel.PsMittel(f.Daten.Betriebsmittel.Pflanzenschutzmittel) With {.Name = "Fungizid X", .DosierEH = l}
+        fungizid.CreateNewId()
+        sb.Details.Add(New Buchen.PsDetail(Nothing) With {.Mittel = fungizid, .GrundMenge = 2})
+
+        writer.AuftragToTask(sb, Terminal(GrundDaten.GeraeteTypen.USBstick), "4.2")
+
+        Dim xml = XDocument.Load(IO.Path.Combine(writer.Ordner, "TASKDATA", "TASKDATA.XML"))
+        Dim mischung = xml.Root.Elements("PDT").Single(Function(p) p.@A = "PDT100")
+        Assert.Equal(xml.Root.Elements("PDT").Single(Function(p) p.@B = "Fungizid X").@A, Assert.Single(mischung.Elements("PRN")).@A)
+    End Sub
+
+    <Fact>
     Public Sub MoPad_bekommt_die_Schlagumrisse_als_Einsatzplan()
         Using geraet As New Loopback("ok 1")
             MoPadFuehrung.BasisUrl = geraet.Url

@@ -285,11 +285,11 @@ Namespace ISOXML
             Next
 
 
-            ' PRT exists only for Ernte. The PsMittel and PSRahmenDetail branches and the Ernte
-            ' MineralDuenger branch append to it without a null check, and it is added to the
+            ' PRT exists only for Pflanzenschutz. The PsMittel and PSRahmenDetail branches and, there,
+            ' the MineralDuenger branch append to it without a null check, and it is added to the
             ' document only after the loop.
             Dim PRT As Xml.XmlElement = Nothing
-            If SBuchung.Bereich = Buchen.BuchungsBereich.Ernte Then PRT = XmlDoc.CreateElement("PDT")
+            If SBuchung.Bereich = Buchen.BuchungsBereich.Pflanzenschutz Then PRT = XmlDoc.CreateElement("PDT")
 
             Dim MengeBasis As Double
             Dim MengeVerbrauch As Double
@@ -457,7 +457,7 @@ Namespace ISOXML
                         Dim PGP As Xml.XmlElement = XmlDoc.CreateElement("PGP")
                         ' Fixed id shared by all mineral fertilisers, written once; it gets no link entry.
                         PGP.SetAttribute("A", "PGP98")
-                        If SBuchung.Bereich = Buchen.BuchungsBereich.Ernte Then
+                        If SBuchung.Bereich = Buchen.BuchungsBereich.Pflanzenschutz Then
                             PGP.SetAttribute("B", "Blattdünger")
                         Else
                             PGP.SetAttribute("B", "Düngemittel")
@@ -484,7 +484,7 @@ Namespace ISOXML
                     XmlDoc.DocumentElement.AppendChild(PDT)
 
 
-                    If SBuchung.Bereich = Buchen.BuchungsBereich.Ernte Then
+                    If SBuchung.Bereich = Buchen.BuchungsBereich.Pflanzenschutz Then
 
                         MengeBasis += Detail.GrundMenge
 
@@ -534,7 +534,7 @@ Namespace ISOXML
             Next
 
 
-            If SBuchung.Bereich = Buchen.BuchungsBereich.Ernte Then
+            If SBuchung.Bereich = Buchen.BuchungsBereich.Pflanzenschutz Then
 
                 If PRT IsNot Nothing Then
 
