@@ -104,6 +104,63 @@ Public Class TaskWriterTests
     End Sub
 
     <Fact>
+    Public Sub Zwei_Sorten_einer_Kulturgruppe_geben_eine_Produktgruppe()
+        Dim writer As New OrdnerWriter
+        Dim s = Schlag("Kirchacker", 66, "9.7,48.1,0 9.8,48.1,0 9.8,48.2,0 9.7,48.1,0")
+        Dim sb = Buchung(s)
+        sb.Bereich = Buchen.BuchungsBereich.Bestellung
+        For Each name In {"Sorte Anna", "Sorte Berta"}
+            Dim sorte As New Datenmodel.Betriebsmittel.Sorten.Sorte(f.Daten.Betriebsmittel.Saatgut) With {.Name = name, .KulturGruppe = s.Hauptkultur.Kulturgruppe}
+            sorte.CreateNewId()
+            sb.Details.Add(New Buchen.BeDetail(Buchen.BEDetails.Instance(Nothing)) With {.Mittel = sorte, .GrundMenge = 150})
+        Next
+
+        writer.AuftragToTask(sb, Terminal(GrundDaten.GeraeteTypen.USBstick), "4.2")
+
+        Dim xml = XDocument.Load(IO.Path.Combine(writer.Ordner, "TASKDATA", "TASKDATA.XML"))
+        Dim pgp = Assert.Single(xml.Root.Elements("PGP"))
+        Assert.Equal({pgp.@A, pgp.@A}, xml.Root.Elements("PDT").Select(Function(p) p.@C))
+    End Sub
+
+    <Fact>
+    Public Sub Zwei_Mineralduenger_geben_eine_Produktgruppe()
+        Dim writer As New OrdnerWriter
+        Dim s = Schlag("Talwiese", 67, "9.9,48.1,0 10.0,48.1,0 10.0,48.2,0 9.9,48.1,0")
+        Dim sb = Buchung(s)
+        sb.Bereich = Buchen.BuchungsBereich.Mineraldüngung
+        For Each name In {"KAS 27", "Kornkali"}
+            Dim md As New Datenmodel.Betriebsmittel.MineralDuenger(f.Daten.Betriebsmittel.Mineralduenger) With {.Name = name, .DosierEH = f.Daten.Stammdaten.DosierEH.getEinheit("kg")}
+            md.CreateNewId()
+            sb.Details.Add(New Buchen.MdDetail(Buchen.MDDetails.Instance(Nothing)) With {.Mittel = md, .GrundMenge = 200})
+        Next
+
+        writer.AuftragToTask(sb, Terminal(GrundDaten.GeraeteTypen.USBstick), "4.2")
+
+        Dim xml = XDocument.Load(IO.Path.Combine(writer.Ordner, "TASKDATA", "TASKDATA.XML"))
+        Dim pgp = Assert.Single(xml.Root.Elements("PGP"))
+        Assert.Equal({pgp.@A, pgp.@A}, xml.Root.Elements("PDT").Select(Function(p) p.@C))
+    End Sub
+
+    <Fact>
+    Public Sub Pflanzenschutzauftrag_bekommt_die_Tankmischung()
+        Dim writer As New OrdnerWriter
+        Dim s = Schlag("Hanglage", 68, "10.1,48.1,0 10.2,48.1,0 10.2,48.2,0 10.1,48.1,0")
+        Dim sb = Buchung(s)
+        sb.Bereich = Buchen.BuchungsBereich.Pflanzenschutz
+        Dim l = f.Daten.Stammdaten.DosierEH.getEinheit("l")
+        sb.Details.Add(New Buchen.PSRahmenDetail(Nothing) With {.Mittel = New Datenmodel.Betriebsmittel.BetriebsmittelElementMaster With {.Name = "Spritzbrühe", .DosierEH = l}, .GrundMenge = 300})
+        Dim fungizid As New Datenmodel.Betriebsmittel.PsMittel(f.Daten.Betriebsmittel.Pflanzenschutzmittel) With {.Name = "Fungizid X", .DosierEH = l}
+        fungizid.CreateNewId()
+        sb.Details.Add(New Buchen.PsDetail(Nothing) With {.Mittel = fungizid, .GrundMenge = 2})
+
+        writer.AuftragToTask(sb, Terminal(GrundDaten.GeraeteTypen.USBstick), "4.2")
+
+        Dim xml = XDocument.Load(IO.Path.Combine(writer.Ordner, "TASKDATA", "TASKDATA.XML"))
+        Dim mischung = xml.Root.Elements("PDT").Single(Function(p) p.@A = "PDT100")
+        Assert.Equal(xml.Root.Elements("PDT").Single(Function(p) p.@B = "Fungizid X").@A, Assert.Single(mischung.Elements("PRN")).@A)
+    End Sub
+
+    <Fact>
     Public Sub MoPad_bekommt_die_Schlagumrisse_als_Einsatzplan()
         Using geraet As New Loopback("ok 1")
             MoPadFuehrung.BasisUrl = geraet.Url

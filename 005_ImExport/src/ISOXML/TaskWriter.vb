@@ -239,6 +239,8 @@ Namespace ISOXML
             Dim TZN As List(Of Xml.XmlElement) = New List(Of Xml.XmlElement)
 
             Dim Wirkbereiche As List(Of String) = New List(Of String)
+            ' Ids of the crop group and fertiliser PGPs written so far, so each is written once.
+            Dim Produktgruppen As List(Of String) = New List(Of String)
 
 
             ' Four fixed value presentations, referenced by id from PDT, PAN and PDV: B is the
@@ -283,11 +285,11 @@ Namespace ISOXML
             Next
 
 
-            ' PRT exists only for Ernte. The PsMittel and PSRahmenDetail branches and the Ernte
-            ' MineralDuenger branch append to it without a null check, and it is added to the
+            ' PRT exists only for Pflanzenschutz. The PsMittel and PSRahmenDetail branches and, there,
+            ' the MineralDuenger branch append to it without a null check, and it is added to the
             ' document only after the loop.
             Dim PRT As Xml.XmlElement = Nothing
-            If SBuchung.Bereich = Buchen.BuchungsBereich.Ernte Then PRT = XmlDoc.CreateElement("PDT")
+            If SBuchung.Bereich = Buchen.BuchungsBereich.Pflanzenschutz Then PRT = XmlDoc.CreateElement("PDT")
 
             Dim MengeBasis As Double
             Dim MengeVerbrauch As Double
@@ -300,11 +302,17 @@ Namespace ISOXML
 
                     Dim Sorte As Betriebsmittel.Sorten.Sorte = TryCast(Detail.Mittel, Betriebsmittel.Sorten.Sorte)
 
-                    Dim PGP As Xml.XmlElement = XmlDoc.CreateElement("PGP")
-                    PGP.SetAttribute("A", GetID("PGP", Sorte.KulturGruppe.Id.Value))
-                    PGP.SetAttribute("B", Sorte.KulturGruppe.Name)
-                    PGP.SetAttribute("C", "2")
-                    XmlDoc.DocumentElement.AppendChild(PGP)
+                    If Not Produktgruppen.Contains(GetID("PGP", Sorte.KulturGruppe.Id.Value)) Then
+
+                        Produktgruppen.Add(GetID("PGP", Sorte.KulturGruppe.Id.Value))
+
+                        Dim PGP As Xml.XmlElement = XmlDoc.CreateElement("PGP")
+                        PGP.SetAttribute("A", GetID("PGP", Sorte.KulturGruppe.Id.Value))
+                        PGP.SetAttribute("B", Sorte.KulturGruppe.Name)
+                        PGP.SetAttribute("C", "2")
+                        XmlDoc.DocumentElement.AppendChild(PGP)
+
+                    End If
 
 
                     Dim PDT As Xml.XmlElement = XmlDoc.CreateElement("PDT")
@@ -442,15 +450,21 @@ Namespace ISOXML
 
                     Dim MineralDuenger As Betriebsmittel.MineralDuenger = TryCast(Detail.Mittel, Betriebsmittel.MineralDuenger)
 
-                    Dim PGP As Xml.XmlElement = XmlDoc.CreateElement("PGP")
-                    ' Fixed id shared by all mineral fertilisers; it gets no link entry.
-                    PGP.SetAttribute("A", "PGP98")
-                    If SBuchung.Bereich = Buchen.BuchungsBereich.Ernte Then
-                        PGP.SetAttribute("B", "Blattdünger")
-                    Else
-                        PGP.SetAttribute("B", "Düngemittel")
+                    If Not Produktgruppen.Contains("PGP98") Then
+
+                        Produktgruppen.Add("PGP98")
+
+                        Dim PGP As Xml.XmlElement = XmlDoc.CreateElement("PGP")
+                        ' Fixed id shared by all mineral fertilisers, written once; it gets no link entry.
+                        PGP.SetAttribute("A", "PGP98")
+                        If SBuchung.Bereich = Buchen.BuchungsBereich.Pflanzenschutz Then
+                            PGP.SetAttribute("B", "Blattdünger")
+                        Else
+                            PGP.SetAttribute("B", "Düngemittel")
+                        End If
+                        XmlDoc.DocumentElement.AppendChild(PGP)
+
                     End If
-                    XmlDoc.DocumentElement.AppendChild(PGP)
 
                     Dim PDT As Xml.XmlElement = XmlDoc.CreateElement("PDT")
                     PDT.SetAttribute("A", GetID("PDT", MineralDuenger.Id.Value))
@@ -470,7 +484,7 @@ Namespace ISOXML
                     XmlDoc.DocumentElement.AppendChild(PDT)
 
 
-                    If SBuchung.Bereich = Buchen.BuchungsBereich.Ernte Then
+                    If SBuchung.Bereich = Buchen.BuchungsBereich.Pflanzenschutz Then
 
                         MengeBasis += Detail.GrundMenge
 
@@ -520,7 +534,7 @@ Namespace ISOXML
             Next
 
 
-            If SBuchung.Bereich = Buchen.BuchungsBereich.Ernte Then
+            If SBuchung.Bereich = Buchen.BuchungsBereich.Pflanzenschutz Then
 
                 If PRT IsNot Nothing Then
 
