@@ -261,7 +261,9 @@ Namespace Bodenproben
             End If
             If Me.SpaltePKlasse > -1 Then
                 PR.PKlasse = DModell.Stammdaten.PKlasse.GetElement(Values(SpaltePKlasse))
-            Else
+            ElseIf PR.Bodenart IsNot Nothing Then
+                ' A class cell matching none of the cases above leaves no soil type, and then no
+                ' class is derived.
                 PR.PKlasse = DModell.Stammdaten.KKlasse.GetElement(Gehaltsklassen(PR.P2O5Gehalt, NährstoffElement.P, PR.Bodenart.Bodenartgruppe))
             End If
             If Me.SpalteK2OGehalt > -1 Then
@@ -271,7 +273,7 @@ Namespace Bodenproben
             End If
             If Me.SpalteKKlasse > -1 Then
                 PR.KKlasse = DModell.Stammdaten.KKlasse.GetElement(Values(SpalteKKlasse))
-            Else
+            ElseIf PR.Bodenart IsNot Nothing Then
                 PR.KKlasse = DModell.Stammdaten.KKlasse.GetElement(Gehaltsklassen(PR.K2OGehalt, NährstoffElement.K, PR.Bodenart.Bodenartgruppe))
             End If
             If Me.SpalteMgGehalt > -1 Then
@@ -279,7 +281,7 @@ Namespace Bodenproben
             End If
             If Me.SpalteMgKlasse > -1 Then
                 PR.MgKlasse = DModell.Stammdaten.MgKlasse.GetElement(Values(SpalteMgKlasse))
-            Else
+            ElseIf PR.Bodenart IsNot Nothing Then
                 PR.MgKlasse = DModell.Stammdaten.KKlasse.GetElement(Gehaltsklassen(PR.MgGehalt, NährstoffElement.Mg, PR.Bodenart.Bodenartgruppe))
             End If
             If Me.SpaltepHWert > -1 Then
