@@ -746,10 +746,12 @@ Public Class BilanzRechner
         T = T.Replace("Ü", "Ue")
         T = T.Replace("ü", "ue")
         T = T.Replace("ß", "ss")
+        T = String.Join("_", T.Split(IO.Path.GetInvalidFileNameChars))
 
         ' The file name is the report type, the year, and the farm name with umlauts and ß spelled
         ' out. For example, "Ölmühle" becomes "Oelmuehle". The timestamp has unpadded day and
-        ' month and two-digit time parts. Other characters are taken over unchanged.
+        ' month and two-digit time parts. Characters not allowed in file names, such as "/" or
+        ' ":", become "_"; other characters are taken over unchanged.
         Dim Dateiname As String = String.Format("{0}_{1}_{2}_{3}.{4}.{5}-{6}.{7:00}.{8:00}.pdf", FTyp.ToString, Bilanzwerte.AktuellesJahr.Jahr, T, Now.Day, Now.Month, Now.Year, Now.Hour, Now.Minute, Now.Second)
 
         Dim Pfad As String = IO.Path.Combine(Bilanz_Path, Dateiname)
