@@ -162,6 +162,9 @@ Public Class Bodenprobeimport
                     Exit Sub
             End Select
 
+            ' The date entered here is for files without a date column; the reader's own date
+            ' dialog then opens with it.
+            l.Datum = Datum
             l.Verarbeiten(Pfad, AktuellesLabor.ID)
         End If
 
