@@ -25,4 +25,15 @@ Public Class BodenprobenMasterTests
         Assert.Null(senke.Bodenart)
         Assert.Equal({Nothing, Nothing, Nothing}, {senke.PKlasse, senke.KKlasse, senke.MgKlasse})
     End Sub
+
+    <Fact>
+    Public Sub Elementgehalte_werden_in_Oxidform_umgerechnet()
+        Dim agrolab As New AgroLab With {.ProbenDatum = #3/1/2025#}
+        agrolab.HeaderAnalyse({"Schlag", "P", "K"})
+        agrolab.ZeileAuswerten({"Rain", "10", "10"})
+
+        ' 10 mg P are 22.914 mg P2O5, 10 mg K are 12.045 mg K2O.
+        Dim rain = agrolab.ProbenListe(0)
+        Assert.Equal({22.914, 12.045}, {Math.Round(rain.P2O5Gehalt, 3), Math.Round(rain.K2OGehalt, 3)})
+    End Sub
 End Class
