@@ -355,12 +355,12 @@ Public Class InvekosReader
                                 Schlag.SchlagNr = Werte(ImportFormat.Nummer)
                             Else
                                 ' Keeps only the digits, for example "12a" becomes 12 and "A-3b7"
-                                ' becomes 37. Text with no digit leaves "", and CInt("") throws.
+                                ' becomes 37. Text with no digit leaves the number unset.
                                 Dim sr = ""
                                 For t = 0 To s.Length - 1
                                     If IsNumeric(s.Substring(t, 1)) Then sr &= s.Substring(t, 1)
                                 Next
-                                Schlag.SchlagNr = CInt(sr)
+                                If sr <> "" Then Schlag.SchlagNr = CInt(sr)
                             End If
                         End If
 
@@ -503,8 +503,8 @@ Public Class InvekosReader
                         End If
                         If ImportFormat.FLIK > 0 Then Schlag.FLIK = Werte(ImportFormat.FLIK)
                         ' Falls back to the Nummer column, including column 0, only when no number
-                        ' was set above.
-                        If Schlag.SchlagNr = 0 AndAlso ImportFormat.Nummer >= 0 Then Schlag.SchlagNr = Werte(ImportFormat.Nummer)
+                        ' was set above and the column is numeric.
+                        If Schlag.SchlagNr = 0 AndAlso ImportFormat.Nummer >= 0 AndAlso IsNumeric(Werte(ImportFormat.Nummer)) Then Schlag.SchlagNr = Werte(ImportFormat.Nummer)
                         ' Numbering by record position overrides every name and number set above,
                         ' for example record 0 becomes "Schlag 1" with number 1.
                         If ImportFormat.AutoSchlagNummern Then
