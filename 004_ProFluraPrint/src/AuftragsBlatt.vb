@@ -39,7 +39,7 @@ Public Class AuftragsBlatt
 					For Each det As Datenmodel.Buchen.BuchungsDetailElementMaster In buchung.Details
 						dt = TryCast(det, Datenmodel.Buchen.PSRahmenDetail)
 						'die erste PSRahmenSpritzung steht für alle
-						If Not dt Is Nothing Then
+						If Not dt Is Nothing AndAlso Not dt.geloescht Then
 							If dt.Duesen <> Guid.Empty Then
 								Dim duese As Datenmodel.GrundDaten.SpritzDuesen.SpritzDuese = cb.Maschine.DuesenListe.FirstOrDefault(Function(D) D.Id = dt.Duesen)
 								If Not duese Is Nothing Then
@@ -88,7 +88,7 @@ Public Class AuftragsBlatt
 		Dim mengeLetzte As Double
 		For Each det As Datenmodel.Buchen.BuchungsDetailElementMaster In buchung.Details
 			If Not det.geloescht Then anzDetail += 1
-			If det.Bereich = Datenmodel.Buchen.BuchungsBereich.PSRahmen Then
+			If det.Bereich = Datenmodel.Buchen.BuchungsBereich.PSRahmen AndAlso Not det.geloescht Then
 				mengeRahmen = det.Menge
 			End If
 		Next

@@ -49,6 +49,41 @@ Public Class AuftragsBlattTests
     End Sub
 
     ''' <summary>
+    ''' Deleted spray liquid details, one before and one after the valid 300 l/ha, give neither the
+    ''' nozzle nor the tank split.
+    ''' </summary>
+    <Fact>
+    Public Sub SpritzauftragUebergehtGeloeschteBruehmengen()
+        Dim spritze As New GrundDaten.Maschinen.Maschine(Nothing) With {
+            .Name = "Feldspritze 24 m", .MaschinenTyp = New Stammdaten.StammdatenMaster.StammdatenElement(6, "Spritze"), .Behaelterinhalt = 1000,
+            .DuesenListe = New ObjectModel.ObservableCollection(Of GrundDaten.SpritzDuesen.SpritzDuese)}
+        Dim alt As New GrundDaten.SpritzDuesen.SpritzDuese(Nothing) With {.Id = Guid.NewGuid, .Fabrikat = "Alt", .NennWeite = "05"}
+        Dim neu As New GrundDaten.SpritzDuesen.SpritzDuese(Nothing) With {.Id = Guid.NewGuid, .Fabrikat = "Neu", .NennWeite = "025"}
+        spritze.DuesenListe.Add(alt)
+        spritze.DuesenListe.Add(neu)
+        Dim kombi As New GrundDaten.MaschinenKombinationen.MaschinenKombi(Nothing) With {.Name = "Spritzen"}
+        kombi.MaschinenEinsatzListe.Add(New GrundDaten.MaschinenEinsaetze.MaschinenEinsatz(Nothing) With {.Maschine = spritze, .Kombination = kombi})
+        Dim buchung As New Sammelbuchung(Nothing, BuchungsBereich.Pflanzenschutz) With {
+            .Mitarbeiter = New GrundDaten.Mitarbeitende.Mitarbeiter(Nothing) With {.Name = "Bauer"},
+            .Taetigkeit = New GrundDaten.Arbeitsgaenge.Arbeitsgang(Nothing) With {.Name = "Pflanzenschutz", .Bereich = "P"},
+            .MaschinenKombi = kombi, .Status = BuchungsStatus.Auftrag}
+        buchung.Zuordnungen.Add(New BuchungsZuordnung(Nothing) With {.Schlag = NeuerSchlag(NeuerBetrieb("Hofmann"), "Breite", 2024, 11.5, NeueKultur("Winterweizen", "A")),
+            .Datum = #4/22/2024#, .Sammelbuchung = buchung, .Reihung = 1})
+        Dim bruehe As New Betriebsmittel.BetriebsmittelElementMaster With {.Name = "Spritzbrühe", .DosierEH = Einheit(1)}
+        buchung.Details.Add(New PSRahmenDetail(Nothing) With {.Mittel = bruehe, .Menge = 500, .Duesen = alt.Id.Value, .geloescht = True})
+        buchung.Details.Add(New PSRahmenDetail(Nothing) With {.Mittel = bruehe, .Menge = 300, .Duesen = neu.Id.Value})
+        buchung.Details.Add(New PSRahmenDetail(Nothing) With {.Mittel = bruehe, .Menge = 500, .Duesen = alt.Id.Value, .geloescht = True})
+        buchung.Details.Add(New PsDetail(Nothing) With {.Mittel = New Betriebsmittel.PsMittel(Nothing) With {.Name = "Fungizid X", .DosierEH = Einheit(1)}, .Menge = 2})
+
+        Dim text = PdfLesen.Seiten(New ProFluraPrint.AuftragsBlatt("Arbeitsauftrag.pdf").create(buchung))(0)
+
+        Assert.Contains("Neu 025", text)
+        Assert.DoesNotContain("Alt 05", text)
+        Assert.Contains("3 x volle Spritze", text)           ' 300 l/ha × 11.5 ha = 3450 l, not 500 l/ha
+        Assert.Contains("Fungizid X 2 l/ha 6,667 l 3 l 23 l", text)
+    End Sub
+
+    ''' <summary>
     ''' A spraying order without a machine combination prints the products without tank columns.
     ''' </summary>
     <Fact>
