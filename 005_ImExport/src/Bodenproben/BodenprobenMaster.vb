@@ -269,7 +269,7 @@ Namespace Bodenproben
             If Me.SpalteK2OGehalt > -1 Then
                 PR.K2OGehalt = CDbl(Values(SpalteK2OGehalt))
             ElseIf Me.SpalteKGehalt > -1 Then
-                PR.K2OGehalt = CDbl(Values(SpalteKGehalt)) / 0.8302
+                PR.KGehalt = CDbl(Values(SpalteKGehalt))
             End If
             If Me.SpalteKKlasse > -1 Then
                 PR.KKlasse = DModell.Stammdaten.KKlasse.GetElement(Values(SpalteKKlasse))
